@@ -1,0 +1,141 @@
+Public Module General
+    '***************************************************************
+    '*      Naam           : General                                 *
+    '*          Gemaakt op     : 26 Juni 2000                        *
+    '***************************************************************
+    '*          Doel           : Algemene functies                  *
+    '***************************************************************
+
+    Public gbInsertPictureError As Boolean = False
+    Dim lsError As String
+    Dim lsTemp As String
+
+    ''' <summary>
+    ''' Trims the path and ensures it ends in a backslash, e.g. " C:\Data " gives "C:\Data\". Blank
+    ''' input returns "".
+    ''' </summary>
+    Public Function ProperPath(ByVal Path As String) As String
+
+        Dim lsTemp As String
+
+        lsTemp = Trim(Path)
+
+        On Error Resume Next
+
+        If lsTemp <> "" Then
+
+            Replace(lsTemp, "\\", "\", 2, -1, CompareMethod.Text)
+
+            If Right(lsTemp, 1) <> "\" Then lsTemp = lsTemp & "\"
+
+
+        End If
+
+        On Error GoTo 0
+
+        ProperPath = lsTemp
+
+    End Function
+    ''' <summary>
+    ''' Returns item liField (counting from 1) of bar-separated text, trimmed, e.g. GetField("a |
+    ''' b|c", "2") gives "b". A number below 1 or beyond the last item returns "".
+    ''' </summary>
+    Public Function GetField(ByVal lsTemp As String, ByVal liField As String) As String
+
+        Dim w As Short
+        Dim lsFase As String
+        Dim liCounter As Integer
+        Dim lsTemp1 As String
+
+        lsTemp = Trim(lsTemp)
+        liCounter = 0
+        lsTemp1 = ""
+
+        Do
+            w = InStr(lsTemp, "|")
+            liCounter = liCounter + 1
+            If w > 0 Then
+                lsFase = Mid(lsTemp, 1, w - 1)
+                lsTemp = Mid(lsTemp, w + 1)
+            Else
+                lsFase = Trim(lsTemp)
+                lsTemp = ""
+            End If
+            If liCounter = liField Then
+                lsTemp1 = Trim(lsFase)
+
+                Exit Do
+
+            ElseIf Trim(lsTemp) = "" Then
+
+                Exit Do
+
+            End If
+
+        Loop
+
+        GetField = lsTemp1
+
+    End Function
+    ''' <summary>
+    ''' Splits at the first "/" only: "A / B/C" gives "A" and "B/C". Without a slash the whole text
+    ''' goes untrimmed into lsNiveau1 and lsNiveau2 stays "".
+    ''' </summary>
+    Public Sub BepaalNiveauRuimteNaam(ByRef lsNiveau1 As Object, ByRef lsNiveau2 As Object, ByRef lsWerk As Object)
+
+        Dim w As Short
+
+        lsNiveau1 = ""
+        lsNiveau2 = ""
+
+        w = InStr(lsWerk, "/")
+
+        If w > 0 Then
+            lsNiveau1 = Trim(Mid(lsWerk, 1, w - 1))
+            lsNiveau2 = Trim(Mid(lsWerk, w + 1))
+
+        Else
+            lsNiveau1 = lsWerk
+
+        End If
+
+    End Sub
+    Public Sub KiesDirectory(ByRef lsCaption As String, ByRef lsTekstLabel As String, ByRef lsBasisDir As String, ByRef lsBasisNaam As String, ByRef lsResultaat As String)
+
+        ''*****************************************************************
+        'Doel : Het kiezen van de dir
+        'Input   lsCaption - Tekst op de gecommuniceert wordt  (in de titel)
+        '        lsTekstLabel  - Tekst die boven de listview wordt geplaatst
+        '        lsBasisDir - De uitgangsdirectory
+        '        lsbasisnaam - De Naam van de basis directory
+        ''     lsResultaat = de directory die is gekozen
+
+        On Error Resume Next
+        ' The base name "xxxxx" marks the base as not clickable and is then cleared.
+        If lsBasisNaam = "xxxxx" Then
+            NietAanklikbaar = True
+            lsBasisNaam = ""
+        Else
+            NietAanklikbaar = False
+        End If
+        ' Lets pending window messages run before gsSelectedDir is read.
+        System.Windows.Forms.Application.DoEvents()
+        lsResultaat = gsSelectedDir
+
+    End Sub
+
+    ''' <summary>
+    ''' Lower-cases the first character of the trimmed text, e.g. " Kamer " gives "kamer". TEKST is
+    ''' ByRef, so the caller's variable changes too.
+    ''' </summary>
+    Public Function LinksKlein(ByRef TEKST As String) As String
+
+        If TEKST <> "" Then
+            TEKST = LCase(Left(Trim(TEKST), 1)) + Mid(Trim(TEKST), 2)
+        End If
+
+        LinksKlein = TEKST
+
+    End Function
+
+End Module

@@ -1,0 +1,25 @@
+Module MailMessageExtension
+
+    <System.Runtime.CompilerServices.Extension()> _
+    Sub Save(ByVal msg As System.Net.Mail.MailMessage, ByVal FileName As String)
+
+        ' Created only to reach the assembly holding the non-public MailWriter type.
+        Dim assembly = New System.Net.Mail.SmtpClient().GetType().Assembly
+        Dim t As System.Type = assembly.GetType("System.Net.Mail.MailWriter")
+
+
+        ' FileMode.Create overwrites an existing file.
+        Using fs = New System.IO.FileStream(FileName, System.IO.FileMode.Create)
+            Dim ctor = t.GetConstructor(System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic, Nothing, New System.Type() {GetType(System.IO.Stream)}, Nothing)
+            Dim writer = ctor.Invoke(New Object() {fs})
+            Dim m = New System.Net.Mail.MailMessage().GetType().GetMethod("Send", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic)
+            m.Invoke(msg, System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic, Nothing, New Object() {writer, True, True}, Nothing)
+            Dim closeMethod = writer.[GetType]().GetMethod("Close", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic)
+            ' Close the writer before the Using disposes the stream, so its remaining output
+            ' reaches the file.
+            closeMethod.Invoke(writer, System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic, Nothing, New Object(-1) {}, Nothing)
+        End Using
+    End Sub
+
+
+End Module

@@ -1,0 +1,25 @@
+Imports System.Security.Cryptography
+Imports RALVORIA.AsbestProjectenDB
+
+Partial Public Class Configuratie
+    Inherits System.Windows.Forms.Form
+
+    Private fileOpened As Boolean = False
+
+    ''' <summary>
+    ''' The control fields stay Nothing until InitializeComponent runs, so nothing may use them
+    ''' before this call.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    ''' <summary>
+    ''' The base Form releases its child controls only when disposing is True; from a finalizer it
+    ''' is False.
+    ''' </summary>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        MyBase.Dispose(disposing)
+    End Sub
+
+End Class

@@ -1,0 +1,54 @@
+Partial Class Hoofdmenu
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents tabpageProjectenActief As System.Windows.Forms.TabPage
+    Friend WithEvents tabpageProjectenArchief As System.Windows.Forms.TabPage
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents mnBestand As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnExport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents btnOpenen As System.Windows.Forms.Button
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents ProjectenBindingSource As System.Windows.Forms.BindingSource
+    Friend WithEvents grdvInventarisaties As System.Windows.Forms.DataGridView
+    Friend WithEvents mnExportTaldato As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnNieuw As System.Windows.Forms.Button
+    Friend WithEvents mnProject As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnProjectOpenen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnProjectNieuw As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnProjectVerwijderen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ConfiguratieToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnConfigConfiguratie As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnFileClose As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnProjectDeArchiveren As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tstrpMnProjectToevoegen As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tstrpMnProjectVerwijderen As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tstrpMnProjectOpenen As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tstrpMnConfiguration As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tstrpProjectArchiveren As System.Windows.Forms.ToolStripButton
+    Friend WithEvents LicentieToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents InformatieToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents grdvInventarisatiesArchief As System.Windows.Forms.DataGridView
+    Friend WithEvents mnFileOverzichtControleren As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SORTLST As System.Windows.Forms.ListBox
+    Friend WithEvents mnProjectOpenProjectfolder As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnLAVSConfiguratie As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnAPEXReceiveDataAndImport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents lblTestSize As System.Windows.Forms.Label
+    Friend WithEvents tstrpSearchrecord As System.Windows.Forms.ToolStripButton
+    Friend WithEvents chkDoNotReactWhenSearch As CheckBox
+    Friend WithEvents chkTimerRefreshWait As CheckBox
+    Friend WithEvents mnProjectToonDetails As ToolStripMenuItem
+    Friend WithEvents mnProjectmapVerplaatsen As ToolStripMenuItem
+    Friend WithEvents FolderBrowserDialog1 As FolderBrowserDialog
+    Friend WithEvents mnBlootstelling As ToolStripMenuItem
+    Friend WithEvents mnBlootstellingOverzichtAanmaken As ToolStripMenuItem
+    Friend WithEvents mnProjectToevoegenBlootstellingDatabase As ToolStripMenuItem
+    Friend WithEvents ToolStripStatusLabel1 As ToolStripStatusLabel
+    Friend WithEvents mnBlootstellingHerberekenen As ToolStripMenuItem
+    Friend WithEvents LoadFromDBToolStripMenuItem As ToolStripMenuItem
+End Class

@@ -1,0 +1,51 @@
+Partial Class Rapportage
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtAanvullendLuchtonderzoek As System.Windows.Forms.TextBox
+    Friend WithEvents btnStandaardtekstenAdviesLangereTermijn As System.Windows.Forms.Button
+    Friend WithEvents btnStandaardtekstenAdviesKorteTermijn As System.Windows.Forms.Button
+    Friend WithEvents btnStandaardtekstenGevaarlijkeSituaties As System.Windows.Forms.Button
+    Friend WithEvents btnStandaardtekstenAanvullendLuchtonderzoek As System.Windows.Forms.Button
+    Friend WithEvents lblAdviesLangereTermijn As System.Windows.Forms.Label
+    Friend WithEvents txtAdviesLangereTermijn As System.Windows.Forms.TextBox
+    Friend WithEvents lblAdviesKorteTermijn As System.Windows.Forms.Label
+    Friend WithEvents txtAdviesKorteTermijn As System.Windows.Forms.TextBox
+    Friend WithEvents lblGevaarlijkeSituaties2 As System.Windows.Forms.Label
+    Friend WithEvents pnlGevaarlijkeSituaties As System.Windows.Forms.Panel
+    Friend WithEvents optGevaarlijkeSituatiesJa As System.Windows.Forms.RadioButton
+    Friend WithEvents optGevaarlijkeSituatiesNee As System.Windows.Forms.RadioButton
+    Friend WithEvents lblGevaarlijkeSituaties As System.Windows.Forms.Label
+    Friend WithEvents txtGevaarlijkeSituaties As System.Windows.Forms.TextBox
+    Friend WithEvents tabpageUitsluitingenEnBeperkingen As System.Windows.Forms.TabPage
+    Friend WithEvents lstBeperkingenSepShadow As ListBox
+    Friend WithEvents btnBeperkingenSepEdit As Button
+    Friend WithEvents lstBeperkingenSep As ListBox
+    Friend WithEvents lblBeperkingenSep As Label
+    Friend WithEvents tabEigenFormulieren As TabControl
+    Friend WithEvents tabpageEigenformulier As TabPage
+    Friend WithEvents lstFormulierSchaduw As ListBox
+    Friend WithEvents lblFormulier As Label
+    Friend WithEvents btnStandaardtekstenAanvullendOnderzoek As Button
+    Friend WithEvents lblAanvullendOnderzoek As Label
+    Friend WithEvents txtAanvullendOnderzoek As TextBox
+    Friend WithEvents pnlAanvullendOnderzoek As Panel
+    Friend WithEvents optAanvullendOnderzoekJa As RadioButton
+    Friend WithEvents optAanvullendOnderzoekNee As RadioButton
+    Friend WithEvents lblAanvullendOnderzoek2 As Label
+    Friend WithEvents lstFormulier As ListView
+    Friend WithEvents cmbProjectZolder As ComboBox
+    Friend WithEvents lblZolder As Label
+    Friend WithEvents lblBouwlagen As Label
+    Friend WithEvents txtBouwlagen As TextBox
+    Friend WithEvents lblProjectFunctie As Label
+    Friend WithEvents txtProjectFunctie As TextBox
+    Friend WithEvents cmbProjectKelder As ComboBox
+    Friend WithEvents lblProjectKelder As Label
+    Friend WithEvents cmbProjectTechnischeRuimte As ComboBox
+    Friend WithEvents lblProjectTechnischeRuimte As Label
+    Friend WithEvents lblBouwjaar As Label
+    Friend WithEvents txtBouwjaar As TextBox
+    Friend WithEvents cmbRapportStatus As ComboBox
+    Friend WithEvents lblRapportStatus As Label
+    Friend WithEvents lblRapportVersienummer As Label
+End Class

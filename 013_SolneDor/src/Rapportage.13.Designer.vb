@@ -1,0 +1,49 @@
+Partial Class Rapportage
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnOpdrachtenEnResultatenVoegHandmatigIDToe As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnOpdrachtenEnResultatenVerwijderOpdracht As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnLAVSMain As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnLAVSExport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnLAVSSluiten As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnLAVSAccepteren As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnSituatieschetsPDFShow As System.Windows.Forms.Button
+    Friend WithEvents btnKadasterkaartPDFShow As System.Windows.Forms.Button
+    Friend WithEvents btnSMARTBijlagePDFShow As System.Windows.Forms.Button
+    Friend WithEvents lblComplexcode As System.Windows.Forms.Label
+    Friend WithEvents txtComplexcode As System.Windows.Forms.TextBox
+    Friend WithEvents lblOpdrachtgeverEmail As System.Windows.Forms.Label
+    Friend WithEvents lblEigenaarEmail As System.Windows.Forms.Label
+    Friend WithEvents mnValideerInvoerConformShowHideRapportage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents txtRisicoklasseSmartDocument As TextBox
+    Friend WithEvents lblRisicoklasseSmartDocument As Label
+    Friend WithEvents btnBeantwoordAlleVragenMetDefaultAntwoord As Button
+    Friend WithEvents btnStandaardTekstenOmschrijvingOpdracht As Button
+    Friend WithEvents mnExportAPEX As ToolStripMenuItem
+    Friend WithEvents pnlRisicoklasseBinnenBuitensanering As Panel
+    Friend WithEvents optRisicoBuitensanering As RadioButton
+    Friend WithEvents optRisicoBinnensanering As RadioButton
+    Friend WithEvents btnStandaardTekstenMogelijkAanwezigeToepassingen As Button
+    Friend WithEvents tabpageLAVSKoppeling As TabPage
+    Friend WithEvents lstLAVSCommunicatieSchaduw As System.Windows.Forms.ListBox
+    Friend WithEvents lstLAVSCommunicatie As System.Windows.Forms.ListView
+    Friend WithEvents lblLAVSCommunicatie As System.Windows.Forms.Label
+    Friend WithEvents lblLAVSStatusWaarde As System.Windows.Forms.Label
+    Friend WithEvents lblLAVSStatus As System.Windows.Forms.Label
+    Friend WithEvents lblLAVSZaaknummer As System.Windows.Forms.Label
+    Friend WithEvents txtLAVSZaaknummerProject As System.Windows.Forms.TextBox
+    Friend WithEvents btnLAVSToonRapport As System.Windows.Forms.Button
+    Friend WithEvents btnLAVSSelectRapport As System.Windows.Forms.Button
+    Friend WithEvents txtLAVSRapportdocument As System.Windows.Forms.TextBox
+    Friend WithEvents lblLAVSRapportdocument As System.Windows.Forms.Label
+    Friend WithEvents btnLAVSCommunicatieBekijken As System.Windows.Forms.Button
+    Friend WithEvents btnLAVSCommunicatieVerwijder As System.Windows.Forms.Button
+    Friend WithEvents cmbBronHoevNumEenheid As System.Windows.Forms.ComboBox
+    Friend WithEvents txtBronHoevNumHoeveelheid As System.Windows.Forms.TextBox
+    Friend WithEvents lblBronHoev1 As System.Windows.Forms.Label
+    Friend WithEvents lblBronHoev As System.Windows.Forms.Label
+    Friend WithEvents txtBronHoevNumAantal As System.Windows.Forms.TextBox
+    Friend WithEvents lblMonsterRedenNietBemonsterd As System.Windows.Forms.Label
+    Friend WithEvents lblHoogteGridBasis As System.Windows.Forms.Label
+    Friend WithEvents lblBronTypeAsbest As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,54 @@
+Partial Class Rapportage
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents cmbBronTypeAsbest As System.Windows.Forms.ComboBox
+    Friend WithEvents btnLAVSCommunicatieStatus As System.Windows.Forms.Button
+    Friend WithEvents lblBronHoevOudeWaarde As System.Windows.Forms.Label
+    Friend WithEvents lblOpdrachtDestructiefWerkToegestaan As System.Windows.Forms.Label
+    Friend WithEvents pnlOpdrachtDestructiefWerkToegestaan As System.Windows.Forms.Panel
+    Friend WithEvents optOpdrachtDestructiefWerkToegestaanJa As System.Windows.Forms.RadioButton
+    Friend WithEvents optOpdrachtDestructiefWerkToegestaanNee As System.Windows.Forms.RadioButton
+    Friend WithEvents txtDestructiefWerkUitgevoerd As System.Windows.Forms.TextBox
+    Friend WithEvents lblDestructiefWerkUitgevoerd As System.Windows.Forms.Label
+    Friend WithEvents lblDestructiefWerkUitgevoerd1 As System.Windows.Forms.Label
+    Friend WithEvents pnlDestructiefWerkUitgevoerd As System.Windows.Forms.Panel
+    Friend WithEvents optDestructiefWerkUitgevoerdJa As System.Windows.Forms.RadioButton
+    Friend WithEvents optDestructiefWerkUitgevoerdNee As System.Windows.Forms.RadioButton
+    Friend WithEvents btnStandaardtekstenDestructiefWerkUitgevoerdAlgemeen As System.Windows.Forms.Button
+    Friend WithEvents lblFactuurReferentie As System.Windows.Forms.Label
+    Friend WithEvents lblFactuurVervaldatum As System.Windows.Forms.Label
+    Friend WithEvents txtFactuurReferentie As System.Windows.Forms.TextBox
+    Friend WithEvents dtpFactuurVervaldatum As System.Windows.Forms.DateTimePicker
+    Friend WithEvents lstFactuurPrijzen As System.Windows.Forms.ListBox
+    Friend WithEvents lstFactuurPrijzenShadow As System.Windows.Forms.ListBox
+    Friend WithEvents cmbTweedeLezer As System.Windows.Forms.ComboBox
+    Friend WithEvents lblTweedeLezer As System.Windows.Forms.Label
+    Friend WithEvents lblToplaagInspectie As System.Windows.Forms.Label
+    Friend WithEvents pnlToplaagInspectie As System.Windows.Forms.Panel
+    Friend WithEvents optToplaagInspectieJa As System.Windows.Forms.RadioButton
+    Friend WithEvents optToplaagInspectieNee As System.Windows.Forms.RadioButton
+    Friend WithEvents lblPotentieelRisicovolMaatregelen As System.Windows.Forms.Label
+    Friend WithEvents lstPotentieelRisicovolMaatregelen As System.Windows.Forms.ListBox
+    Friend WithEvents pnlPotentieelRisicovol As System.Windows.Forms.Panel
+    Friend WithEvents optPotentieelRisicovolJa As System.Windows.Forms.RadioButton
+    Friend WithEvents optPotentieelRisicovolNee As System.Windows.Forms.RadioButton
+    Friend WithEvents lblPotentieelRisicovol As System.Windows.Forms.Label
+    Friend WithEvents txtDoelvanhetOnderzoek As System.Windows.Forms.TextBox
+    Friend WithEvents lstDoelvanhetOnderzoek As System.Windows.Forms.ListBox
+    Friend WithEvents lblDoelvanhetOnderzoek As System.Windows.Forms.Label
+    Friend WithEvents lblKeramischWol As System.Windows.Forms.Label
+    Friend WithEvents txtKeramischWol As System.Windows.Forms.TextBox
+    Friend WithEvents tabpageDigInformatiedragers As System.Windows.Forms.TabPage
+    Friend WithEvents tabpageValidatiemetingen As System.Windows.Forms.TabPage
+    Friend WithEvents btnDigInformatiedragers As System.Windows.Forms.Button
+    Friend WithEvents lstDigInformatiedragers As System.Windows.Forms.ListBox
+    Friend WithEvents lblDigInformatiedragers As System.Windows.Forms.Label
+    Friend WithEvents btnValidatiemetingen As System.Windows.Forms.Button
+    Friend WithEvents lstValidatieMetingen As System.Windows.Forms.ListBox
+    Friend WithEvents lblValidatieMetingen As System.Windows.Forms.Label
+    Friend WithEvents lstDigInformatiedragersSchaduw As System.Windows.Forms.ListBox
+    Friend WithEvents lstValidatieMetingenSchaduw As System.Windows.Forms.ListBox
+    Friend WithEvents cmbBronVerdieping As Label
+    Friend WithEvents lblBronVerdieping As Label
+    Friend WithEvents cmbRuimteVerdieping As Label
+End Class

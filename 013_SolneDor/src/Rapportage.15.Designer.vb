@@ -1,0 +1,55 @@
+Partial Class Rapportage
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lblRuimteVerdieping As Label
+    Friend WithEvents mnExportAPEXExport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnExportAPEXExportSent As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents txtRuimteBarcode As System.Windows.Forms.Label
+    Friend WithEvents lblRuimteBarcode As System.Windows.Forms.Label
+    Friend WithEvents txtBronHoeveelheid As System.Windows.Forms.Label
+    Friend WithEvents lblBronHoeveelheid As System.Windows.Forms.Label
+    Friend WithEvents ExporteerFotosToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnStandaardtekstenConclusionSummary As System.Windows.Forms.Button
+    Friend WithEvents txtConclusionSummary As System.Windows.Forms.TextBox
+    Friend WithEvents lblConclusionSummary As System.Windows.Forms.Label
+    Friend WithEvents pnlOpnemenLAVSExport As System.Windows.Forms.Panel
+    Friend WithEvents optOpnemenLAVSExportJa As System.Windows.Forms.RadioButton
+    Friend WithEvents optOpnemenLAVSExportNee As System.Windows.Forms.RadioButton
+    Friend WithEvents lblOpnemenLAVSExport As System.Windows.Forms.Label
+    Friend WithEvents ToolStrip2 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripButton1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton2 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripButton3 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton5 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton4 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripComboBox1 As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents ToolStripLabel2 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents txtInspectieUitgevoerdDoor As System.Windows.Forms.TextBox
+    Friend WithEvents txtNumberAddition As System.Windows.Forms.TextBox
+    Friend WithEvents lblNumberAddition As System.Windows.Forms.Label
+    Friend WithEvents txtNumberLetter As System.Windows.Forms.TextBox
+    Friend WithEvents lblNumberLetter As System.Windows.Forms.Label
+    Friend WithEvents txtNumber As System.Windows.Forms.TextBox
+    Friend WithEvents lblNumber As System.Windows.Forms.Label
+    Friend WithEvents TabControl2 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents tabVeldwerk As System.Windows.Forms.TabControl
+    Friend WithEvents tabpageVeldwerk As System.Windows.Forms.TabPage
+    Friend WithEvents btnStandaardTekstenArboMiddelenVoldoenToel As System.Windows.Forms.Button
+    Friend WithEvents txtArboMiddelenVoldoenToel As System.Windows.Forms.TextBox
+    Friend WithEvents lblArboMiddelenVoldoen As System.Windows.Forms.Label
+    Friend WithEvents lblArboMiddelenVoldoenToel As System.Windows.Forms.Label
+    Friend WithEvents pnlArboMiddelenVoldoen As System.Windows.Forms.Panel
+    Friend WithEvents optArboMiddelenVoldoenNee As System.Windows.Forms.RadioButton
+    Friend WithEvents optArboMiddelenVoldoenJa As System.Windows.Forms.RadioButton
+    Friend WithEvents btnStandaardTekstenWerkplanVoldoetToel As System.Windows.Forms.Button
+    Friend WithEvents txtWerkplanVoldoetToel As System.Windows.Forms.TextBox
+    Friend WithEvents lblWerkplanVoldoet As System.Windows.Forms.Label
+    Friend WithEvents lblWerkplanVoldoetToel As System.Windows.Forms.Label
+    Friend WithEvents pnlWerkplanVoldoet As System.Windows.Forms.Panel
+    Friend WithEvents optWerkplanVoldoetNee As System.Windows.Forms.RadioButton
+    Friend WithEvents optWerkplanVoldoetJa As System.Windows.Forms.RadioButton
+End Class

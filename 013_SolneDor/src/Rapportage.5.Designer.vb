@@ -1,0 +1,51 @@
+Partial Class Rapportage
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents STARTDATETXT As System.Windows.Forms.TextBox
+    Friend WithEvents lblOrdernummer As System.Windows.Forms.Label
+    Friend WithEvents txtOrdernummer As System.Windows.Forms.TextBox
+    Friend WithEvents lblOppervlakteBebouwd2 As System.Windows.Forms.Label
+    Friend WithEvents lblOppervlakteBebouwd As System.Windows.Forms.Label
+    Friend WithEvents txtOppervlakteBebouwd As System.Windows.Forms.TextBox
+    Friend WithEvents lblOppervlakteLocatie2 As System.Windows.Forms.Label
+    Friend WithEvents lblOppervlakteLocatie As System.Windows.Forms.Label
+    Friend WithEvents txtOppervlakteLocatie As System.Windows.Forms.TextBox
+    Friend WithEvents lblCoord3 As System.Windows.Forms.Label
+    Friend WithEvents txtCoordY As System.Windows.Forms.TextBox
+    Friend WithEvents lblCoord2 As System.Windows.Forms.Label
+    Friend WithEvents lblCoord1 As System.Windows.Forms.Label
+    Friend WithEvents txtCoordX As System.Windows.Forms.TextBox
+    Friend WithEvents lblGemeentenaam As System.Windows.Forms.Label
+    Friend WithEvents txtGemeente As System.Windows.Forms.TextBox
+    Friend WithEvents txtOpdrachtgeverKlantnummer As System.Windows.Forms.TextBox
+    Friend WithEvents lblOpdrachtgeverKlantnummer As System.Windows.Forms.Label
+    Friend WithEvents Panel8 As System.Windows.Forms.Panel
+    Friend WithEvents btnFactuurPrijzenCalculate As System.Windows.Forms.Button
+    Friend WithEvents btnFactuurPrijzenDelete As System.Windows.Forms.Button
+    Friend WithEvents btnFactuurPrijzenAdd As System.Windows.Forms.Button
+    Friend WithEvents lblFactuurPrijzen As System.Windows.Forms.Label
+    Friend WithEvents lblFactuurInclBTW As System.Windows.Forms.Label
+    Friend WithEvents txtFactuurTotaalPrijsIncl As System.Windows.Forms.TextBox
+    Friend WithEvents lblFactuurBTW As System.Windows.Forms.Label
+    Friend WithEvents txtFactuurBTW As System.Windows.Forms.TextBox
+    Friend WithEvents lblFactuurDebiteurnummer As System.Windows.Forms.Label
+    Friend WithEvents txtFactuurDebiteurnummer As System.Windows.Forms.TextBox
+    Friend WithEvents lblFactuurNummer As System.Windows.Forms.Label
+    Friend WithEvents txtFactuurNummer As System.Windows.Forms.TextBox
+    Friend WithEvents lblFactuurKop2 As System.Windows.Forms.Label
+    Friend WithEvents lblLijnFactuurFactuur As System.Windows.Forms.Label
+    Friend WithEvents Label64 As System.Windows.Forms.Label
+    Friend WithEvents lblLijnFactuurAdressering As System.Windows.Forms.Label
+    Friend WithEvents lblFactuurAdres As System.Windows.Forms.Label
+    Friend WithEvents txtFactuurAdres As System.Windows.Forms.TextBox
+    Friend WithEvents txtFactuurContactpersoonAchternaam As System.Windows.Forms.TextBox
+    Friend WithEvents txtFactuurContactpersoonVoorletters As System.Windows.Forms.TextBox
+    Friend WithEvents txtFactuurPostcodePlaats As System.Windows.Forms.TextBox
+    Friend WithEvents lblFactuurPostcodePlaats As System.Windows.Forms.Label
+    Friend WithEvents lblFactuurContactpersoon As System.Windows.Forms.Label
+    Friend WithEvents txtFactuurContactpersoonTitel As System.Windows.Forms.TextBox
+    Friend WithEvents btnKISFactuur As System.Windows.Forms.Button
+    Friend WithEvents lblFactuurNaam As System.Windows.Forms.Label
+    Friend WithEvents txtFactuurNaam As System.Windows.Forms.TextBox
+    Friend WithEvents lblFactuurTotaalPrijsExcl As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,55 @@
+Partial Class Rapportage
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtFactuurTotaalPrijsExcl As System.Windows.Forms.TextBox
+    Friend WithEvents chkBTWVerlegd As System.Windows.Forms.CheckBox
+    Friend WithEvents tabpageGebruik As System.Windows.Forms.TabPage
+    Friend WithEvents btnStandaardTekstenToekomstiggebruik As System.Windows.Forms.Button
+    Friend WithEvents btnStandaardTekstenBouwgeschiedenis As System.Windows.Forms.Button
+    Friend WithEvents btnStandaardTekstenLocatieomschrijving As System.Windows.Forms.Button
+    Friend WithEvents pnlRecentesanering As System.Windows.Forms.Panel
+    Friend WithEvents optRecenteSaneringJa As System.Windows.Forms.RadioButton
+    Friend WithEvents optRecenteSaneringNee As System.Windows.Forms.RadioButton
+    Friend WithEvents txtRecenteSanering As System.Windows.Forms.TextBox
+    Friend WithEvents lblRecentesanering As System.Windows.Forms.Label
+    Friend WithEvents txtToekomstigGebruik As System.Windows.Forms.TextBox
+    Friend WithEvents lblToekomstigGebruik As System.Windows.Forms.Label
+    Friend WithEvents lblDirectievoerder As System.Windows.Forms.Label
+    Friend WithEvents txtDirectievoerder As System.Windows.Forms.TextBox
+    Friend WithEvents lblAsbestinventarisatieDerdepartijAscertcode As System.Windows.Forms.Label
+    Friend WithEvents txtAsbestinventarisatieDerdepartijAscertcode As System.Windows.Forms.TextBox
+    Friend WithEvents lblAsbestinventarisatieDerdepartij As System.Windows.Forms.Label
+    Friend WithEvents txtAsbestinventarisatieDerdepartij As System.Windows.Forms.TextBox
+    Friend WithEvents lblVrijgavelabo As System.Windows.Forms.Label
+    Friend WithEvents txtVrijgavelabo As System.Windows.Forms.TextBox
+    Friend WithEvents lblAsbestverwijderingsbedrijf As System.Windows.Forms.Label
+    Friend WithEvents txtAsbestverwijderingsbedrijf As System.Windows.Forms.TextBox
+    Friend WithEvents lblProjectbegeleiding As System.Windows.Forms.Label
+    Friend WithEvents txtProjectbegeleiding As System.Windows.Forms.TextBox
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents lblLijnGegevensDerdePartij As System.Windows.Forms.Label
+    Friend WithEvents TextBox9 As System.Windows.Forms.TextBox
+    Friend WithEvents ListBox4 As System.Windows.Forms.ListBox
+    Friend WithEvents Label123 As System.Windows.Forms.Label
+    Friend WithEvents tabAlgemeensub As System.Windows.Forms.TabControl
+    Friend WithEvents tabpageAlgemeen1 As System.Windows.Forms.TabPage
+    Friend WithEvents tabpageAlgemeenGerichtop As System.Windows.Forms.TabPage
+    Friend WithEvents Label122 As System.Windows.Forms.Label
+    Friend WithEvents tabpageAlgemeenProjectfoto As System.Windows.Forms.TabPage
+    Friend WithEvents lstOverzichtItemsNiet As System.Windows.Forms.ListBox
+    Friend WithEvents lblOverzichtItemsNiet As System.Windows.Forms.Label
+    Friend WithEvents lstOverzichtItems As System.Windows.Forms.ListBox
+    Friend WithEvents lblOverzichtItems As System.Windows.Forms.Label
+    Friend WithEvents cmdOverzichtitemsNietDel As System.Windows.Forms.Button
+    Friend WithEvents cmdOverzichtitemsNietAdd As System.Windows.Forms.Button
+    Friend WithEvents cmdOverzichtitemsDel As System.Windows.Forms.Button
+    Friend WithEvents cmdOverzichtitemsAdd As System.Windows.Forms.Button
+    Friend WithEvents tabBijlagen As System.Windows.Forms.TabControl
+    Friend WithEvents tabpageSituatieschets As System.Windows.Forms.TabPage
+    Friend WithEvents tabpageKadastraleKaarten As System.Windows.Forms.TabPage
+    Friend WithEvents tabpageAnalyseresultatenBijlage As System.Windows.Forms.TabPage
+    Friend WithEvents tabpageSmartdocumenten As System.Windows.Forms.TabPage
+    Friend WithEvents lblAdviesTypeBOnderzoek2 As System.Windows.Forms.Label
+    Friend WithEvents lblAdviesType0Onderzoek2 As System.Windows.Forms.Label
+    Friend WithEvents lblStandaardConclusies As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,50 @@
+Partial Class Rapportage
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lstConclLoc As System.Windows.Forms.ListBox
+    Friend WithEvents btnHelpConclusieStandaard As System.Windows.Forms.Button
+    Friend WithEvents btnStandaardtekstenConclusieAanvullend As System.Windows.Forms.Button
+    Friend WithEvents lblAanvullendeConlcusiesEnAanbevelingen As System.Windows.Forms.Label
+    Friend WithEvents txtConclLoc As System.Windows.Forms.TextBox
+    Friend WithEvents btnStandaardtekstenBReden As System.Windows.Forms.Button
+    Friend WithEvents pnlAdviesTypeBOnderzoek As System.Windows.Forms.Panel
+    Friend WithEvents optBOnderzoekAdviesJa As System.Windows.Forms.RadioButton
+    Friend WithEvents optBOnderzoekAdviesNee As System.Windows.Forms.RadioButton
+    Friend WithEvents lblAdviesTypeBOnderzoek As System.Windows.Forms.Label
+    Friend WithEvents txtToelBonderzoek As System.Windows.Forms.TextBox
+    Friend WithEvents pnlAdviesType0Onderzoek As System.Windows.Forms.Panel
+    Friend WithEvents opt0OnderzoekAdviesJa As System.Windows.Forms.RadioButton
+    Friend WithEvents opt0OnderzoekAdviesNee As System.Windows.Forms.RadioButton
+    Friend WithEvents btnStandaardteksten0Reden As System.Windows.Forms.Button
+    Friend WithEvents btnStandaardtekstenMotiveringOnvolledig As System.Windows.Forms.Button
+    Friend WithEvents btnStandaardtekstenAfwijkingenenBijzonderheden As System.Windows.Forms.Button
+    Friend WithEvents txtRuimteAfmetingen As System.Windows.Forms.Label
+    Friend WithEvents cmbRuimteUitvoerendInspecteur As System.Windows.Forms.Label
+    Friend WithEvents txtRuimteDatumUitvoering As System.Windows.Forms.Label
+    Friend WithEvents txtRuimteOmschrijving As System.Windows.Forms.Label
+    Friend WithEvents txtRuimteNaam As System.Windows.Forms.Label
+    Friend WithEvents lblRuimteConclusieStandaard As System.Windows.Forms.Label
+    Friend WithEvents txtRuimteConclusieStandaard As System.Windows.Forms.ListBox
+    Friend WithEvents btnHelpRuimteConclusieStandaard As System.Windows.Forms.Button
+    Friend WithEvents btnStandaardtekstenRuimteConclusie As System.Windows.Forms.Button
+    Friend WithEvents lblRuimteConclusieTekst As System.Windows.Forms.Label
+    Friend WithEvents txtRuimteConclusieTekst As System.Windows.Forms.TextBox
+    Friend WithEvents lblMeerIndirectAsbestVermoed As System.Windows.Forms.Label
+    Friend WithEvents lblSaneringsUrgentie As System.Windows.Forms.Label
+    Friend WithEvents lblSaneringsUrgentieTekst As System.Windows.Forms.Label
+    Friend WithEvents txtSaneringsurgentieTekst As System.Windows.Forms.TextBox
+    Friend WithEvents cmbSaneringsurgentie As System.Windows.Forms.ComboBox
+    Friend WithEvents lblBronRisicoklasse As System.Windows.Forms.Label
+    Friend WithEvents pnlAsbestVermoedBevestigd As System.Windows.Forms.Panel
+    Friend WithEvents optAsbestVermoedBevestigdJa As System.Windows.Forms.RadioButton
+    Friend WithEvents optAsbestVermoedBevestigdNee As System.Windows.Forms.RadioButton
+    Friend WithEvents pnlOnvoorzien As System.Windows.Forms.Panel
+    Friend WithEvents optOnvoorzienJa As System.Windows.Forms.RadioButton
+    Friend WithEvents optOnvoorzienNee As System.Windows.Forms.RadioButton
+    Friend WithEvents txtBronOmschrijving As System.Windows.Forms.Label
+    Friend WithEvents txtBronNaam As System.Windows.Forms.Label
+    Friend WithEvents lblAsbestVermoedBevestigd As System.Windows.Forms.Label
+    Friend WithEvents lblOnvoorzien As System.Windows.Forms.Label
+    Friend WithEvents cmbBronSoortAsbest As System.Windows.Forms.Label
+    Friend WithEvents cmbBronUitvoerendInspecteur As System.Windows.Forms.Label
+End Class

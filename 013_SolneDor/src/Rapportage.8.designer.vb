@@ -1,0 +1,53 @@
+Partial Class Rapportage
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtBronUitvoering As System.Windows.Forms.Label
+    Friend WithEvents lblBronUitvoerendInspecteur As System.Windows.Forms.Label
+    Friend WithEvents lblBronUitvoering As System.Windows.Forms.Label
+    Friend WithEvents lblBronInspecteerbaar As System.Windows.Forms.Label
+    Friend WithEvents tabpageBronConclusie2 As System.Windows.Forms.TabPage
+    Friend WithEvents btnStandaardtekstenBronRisicoklasseToelichting As System.Windows.Forms.Button
+    Friend WithEvents lblRisicoklasse1 As System.Windows.Forms.Label
+    Friend WithEvents txtRisicoklasseToelichting As System.Windows.Forms.TextBox
+    Friend WithEvents btnStandaardtekstenBronOpmerking As System.Windows.Forms.Button
+    Friend WithEvents lblOpmerkingen As System.Windows.Forms.Label
+    Friend WithEvents txtOpmerkingen As System.Windows.Forms.TextBox
+    Friend WithEvents btnStandaardtekstenBronBeschrijvingObject As System.Windows.Forms.Button
+    Friend WithEvents lblBeschrijving As System.Windows.Forms.Label
+    Friend WithEvents txtBeschrijving As System.Windows.Forms.TextBox
+    Friend WithEvents lblBronVerwijdermethode As System.Windows.Forms.Label
+    Friend WithEvents cmbBronVerwijdermethode As System.Windows.Forms.ComboBox
+    Friend WithEvents btnStandaardtekstenBronSaneringsurgentieToelichting As System.Windows.Forms.Button
+    Friend WithEvents txtBronOmschrijving1 As System.Windows.Forms.Label
+    Friend WithEvents txtBronNaam1 As System.Windows.Forms.Label
+    Friend WithEvents lblKenmBronnaam As System.Windows.Forms.Label
+    Friend WithEvents lblKenmOmschrBron As System.Windows.Forms.Label
+    Friend WithEvents txtBronNaam2 As System.Windows.Forms.Label
+    Friend WithEvents Label128 As System.Windows.Forms.Label
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents ANLVERWIJDERCMD As System.Windows.Forms.Button
+    Friend WithEvents ANLCMD As System.Windows.Forms.Button
+    Friend WithEvents mnRapport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnRapportGenereer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolstripmenuGenereerWord As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnSituatieschetsPDFDown As System.Windows.Forms.Button
+    Friend WithEvents btnSituatieschetsPDFUp As System.Windows.Forms.Button
+    Friend WithEvents btnSituatieschetsPDFDelete As System.Windows.Forms.Button
+    Friend WithEvents btnSituatieschetsPDFAdd As System.Windows.Forms.Button
+    Friend WithEvents lstSituatieschetsPDFs As System.Windows.Forms.ListBox
+    Friend WithEvents lblSituatieschetsPDFs As System.Windows.Forms.Label
+    Friend WithEvents NBLANCOTXT As System.Windows.Forms.TextBox
+    Friend WithEvents lblSituatieschetsPaginas As System.Windows.Forms.Label
+    Friend WithEvents lblSituatieschetsHeader As System.Windows.Forms.Label
+    Friend WithEvents lblSituatieschetsHeaderLine As System.Windows.Forms.Label
+    Friend WithEvents Label131 As System.Windows.Forms.Label
+    Friend WithEvents optSituatieschetsPDF As System.Windows.Forms.RadioButton
+    Friend WithEvents optSituatieschetsLegepaginas As System.Windows.Forms.RadioButton
+    Friend WithEvents toolstripToonResultaten As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolstripToonResultatenSep As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btnKadasterkaartPDFDown As System.Windows.Forms.Button
+    Friend WithEvents btnKadasterkaartPDFUp As System.Windows.Forms.Button
+    Friend WithEvents btnKadasterkaartPDFDelete As System.Windows.Forms.Button
+    Friend WithEvents btnKadasterkaartPDFAdd As System.Windows.Forms.Button
+End Class

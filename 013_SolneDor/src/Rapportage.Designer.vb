@@ -1,0 +1,49 @@
+Partial Class Rapportage
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents BestandToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents treeProject As System.Windows.Forms.TreeView
+    Friend WithEvents tabProjectgegevens As System.Windows.Forms.TabControl
+    Friend WithEvents tabpageProjectidentificatie As System.Windows.Forms.TabPage
+    Friend WithEvents tabpageNAWGegevens As System.Windows.Forms.TabPage
+    Friend WithEvents lblProjectName As System.Windows.Forms.Label
+    Friend WithEvents TabPageOverige As System.Windows.Forms.TabPage
+    Friend WithEvents lblOmvang As System.Windows.Forms.Label
+    Friend WithEvents lblProjectAfbeelding As System.Windows.Forms.Label
+    Friend WithEvents btnProjectSelectFoto As System.Windows.Forms.Button
+    Friend WithEvents lblOmvangKort As System.Windows.Forms.Label
+    Friend WithEvents btnCancel As System.Windows.Forms.Button
+    Friend WithEvents btnOpslaan As System.Windows.Forms.Button
+    Friend WithEvents tstrpMnSave As System.Windows.Forms.ToolStripButton
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents lblOpmerkingOnderwerp As System.Windows.Forms.Label
+    Friend WithEvents cmbOnderwerp As System.Windows.Forms.ComboBox
+    Friend WithEvents lblOnderwerkInventarisatie As System.Windows.Forms.Label
+    Friend WithEvents lblStraatnaam As System.Windows.Forms.Label
+    Friend WithEvents lblPostcodePlaats As System.Windows.Forms.Label
+    Friend WithEvents txtLocatiePlaats As System.Windows.Forms.TextBox
+    Friend WithEvents txtLocatiePostcode As System.Windows.Forms.TextBox
+    Friend WithEvents txtLocatieStreet As System.Windows.Forms.TextBox
+    Friend WithEvents lblOpdrachtgeverTelefoon As System.Windows.Forms.Label
+    Friend WithEvents txtOpdrachtgeverEmail As System.Windows.Forms.TextBox
+    Friend WithEvents txtOpdrachtgeverTelefoon As System.Windows.Forms.TextBox
+    Friend WithEvents lblOpdrachtgeverContactpersoon As System.Windows.Forms.Label
+    Friend WithEvents txtOpdrachtgeverContactpersoonTitel As System.Windows.Forms.TextBox
+    Friend WithEvents btnKISOpdrachgever As System.Windows.Forms.Button
+    Friend WithEvents btnKISEigenaar As System.Windows.Forms.Button
+    Friend WithEvents txtEigenaarPlaats As System.Windows.Forms.TextBox
+    Friend WithEvents txtEigenaarPostcode As System.Windows.Forms.TextBox
+    Friend WithEvents lblEigenaarPostcodePlaats As System.Windows.Forms.Label
+    Friend WithEvents lblOpdrachtgeverNaam As System.Windows.Forms.Label
+    Friend WithEvents txtOpdrachtgeverNaam As System.Windows.Forms.TextBox
+    Friend WithEvents lblEigenaarNaam As System.Windows.Forms.Label
+    Friend WithEvents txtEigenaarNaam As System.Windows.Forms.TextBox
+    Friend WithEvents tabMonsters As System.Windows.Forms.TabControl
+    Friend WithEvents tabpageMonsters As System.Windows.Forms.TabPage
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents txtDatumInspectie As System.Windows.Forms.TextBox
+End Class

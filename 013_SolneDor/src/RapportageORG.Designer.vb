@@ -1,0 +1,54 @@
+Partial Class Rapportage
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents cmbTechVerantwoordelijke1 As System.Windows.Forms.ComboBox
+    Friend WithEvents lblTechVerantwoordelijke1 As System.Windows.Forms.Label
+    Friend WithEvents btnStandaardTekstenDoelRapportToelichting As System.Windows.Forms.Button
+    Friend WithEvents txtDoelRapportToelichting As System.Windows.Forms.TextBox
+    Friend WithEvents lblDoelRapportToelichting As System.Windows.Forms.Label
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents btnStandaardTekstenVooronderzoekVoldoetToel As System.Windows.Forms.Button
+    Friend WithEvents txtVooronderzoekVoldoetToel As System.Windows.Forms.TextBox
+    Friend WithEvents lblVooronderzoekVoldoet As System.Windows.Forms.Label
+    Friend WithEvents lblVooronderzoekVoldoetToel As System.Windows.Forms.Label
+    Friend WithEvents pnlVooronderzoekVoldoet As System.Windows.Forms.Panel
+    Friend WithEvents optVooronderzoekVoldoetNee As System.Windows.Forms.RadioButton
+    Friend WithEvents optVooronderzoekVoldoetJa As System.Windows.Forms.RadioButton
+    Friend WithEvents btnStandaardTekstenOmvangToelichting As System.Windows.Forms.Button
+    Friend WithEvents txtOmvangToelichting As System.Windows.Forms.TextBox
+    Friend WithEvents lblOmvangToelichting As System.Windows.Forms.Label
+    Friend WithEvents TabPage5 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage6 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage7 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage8 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage9 As System.Windows.Forms.TabPage
+    Friend WithEvents TabComplex As System.Windows.Forms.TabControl
+    Friend WithEvents tabpageComplex As System.Windows.Forms.TabPage
+    Friend WithEvents lblComplexCode1 As System.Windows.Forms.Label
+    Friend WithEvents txtComplexCode1 As System.Windows.Forms.TextBox
+    Friend WithEvents lblComplexPlace As System.Windows.Forms.Label
+    Friend WithEvents txtComplexPlace As System.Windows.Forms.TextBox
+    Friend WithEvents lblComplexZip As System.Windows.Forms.Label
+    Friend WithEvents txtComplexZip As System.Windows.Forms.TextBox
+    Friend WithEvents btnComplexAddressesEdit As System.Windows.Forms.Button
+    Friend WithEvents btnStandaardTekstenComplexDescription As System.Windows.Forms.Button
+    Friend WithEvents lblComplexName As System.Windows.Forms.Label
+    Friend WithEvents txtComplexDescription As System.Windows.Forms.TextBox
+    Friend WithEvents lblComplexAddresses As System.Windows.Forms.Label
+    Friend WithEvents lblComplexDescription As System.Windows.Forms.Label
+    Friend WithEvents lstComplexAddresses As System.Windows.Forms.ListBox
+    Friend WithEvents lblComplexAddressDescription As System.Windows.Forms.Label
+    Friend WithEvents lstComplexAddressesShadow As System.Windows.Forms.ListBox
+    Friend WithEvents txtComplexAddressDescription As System.Windows.Forms.TextBox
+    Friend WithEvents txtComplexName As System.Windows.Forms.TextBox
+    Friend WithEvents tabpageComplexInventory As System.Windows.Forms.TabPage
+    Friend WithEvents dgvComplexInventory As System.Windows.Forms.DataGridView
+    Friend WithEvents Question As System.Windows.Forms.DataGridViewButtonColumn
+    Friend WithEvents Answer As System.Windows.Forms.DataGridViewButtonColumn
+    Friend WithEvents tabpageBronPerAddress As System.Windows.Forms.TabPage
+    Friend WithEvents lblBronPerAdresBron2 As System.Windows.Forms.Label
+    Friend WithEvents lblBronPerAdresAdres2 As System.Windows.Forms.Label
+    Friend WithEvents lblBronPerAdresBron As System.Windows.Forms.Label
+    Friend WithEvents lblBronPerAdresAdres As System.Windows.Forms.Label
+    Friend WithEvents txtRuimteCode As System.Windows.Forms.Label
+End Class
