@@ -606,7 +606,7 @@ Public Class RALVORIA_General_Functions
             ch_maand = "0" & ch_maand
         Loop
         ch_uitvoer = ch_jaar & ch_maand
-        ch_dag = Day(da_datum).ToString
+        ch_dag = DateAndTime.Day(da_datum).ToString
         Do Until Len(ch_dag) >= 2
             ch_dag = "0" & ch_dag
         Loop

@@ -1,4 +1,4 @@
-Module modGraphics
+Public Module modGraphics
     Public Function OverLayPhoto(ByVal PhotoFile As String, ByVal OverlayFile As String) As String
         Dim sExt As String = IO.Path.GetExtension(PhotoFile)
         ' Names the result next to the photo, e.g. "a.jpg" becomes "a_overlay.jpg".
