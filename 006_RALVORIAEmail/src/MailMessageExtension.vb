@@ -6,6 +6,20 @@ Module MailMessageExtension
         ' Created only to reach the assembly holding the non-public MailWriter type.
         Dim assembly = New System.Net.Mail.SmtpClient().GetType().Assembly
         Dim t As System.Type = assembly.GetType("System.Net.Mail.MailWriter")
+        If t Is Nothing Then
+            ' Mono has no MailWriter: an SmtpClient writes the message into an empty pickup folder
+            ' instead, and that file becomes FileName.
+            Dim lsPickup As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.IO.Path.GetRandomFileName())
+            System.IO.Directory.CreateDirectory(lsPickup)
+            Try
+                Dim client As New System.Net.Mail.SmtpClient With {.DeliveryMethod = System.Net.Mail.SmtpDeliveryMethod.SpecifiedPickupDirectory, .PickupDirectoryLocation = lsPickup}
+                client.Send(msg)
+                System.IO.File.Copy(System.IO.Directory.GetFiles(lsPickup)(0), FileName, True)
+            Finally
+                System.IO.Directory.Delete(lsPickup, True)
+            End Try
+            Exit Sub
+        End If
 
 
         ' FileMode.Create overwrites an existing file.

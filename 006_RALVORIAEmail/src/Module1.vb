@@ -172,7 +172,7 @@ Module Module1
         'Load database in datagrid
         If Not File.Exists(lsDBSource) Then
             Try
-                File.Copy(gsDirConfigCentral & "EMailDatabaseAddresses_sjabloon.mdb", gsDirConfigCentral & "EMailDatabaseAddresses.mdb", True)
+                File.Copy(gsDirConfigCentral & "EMailDatabaseAddresses_sjabloon.mdb", lsDBSource, True)
             Catch ex As Exception
                 gsRALVORIAGeneral.ToLog("LoadDatabaseEmail: sjabloon could not be copied ex=" & ex.Message)
             End Try
@@ -939,7 +939,7 @@ CloseAndExit:
         'Load database in datagrid
         If Not File.Exists(DBSource) Then
             Try
-                File.Copy(gsDirConfigCentral & "EMailDatabaseAddresses_sjabloon.mdb", gsDirConfigCentral & "EMailDatabaseAddresses.mdb", True)
+                File.Copy(gsDirConfigCentral & "EMailSent_sjabloon.mdb", DBSource, True)
             Catch ex As Exception
                 gsRALVORIAGeneral.ToLog("LoadDatabaseSentEmail: sjabloon could not be copied ex=" & ex.Message)
             End Try

@@ -224,7 +224,7 @@ Partial Public Class Algemeen
             lsMonth = "0" & lsMonth
         Loop
         lsDate &= lsMonth
-        lsMonth = Day(lDate).ToString
+        lsMonth = DateAndTime.Day(lDate).ToString
         Do While Len(lsMonth) < 2
             lsMonth = "0" & lsMonth
         Loop

@@ -248,7 +248,7 @@ Partial Public Class Algemeen
     Private Function CheckForDataConversion(ByVal psDB_Path As String _
                                             , ByVal psTeksten() As String _
                                             , ByVal psTemplateDir As String _
-                                            , ByRef pVoortgang As Voortgang) As String
+                                            , ByRef pVoortgang As RALVORIA.General.Voortgang) As String
         Dim lsMessage As String
 
         Cursor.Current = Cursors.WaitCursor
@@ -319,7 +319,7 @@ Partial Public Class Algemeen
     End Function
     Private Function ConvertDB(ByVal psSourceFileNamePath As String _
                                , ByVal psDBTemplateDir As String _
-                               , ByRef voortgang As Voortgang _
+                               , ByRef voortgang As RALVORIA.General.Voortgang _
                                , ByVal psTeksten() As String) As Boolean
 
         Dim lsDbTemplate As String = ""

@@ -7,7 +7,7 @@ Partial Public Class Algemeen
     ''' Acts only when lsModus is "Show". liTop is advanced past the row just placed, so successive
     ''' calls stack rows vertically.
     ''' </summary>
-    Public Sub SetControlsAlgemeen(lsModus As String, lsSection As String, lsDefault As String, ByRef liTop As Integer, ByRef lbLabel As Label, ByRef txTextbox As Object, Optional ByRef btButton As Object = Nothing _
+    Public Sub SetControlsAlgemeen(lsModus As String, lsSection As String, lsDefault As String, Optional ByRef liTop As Integer = 0, Optional ByRef lbLabel As Label = Nothing, Optional ByRef txTextbox As Object = Nothing, Optional ByRef btButton As Object = Nothing _
                                   , Optional ByRef btButton2 As Object = Nothing, Optional ByRef btButton3 As Object = Nothing, Optional ByRef btButton4 As Object = Nothing, Optional ExtraPArameters As Dictionary(Of String, String) = Nothing)
 
         Dim lsRes As String

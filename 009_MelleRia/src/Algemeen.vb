@@ -220,19 +220,6 @@ Partial Public Class Algemeen
     Public NVTRisicoBeoordeling As String = "0"
     Public lbKisOpdrCPEmail As Boolean = False
     Public lbKisEignrCPEmail As Boolean = False
-    ''' <summary>
-    ''' Every field is a string, including the image index and the flags, so callers convert them
-    ''' where needed.
-    ''' </summary>
-    Public Structure StatusInformationStructure
-        Public StatusCode As String
-        Public StatusName As String
-        Public StatusMySQLName As String
-        Public StatusNeedInspectorAndDate As String
-        Public StatusImgName As String
-        Public StatusImgIndex As String
-        Public StatusFlowToNext As String
-    End Structure
 
     Public StatusAdresComplex() As StatusInformationStructure
     Public StatusAdresComplexActive As String = ""
@@ -301,8 +288,9 @@ Partial Public Class Algemeen
             ' If the constructor below throws, the assignment is skipped and gsRALVORIAGeneral
             ' keeps its previous value, which is Nothing on first use.
             On Error Resume Next
-            gsRALVORIAGeneral = New RALVORIA.General.RALVORIA_General_Functions("LICENSE_KEY_PLACEHOLDER")
+            gsRALVORIAGeneral = New RALVORIA.General.RALVORIA_General_Functions("LICENSE_KEY_PLACEHOLDER", False)
             On Error GoTo 0
+            BepaalDigit()
         End Set
     End Property
     Public WriteOnly Property SoftwareNaam() As String
