@@ -369,8 +369,8 @@ Public Class RALVORIA_General_Functions
                 Dim fStream As New FileStream(ConfigFolder & TranslationTable, FileMode.Open, FileAccess.Read)
                 Dim sReader As New StreamReader(fStream, System.Text.Encoding.Default)
                 Dim lsArray() As String
-                ' Lines are split on CRLF, the line end StreamWriter.WriteLine writes on Windows.
-                lsArray = Split(sReader.ReadToEnd, vbCrLf)
+                ' Lines end in CRLF (Windows) or LF (what StreamWriter.WriteLine writes elsewhere).
+                lsArray = sReader.ReadToEnd.Split(New String() {vbCrLf, vbLf}, StringSplitOptions.None)
                 sReader.Close()
 
                 If Not IsNothing(lsArray) Then

@@ -74,7 +74,7 @@ Partial Class Voortgang
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents lblVoortganghead As System.Windows.Forms.Label
-    Friend WithEvents lblVoortgang As System.Windows.Forms.Label
+    Public WithEvents lblVoortganghead As System.Windows.Forms.Label
+    Public WithEvents lblVoortgang As System.Windows.Forms.Label
     Friend WithEvents ProgressBar1 As ProgressBar
 End Class
