@@ -528,9 +528,9 @@ Module Algemeen
     Private Function OntsleutelStream(ByVal objEncryptedStream As System.IO.MemoryStream) As System.IO.MemoryStream
         Dim bytEncrypted(CInt(objEncryptedStream.Length - 1)) As Byte
         Dim intRecordCount As Integer = 0
-        Dim mcsInputStream As Security.Cryptography.CryptoStream
+        Dim mcsInputStream As System.Security.Cryptography.CryptoStream
         Dim bytDecryptedStream As New System.IO.MemoryStream
-        Dim rndRijndael As New Security.Cryptography.RijndaelManaged
+        Dim rndRijndael As New System.Security.Cryptography.RijndaelManaged
 
 
         With rndRijndael
@@ -582,9 +582,9 @@ Module Algemeen
     ''' <returns></returns>
     Private Function VersleutelStream(ByVal objTekstStream As System.IO.MemoryStream) As System.IO.MemoryStream
         Dim mbytTekst As Byte()
-        Dim mcsEncryptedStream As Security.Cryptography.CryptoStream
+        Dim mcsEncryptedStream As System.Security.Cryptography.CryptoStream
         Dim bytEncryptedStream As New MemoryStream
-        Dim rndRijndael As New Security.Cryptography.RijndaelManaged
+        Dim rndRijndael As New System.Security.Cryptography.RijndaelManaged
 
         mbytTekst = objTekstStream.ToArray()
         ' *Moet* ook met key, aangezien het een encryptie is

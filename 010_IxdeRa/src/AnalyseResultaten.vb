@@ -94,8 +94,8 @@ Public Class AnalyseResultaten
                 fi = aryFi(i)
                 ' The second argument is the name that LeesAnalyseresultatenXML compares with
                 ' Bestandsnaam to skip a file it has already read.
-                Dim lsfile As String = lsDirProjectAktueel & fi.ToString
-                Dim lsResultaat As String = LeesAnalyseresultatenXML(lsfile, fi.ToString, liNrAnalyseProjecten, lsAnalyseProjecten, liNrAnalyseMonsters, lsAnalyseMonsters, liNrAnalyseResultaten, lsAnalyseResultaten, lsSoftwareNaam, lsDirConfig, lsDirConfigCentraal)
+                Dim lsfile As String = fi.FullName
+                Dim lsResultaat As String = LeesAnalyseresultatenXML(lsfile, fi.Name, liNrAnalyseProjecten, lsAnalyseProjecten, liNrAnalyseMonsters, lsAnalyseMonsters, liNrAnalyseResultaten, lsAnalyseResultaten, lsSoftwareNaam, lsDirConfig, lsDirConfigCentraal)
                 If Not lsResultaat = "OK" Then
                 End If
             Next
@@ -116,10 +116,10 @@ Public Class AnalyseResultaten
             For i = 0 To aryFi.Length - 1
                 fi = aryFi(i)
 
-                Dim lsfile As String = lsDirProjectAktueel & fi.ToString
+                Dim lsfile As String = fi.FullName
                 ' The ANL reader does not compare with Bestandsnaam, so every .anl found here adds
                 ' a new project entry.
-                Dim lsResultaat As String = LeesAnalyseresultatenANL(lsfile, fi.ToString, liNrAnalyseProjecten, lsAnalyseProjecten, liNrAnalyseMonsters, lsAnalyseMonsters, liNrAnalyseResultaten, lsAnalyseResultaten, lsSoftwareNaam, lsDirConfig, lsDirConfigCentraal)
+                Dim lsResultaat As String = LeesAnalyseresultatenANL(lsfile, fi.Name, liNrAnalyseProjecten, lsAnalyseProjecten, liNrAnalyseMonsters, lsAnalyseMonsters, liNrAnalyseResultaten, lsAnalyseResultaten, lsSoftwareNaam, lsDirConfig, lsDirConfigCentraal)
                 If Not lsResultaat = "OK" Then
                 End If
             Next
@@ -1490,7 +1490,7 @@ Verlaten:
             Dim streamReader As StreamReader
             streamReader = New StreamReader(file, System.Text.Encoding.Default)
             Dim lsResultaatDoorverwoording As String = streamReader.ReadToEnd
-            lsBestandsIn = Split(lsResultaatDoorverwoording, vbCrLf)
+            lsBestandsIn = Split(lsResultaatDoorverwoording.Replace(vbCrLf, vbLf), vbLf)
             streamReader.Close()
             file.Close()
 

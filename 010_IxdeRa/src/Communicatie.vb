@@ -140,7 +140,7 @@ Public Class Communicatie
         Dim lsFTPResponseSuccess As String = "0"
 
         Dim lFTPActualSize As Long = -1
-        Dim myAlg As New Algemeen
+        Dim myAlg As New MelleRia.Algemeen
         myAlg.Activation = "<ACTIVATION_CODE>"
         myAlg.DirConfigCentraal = lsDirConfigCentraal
 

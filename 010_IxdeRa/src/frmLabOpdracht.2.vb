@@ -440,7 +440,7 @@ halen:
         Dim lsTypeMonster As String
         Dim lsMonstertype As String
 
-        If dgvMonstersAanmelden.CurrentCell.ColumnIndex = dgvMonstersAanmelden.Columns("Monstercode").Index Then
+        If lsValue <> "" OrElse dgvMonstersAanmelden.CurrentCell.ColumnIndex = dgvMonstersAanmelden.Columns("Monstercode").Index Then
             ' Called either from a combo event (lsValue empty, sender is the combo) or directly
             ' with a sample code. cmb is only read when lsValue is empty.
             If lsValue = "" Then
@@ -648,7 +648,7 @@ halen:
 
     '-----------------------------------------------------------------------
     'start code added in Version 2.5.5
-    Private Sub dgvMonstersAanmelden_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs)
+    Private Sub dgvMonstersAanmelden_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles dgvMonstersAanmelden.EditingControlShowing
         If dgvMonstersAanmelden.CurrentCell.ColumnIndex = dgvMonstersAanmelden.Columns("Monstercode").Index Then
             Dim combo As ComboBox = CType(e.Control, ComboBox)
             ' Both combo columns share one handler, which tells them apart by the current cell's
@@ -660,7 +660,7 @@ halen:
         End If
     End Sub
 
-    Private Sub TabOpdracht_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TabOpdracht_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabOpdracht.SelectedIndexChanged
         Dim lsName As String
 
         lsName = TabOpdracht.SelectedTab.Name

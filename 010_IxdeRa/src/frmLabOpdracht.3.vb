@@ -10,7 +10,7 @@ Partial Public Class frmLabOpdracht
 #End Region
 
 
-    Private Sub cmbLaboratorium_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cmbLaboratorium_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbLaboratorium.SelectedIndexChanged
         Dim lstDGVCbo As New DataGridViewComboBoxColumn
         Dim lsLaboratorium As String
         Dim lsKlantcode As String
@@ -294,7 +294,7 @@ Partial Public Class frmLabOpdracht
     ''' The cached row is cleared so the selection handler redraws the details for whatever row
     ''' becomes current.
     ''' </summary>
-    Private Sub dgvMonstersAanmelden_RowsRemoved(sender As Object, e As DataGridViewRowsRemovedEventArgs)
+    Private Sub dgvMonstersAanmelden_RowsRemoved(sender As Object, e As DataGridViewRowsRemovedEventArgs) Handles dgvMonstersAanmelden.RowsRemoved
         liLastRowSelected = -1
         If IsNothing(dgvMonstersAanmelden.CurrentCell) Then
             Exit Sub
@@ -303,7 +303,7 @@ Partial Public Class frmLabOpdracht
         dgvMonstersAanmelden_SelectionChanged(sender, e)
     End Sub
 
-    Private Sub dgvMonstersAanmelden_SelectionChanged(sender As Object, e As EventArgs)
+    Private Sub dgvMonstersAanmelden_SelectionChanged(sender As Object, e As EventArgs) Handles dgvMonstersAanmelden.SelectionChanged
         Dim liRowCounter As Integer
         Dim lsPakketOmschrijving As String
         Dim lsPakketSamenstelling As String

@@ -7,7 +7,7 @@ Imports RALVORIA
 Partial Public Class frmLabOpdracht
     Inherits System.Windows.Forms.Form
 
-    Private Sub AanmakenOpdrachtEnVerzenden_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AanmakenOpdrachtEnVerzenden_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAanmaken.Click, tstrpSaveAndClose.Click, OpslaanEnDoorgaanToolStripMenuItem.Click
         'Ga verder
         Enabled = False
         System.Windows.Forms.Application.DoEvents()

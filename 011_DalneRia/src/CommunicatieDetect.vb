@@ -113,7 +113,7 @@ Public Class CommunicatieDetect
         End If
     End Function
 
-    Private Sub ToDump(lsTekst As Object)
+    Friend Sub ToDump(lsTekst As Object)
         Dim lnFile As Integer
         If lsDatadumpFile = "" Then
             Exit Sub

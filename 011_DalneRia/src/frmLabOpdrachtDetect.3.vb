@@ -10,7 +10,7 @@ Partial Public Class frmLabOpdrachtDetect
         ''If a combobox in the DataGriView is selected
 
         Dim cboMonsterComboBox As ComboBox
-        If dgvMonstersAanmelden.CurrentCell.ColumnIndex = dgvMonstersAanmelden.Columns.Item("Monstercode").Index Then
+        If lsValue <> "" OrElse dgvMonstersAanmelden.CurrentCell.ColumnIndex = dgvMonstersAanmelden.Columns.Item("Monstercode").Index Then
             ''Monstercode
 
             If lsValue = "" Then cboMonsterComboBox = CType(sender, System.Windows.Forms.ComboBox)
@@ -143,7 +143,7 @@ Partial Public Class frmLabOpdrachtDetect
     ''' Both combo columns share one SelectedIndexChanged handler, which tells them apart by the
     ''' current cell's column.
     ''' </summary>
-    Private Sub dgvMonstersAanmelden_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs)
+    Private Sub dgvMonstersAanmelden_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles dgvMonstersAanmelden.EditingControlShowing
         ''Add an event handler to the ComboBox control on the EditingControlShowing event
 
         If dgvMonstersAanmelden.CurrentCell.ColumnIndex = dgvMonstersAanmelden.Columns.Item("Monstercode").Index Then                   ''Monstercode
@@ -157,7 +157,7 @@ Partial Public Class frmLabOpdrachtDetect
         End If
     End Sub
 
-    Private Sub dgvMonstersAanmelden_RowsRemoved(sender As Object, e As DataGridViewRowsRemovedEventArgs)
+    Private Sub dgvMonstersAanmelden_RowsRemoved(sender As Object, e As DataGridViewRowsRemovedEventArgs) Handles dgvMonstersAanmelden.RowsRemoved
         ' Setting -1 makes the SelectionChanged call below refresh the labels even if the row
         ' index stays the same.
         liLastRowSelected = -1
@@ -168,7 +168,7 @@ Partial Public Class frmLabOpdrachtDetect
     End Sub
 
 
-    Private Sub dgvMonstersAanmelden_SelectionChanged(sender As Object, e As EventArgs)
+    Private Sub dgvMonstersAanmelden_SelectionChanged(sender As Object, e As EventArgs) Handles dgvMonstersAanmelden.SelectionChanged
         If IsNothing(dgvMonstersAanmelden.CurrentRow) Then Exit Sub
 
         Dim liIndex As Integer = dgvMonstersAanmelden.CurrentRow.Index

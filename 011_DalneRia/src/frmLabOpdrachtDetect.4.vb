@@ -8,7 +8,7 @@ Partial Public Class frmLabOpdrachtDetect
     ''' request to the lab web service, writes an order file, writes resend files when the request
     ''' was not delivered, prints the order and records the outcome in lsResultSessie.
     ''' </summary>
-    Private Sub AanmakenOpdrachtEnVerzenden_Click(sender As Object, e As EventArgs)
+    Private Sub AanmakenOpdrachtEnVerzenden_Click(sender As Object, e As EventArgs) Handles btnAanmaken.Click, tstrpSaveAndClose.Click, OpslaanEnDoorgaanToolStripMenuItem.Click
         Dim Monsternummer, Monsternummer2 As String
         Dim TestWaarde As Boolean
         Dim liMonsterIndex As Integer
@@ -533,7 +533,7 @@ Partial Public Class frmLabOpdrachtDetect
             OK = True
             Try
                 OpdrachtFileStream = New FileStream(lsDirProjectAktueel & BestandsNaam, FileMode.CreateNew)
-                OpdrachtWriter = New System.IO.StreamWriter(OpdrachtFileStream, System.Text.Encoding.Default)
+                OpdrachtWriter = New System.IO.StreamWriter(OpdrachtFileStream, System.Text.Encoding.Default) With {.NewLine = vbCrLf}
             Catch ex As Exception
                 OK = False
             End Try
@@ -716,7 +716,7 @@ Partial Public Class frmLabOpdrachtDetect
                 OK = True
                 Try
                     OpdrachtFileStream = New FileStream(lsDirAanmeldingenNietVerzonden & Monsternummer2, FileMode.CreateNew)
-                    OpdrachtWriter = New System.IO.StreamWriter(OpdrachtFileStream, System.Text.Encoding.Default)
+                    OpdrachtWriter = New System.IO.StreamWriter(OpdrachtFileStream, System.Text.Encoding.Default) With {.NewLine = vbCrLf}
                 Catch ex As Exception
                     OK = False
                 End Try

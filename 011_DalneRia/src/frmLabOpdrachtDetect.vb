@@ -1,4 +1,5 @@
 Imports MelleRia
+Imports OpdrachtResult = IxdeRa.frmLabOpdracht.OpdrachtResult
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class frmLabOpdrachtDetect
