@@ -302,6 +302,7 @@ Partial Public Class RALVORIA_Applications_Functions
         ConfirmationSent
         FilesProcessed
         None
+        [Error]
     End Enum
 
     Public Structure APEXExportStatusInfo

@@ -80,6 +80,12 @@ Public Class RALVORIA_Licensing_Functions
 
     End Sub
 
+    ''' <summary>
+    ''' For callers that pass the activation through the Activation property; gbActivated stays as it is.
+    ''' </summary>
+    Public Sub New()
+    End Sub
+
 #Region "Licensing"
 
     ''' <summary>

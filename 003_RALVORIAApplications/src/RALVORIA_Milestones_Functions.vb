@@ -83,17 +83,7 @@ Public Class RALVORIA_Milestones_Functions
         liType = ini.GetString("Communication", "Type", "3")
         StatusInfo.CommunicationType = liType
         Select Case liType
-            Case "1"
-                Dim sSent = ini.GetString("Communication", "sFTPHostName", "")
-                Dim sUser = ini.GetString("Communication", "sFTPUser", "")
-                Dim sPassword = ini.GetString("Communication", "sFTPPassword", "")
-                Dim x = sPassword
-                Dim xx = sPassword
-                InitialiseerKeyEnIV("ENCRYPTION_KEY_PLACEHOLDER")
-                sPassword = Trim(OntsleutelTekst(sPassword))
-                If sPassword = "ERROR" Then sPassword = xx
-                Dim sFingerprint = ini.GetString("Communication", "SFTPFingerprint", "")
-            Case "2"
+            Case "1", "2"
                 'Files na de creatie naar een temp directory kopieren dan de bestanden kopieren
                 Dim sftpSession As Session
                 Dim ReturnValue As String

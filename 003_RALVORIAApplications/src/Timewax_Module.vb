@@ -1,4 +1,4 @@
-Imports RALVORIA_Timewax_Functions
+Imports RALVORIA.Applications.RALVORIA_Timewax_Functions
 Imports System.Xml
 Imports System.IO
 Imports System.Net

@@ -515,7 +515,7 @@ Partial Public Class BRABEVIO_Export
         lvValidationResult = gsBRABEVIOExport.ValidateBaseInformation
         ' On failed validation the progress form is closed, disposed and set to Nothing through
         ' the ByRef parameter, so the caller's later IsNothing checks skip it.
-        If lvValidationResult.Resultaat <> ValidationResults.AllesValide Then
+        If lvValidationResult.Resultaat <> EnumResultaatValidatie.OK Then
             If IsNothing(lvVoortgang) = False Then
                 Try
                     lvVoortgang.Close()

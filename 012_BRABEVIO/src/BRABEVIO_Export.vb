@@ -369,6 +369,8 @@ Partial Public Class BRABEVIO_Export
                 lsCertificateFindValue = lIniFile.GetAppSetting("Certificate", "FindValue", "")
 
                 lsTypeVerbindingMaken = lIniFile.GetAppSetting("General", "TypeVerbindingMaken", "3")
+                lsEndPointAdressInrichtingOpen = lIniFile.GetAppSetting("General", "EndPointInrichtingOpen", lsEndPointAdressInrichtingOpen)
+                lsEndPointAdressProductieOpen = lIniFile.GetAppSetting("General", "EndPointProductieOpen", lsEndPointAdressProductieOpen)
                 ' Any connection type other than 1, 2 or 4, including an empty or missing key,
                 ' becomes 3. The result is written back so the ini file always holds a valid type
                 ' after a read.

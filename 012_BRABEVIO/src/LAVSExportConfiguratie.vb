@@ -264,7 +264,7 @@ Public Class LAVSExportConfiguratie
         End If
 
         'Find Type subject
-        lsVal = lsBRABEVIOExport.lsCertificateFindValue
+        lsVal = lsBRABEVIOExport.lsCertificateFindTypeSubjectName
         ' Codes "2" to "11" map to index code minus one, for example "10" gives index 9. Unknown
         ' values select FindBySubjectName at index 0.
         If lsVal = "2" Or lsVal.Replace(" ", "").ToLower = "FindByApplicationPolicy".ToLower Then
@@ -390,27 +390,27 @@ Public Class LAVSExportConfiguratie
 
         'Find Type subject
         If Me.cmbFindTypeSubject.SelectedIndex = 1 Then
-            lsBRABEVIOExport.lsCertificateFindValue = "FindByApplicationPolicy"
+            lsBRABEVIOExport.lsCertificateFindTypeSubjectName = "FindByApplicationPolicy"
         ElseIf Me.cmbFindTypeSubject.SelectedIndex = 2 Then
-            lsBRABEVIOExport.lsCertificateFindValue = "FindByCertificatePolicy"
+            lsBRABEVIOExport.lsCertificateFindTypeSubjectName = "FindByCertificatePolicy"
         ElseIf Me.cmbFindTypeSubject.SelectedIndex = 3 Then
-            lsBRABEVIOExport.lsCertificateFindValue = "FindByExtension"
+            lsBRABEVIOExport.lsCertificateFindTypeSubjectName = "FindByExtension"
         ElseIf Me.cmbFindTypeSubject.SelectedIndex = 4 Then
-            lsBRABEVIOExport.lsCertificateFindValue = "FindByIssuerDistinguishedName"
+            lsBRABEVIOExport.lsCertificateFindTypeSubjectName = "FindByIssuerDistinguishedName"
         ElseIf Me.cmbFindTypeSubject.SelectedIndex = 5 Then
-            lsBRABEVIOExport.lsCertificateFindValue = "FindByIssuerName"
+            lsBRABEVIOExport.lsCertificateFindTypeSubjectName = "FindByIssuerName"
         ElseIf Me.cmbFindTypeSubject.SelectedIndex = 6 Then
-            lsBRABEVIOExport.lsCertificateFindValue = "FindByKeyUsage"
+            lsBRABEVIOExport.lsCertificateFindTypeSubjectName = "FindByKeyUsage"
         ElseIf Me.cmbFindTypeSubject.SelectedIndex = 7 Then
-            lsBRABEVIOExport.lsCertificateFindValue = "FindBySerialNumber"
+            lsBRABEVIOExport.lsCertificateFindTypeSubjectName = "FindBySerialNumber"
         ElseIf Me.cmbFindTypeSubject.SelectedIndex = 8 Then
-            lsBRABEVIOExport.lsCertificateFindValue = "FindBySubjectDistinguishedName"
+            lsBRABEVIOExport.lsCertificateFindTypeSubjectName = "FindBySubjectDistinguishedName"
         ElseIf Me.cmbFindTypeSubject.SelectedIndex = 9 Then
-            lsBRABEVIOExport.lsCertificateFindValue = "FindBySubjectKeyIdentifier"
+            lsBRABEVIOExport.lsCertificateFindTypeSubjectName = "FindBySubjectKeyIdentifier"
         ElseIf Me.cmbFindTypeSubject.SelectedIndex = 10 Then
-            lsBRABEVIOExport.lsCertificateFindValue = "FindByTemplateName"
+            lsBRABEVIOExport.lsCertificateFindTypeSubjectName = "FindByTemplateName"
         Else
-            lsBRABEVIOExport.lsCertificateFindValue = "FindBySubjectName"
+            lsBRABEVIOExport.lsCertificateFindTypeSubjectName = "FindBySubjectName"
         End If
 
         'Subject
