@@ -52,7 +52,7 @@ Partial Module Module1
                     End If
                     ' A failed row creation stops the loop at once. Rows already added for earlier
                     ' entries stay in dtTable.
-                    If CreateDatarowOfTable(lsTableDocuments, dsData, dtTable, drRow,, lsIDOrg, lsCommand, lsError).Code <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.OK Then
+                    If CreateDatarowOfTable(lsTableDocuments, dsData, dtTable, drRow, Nothing, lsIDOrg, lsCommand, lsError).Code <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.OK Then
                         Return lsError
                     End If
 
@@ -157,7 +157,7 @@ Partial Module Module1
                         End If
                     End If
 
-                    If CreateDatarowOfTable(lsTableDocuments, dsData, dtTable, drRow,, lsIDOrg, lsCommand, lsError).Code <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.OK Then
+                    If CreateDatarowOfTable(lsTableDocuments, dsData, dtTable, drRow, Nothing, lsIDOrg, lsCommand, lsError).Code <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.OK Then
                         Return lsError
                     End If
 

@@ -1724,7 +1724,7 @@ Partial Module Module1
             ' The project code becomes the file name, which is why an empty code is rejected at
             ' the start. A code containing "..\" or a rooted path can resolve outside the folder;
             ' such a path fails the check below and no file is opened.
-            Dim sAprPath As String = gsDirReceivedFilesBeforeProcessing & sProjNumber & ".APR"
+            Dim sAprPath As String = gsDirReceivedFilesBeforeProcessing & sProjNumber & ".apr"
             If IsInsideBaseFolder(gsDirReceivedFilesBeforeProcessing, sAprPath) Then
                 ' OpenMode.Output replaces any existing file of the same name.
                 FileOpen(FileOutputAPR, sAprPath, OpenMode.Output, OpenAccess.Write)

@@ -33,7 +33,9 @@ Partial Module Module1
                                             ByRef lsAPRDataVerificationofRemoval As RALVORIA_ApeX_Functions.APRDataStructure_VerificationOfRemoval,
                                             ByRef lsAPRDataComplex As RALVORIA_ApeX_Functions.APRDataStructure_Complex,
                                             ByVal liNrAPRDataSubComplex As Integer,
-                                            ByVal lsAPRDataSubComplex() As RALVORIA_ApeX_Functions.APRDataStructure_SubComplex) As RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_Result
+                                            ByVal lsAPRDataSubComplex() As RALVORIA_ApeX_Functions.APRDataStructure_SubComplex,
+                                            Optional ByRef li_NrOfTotalAdditionalFiles As Integer = 0,
+                                            Optional ByRef ls_AdditionalFilesInfo() As String = Nothing) As RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_Result
         Dim lsCreateApexXMLFromDataFileResult As RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_Result
         Dim li_InsertChecklist As Integer
         Dim lb_result As Boolean
@@ -45,10 +47,9 @@ Partial Module Module1
         Dim ls_record28 As String
         Dim ls_record29 As String
         Dim ls_ID As String
-        Dim li_NrOfTotalAdditionalFiles As Integer = 0
-        ' The upper bound starts at 0, so the additional-file list is 1-based like the other
-        ' lists.
-        Dim ls_AdditionalFilesInfo(li_NrOfTotalAdditionalFiles) As String
+        ' The upper bound starts at the caller's count, so the additional-file list is 1-based
+        ' like the other lists.
+        If IsNothing(ls_AdditionalFilesInfo) Then ReDim ls_AdditionalFilesInfo(li_NrOfTotalAdditionalFiles)
         Dim ls_ApexCheckResult As String
         Dim lb_ReadInventory As Boolean
         Dim lb_pordinfo1 As Boolean
@@ -1647,6 +1648,63 @@ Partial Module Module1
                 End If
             End If
         Next
+    End Function
+
+    ''' <summary>
+    ''' The 2.0 reader. It reads the file as FillStructureFromASBFile does, appending the attached
+    ''' files to DocumentsData, and then shapes the result for the 2.0 writer: the one location of
+    ''' the file becomes element 0 of the location array and carries the inventory, every
+    ''' sublocation belongs to location 1, a single "General" sub complex is what IDSubComplex 0
+    ''' points at, and the project takes its status and status code from StatusInfo.
+    ''' </summary>
+    Public Function FillStructureFromASBFileV20(ByVal FileToConvert As String,
+                                            ByVal TypeOfDataStorage As RALVORIA_ApeX_Functions.TypeOfDataStorage,
+                                            ByVal ProjectFolder As String,
+                                            ByRef lsAPRDataProject As RALVORIA_ApeX_Functions.APRDataStructure_Project,
+                                            ByRef lsAPRDataLocation() As RALVORIA_ApeX_Functions.APRDataStructure_Location,
+                                            ByRef lsAPRDataOwner As RALVORIA_ApeX_Functions.APRDataStructure_CompanyData,
+                                            ByRef NrPreviousInventories As Integer,
+                                            ByRef lsAPRDataPrevInventories() As RALVORIA_ApeX_Functions.APRDataStructure_PreviousInventory,
+                                            ByRef lsAPRDataInventory As RALVORIA_ApeX_Functions.APRDataStructure_Inventory,
+                                            ByRef lsAPRDataOrder As RALVORIA_ApeX_Functions.APRDataStructure_OrderInformation,
+                                            ByRef lsAPRDataClient As RALVORIA_ApeX_Functions.APRDataStructure_CompanyData,
+                                            ByRef APRDataDeskresearch As RALVORIA_ApeX_Functions.APRDataStructure_Deskresearch,
+                                            ByRef NrDeskResearchSources As Integer,
+                                            ByRef APRDataDeskResearchSources() As RALVORIA_ApeX_Functions.APRDataStructure_DeskResearchSources,
+                                            ByRef NrInterviews As Integer,
+                                            ByRef APRDataInterviews() As RALVORIA_ApeX_Functions.APRDataStructure_Interviews,
+                                            ByRef liNrSubLocation As Integer,
+                                            ByRef lsAPRDataSubLocation() As RALVORIA_ApeX_Functions.APRDataStructure_SubLocation,
+                                            ByRef lsAPRDataVerificationofRemoval As RALVORIA_ApeX_Functions.APRDataStructure_VerificationOfRemoval,
+                                            ByRef lsAPRDataComplex As RALVORIA_ApeX_Functions.APRDataStructure_Complex,
+                                            ByRef lsAPRDataSubComplex() As RALVORIA_ApeX_Functions.APRDataStructure_SubComplex,
+                                            ByVal StatusInfo As RALVORIA.Applications.RALVORIA_Applications_Functions.APEXExportStatusInfo,
+                                            ByRef liNrDocumentsData As Integer,
+                                            ByRef DocumentsData() As String) As RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_Result
+        Dim lsLocation As RALVORIA_ApeX_Functions.APRDataStructure_Location
+        Dim lsResult = FillStructureFromASBFile(FileToConvert, TypeOfDataStorage, ProjectFolder,
+                                                lsAPRDataProject, lsLocation, lsAPRDataOwner,
+                                                NrPreviousInventories, lsAPRDataPrevInventories,
+                                                lsAPRDataInventory, lsAPRDataOrder,
+                                                lsAPRDataClient, APRDataDeskresearch, NrDeskResearchSources, APRDataDeskResearchSources,
+                                                NrInterviews, APRDataInterviews,
+                                                liNrSubLocation, lsAPRDataSubLocation, lsAPRDataVerificationofRemoval,
+                                                lsAPRDataComplex, 0, lsAPRDataSubComplex, liNrDocumentsData, DocumentsData)
+        If CInt(lsResult.Code) <> 0 Then Return lsResult
+
+        lsAPRDataProject.Status = StatusInfo.Status
+        lsAPRDataProject.StatusCode = StatusInfo.StatusCode
+        lsAPRDataComplex.ID = "0"
+        ReDim lsAPRDataSubComplex(0)
+        lsAPRDataSubComplex(0).ID = "0"
+        lsAPRDataSubComplex(0).Name = "General"
+        lsLocation.DataInventory = lsAPRDataInventory
+        ReDim lsAPRDataLocation(0)
+        lsAPRDataLocation(0) = lsLocation
+        For liSub As Integer = 1 To liNrSubLocation
+            lsAPRDataSubLocation(liSub).LocationNumber = 1
+        Next
+        Return lsResult
     End Function
 
 End Module

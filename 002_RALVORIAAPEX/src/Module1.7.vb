@@ -463,7 +463,10 @@ Partial Module Module1
             '_____________________________________________________________________________________________________________
             ' write to XML
             Try
-                lsDataSet.WriteXml(lsFileToCreate)
+                ' Lines end in CR LF on every platform, as the version stamp below splits on them.
+                Using loXmlWriter As XmlWriter = XmlWriter.Create(lsFileToCreate, New XmlWriterSettings With {.Indent = True, .NewLineChars = vbCrLf})
+                    lsDataSet.WriteXml(loXmlWriter)
+                End Using
             Catch ex As Exception
 
                 If gbShowMessage = True Then MsgBox(gRALVORIAGeneralDll.SetText(116, gsTranslationAPEX(116), gsShowTranslationNumbers) & " '" & lsFileToCreate & "' " & gRALVORIAGeneralDll.SetText(117, gsTranslationAPEX(117), gsShowTranslationNumbers), MsgBoxStyle.Information, gsSoftwareName)
@@ -531,6 +534,7 @@ Partial Module Module1
                     ' WriteLine also ends the file with a line break.
                     lsFileXML = New System.IO.FileStream(lsFileToCreate, IO.FileMode.CreateNew)
                     lswXMLAnswer = New System.IO.StreamWriter(lsFileXML, System.Text.Encoding.Default)
+                    lswXMLAnswer.NewLine = vbCrLf
 
                     For liSample As Integer = 0 To lsaLine.Length - 1
                         lswXMLAnswer.WriteLine(lsaLine(liSample))
@@ -571,7 +575,7 @@ Partial Module Module1
     ''' Writes one text field of the row. Any error, such as a column the schema lacks, is ignored
     ''' and leaves the row unchanged.
     ''' </summary>
-    Public Sub AddToApexField(ByVal DataField As String, ByVal Data As String, ByRef drRow As DataRow, ByVal liLength As Integer, Optional ByVal DoNotWriteIfEmpty As Boolean = False)
+    Public Sub AddToApexField(ByVal DataField As String, ByVal Data As String, ByRef drRow As DataRow, Optional ByVal liLength As Integer = -1, Optional ByVal DoNotWriteIfEmpty As Boolean = False)
 
         Dim lodatacolumn As New DataColumn(Data)
 

@@ -2413,7 +2413,7 @@ Partial Module ModuleV20
                                                                                     ' directory and the name are joined by plain
                                                                                     ' concatenation, so the directory has to end with a
                                                                                     ' path separator.
-                                                                                    FileOpen(liFile, gsDirReceivedFilesBeforeProcessing & lsProjectCode & ".APR", OpenMode.Output, OpenAccess.Write)
+                                                                                    FileOpen(liFile, gsDirReceivedFilesBeforeProcessing & lsProjectCode & ".apr", OpenMode.Output, OpenAccess.Write)
                                                                                 End If
                                                                             Catch ex As Exception
                                                                                 liError = 1

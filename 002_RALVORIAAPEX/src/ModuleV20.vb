@@ -402,7 +402,10 @@ LBL_RETRY:
 
         'ADD Contents to file:
         Try
-            XsdDataSetAPR.WriteXml(lsFileToCreate)
+            ' Lines end in CR LF on every platform, as the version stamp below splits on them.
+            Using loXmlWriter As XmlWriter = XmlWriter.Create(lsFileToCreate, New XmlWriterSettings With {.Indent = True, .NewLineChars = vbCrLf})
+                XsdDataSetAPR.WriteXml(loXmlWriter)
+            End Using
         Catch ex As Exception
             If gbShowMessage Then MsgBox(gRALVORIAGeneralDll.SetText(116, gsTranslationAPEX(116), gsShowTranslationNumbers) & _
             " '" & lsFileToCreate & "' " & _
@@ -449,6 +452,7 @@ LBL_RETRY:
                 System.IO.File.Delete(lsFileToCreate)
                 rdr = New System.IO.FileStream(lsFileToCreate, IO.FileMode.CreateNew)
                 swrt = New System.IO.StreamWriter(rdr, System.Text.Encoding.Default)
+                swrt.NewLine = vbCrLf
                 For j2 As Integer = 0 To lsData.Length - 1
                     swrt.WriteLine(lsData(j2))
                 Next

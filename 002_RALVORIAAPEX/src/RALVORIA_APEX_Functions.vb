@@ -141,6 +141,7 @@ Partial Public Class RALVORIA_ApeX_Functions
         giPPCPort = PPCPort
         gsNickName = Nickname
         gsDirConfig = DirConfig
+        lsDirConfigCentraal = gRALVORIAGeneralDll.ProperPath(DirConfig)
         ' Only the import mode runs without an archive folder. This test is case-sensitive, while
         ' the choice of action below ignores case.
         If Mode = "ASBESTINVENTARISATIONIMPORT" Then
@@ -151,6 +152,7 @@ Partial Public Class RALVORIA_ApeX_Functions
             gsDirReceivedFilesBeforeProcessing = gRALVORIAGeneralDll.ProperPath(DirReceivedTemp)
             ' Archive\ is a subfolder of the received-temp folder.
             gsDirReceivedFilesBeforeProcessingArchive = gRALVORIAGeneralDll.ProperPath(gsDirReceivedFilesBeforeProcessing) & "Archive\"
+            If Not System.IO.Directory.Exists(gsDirReceivedFilesBeforeProcessingArchive) Then System.IO.Directory.CreateDirectory(gsDirReceivedFilesBeforeProcessingArchive)
             gsDirProcessReceivedFilesTo = gRALVORIAGeneralDll.ProperPath(DirProjectData)
         End If
         gformCommunication = New frmCommunication
@@ -312,7 +314,17 @@ Partial Public Class RALVORIA_ApeX_Functions
             .ShowDialog()
             Dummy = .GetResult
         End With
+        SentInspectionExport = Dummy
     End Function
+
+    ''' <summary>
+    ''' Releases the communication dialog that the last GetInspectionOrders or SentInspectionExport
+    ''' left behind.
+    ''' </summary>
+    Public Sub Dispose()
+        If Not IsNothing(gformCommunication) Then gformCommunication.Dispose()
+        gformCommunication = Nothing
+    End Sub
 
     ''' <summary>
     ''' Copies Value into Field only when Value is non-empty, so an existing value is never

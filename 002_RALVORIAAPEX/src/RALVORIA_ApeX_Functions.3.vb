@@ -72,6 +72,10 @@ Partial Public Class RALVORIA_ApeX_Functions
         FileContainsNoData
         FileNo0Record
         NoTitleNotesAndAppointments
+        NoError = OK
+        Succes = OK
+        Succeeded = OK
+        CreateApeXXML_Successful = OKNewFileCreated
     End Enum
 
     Public Enum CreateApexXMLFromAPRFile_ModeCreate
@@ -118,6 +122,7 @@ Partial Public Class RALVORIA_ApeX_Functions
         ECB
         APR
         NONE
+        bsn_Short_7digit = APR
     End Enum
 
     ''' <summary>
@@ -127,6 +132,7 @@ Partial Public Class RALVORIA_ApeX_Functions
     Public Enum TypeOfDataStorage
         DataStorage
         Export
+        InternalVariable = DataStorage
     End Enum
 
     ''' <summary>
@@ -135,6 +141,8 @@ Partial Public Class RALVORIA_ApeX_Functions
     Public Enum TypeOfASBProject
         Inventory
         VerificationOfRemoval
+        Asbest = Inventory
+        AsbestRapportage = Inventory
     End Enum
 
 End Class

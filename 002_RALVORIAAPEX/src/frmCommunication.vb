@@ -893,7 +893,8 @@ ExitFunction:
 
                 System.IO.File.Delete(FolderName & lsEntryFileName)
 
-                Dim streamWriter As System.IO.FileStream = System.IO.File.Create("\\?\" & FolderName & lsEntryFileName, 2048)
+                ' The long-path prefix \\?\ exists on Windows only.
+                Dim streamWriter As System.IO.FileStream = System.IO.File.Create(If(System.IO.Path.DirectorySeparatorChar = "\"c, "\\?\", "") & FolderName & lsEntryFileName, 2048)
 
                 Do
                     size = s.Read(buffer, 0, 2048)
@@ -1841,7 +1842,7 @@ ExitError:
                     i = i + 1
 
                     myVoortGang.Visible = True
-                    Dim lsVoortgang As String = lsFileName.Substring(lsFileName.LastIndexOf("\") + 1)
+                    Dim lsVoortgang As String = System.IO.Path.GetFileName(lsFileName)
 
                     '12345678901234
                     lsVoortgang = lsVoortgang.Substring(7)
@@ -1864,11 +1865,11 @@ ExitError:
                             liNrReceivedFilesError += 1
                             ReDim Preserve lsReceivedFilesError(liNrReceivedFilesError)
                             ReDim Preserve lsReceivedFilesErrorCode(liNrReceivedFilesError)
-                            lsReceivedFilesError(liNrReceivedFilesError) = lsFileName.Substring(lsFileName.LastIndexOf("\") + 1)
+                            lsReceivedFilesError(liNrReceivedFilesError) = System.IO.Path.GetFileName(lsFileName)
                             lsReceivedFilesErrorCode(liNrReceivedFilesError) = CStr(lsError.Code) & "|" & lsError.Message
 
                             gRALVORIAGeneralDll.SetField(lsVerzondenResultaat, lsVerzondenTeller, "ERRORCONVERSION")
-                            Dim lsSub As String = lsFileName.Substring(lsFileName.LastIndexOf("\") + 1)
+                            Dim lsSub As String = System.IO.Path.GetFileName(lsFileName)
 
                             '12345678901234
                             lsSub = lsSub.Substring(7)
@@ -1884,18 +1885,23 @@ ExitError:
                     ElseIf gsConversionAsbest = "APR" Then
                         AddVoortgang("   > " & lsVoortgang, False)
                         Dim lsDir As String = lsDirConfigCentraal
+                        ' The newest "APEX_*.XSD" in the central config folder chooses the
+                        ' converter, as it chooses the schema of an export.
+                        Dim lsXSDFiles() As String = System.IO.Directory.GetFiles(lsDir, "APEX_*.XSD")
+                        Array.Sort(lsXSDFiles)
+                        If lsXSDFiles.Length > 0 Then lsDir = lsXSDFiles(lsXSDFiles.Length - 1)
                         Dim lsError As RALVORIA_ApeX_Functions.CreateASBFileFromApexXML_Result = CreateAPRFileFromApexXmlSub(lsFileName, "", lsDir, myVoortGang, i, frmTcpVoortgang)
 
                         If lsError.Code <> RALVORIA_ApeX_Functions.CreateASBFileFromApexXml_ResultCode.OK Then
                             liNrReceivedFilesError += 1
                             ReDim Preserve lsReceivedFilesError(liNrReceivedFilesError)
                             ReDim Preserve lsReceivedFilesErrorCode(liNrReceivedFilesError)
-                            lsReceivedFilesError(liNrReceivedFilesError) = lsFileName.Substring(lsFileName.LastIndexOf("\") + 1)
+                            lsReceivedFilesError(liNrReceivedFilesError) = System.IO.Path.GetFileName(lsFileName)
                             lsReceivedFilesErrorCode(liNrReceivedFilesError) = CStr(lsError.Code) & "|" & lsError.Message
 
                             gRALVORIAGeneralDll.SetField(lsVerzondenResultaat, lsVerzondenTeller, "ERRORCONVERSION")
 
-                            Dim lsSub As String = lsFileName.Substring(lsFileName.LastIndexOf("\") + 1)
+                            Dim lsSub As String = System.IO.Path.GetFileName(lsFileName)
 
                             '12345678901234
                             lsSub = lsSub.Substring(7)
@@ -2078,7 +2084,8 @@ ExitError:
                 System.IO.File.Delete(lsFolderName & lsEntryFileName)
 
 
-                Dim streamWriter As System.IO.FileStream = System.IO.File.Create("\\?\" & lsFolderName & lsEntryFileName, 2048)
+                ' The long-path prefix \\?\ exists on Windows only.
+                Dim streamWriter As System.IO.FileStream = System.IO.File.Create(If(System.IO.Path.DirectorySeparatorChar = "\"c, "\\?\", "") & lsFolderName & lsEntryFileName, 2048)
 
                 Do
                     size = s.Read(buffer, 0, 2048)
