@@ -432,7 +432,7 @@ Module Module1
         ' Returns True only when ReadWriteTranslationTable reports OK for "RALVORIA Asbestos
         ' translation.dat" in ConfigFolder. The defaults above are passed in as the starting
         ' table.
-        If gsRALVORIAGeneral.ReadWriteTranslationTable(ConfigFolder, "RALVORIA Asbestos translation.dat", gsTranslationRALVORIAAsbestos).Result <> RALVORIA_General_Functions.ResultCode_General.OK Then
+        If gsRALVORIAGeneral.ReadWriteTranslationTable(ConfigFolder, "RALVORIA Asbestos translation.dat", gsTranslationRALVORIAAsbestos).Result <> RALVORIA_General_Functions.ReadWriteTranslationTable_ResultCode.OK Then
             Return False
         Else
             Return True

@@ -170,6 +170,7 @@ Partial Public Class RALVORIA_Asbestos_Functions
             ' "5|", "80|a".
             Dim NewFS As New System.IO.FileStream(lsProjectfileA, IO.FileMode.Create)
             Dim NewWS As New System.IO.StreamWriter(NewFS, System.Text.Encoding.Default)
+            NewWS.NewLine = vbCrLf
 
             'Eerst alle regels behalve de 80 vakken wegschrijven
             For lI = 0 To lsProjectDataA.Length - 1
@@ -243,6 +244,7 @@ Partial Public Class RALVORIA_Asbestos_Functions
             Try
                 Dim NewFS As New System.IO.FileStream(lsAPRFile, IO.FileMode.Create)
                 Dim NewWS As New System.IO.StreamWriter(NewFS, System.Text.Encoding.Default)
+                NewWS.NewLine = vbCrLf
                 Dim lsNewLine As String
 
                 For Each lsAPRRegel As String In lsAPRData

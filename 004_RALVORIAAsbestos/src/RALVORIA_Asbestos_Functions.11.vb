@@ -171,6 +171,16 @@ Partial Public Class RALVORIA_Asbestos_Functions
 		Place = 2
 		Zip = 3
 		ZipAndPlace = 4
+		' The same answers under the names that SolneDor uses.
+		Straat = 0
+		Street_Number_NumberLetter_NumberAddition = 0
+		RESULT_RETURN = 0
+		gs100_Location_And_Postalcode = 0
+		Plaats = 2
+		Plaatsnaam = 2
+		RESULT_CITY = 2
+		gs500_place_name = 2
+		PostcodePlace = 4
 	End Enum
 #End Region
 
@@ -220,10 +230,6 @@ Partial Public Class RALVORIA_Asbestos_Functions
 
 	End Enum
 
-	Public Structure ProjectDrawingsEdit_ErrorStructure
-		Dim Code As ProjectDrawingsEdit_ResultCode
-		Dim Message As String
-	End Structure
 
 
 #End Region
@@ -240,6 +246,20 @@ Partial Public Class RALVORIA_Asbestos_Functions
 		DeletingOldProjectFolder = 6
 		ConfiguratiePathSameAsProjectpath = 7
 		ErrorMovingFileToBackup = 8
+		' Names that SolneDor compares with: ERROR_None and Gereed are OK; the others are results
+		' that these functions do not give.
+		ERROR_None = 0
+		Gereed = 0
+		Canceled = 9
+		Geannuleerd = 9
+		AbortAfterError = 10
+		AlreadyExists = 11
+		ReedsGearchiveerd = 11
+		ErrorOccured = 12
+		Gevonden = 13
+		Unknown = 14
+		Opgehouden = 15
+		Inputfout = 16
 	End Enum
 
 	Public Structure ResultStructure_General

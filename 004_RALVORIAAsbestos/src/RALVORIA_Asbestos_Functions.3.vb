@@ -112,6 +112,7 @@ Partial Public Class RALVORIA_Asbestos_Functions
         ' Windows file names ignore case, so this overwrites the ASBESTTO.LST that was read above.
         ExportFs = New System.IO.FileStream(gsDirConfigCentral & "Asbestto.lst", IO.FileMode.Create)
         SW = New StreamWriter(ExportFs)
+        SW.NewLine = vbCrLf
         For liCounterLine_InvestigationPlans = 0 To ImportList.Length - 1
           ' Empty entries are dropped, including the one left by a trailing CRLF or an empty list.
           If ImportList(liCounterLine_InvestigationPlans) <> "" Then

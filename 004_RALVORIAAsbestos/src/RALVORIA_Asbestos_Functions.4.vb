@@ -277,6 +277,7 @@ ZoekNew:
                     On Error Resume Next
                     aFileStream = New FileStream(gsDirConfigCentral & "Geschiktheid.DAT", FileMode.Create)
                     hFileStream = New StreamWriter(aFileStream, System.Text.Encoding.Default)
+                    hFileStream.NewLine = vbCrLf
                     If gsGeschiktheid(1) = "" Then
                         gsGeschiktheid(1) = "Niet geschikt voor asbestverwijdering, risicobeoordeling noodzakelijk"
                     End If
@@ -597,6 +598,7 @@ ZoekNew:
                     aFileStream = New FileStream(gsDirConfigCentral & "Reikwijdte.DAT", FileMode.Create)
                     Dim hFileStream As StreamWriter
                     hFileStream = New StreamWriter(aFileStream, System.Text.Encoding.Default)
+                    hFileStream.NewLine = vbCrLf
                     hFileStream.WriteLine("Gehele bouwwerk of object" & "|" & "Gehele bouwwerk of object" & "|" & "Gehele bouwwerk of object")
                     hFileStream.WriteLine("Gedeelte van bouwwerk of object" & "|" & "Gedeelte van bouwwerk of object" & "|" & "Gedeelte van bouwwerk of object")
                     hFileStream.WriteLine("Bouwwerk of object en het gebied rondom het bouwwerk of object" & "|" & "Bouwwerk of object en het gebied rondom het bouwwerk of object" & "|" & "Bouwwerk of object en het gebied rondom het bouwwerk of object")

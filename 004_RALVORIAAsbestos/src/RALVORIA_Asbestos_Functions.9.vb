@@ -226,6 +226,7 @@ Partial Public Class RALVORIA_Asbestos_Functions
             ' Create truncates an existing file.
             Dim TotWBestand As New System.IO.FileStream(ProjectFile, IO.FileMode.Create)
             Dim TotWSW As New System.IO.StreamWriter(TotWBestand, System.Text.Encoding.Default)
+            TotWSW.NewLine = vbCrLf
             ' Rewrites every non-empty line except "80|" lines, keeping their order. Then only
             ' the first "80|" line is appended at the end, so blank lines and extra "80|"
             ' lines are dropped.

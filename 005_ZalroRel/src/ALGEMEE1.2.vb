@@ -225,7 +225,7 @@ Partial Module ALGEMEE1
             'alleen tekst
             CHR11 = vbCrLf & vbCrLf
             'formfeed
-            CHR12 = Chr$(12)
+            CHR12 = Chr(12)
         End If
 
         If REGELSCH <> "1" Then

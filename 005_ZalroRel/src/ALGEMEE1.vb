@@ -436,7 +436,7 @@ Partial Module ALGEMEE1
             ' culture, so an empty input or a trailing comma gives an empty piece that CDate
             ' rejects.
             lsDATUMECHT = CStr(Year(CDate(lsDatumRecords(liECHTETEL)))) & Format(Month(CDate(lsDatumRecords(liECHTETEL))), "00") &
-                Format(Day(CDate(lsDatumRecords(liECHTETEL))), "00")
+                Format(DateAndTime.Day(CDate(lsDatumRecords(liECHTETEL))), "00")
             liPOSYEAR = CShort(Left(lsDATUMECHT, 4))
             ' Years before 1970 get their century replaced by 20, so "19450205" becomes
             ' "20450205".

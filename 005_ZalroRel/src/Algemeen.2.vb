@@ -11,51 +11,11 @@ Friend Module IniFunctions
 
     Private msIniFile As String
 
-    '*****************************************************************
-    '*   This function is used to retrieve information from the     *
-    '*   given sections in the initialization (.INI) file.          *
-    '*                                                              *
-    '*   This Routine is called by the following functions:         *
-    '*       GetProfileSetting                                      *
-    '*****************************************************************
-    '
-    Private Declare Function GetPrivateProfileString% Lib "kernel32" _
-    Alias "GetPrivateProfileStringA" _
-    (ByVal lpSectionName$, ByVal lpKeyName$, _
-     ByVal lpDefault$, ByVal lpReturnedString$, _
-     ByVal nSize%, ByVal lpFileName$)
-
-    '**************************************************************
-    ' THIS ROUTINE IS USED TO SAVE INFORMATION TO THE INITIALIZATION
-    '  FILE
-    '**************************************************************
-    Private Declare Function WritePrivateProfileString% Lib "kernel32" _
-     Alias "WritePrivateProfileStringA" _
-    (ByVal lpSectionName$, ByVal lpKeyName As Object, ByVal lpString As Object, _
-     ByVal lpFileName$)
-
     Public Sub SaveProfileSetting(ByRef SectionName As String, ByRef KeyName As String, ByRef Value As String)
-        WritePrivateProfileString(SectionName, KeyName, Value, msIniFile)
+        Call New RALVORIA.General.iniFile(msIniFile).WriteString(SectionName, KeyName, Value)
     End Sub
     Public Function GetProfileSetting(ByRef SectionName As String, ByRef KeyName As String, Optional ByRef DefaultValue As String = "") As String
-        Dim lngRc As Integer
-        Dim lngLenReturnBuf As Integer ' Length of the returned data
-        Dim strReturnBuf As String ' Returned keyword
-        GetProfileSetting = ""
-        ' Allocate enough space for the buffer which will contain
-        ' the returned data
-        strReturnBuf = Space(2048)
-        lngLenReturnBuf = Len(strReturnBuf)
-        ' Read the string information
-        lngRc = GetPrivateProfileString(SectionName, KeyName, _
-         DefaultValue, strReturnBuf, lngLenReturnBuf, msIniFile)
-        ' The call returns the number of characters copied, not counting the trailing null.
-        ' Zero means an empty value, or a missing key with an empty default, so the result
-        ' stays "".
-        If lngRc Then ' If success
-            ' Left cuts off the unused padding spaces from the 2048-character buffer.
-            GetProfileSetting = Left(strReturnBuf, lngRc)
-        End If
+        GetProfileSetting = New RALVORIA.General.iniFile(msIniFile).GetString(SectionName, KeyName, DefaultValue)
     End Function
     Public Function GetAppSetting(ByRef Section As String, ByRef Key As String, Optional ByRef Default_Renamed As String = "") As String
         ' Raises 2000 when no file is set and 2001 when it is missing, before any read.

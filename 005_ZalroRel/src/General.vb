@@ -138,4 +138,41 @@ Public Module General
 
     End Function
 
+    ''' <summary>
+    ''' Sends one WordBasic command, such as "[Insert ""text""]", to the Word document of this run.
+    ''' A picture that Word cannot insert sets gbInsertPictureError; other failures are logged.
+    ''' </summary>
+    Public Sub LKE(ByVal lsCommand As String)
+        If objWdApp Is Nothing Then Exit Sub
+        Try
+            objWdApp.LinkExecute(lsCommand)
+        Catch ex As Exception
+            If InStr(UCase(lsCommand), "[INSERTPICTURE") = 1 Then gbInsertPictureError = True
+            If gbMakeDataDump Then ToDump("LKE " & lsCommand & ": " & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Field numbers in the "3|" (location) and "5|" (source per location) records.
+    ''' </summary>
+    Public Enum FieldName
+        _3_BronNummer = 13
+        _5_BronNummer = 2
+        _5_ObjectIndex = 3
+        _5_Typemateriaal = 5
+        _5_insp = 6
+        _5_datum = 7
+        _5_Bereikbaarheid = 13
+        _5_BezichtigingBemonstering = 14
+        _5_Structuur = 18
+        _5_Conditie = 19
+        _5_Hoeveelheid = 26
+        _5_Eenheid = 27
+        _5_Risicoklasse = 29
+        _5_RisicoklasseVoettekst = 30
+        _5_RisicoklasseBinnenBuitensanering = 54
+        _5_Hoeveelheidmethode = 72
+        _5_RisicoklasseToel = 74
+    End Enum
+
 End Module

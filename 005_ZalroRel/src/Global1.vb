@@ -357,7 +357,9 @@ Module Global1
     Public gs78Record As String
 
 
-    Public Declare Sub Sleep Lib "kernel32" Alias "Sleep" (ByVal dwMilliseconds As Int32)
+    Public Sub Sleep(ByVal dwMilliseconds As Int32)
+        Threading.Thread.Sleep(dwMilliseconds)
+    End Sub
 
 
     Private Declare Function GetVersionEx Lib "kernel32" Alias "GetVersionExA" (ByRef lpVersionInformation As OSVERSIONINFO) As Integer

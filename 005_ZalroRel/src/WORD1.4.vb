@@ -494,23 +494,23 @@ Partial Module WORD1
             Else
                 LKE("[TableInsertTable .NumColumns=" & Str$(hor) & ", .NumRows=" & Str$(lp3max) & "]")
             End If
-            LKE("[TableColumnWidth .SpaceBetweenCols=" & Chr$(34) & lsTabBreedte & Chr$(34) & "]")
+            LKE("[TableColumnWidth .SpaceBetweenCols=" & Chr(34) & lsTabBreedte & Chr(34) & "]")
             LKE("[TableSelectTable]")
-            LKE("[FormatFont .Points=" & Chr$(34) & Str$(FontSize) & Chr$(34) & "]")
+            LKE("[FormatFont .Points=" & Chr(34) & Str$(FontSize) & Chr(34) & "]")
             ' For caption contents "6" and "8" the spacing falls only on the caption side: before
             ' the paragraph when captions are above, after it when below.
             If lsFotoOpmerking = "6" Or lsFotoOpmerking = "8" Then
                 If lsTekst = "3" Or lsTekst = "4" Then
-                    LKE("[FormatParagraph .Before=" & Chr$(34) & lsVoor & " pt" & Chr$(34) & ", .After=" & Chr$(34) & "0 pt" & Chr$(34) & ", .LineSpacingRule = 0, .LineSpacing = " & Chr$(34) & Chr$(34) & "]")
+                    LKE("[FormatParagraph .Before=" & Chr(34) & lsVoor & " pt" & Chr(34) & ", .After=" & Chr(34) & "0 pt" & Chr(34) & ", .LineSpacingRule = 0, .LineSpacing = " & Chr(34) & Chr(34) & "]")
                 Else
-                    LKE("[FormatParagraph .Before=" & Chr$(34) & "0 pt" & Chr$(34) & ", .After=" & Chr$(34) & lsNa & " pt" & Chr$(34) & ", .LineSpacingRule = 0, .LineSpacing = " & Chr$(34) & Chr$(34) & "]")
+                    LKE("[FormatParagraph .Before=" & Chr(34) & "0 pt" & Chr(34) & ", .After=" & Chr(34) & lsNa & " pt" & Chr(34) & ", .LineSpacingRule = 0, .LineSpacing = " & Chr(34) & Chr(34) & "]")
                 End If
             Else
-                LKE("[FormatParagraph .Before=" & Chr$(34) & lsVoor & " pt" & Chr$(34) & ", .After=" & Chr$(34) & lsNa & " pt" & Chr$(34) & ", .LineSpacingRule = 0, .LineSpacing = " & Chr$(34) & Chr$(34) & "]")
+                LKE("[FormatParagraph .Before=" & Chr(34) & lsVoor & " pt" & Chr(34) & ", .After=" & Chr(34) & lsNa & " pt" & Chr(34) & ", .LineSpacingRule = 0, .LineSpacing = " & Chr(34) & Chr(34) & "]")
             End If
             ' Table rows may not break across pages.
             LKE("[TableRowHeight .AllowRowSplit = 0]")
-            LKE("[FormatParagraph .LeftIndent=" & Chr$(34) & lsInspring & " cm" & Chr$(34) & "]")
+            LKE("[FormatParagraph .LeftIndent=" & Chr(34) & lsInspring & " cm" & Chr(34) & "]")
             If vert = -1 Then
                 LKE("[CenterPara]")
             End If
@@ -780,9 +780,9 @@ Partial Module WORD1
                             LKE("[FormatParagraph .KeepWithNext=1]")
                             LKE("[TableMergeCells]")
                             LKE("[CharLeft 1]")
-                            LKE("[FormatParagraph .LeftIndent=" & Chr$(34) & "0 cm" & Chr$(34) & "]")
-                            LKE("[FormatFont .Points=" & Chr$(34) & Str$(FontSize + 2) & Chr$(34) & "]")
-                            LKE("[FormatParagraph .Before=" & Chr$(34) & CStr(CInt(lsVoor) + 2) & " pt" & Chr$(34) & ", .After=" & Chr$(34) & CStr(CInt(lsNa) + 2) & " pt" & Chr$(34) & ", .LineSpacingRule = 0, .LineSpacing = " & Chr$(34) & Chr$(34) & "]")
+                            LKE("[FormatParagraph .LeftIndent=" & Chr(34) & "0 cm" & Chr(34) & "]")
+                            LKE("[FormatFont .Points=" & Chr(34) & Str$(FontSize + 2) & Chr(34) & "]")
+                            LKE("[FormatParagraph .Before=" & Chr(34) & CStr(CInt(lsVoor) + 2) & " pt" & Chr(34) & ", .After=" & Chr(34) & CStr(CInt(lsNa) + 2) & " pt" & Chr(34) & ", .LineSpacingRule = 0, .LineSpacing = " & Chr(34) & Chr(34) & "]")
                             LKE("[Bold 1]")
                             Dim lsObjectRuimteIndex As String
 
@@ -969,9 +969,9 @@ Partial Module WORD1
                                 FileCopy(Trim(lsPath), gsTempNovNaam)
                                 Application.DoEvents()
 
-                                LKE("[ToolsMacro .Name=" & Chr$(34) & "PictureInvoegen" & Chr$(34) & ", .Run, .Show=0, .Description=" & Chr$(34) & Chr$(34) & ", .NewName=" & Chr$(34) & Chr$(34) & "]")
+                                LKE("[ToolsMacro .Name=" & Chr(34) & "PictureInvoegen" & Chr(34) & ", .Run, .Show=0, .Description=" & Chr(34) & Chr(34) & ", .NewName=" & Chr(34) & Chr(34) & "]")
                             Else
-                                LKE("[InsertPicture .Name = " & Chr$(34) & lsPath & Chr$(34) & ", .LinkToFile = " & Chr$(34) & "0" & Chr$(34) & "]")
+                                LKE("[InsertPicture .Name = " & Chr(34) & lsPath & Chr(34) & ", .LinkToFile = " & Chr(34) & "0" & Chr(34) & "]")
                             End If
                             ' Word gets a pause after the insert before the picture is formatted.
                             PAUSE(Global5.PAUSES(22))
@@ -980,14 +980,14 @@ Partial Module WORD1
                                     ' CharLeft with extend selects the picture just inserted as
                                     ' one character; CharRight afterwards moves past it again.
                                     LKE("[CharLeft 1, 1]")
-                                    LKE("[FormatPicture .ScaleX = " & Chr$(34) & lsScaling & "%" & Chr$(34) & ", .ScaleY = " & Chr$(34) & lsScaling & "%" & Chr$(34) & "]")
+                                    LKE("[FormatPicture .ScaleX = " & Chr(34) & lsScaling & "%" & Chr(34) & ", .ScaleY = " & Chr(34) & lsScaling & "%" & Chr(34) & "]")
                                     PAUSE(Global5.PAUSES(22))
                                     LKE("[CharRight 1]")
                                 End If
                                 On Error Resume Next
                                 If lsFotoBreedte <> "" And lsFotoHoogte <> "" Then
                                     LKE("[CharLeft 1, 1]")
-                                    LKE("[FormatPicture .SetSize = 1, .SizeX = " & Chr$(34) & lsFotoBreedte & " cm" & Chr$(34) & ", .SizeY = " & Chr$(34) & lsFotoHoogte & " cm" & Chr$(34) & "]")
+                                    LKE("[FormatPicture .SetSize = 1, .SizeX = " & Chr(34) & lsFotoBreedte & " cm" & Chr(34) & ", .SizeY = " & Chr(34) & lsFotoHoogte & " cm" & Chr(34) & "]")
                                     PAUSE(Global5.PAUSES(22))
                                     LKE("[CharRight 1]")
                                 End If
@@ -1099,11 +1099,11 @@ Partial Module WORD1
                                         End If
                                     End If
                                     If lsToonPijlType = "1" Then
-                                        LKE("[ToolsMacro .Name=" & Chr$(34) & "AddArrowPictureAsbest" & Chr$(34) & ", .Run]")
+                                        LKE("[ToolsMacro .Name=" & Chr(34) & "AddArrowPictureAsbest" & Chr(34) & ", .Run]")
                                     ElseIf lsToonPijlType = "2" Then
-                                        LKE("[ToolsMacro .Name=" & Chr$(34) & "AddArrowPictureAsbestNo" & Chr$(34) & ", .Run]")
+                                        LKE("[ToolsMacro .Name=" & Chr(34) & "AddArrowPictureAsbestNo" & Chr(34) & ", .Run]")
                                     ElseIf lsToonPijlType = "3" Then
-                                        LKE("[ToolsMacro .Name=" & Chr$(34) & "AddArrowPictureAsbestUnknown" & Chr$(34) & ", .Run]")
+                                        LKE("[ToolsMacro .Name=" & Chr(34) & "AddArrowPictureAsbestUnknown" & Chr(34) & ", .Run]")
                                     End If
                                 End If
                                 ' And binds tighter than Or, so text box mode "1" always adds the
@@ -1162,11 +1162,11 @@ Partial Module WORD1
                                         ' cell after the macro has added the text box and its text
                                         ' has been typed.
                                         lsBookMark = "PH" & CStr(lp0max)
-                                        LKE("[EditBookmark .Name = " & Chr$(34) & lsBookMark & Chr$(34) & ", .SortBy = 0, .Add]")
-                                        LKE("[ToolsMacro .Name=" & Chr$(34) & "AddTextFieldToPicture" & Chr$(34) & ", .Run]")
+                                        LKE("[EditBookmark .Name = " & Chr(34) & lsBookMark & Chr(34) & ", .SortBy = 0, .Add]")
+                                        LKE("[ToolsMacro .Name=" & Chr(34) & "AddTextFieldToPicture" & Chr(34) & ", .Run]")
                                         OUTSTR(lsMonsterNamen & VERTAAL.TEKST(490), WAIT)
                                         PAUSE(Global5.PAUSES(22))
-                                        LKE("[EditBookmark .Name=" & Chr$(34) & lsBookMark & Chr$(34) & ", .Goto]")
+                                        LKE("[EditBookmark .Name=" & Chr(34) & lsBookMark & Chr(34) & ", .Goto]")
                                     End If
                                 End If
                                 On Error GoTo 0
@@ -1354,10 +1354,10 @@ Partial Module WORD1
             LKE("[LineDown 1]")
             PAUSE(Global5.PAUSES(24))
             If lsTableVBAcontrole <> "" Then
-                LKE("[ToolsMacro .Name=" & Chr$(34) & lsTableVBAcontrole & Chr$(34) & ", .Run]")
+                LKE("[ToolsMacro .Name=" & Chr(34) & lsTableVBAcontrole & Chr(34) & ", .Run]")
             End If
             LKE("[EndOfDocument]")
-            LKE("[Style " & Chr$(34) & "Normal" & Chr$(34) & "]") 'Terug naar normale stijl
+            LKE("[Style " & Chr(34) & "Normal" & Chr(34) & "]") 'Terug naar normale stijl
             If STARTRAP.giTelOleVoortgang > -1 And lsMaxAantalKolommen > 2 Then
                 VoortgangRapportfrm.ProgressBar2.Visible = False
                 Application.DoEvents()

@@ -578,15 +578,15 @@ Partial Module WORD2
             sTemp = "[TableSelectTable]"
             LKE(sTemp)
             If sFontType <> "" Then
-                sTemp = "[FormatFont .Points=" & Chr$(34) & Str$(iFontsize) & Chr$(34) & ", .Font=" & Chr$(34) & sFontType & Chr$(34) & "]"
+                sTemp = "[FormatFont .Points=" & Chr(34) & Str$(iFontsize) & Chr(34) & ", .Font=" & Chr(34) & sFontType & Chr(34) & "]"
                 LKE(sTemp)
             Else
-                sTemp = "[FormatFont .Points=" & Chr$(34) & Str$(iFontsize) & Chr$(34) & "]"
+                sTemp = "[FormatFont .Points=" & Chr(34) & Str$(iFontsize) & Chr(34) & "]"
                 LKE(sTemp)
             End If
             ' The same value, 0 to 9 pt (default 1), is used for the space before and after each
             ' paragraph in the table.
-            sTemp = "[FormatParagraph .Before=" & Chr$(34) & sSpaceLeft & " pt" & Chr$(34) & ", .After=" & Chr$(34) & sSpaceRight & " pt" & Chr$(34) & ", .LineSpacingRule = 0, .LineSpacing = " & Chr$(34) & Chr$(34) & "]"
+            sTemp = "[FormatParagraph .Before=" & Chr(34) & sSpaceLeft & " pt" & Chr(34) & ", .After=" & Chr(34) & sSpaceRight & " pt" & Chr(34) & ", .LineSpacingRule = 0, .LineSpacing = " & Chr(34) & Chr(34) & "]"
             LKE(sTemp)
             ' Rows may not break across a page, and keep-with-next on every row holds the table
             ' together. The last row has it switched off at the end so the table is not tied to
@@ -637,7 +637,7 @@ Partial Module WORD2
                                 DoTab()
                             End If
                             bActivateFlag = False
-                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr$(34) & dColWidthA & " cm" & Chr$(34) & ", .SpaceBetweenCols=" & Chr$(34) & sSpaceBetweenCols & Chr$(34) & "]"
+                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr(34) & dColWidthA & " cm" & Chr(34) & ", .SpaceBetweenCols=" & Chr(34) & sSpaceBetweenCols & Chr(34) & "]"
                             LKE(sTemp)
                             sTemp = VERTAAL.TEKST(700)
                             Call OUTSTR(sTemp, WAIT)
@@ -648,7 +648,7 @@ Partial Module WORD2
                                 DoTab()
                             End If
                             bActivateFlag = False
-                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr$(34) & dColWidthB & " cm" & Chr$(34) & ", .SpaceBetweenCols=" & Chr$(34) & sSpaceBetweenCols & Chr$(34) & "]"
+                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr(34) & dColWidthB & " cm" & Chr(34) & ", .SpaceBetweenCols=" & Chr(34) & sSpaceBetweenCols & Chr(34) & "]"
                             LKE(sTemp)
                             sTemp = VERTAAL.TEKST(701)
                             Call OUTSTR(sTemp, WAIT)
@@ -659,7 +659,7 @@ Partial Module WORD2
                                 DoTab()
                             End If
                             bActivateFlag = False
-                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr$(34) & dColWidthC & " cm" & Chr$(34) & ", .SpaceBetweenCols=" & Chr$(34) & sSpaceBetweenCols & Chr$(34) & "]"
+                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr(34) & dColWidthC & " cm" & Chr(34) & ", .SpaceBetweenCols=" & Chr(34) & sSpaceBetweenCols & Chr(34) & "]"
                             LKE(sTemp)
                             sTemp = VERTAAL.TEKST(702)
                             Call OUTSTR(sTemp, WAIT)
@@ -670,7 +670,7 @@ Partial Module WORD2
                                 DoTab()
                             End If
                             bActivateFlag = False
-                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr$(34) & dColWidthD & " cm" & Chr$(34) & ", .SpaceBetweenCols=" & Chr$(34) & sSpaceBetweenCols & Chr$(34) & "]"
+                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr(34) & dColWidthD & " cm" & Chr(34) & ", .SpaceBetweenCols=" & Chr(34) & sSpaceBetweenCols & Chr(34) & "]"
                             LKE(sTemp)
                             sTemp = VERTAAL.TEKST(703)
                             Call OUTSTR(sTemp, WAIT)
@@ -681,7 +681,7 @@ Partial Module WORD2
                                 DoTab()
                             End If
                             bActivateFlag = False
-                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr$(34) & dColWidthE & " cm" & Chr$(34) & ", .SpaceBetweenCols=" & Chr$(34) & sSpaceBetweenCols & Chr$(34) & "]"
+                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr(34) & dColWidthE & " cm" & Chr(34) & ", .SpaceBetweenCols=" & Chr(34) & sSpaceBetweenCols & Chr(34) & "]"
                             LKE(sTemp)
                             sTemp = VERTAAL.TEKST(704)
                             Call OUTSTR(sTemp, WAIT)
@@ -692,7 +692,7 @@ Partial Module WORD2
                                 DoTab()
                             End If
                             bActivateFlag = False
-                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr$(34) & dColWidthF & " cm" & Chr$(34) & ", .SpaceBetweenCols=" & Chr$(34) & sSpaceBetweenCols & Chr$(34) & "]"
+                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr(34) & dColWidthF & " cm" & Chr(34) & ", .SpaceBetweenCols=" & Chr(34) & sSpaceBetweenCols & Chr(34) & "]"
                             LKE(sTemp)
                             sTemp = VERTAAL.TEKST(705)
                             Call OUTSTR(sTemp, WAIT)
@@ -703,7 +703,7 @@ Partial Module WORD2
                                 DoTab()
                             End If
                             bActivateFlag = False
-                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr$(34) & dColWidthG & " cm" & Chr$(34) & ", .SpaceBetweenCols=" & Chr$(34) & sSpaceBetweenCols & Chr$(34) & "]"
+                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr(34) & dColWidthG & " cm" & Chr(34) & ", .SpaceBetweenCols=" & Chr(34) & sSpaceBetweenCols & Chr(34) & "]"
                             LKE(sTemp)
                             sTemp = VERTAAL.TEKST(706)
                             Call OUTSTR(sTemp, WAIT)
@@ -714,7 +714,7 @@ Partial Module WORD2
                                 DoTab()
                             End If
                             bActivateFlag = False
-                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr$(34) & dColWidthH & " cm" & Chr$(34) & ", .SpaceBetweenCols=" & Chr$(34) & sSpaceBetweenCols & Chr$(34) & "]"
+                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr(34) & dColWidthH & " cm" & Chr(34) & ", .SpaceBetweenCols=" & Chr(34) & sSpaceBetweenCols & Chr(34) & "]"
                             LKE(sTemp)
                             sTemp = VERTAAL.TEKST(707)
                             Call OUTSTR(sTemp, WAIT)
@@ -725,7 +725,7 @@ Partial Module WORD2
                                 DoTab()
                             End If
                             bActivateFlag = False
-                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr$(34) & dColWidthI & " cm" & Chr$(34) & ", .SpaceBetweenCols=" & Chr$(34) & sSpaceBetweenCols & Chr$(34) & "]"
+                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr(34) & dColWidthI & " cm" & Chr(34) & ", .SpaceBetweenCols=" & Chr(34) & sSpaceBetweenCols & Chr(34) & "]"
                             LKE(sTemp)
                             sTemp = VERTAAL.TEKST(709)
                             Call OUTSTR(sTemp, WAIT)
@@ -736,7 +736,7 @@ Partial Module WORD2
                                 DoTab()
                             End If
                             bActivateFlag = False
-                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr$(34) & dColWidthJ & " cm" & Chr$(34) & ", .SpaceBetweenCols=" & Chr$(34) & sSpaceBetweenCols & Chr$(34) & "]"
+                            sTemp = "[TableColumnWidth .ColumnWidth=" & Chr(34) & dColWidthJ & " cm" & Chr(34) & ", .SpaceBetweenCols=" & Chr(34) & sSpaceBetweenCols & Chr(34) & "]"
                             LKE(sTemp)
                             sTemp = VERTAAL.TEKST(710)
                             Call OUTSTR(sTemp, WAIT)
@@ -970,12 +970,12 @@ Partial Module WORD2
             LKE(sTemp)
             ' RUBRIEK(8), when set, names a Word macro that is run right after the table is built.
             If sValidateGelegenOm <> "" Then
-                sTemp = "[ToolsMacro .Name=" & Chr$(34) & sValidateGelegenOm & Chr$(34) & ", .Run]"
+                sTemp = "[ToolsMacro .Name=" & Chr(34) & sValidateGelegenOm & Chr(34) & ", .Run]"
                 LKE(sTemp)
             End If
             sTemp = "[EndOfDocument]"
             LKE(sTemp)
-            sTemp = "[Style " & Chr$(34) & "Normal" & Chr$(34) & "]"
+            sTemp = "[Style " & Chr(34) & "Normal" & Chr(34) & "]"
             LKE(sTemp)
 
         End If

@@ -7,6 +7,14 @@ Module starten
     ''' </summary>
     Public Declare Function SHGetFolderPath Lib "shfolder" Alias "SHGetFolderPathA" (ByVal hwndOwner As Integer, ByVal nFolder As Integer, ByVal hToken As Integer, ByVal dwFlags As Integer, ByVal pszPath As String) As Integer
 
+    Private Declare Function CreateProcessA Lib "kernel32" (ByVal lpApplicationName As String, ByVal lpCommandLine As String, ByVal lpProcessAttributes As Integer, ByVal lpThreadAttributes As Integer, ByVal bInheritHandles As Integer, ByVal dwCreationFlags As Integer, ByVal lpEnvironment As Integer, ByVal lpCurrentDirectory As String, ByRef lpStartupInfo As STARTUPINFO, ByRef lpProcessInformation As PROCESS_INFORMATION) As Integer
+    Private Declare Function WaitForSingleObject Lib "kernel32" (ByVal hHandle As Integer, ByVal dwMilliseconds As Integer) As Integer
+    Private Declare Function GetExitCodeProcess Lib "kernel32" (ByVal hProcess As Integer, ByRef lpExitCode As Integer) As Integer
+    Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Integer) As Integer
+    ' The copy protection: the DLLs fill the buffer with the licence status.
+    Private Declare Sub VERPROT32CALL Lib "SCPW32.DLL" (ByVal BBIBuf As String)
+    Private Declare Sub VERNLW32CALL Lib "NLWDLL32.DLL" (ByVal PARBuf As String)
+
     Public gsSpatiesinHoeveelheid As String = "1"
     Public gsVersionInName As String = "0"
     Public gsDirConfigCentraal As String
