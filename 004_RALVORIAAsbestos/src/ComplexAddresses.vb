@@ -265,6 +265,13 @@ Public Class ComplexAddresses
         UpdateNodeText()
     End Sub
 
+    ''' <summary>Edits the explanation or description in the large text editor with standard texts.</summary>
+    Private Sub btnStandaardteksten_Click(sender As Object, e As EventArgs) Handles btnStandaardtekstenDescription.Click, btnStandaardtekstenDescriptionCD.Click
+        Dim txt As TextBox = If(sender Is btnStandaardtekstenDescriptionCD, txtDescriptionCD, txtExplanation)
+        Dim lsText As String = txt.Text
+        If gsRALVORIAGeneral.ShowFormStandardTextLargeTextbox(gsSoftwarename, Icon, gsDirConfigCentral, gsShowKeyboardDynamically, gsDirTabTipKeyboard, lsText, "txt") = RALVORIA.General.RALVORIA_General_Functions.ShowFormStandardTextLargeTextbox_ResultCode.Changed Then txt.Text = lsText
+    End Sub
+
     Private Sub btnAddItem_Click(sender As Object, e As EventArgs) Handles btnAddItem.Click
         AddItem("AD")
     End Sub

@@ -859,10 +859,10 @@ Module Module1
                     'oude diskdrive en path bewaren zodat deze na dit process weer kunnen worden teruggezet
                     Curdir1 = CurDir()
                     Try
-                        ' ChDrive takes the first character of the temp path, so this relies on
-                        ' the temp path starting with a drive letter. A UNC temp path would fail
-                        ' here and end the conversion with False.
-                        ChDrive(UCase(Left(lsWerkmap, 1)) & ":")
+                        ' ChDrive takes the first character of the temp path, so it runs only
+                        ' when the temp path starts with a drive letter; a path without one keeps
+                        ' the current drive.
+                        If Mid(lsWerkmap, 2, 1) = ":" Then ChDrive(UCase(Left(lsWerkmap, 1)) & ":")
                         ChDir(lsWerkmap)
                     Catch ex As Exception
                         If gsLogFile <> "" Then gsRALVORIAGeneral.ToLog("Error=" & ex.Message)
@@ -945,11 +945,11 @@ Module Module1
                                     End If
                                     If theFile.Length > 0 Then
                                         sFileName = FileToProcess
-                                        ' The file name is cut off after the last backslash, so
+                                        ' The file name is cut off after the last backslash or slash, so
                                         ' "C:\plans\floor.pdf" becomes "floor.pdf" before the
                                         ' extension is removed.
-                                        If sFileName.LastIndexOf("\") > 0 Then
-                                            sFileName = sFileName.Substring(sFileName.LastIndexOf("\") + 1)
+                                        If sFileName.LastIndexOfAny({"\"c, "/"c}) > 0 Then
+                                            sFileName = sFileName.Substring(sFileName.LastIndexOfAny({"\"c, "/"c}) + 1)
                                         End If
                                         ' ".jpeg" loses five characters and every other name loses
                                         ' four, so "floor.pdf" becomes "floor". Longer extensions
@@ -1036,7 +1036,7 @@ Module Module1
         If Curdir1 <> "" Then
             Try
                 'de diskdrive en path weer terugzetten naar de orginele
-                ChDrive(UCase(Curdir1) & ":")
+                If Mid(Curdir1, 2, 1) = ":" Then ChDrive(UCase(Curdir1) & ":")
                 ChDir(Curdir1)
             Catch ex As Exception
             End Try

@@ -129,6 +129,11 @@ Public Class ProjectDrawings
         If cmbTypeDrawing.SelectedIndex >= 0 Then SetItemField(7, cmbTypeDrawing.SelectedItem.ToString)
     End Sub
 
+    Private Sub btnStandaardtekstenDescription_Click(sender As Object, e As EventArgs) Handles btnStandaardtekstenDescription.Click
+        Dim lsText As String = txtExplanation.Text
+        If gsRALVORIAGeneral.ShowFormStandardTextLargeTextbox(gsSoftwarename, Icon, gsDirConfigCentral, gsShowKeyboardDynamically, gsDirTabTipKeyboard, lsText, "txt") = RALVORIA.General.RALVORIA_General_Functions.ShowFormStandardTextLargeTextbox_ResultCode.Changed Then txtExplanation.Text = lsText
+    End Sub
+
     Private Sub btnAddItem_Click(sender As Object, e As EventArgs) Handles btnAddItem.Click, tstrpMnAdd.Click
         LoadDrawingsProjectItems(-1)
     End Sub
@@ -216,6 +221,28 @@ Public Class ProjectDrawings
             Exit Sub
         End If
         Process.Start(lsFile)
+    End Sub
+
+    ''' <summary>Opens the drawing in the Graphics Marker editor.</summary>
+    Private Sub btnEditRALVORIAMarker_Click(sender As Object, e As EventArgs) Handles btnEditRALVORIAMarker.Click
+        If Not {".jpg", ".jpeg", ".png", ".bmp", ".gif", ".tif"}.Contains(IO.Path.GetExtension(txtDocument.Text).ToLower) Then
+            MsgBox(gsRALVORIAGeneral.SetText(325, gsTranslationRALVORIAAsbestos(325), gsShowTranslationNumbers), MsgBoxStyle.Information, gsSoftwarename)
+            Exit Sub
+        End If
+        Dim RALVORIAMarker As New RALVORIAGraphicsMarker.RALVORIA_Marker_functions
+        With RALVORIAMarker
+            .Activation = "YOUR-MARKER-ACTIVATION-KEY"
+            .DirConfigCentraal = gsDirConfigCentral
+            .Filename = txtDocument.Text
+            .FilePath = gsDirProject
+            .DatadumpFile = ""
+            .Projectcode = gsProjnaam
+            .ToonKeyboardDynamisch = gsShowKeyboardDynamically
+            .DirTabTipKeyboard = gsDirTabTipKeyboard
+            .StartupScreenIndex = giParentFormScreenIndex
+            .EditGraphic()
+            If .GetResult.Result <> "" AndAlso .GetResult.Result <> "OK" AndAlso .GetResult.Message <> "" Then MsgBox(.GetResult.Message, MsgBoxStyle.Information, "")
+        End With
     End Sub
 
     Private Sub btnTakePicture_Click(sender As Object, e As EventArgs) Handles btnTakePicture.Click

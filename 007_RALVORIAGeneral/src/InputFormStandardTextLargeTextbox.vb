@@ -33,10 +33,10 @@ Friend Class InputFormStandardTextLargeTextbox
 
         cmdOK.Enabled = False
         cmdQuit.Enabled = True
-        ' Under ShowDialog the form closes after this handler returns, so lsReturnValue is already
-        ' "OK" when FormClosing checks it.
-        DialogResult = DialogResult.OK
+        ' lsReturnValue is set first: the form may already close while DialogResult is set, and
+        ' FormClosing checks it.
         lsReturnValue = "OK"
+        DialogResult = DialogResult.OK
 
     End Sub
 

@@ -3,7 +3,8 @@ Imports System.IO
 ''' <summary>
 ''' A plain ini text file ([Section] and Key=Value lines), read and written on every call as the
 ''' private profile functions do: section and key names ignore case, a missing file, section or
-''' key gives the default, and writing creates the file, the section or the key where needed.
+''' key gives the default, and writing creates the file, the section or the key where needed. A file
+''' that can't be read or written gives the defaults or stays as it is, without an error.
 ''' </summary>
 Public Class iniFile
 
@@ -79,11 +80,18 @@ Public Class iniFile
 
     Private Function ReadLines() As List(Of String)
         If String.IsNullOrEmpty(msFileName) OrElse Not File.Exists(msFileName) Then Return New List(Of String)
-        Return New List(Of String)(File.ReadAllLines(msFileName, System.Text.Encoding.Default))
+        Try
+            Return New List(Of String)(File.ReadAllLines(msFileName, System.Text.Encoding.Default))
+        Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is UnauthorizedAccessException
+            Return New List(Of String)
+        End Try
     End Function
 
     Private Sub WriteLines(ByVal Lines As List(Of String))
-        File.WriteAllLines(msFileName, Lines.ToArray, System.Text.Encoding.Default)
+        Try
+            File.WriteAllLines(msFileName, Lines.ToArray, System.Text.Encoding.Default)
+        Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is UnauthorizedAccessException OrElse TypeOf ex Is ArgumentException
+        End Try
     End Sub
 
     Private Function FindSection(ByVal Lines As List(Of String), ByVal Section As String) As Integer

@@ -19,7 +19,10 @@ Public Module modGraphics
         Dim g = Graphics.FromImage(bm)
         g.DrawImage(Photo, 0, 0, Overlay.Width, Overlay.Height)
         g.DrawImage(Overlay, 0, 0, Overlay.Width, Overlay.Height)
-        bm.Save(sNewFile, Imaging.ImageFormat.Jpeg)
+        ' Saved through a stream: GDI+ gets no file name, so a name with backslashes also works here.
+        Using fs As New IO.FileStream(sNewFile, IO.FileMode.Create)
+            bm.Save(fs, Imaging.ImageFormat.Jpeg)
+        End Using
         Return sNewFile
     End Function
 
@@ -33,13 +36,15 @@ Public Module modGraphics
         nHeight = Convert.ToInt32(aFotoFileSize(1))
 
 
-        Dim aImg As New Bitmap(PhotoFile)
+        Dim aImg As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(PhotoFile)))
         ' Create a new bitmap and draw the result on it.
         Dim iRescaled As New Bitmap(nWidth, nHeight, Imaging.PixelFormat.Format24bppRgb)
         Dim gr_dest As Graphics = Graphics.FromImage(iRescaled)
         ' Aspect ratio is not kept.
         gr_dest.DrawImage(aImg, 0, 0, nWidth, nHeight)
-        iRescaled.Save(NewFile, Imaging.ImageFormat.Jpeg)
+        Using fs As New IO.FileStream(NewFile, IO.FileMode.Create)
+            iRescaled.Save(fs, Imaging.ImageFormat.Jpeg)
+        End Using
         gr_dest.Dispose()
         aImg.Dispose()
         ' Runs only after Save returned, so a failed save keeps the original.

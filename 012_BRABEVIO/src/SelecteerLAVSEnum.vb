@@ -6,12 +6,12 @@
 Public Class SelecteerLAVSEnum
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents lblHeader As New Label With {.Location = New Point(12, 9), .Size = New Size(360, 60)}
-    Friend WithEvents lstKeuzelijst As New ListBox With {.Location = New Point(12, 75), .Size = New Size(360, 200)}
-    Friend WithEvents lblKeuzeOpslaan As New CheckBox With {.Location = New Point(12, 282), .Size = New Size(360, 20)}
-    Friend WithEvents lblSoftwarenaam As New Label With {.Location = New Point(12, 312), .Size = New Size(180, 20)}
-    Friend WithEvents btnOK As New Button With {.Location = New Point(216, 308), .DialogResult = DialogResult.OK}
-    Friend WithEvents btnAnnuleren As New Button With {.Location = New Point(297, 308), .DialogResult = DialogResult.Cancel}
+    Friend WithEvents lblHeader As New Label With {.Name = "lblHeader", .Location = New Point(12, 9), .Size = New Size(360, 60)}
+    Friend WithEvents lstKeuzelijst As New ListBox With {.Name = "lstKeuzelijst", .Location = New Point(12, 75), .Size = New Size(360, 200)}
+    Friend WithEvents lblKeuzeOpslaan As New CheckBox With {.Name = "lblKeuzeOpslaan", .Location = New Point(12, 282), .Size = New Size(360, 20)}
+    Friend WithEvents lblSoftwarenaam As New Label With {.Name = "lblSoftwarenaam", .Location = New Point(12, 312), .Size = New Size(180, 20)}
+    Friend WithEvents btnOK As New Button With {.Name = "btnOK", .Location = New Point(216, 308), .DialogResult = DialogResult.OK}
+    Friend WithEvents btnAnnuleren As New Button With {.Name = "btnAnnuleren", .Location = New Point(297, 308), .DialogResult = DialogResult.Cancel}
 
     Public Sub New()
         ClientSize = New Size(384, 342)

@@ -4,7 +4,7 @@
 Public Class frmDebugshow
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents txtMessages As New TextBox With {.Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Both, .WordWrap = False, .Dock = DockStyle.Fill}
+    Friend WithEvents txtMessages As New TextBox With {.Name = "txtMessages", .Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Both, .WordWrap = False, .Dock = DockStyle.Fill}
 
     Public Sub New()
         Text = "Debug"
