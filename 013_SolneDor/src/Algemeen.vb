@@ -2058,7 +2058,7 @@ CYCLIC_L1:
 
     End Sub
 
-    Public Sub AddVoortgang(ByVal lsTekst As String, ByVal lvForm As Voortgang)
+    Public Sub AddVoortgang(ByVal lsTekst As String, ByVal lvForm As RALVORIA.General.Voortgang)
         On Error Resume Next
         lvForm.lblVoortgang.Text = lsTekst
         lvForm.BringToFront()

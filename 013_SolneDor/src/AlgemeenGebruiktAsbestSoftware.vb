@@ -74,7 +74,7 @@ Foutoplossing:
             TEKST = TEKSTID
             Exit Function
         End If
-        TEKST = Opstarten.TEKSTEN.Item(TEKSTID)
+        TEKST = Opstarten.TEKSTEN(TEKSTID)
         If UCase(TEKST) = "[EMPTY]" Then
             TEKST = ""
         Else

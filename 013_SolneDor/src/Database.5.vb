@@ -344,11 +344,11 @@ einde:
                                 ' An index outside gsInvestigationPlan throws. The catch below
                                 ' then stops the whole run with False.
                                 Dim liSelectedIP As Integer = Opstarten.giInvestigationPlanSelected
-                                AddField(drRow, "InvPlan", gsInvestigationPlan.Item(liSelectedIP).Overview, _
+                                AddField(drRow, "InvPlan", gsInvestigationPlan(liSelectedIP).Overview, _
                                          giDatabaseLengthInvPlan)
-                                AddField(drRow, "InvPlanCode", gsInvestigationPlan.Item(liSelectedIP).UniqueID, _
+                                AddField(drRow, "InvPlanCode", gsInvestigationPlan(liSelectedIP).UniqueID, _
                                          giDatabaseLengthInvPlan)
-                                If gsInvestigationPlan.Item(liSelectedIP).Pre2017 = "1" Then
+                                If gsInvestigationPlan(liSelectedIP).Pre2017 = "1" Then
                                     ' Pre-2017 plans always get an empty Complex, whatever
                                     ' gbComplex is.
                                     AddField(drRow, "Pre2017", "1", 50)

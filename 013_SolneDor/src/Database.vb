@@ -171,7 +171,7 @@ Partial Module Database
 
                 '1e kolom
                 With lsDatagrid.Columns("Type")
-                    .Width = 0
+                    .Width = .MinimumWidth
                     .HeaderText = "Type"
                     .Visible = False
                 End With

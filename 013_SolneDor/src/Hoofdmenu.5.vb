@@ -226,7 +226,7 @@ Go_End:
     Private Sub Button1_Click_2(sender As Object, e As EventArgs)
         Dim I As String
         I = RALVORIAInputbox("Projectcode inventarisatie", "Geef de unieke projectcode voor de aan te maken inventarisatie", "")
-        I = InputBox("Projectcode inventarisatie", "Geef de unieke projectcode voor de aan te maken inventarisatie")
+        I = Interaction.InputBox("Projectcode inventarisatie", "Geef de unieke projectcode voor de aan te maken inventarisatie")
     End Sub
 
     Private Sub mnProjectToevoegenBlootstellingDatabase_Click(sender As Object, e As EventArgs) Handles mnProjectToevoegenBlootstellingDatabase.Click

@@ -15,7 +15,7 @@ Module LAVS
     ''' the message setup fails. Otherwise it returns the numeric result code as text, for example
     ''' "3". Results 0 and 9 count as success throughout this module.
     ''' </summary>
-    Function LAVSOpdrachtActie(ByVal lsActieTeDoen As String, ByVal lsLAVSZaaknummer As String, ByRef lsToelichting As String, ByVal lbVraagOmToelichting As Boolean, ByRef lvVoortgang As BRABEVIO.Voortgang) As String
+    Function LAVSOpdrachtActie(ByVal lsActieTeDoen As String, ByVal lsLAVSZaaknummer As String, ByRef lsToelichting As String, ByVal lbVraagOmToelichting As Boolean, ByRef lvVoortgang As RALVORIA.General.Voortgang) As String
         Dim BRABEVIO As New BRABEVIO_Export
         Dim lsTitel As String
         Dim lsTekst As String
@@ -207,7 +207,7 @@ Module LAVS
     ''' flags change while it runs and are put back on each exit. gsObjectLAVSNaamWaarde keeps the
     ''' names chosen here.
     ''' </summary>
-    Function LAVSBijwerkenInventarisatieZaak(ByVal lsActieTeDoen As String, ByVal lsLAVSZaaknummer As String, ByRef lsToelichting As String, ByVal lbVraagOmToelichting As Boolean, ByRef lvVoortgang As BRABEVIO.Voortgang, ByVal lbComplex As Boolean, ByVal ComplexAddressPart As BRABEVIO_Export.StructureComplexPart) As String
+    Function LAVSBijwerkenInventarisatieZaak(ByVal lsActieTeDoen As String, ByVal lsLAVSZaaknummer As String, ByRef lsToelichting As String, ByVal lbVraagOmToelichting As Boolean, ByRef lvVoortgang As RALVORIA.General.Voortgang, ByVal lbComplex As Boolean, ByVal ComplexAddressPart As BRABEVIO_Export.StructureComplexPart) As String
         Dim BRABEVIO As New BRABEVIO_Export
         Dim lsProjectenLAVSNrKVK As String = ""
         Dim lsProjectenLAVSVestigingID As String = ""
@@ -1980,7 +1980,7 @@ FoutinParameters:
     ''' address. Returns "OK" even when single uploads fail; each failure is logged.
     ''' </summary>
     Function LAVSToevoegenBijlage(ByVal lsActieTeDoen As String, ByVal lsLAVSZaaknummer As String,
-                                  ByRef lvVoortgang As BRABEVIO.Voortgang, ByVal lbComplex As Boolean,
+                                  ByRef lvVoortgang As RALVORIA.General.Voortgang, ByVal lbComplex As Boolean,
                                   ByVal ComplexAddressPart As BRABEVIO_Export.StructureComplexPart, ByRef liExportedReport As Integer,
                                   ByVal NrComplexAddressPart As Integer, ByVal ComplexAddressPartAll() As BRABEVIO_Export.StructureComplexPart) As String
         Dim BRABEVIO As New BRABEVIO_Export

@@ -23,11 +23,6 @@ Module Opstarten
     Public ZINTAFMSG As Boolean
     Private Const NORMAL_PRIORITY_CLASS As Integer = &H20
     Private Const IDLE_PRIORITY_CLASS As Integer = &H40
-    Private TABOO() As String
-    Public UKTEXT() As String
-    Public NLTEXT() As String
-    Public gsRALVORIAAlgemeen As MelleRia.Algemeen
-    Public gbModusCloud As Boolean
 
     ''' <summary>
     ''' Fills the global defaults. Three things must be set beforehand: gbModusCloud (it picks the

@@ -112,9 +112,9 @@ Partial Module Opstarten
                 ElseIf licsize = -1 Then
                     ' The drive byte is the drive letter's code minus &H40, so drive C (67)
                     ' becomes 3 and drive A becomes 1.
-                    Mid(lsTekst, 17, 1) = Chr(Asc(Left(CurDir().ToUpper, 1)) - IDLE_PRIORITY_CLASS)
+                    Mid(lsTekst, 17, 1) = Chr(Math.Max(0, Asc(Left(CurDir().ToUpper, 1)) - IDLE_PRIORITY_CLASS))
                 Else
-                    Mid(lsTekst, 17, 1) = Chr(Asc(Left(CurDir().ToUpper, 1)) - IDLE_PRIORITY_CLASS)
+                    Mid(lsTekst, 17, 1) = Chr(Math.Max(0, Asc(Left(CurDir().ToUpper, 1)) - IDLE_PRIORITY_CLASS))
                 End If
                 Mid(lsTekst, 19, 9) = "ASBESTRP" & Chr(0)           'Licentieset
                 Mid(lsTekst, 33, 1) = Chr(1)                                'Applicatiecode (1=Welcoming Officer, 2=User)

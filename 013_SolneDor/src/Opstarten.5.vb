@@ -69,10 +69,10 @@ Partial Module Opstarten
             Dim lCryptoLicentie As New CryptoLicensingClass
             lCryptoLicentie.Activation = "<CRYPTOLICENSING_ACTIVATION_KEY>"
             With lCryptoLicentie
-                .SoftwareNaam = gsSoftwareNaam
-                .ValidatieSleutel = lsValidatieSleutel
-                .LicentieNaam = lsValideLicentieNaam
-                .LicentieNaamLengte = lsValideLicentieNaamLengte
+                .SoftwareName = gsSoftwareNaam
+                .ValidationKey = lsValidatieSleutel
+                .LicenseName = lsValideLicentieNaam
+                .LicenseNameLength = lsValideLicentieNaamLengte
                 Dim sPath As StringBuilder = New StringBuilder(300)
                 ' 35 is CSIDL_COMMON_APPDATA, so the licence path is shared by all Windows users
                 ' of the machine.
@@ -81,7 +81,7 @@ Partial Module Opstarten
 
                 .VistaSafeLicensePath = gsVistaSafeLicensePath
                 .LicenceServiceURLPath = gsDirProgram
-                .ValidatieSleutelFloatingLicense = lsValidatieSleutelFloatingLicense
+                .ValidationKeyFloatingLicense = lsValidatieSleutelFloatingLicense
                 .LicenseServiceSettingsFilePath = lsLicenseSettingsFilePath
                 .LicenseServiceQueryCode = lsLicenseFilePath
                 ' "0" is the starting state. The fout1 path changes it to "2".

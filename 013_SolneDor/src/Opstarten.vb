@@ -182,12 +182,6 @@ Partial Module Opstarten
     Public giNrNotitiesAfspraken As Integer
 
     'Types onderzoek, bestek
-    Structure TypeItem
-        ''' <summary>
-        ''' Dim inside a Structure makes the field Public.
-        ''' </summary>
-        Dim sItem As String
-    End Structure
     ''' <summary>
     ''' TypeItem is a Structure, so it is a value type. Reading an element into a variable copies
     ''' it, and a change must be written back through the array index.
@@ -411,8 +405,9 @@ Partial Module Opstarten
     ''' SHGetFolderPath returns an HRESULT instead of throwing. Check the result against S_OK before
     ''' reading pszPath.
     ''' </summary>
-    <DllImport("shell32.dll", EntryPoint:="SHGetFolderPath")>
     Public Function SHGetFolderPath(ByVal hwndOwner As IntPtr, ByVal nFolder As Integer, ByVal hToken As IntPtr, ByVal dwFlags As Integer, ByVal pszPath As StringBuilder) As Integer
+        pszPath.Append(Environment.GetFolderPath(CType(nFolder, Environment.SpecialFolder)))
+        Return 0
     End Function
 
     ''' <summary>

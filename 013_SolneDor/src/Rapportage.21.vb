@@ -252,7 +252,7 @@ Partial Public Class Rapportage
 
                                 ' The fill call receives the new record count, which equals the
                                 ' index of the record just added.
-                                FillFotosProject(giNr10Records, progress:=Nothing)
+                                FillFotosProject(giNr10Records, lvVoortgang:=Nothing)
                                 ' For photo targets the change flags are set on frmInspectie; the
                                 ' other targets use Me.
                                 frmInspectie.SetControlsProjectChange(True, 0)

@@ -199,7 +199,7 @@ Partial Public Class Rapportage
         Dim LAVS_Actie As String = ""
         Dim mnLAVSSystemen As ToolStripMenuItem
         Dim fEDocumentsDirCurrentProject As String
-        Dim oReturnValues As BRABEVIO.Voortgang
+        Dim oReturnValues As RALVORIA.General.Voortgang
 
         If txtLAVSZaaknummerProject.Text.Trim = "" Then
             MsgBox(TEKST(3080), MsgBoxStyle.Information, gsSoftwareNaam)
@@ -225,7 +225,7 @@ Partial Public Class Rapportage
         ' Project data is saved before the call, so the tracking system action works on the
         ' current state.
         Call SaveProjectgegevens()
-        oReturnValues = New BRABEVIO.Voortgang()
+        oReturnValues = New RALVORIA.General.Voortgang()
 
         fEDocumentsDirCurrentProject = ""
         If LAVS.LAVSOpdrachtActie(LAVS_Actie, txtLAVSZaaknummerProject.Text.ToUpper.Trim, fEDocumentsDirCurrentProject, True, oReturnValues) = "OK" Then
@@ -423,7 +423,7 @@ Partial Public Class Rapportage
         Dim sRecord As String
 
         Dim oLAVS_Export As BRABEVIO.BRABEVIO_Export
-        Dim oReturnValues As BRABEVIO.Voortgang
+        Dim oReturnValues As RALVORIA.General.Voortgang
 
         ' The status query only runs with exactly one selected entry.
         If lstLAVSCommunicatie.SelectedIndices.Count <> 1 Then Exit Sub
@@ -441,7 +441,7 @@ Partial Public Class Rapportage
         Next
         If iIndex41 < 1 Then Exit Sub
 
-        oReturnValues = New BRABEVIO.Voortgang()
+        oReturnValues = New RALVORIA.General.Voortgang()
         oLAVS_Export = New BRABEVIO.BRABEVIO_Export()
         ' On OK the list is rebuilt and the project is marked changed. The buttons are disabled
         ' because the selection is gone.

@@ -1287,7 +1287,7 @@ Partial Public Class Rapportage
                         End If
 
 
-                        If IsNothing(My.Forms.Voortgang) = False Then
+                        If IsNothing(gvoortgang) = False Then
                             gvoortgang.ProgressFormChange(sPicturePath, TEKST(4331))
                             System.Threading.Thread.Sleep(100)
                         End If

@@ -56,31 +56,31 @@ Partial Public Class Rapportage
                     Dim a As Integer = -1
 
                     'Datum
-                    s = RALVORIA.Applications.AlgemeenGebruiktAsbestSoftware.GetField(gs17Records(iRecord), 2)
+                    s = AlgemeenGebruiktAsbestSoftware.GetField(gs17Records(iRecord), 2)
 
                     a = a + 1
                     Header(a) = s
 
                     'Laboratorium
-                    s = RALVORIA.Applications.AlgemeenGebruiktAsbestSoftware.GetField(gs17Records(iRecord), 4)
+                    s = AlgemeenGebruiktAsbestSoftware.GetField(gs17Records(iRecord), 4)
 
                     a = a + 1
                     Header(a) = s
 
                     'Status
-                    s = RALVORIA.Applications.AlgemeenGebruiktAsbestSoftware.GetField(gs17Records(iRecord), 3)
+                    s = AlgemeenGebruiktAsbestSoftware.GetField(gs17Records(iRecord), 3)
 
                     a = a + 1
                     Header(a) = s
 
                     'Monsters
-                    s = RALVORIA.Applications.AlgemeenGebruiktAsbestSoftware.GetField(gs17Records(iRecord), 6)
+                    s = AlgemeenGebruiktAsbestSoftware.GetField(gs17Records(iRecord), 6)
 
                     a = a + 1
                     Header(a) = s
 
                     'Rapportnummer
-                    s = RALVORIA.Applications.AlgemeenGebruiktAsbestSoftware.GetField(gs17Records(iRecord), 10)
+                    s = AlgemeenGebruiktAsbestSoftware.GetField(gs17Records(iRecord), 10)
 
                     a = a + 1
                     Header(a) = s
@@ -112,7 +112,7 @@ Partial Public Class Rapportage
                             ' A file counts as registered when field 8 of any 17-record equals its
                             ' file name, ignoring case. Otherwise it is shown below the records
                             ' with placeholder values.
-                            If RALVORIA.Applications.AlgemeenGebruiktAsbestSoftware.GetField(gs17Records(iRecord), 8).ToLower = s.ToLower Then
+                            If AlgemeenGebruiktAsbestSoftware.GetField(gs17Records(iRecord), 8).ToLower = s.ToLower Then
                                 bIsNew = False
                                 Exit For
                             End If

@@ -495,7 +495,7 @@ Module modCompletionWizard
         ' Each upload overwrites UploadResult, so the check below sees only the last file's
         ' result. With no files it stays empty and the step fails.
         For Each Bestand As String In NewFiles
-            UploadResult = PdfUploadResult.FTPUploadFile(Bestand, DestinationFolder, UserName, Password, Servername,
+            UploadResult = PdfUploadResult.FTPUploadFile(Bestand, DestinationFolder, Servername, UserName, Password,
                                                  Port, PortNumer, gsDirConfigCentraal)
         Next
 
@@ -1229,7 +1229,7 @@ Module modCompletionWizard
 
         Dim PdfUploadResult As New IxdeRa.Communicatie
 
-        UploadResult = PdfUploadResult.FTPUploadFile(dummy2, DestinationFolder, UserName, Password, Servername,
+        UploadResult = PdfUploadResult.FTPUploadFile(dummy2, DestinationFolder, Servername, UserName, Password,
                                                  Port, PortNumer, gsDirConfigCentraal)
         llvoortgang.Close()
         llvoortgang.Dispose()

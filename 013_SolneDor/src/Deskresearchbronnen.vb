@@ -1,0 +1,172 @@
+''' <summary>
+''' The sources of the desk research of a project, listed in treeOverzicht; cmbType and lstTypeShadow
+''' hold the types in step.
+''' </summary>
+Public Class Deskresearchbronnen
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents treeOverzicht As System.Windows.Forms.TreeView
+    Friend WithEvents cmbType As System.Windows.Forms.ComboBox
+    Friend WithEvents txtTitel As System.Windows.Forms.TextBox
+    Friend WithEvents lblDocument As System.Windows.Forms.Label
+    Friend WithEvents txtDocument As System.Windows.Forms.TextBox
+    Friend WithEvents btnSelectDocument As System.Windows.Forms.Button
+    Friend WithEvents btnOpenDocument As System.Windows.Forms.Button
+    Friend WithEvents btnTakePicture As System.Windows.Forms.Button
+    Friend WithEvents btnEditRALVORIAMarker As System.Windows.Forms.Button
+    Friend WithEvents lblHerkomstDocument As System.Windows.Forms.Label
+    Friend WithEvents txtHerkomstDocument As System.Windows.Forms.TextBox
+    Friend WithEvents lblNaamGeinterviewde As System.Windows.Forms.Label
+    Friend WithEvents txtNaamGeinterviewde As System.Windows.Forms.TextBox
+    Friend WithEvents lblFunctie As System.Windows.Forms.Label
+    Friend WithEvents txtFunctie As System.Windows.Forms.TextBox
+    Friend WithEvents lblTelefoonnummer As System.Windows.Forms.Label
+    Friend WithEvents txtTelefoonnummer As System.Windows.Forms.TextBox
+    Friend WithEvents lblLocatieOpname As System.Windows.Forms.Label
+    Friend WithEvents txtLocatieOpname As System.Windows.Forms.TextBox
+    Friend WithEvents lblJaar As System.Windows.Forms.Label
+    Friend WithEvents txtJaar As System.Windows.Forms.TextBox
+    Friend WithEvents lblConclusie As System.Windows.Forms.Label
+    Friend WithEvents txtConclusie As System.Windows.Forms.TextBox
+    Friend WithEvents lblbgverbouwingsjaar As System.Windows.Forms.Label
+    Friend WithEvents txtbgVerbouwingsJaar As System.Windows.Forms.TextBox
+    Friend WithEvents lblbgMogelijkeAsbest As System.Windows.Forms.Label
+    Friend WithEvents txtbgMogelijkeAsbest As System.Windows.Forms.TextBox
+    Friend WithEvents lblbgPlannen As System.Windows.Forms.Label
+    Friend WithEvents txtbgPlannen As System.Windows.Forms.TextBox
+    Friend WithEvents lblbgEerdereInventarisatie As System.Windows.Forms.Label
+    Friend WithEvents txtbgEerdereInventarisatie As System.Windows.Forms.TextBox
+    Friend WithEvents btnStandaardTekstenEerdereInventarisatie As System.Windows.Forms.Button
+    Friend WithEvents lblbgEerdereSanering As System.Windows.Forms.Label
+    Friend WithEvents txtbgEerdereSanering As System.Windows.Forms.TextBox
+    Friend WithEvents btnStandaardTekstenEerdereSanering As System.Windows.Forms.Button
+    Friend WithEvents lblbgGeenInfo As System.Windows.Forms.Label
+    Friend WithEvents chkbbgGeenInfo As System.Windows.Forms.CheckBox
+    Friend WithEvents lblInRapportage As System.Windows.Forms.Label
+    Friend WithEvents chkOpnemenRapport As System.Windows.Forms.CheckBox
+    Friend WithEvents lblGevalideerd As System.Windows.Forms.Label
+    Friend WithEvents pnlGevalideerd As System.Windows.Forms.Panel
+    Friend WithEvents lstTypeShadow As System.Windows.Forms.ListBox
+    Public StartupScreenIndex As Integer = -1
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    Private Sub InitializeComponent()
+        Me.treeOverzicht = New System.Windows.Forms.TreeView With {.Name = "treeOverzicht"}
+        Me.cmbType = New System.Windows.Forms.ComboBox With {.Name = "cmbType"}
+        Me.txtTitel = New System.Windows.Forms.TextBox With {.Name = "txtTitel"}
+        Me.lblDocument = New System.Windows.Forms.Label With {.Name = "lblDocument"}
+        Me.txtDocument = New System.Windows.Forms.TextBox With {.Name = "txtDocument"}
+        Me.btnSelectDocument = New System.Windows.Forms.Button With {.Name = "btnSelectDocument"}
+        Me.btnOpenDocument = New System.Windows.Forms.Button With {.Name = "btnOpenDocument"}
+        Me.btnTakePicture = New System.Windows.Forms.Button With {.Name = "btnTakePicture"}
+        Me.btnEditRALVORIAMarker = New System.Windows.Forms.Button With {.Name = "btnEditRALVORIAMarker"}
+        Me.lblHerkomstDocument = New System.Windows.Forms.Label With {.Name = "lblHerkomstDocument"}
+        Me.txtHerkomstDocument = New System.Windows.Forms.TextBox With {.Name = "txtHerkomstDocument"}
+        Me.lblNaamGeinterviewde = New System.Windows.Forms.Label With {.Name = "lblNaamGeinterviewde"}
+        Me.txtNaamGeinterviewde = New System.Windows.Forms.TextBox With {.Name = "txtNaamGeinterviewde"}
+        Me.lblFunctie = New System.Windows.Forms.Label With {.Name = "lblFunctie"}
+        Me.txtFunctie = New System.Windows.Forms.TextBox With {.Name = "txtFunctie"}
+        Me.lblTelefoonnummer = New System.Windows.Forms.Label With {.Name = "lblTelefoonnummer"}
+        Me.txtTelefoonnummer = New System.Windows.Forms.TextBox With {.Name = "txtTelefoonnummer"}
+        Me.lblLocatieOpname = New System.Windows.Forms.Label With {.Name = "lblLocatieOpname"}
+        Me.txtLocatieOpname = New System.Windows.Forms.TextBox With {.Name = "txtLocatieOpname"}
+        Me.lblJaar = New System.Windows.Forms.Label With {.Name = "lblJaar"}
+        Me.txtJaar = New System.Windows.Forms.TextBox With {.Name = "txtJaar"}
+        Me.lblConclusie = New System.Windows.Forms.Label With {.Name = "lblConclusie"}
+        Me.txtConclusie = New System.Windows.Forms.TextBox With {.Name = "txtConclusie"}
+        Me.lblbgverbouwingsjaar = New System.Windows.Forms.Label With {.Name = "lblbgverbouwingsjaar"}
+        Me.txtbgVerbouwingsJaar = New System.Windows.Forms.TextBox With {.Name = "txtbgVerbouwingsJaar"}
+        Me.lblbgMogelijkeAsbest = New System.Windows.Forms.Label With {.Name = "lblbgMogelijkeAsbest"}
+        Me.txtbgMogelijkeAsbest = New System.Windows.Forms.TextBox With {.Name = "txtbgMogelijkeAsbest"}
+        Me.lblbgPlannen = New System.Windows.Forms.Label With {.Name = "lblbgPlannen"}
+        Me.txtbgPlannen = New System.Windows.Forms.TextBox With {.Name = "txtbgPlannen"}
+        Me.lblbgEerdereInventarisatie = New System.Windows.Forms.Label With {.Name = "lblbgEerdereInventarisatie"}
+        Me.txtbgEerdereInventarisatie = New System.Windows.Forms.TextBox With {.Name = "txtbgEerdereInventarisatie"}
+        Me.btnStandaardTekstenEerdereInventarisatie = New System.Windows.Forms.Button With {.Name = "btnStandaardTekstenEerdereInventarisatie"}
+        Me.lblbgEerdereSanering = New System.Windows.Forms.Label With {.Name = "lblbgEerdereSanering"}
+        Me.txtbgEerdereSanering = New System.Windows.Forms.TextBox With {.Name = "txtbgEerdereSanering"}
+        Me.btnStandaardTekstenEerdereSanering = New System.Windows.Forms.Button With {.Name = "btnStandaardTekstenEerdereSanering"}
+        Me.lblbgGeenInfo = New System.Windows.Forms.Label With {.Name = "lblbgGeenInfo"}
+        Me.chkbbgGeenInfo = New System.Windows.Forms.CheckBox With {.Name = "chkbbgGeenInfo"}
+        Me.lblInRapportage = New System.Windows.Forms.Label With {.Name = "lblInRapportage"}
+        Me.chkOpnemenRapport = New System.Windows.Forms.CheckBox With {.Name = "chkOpnemenRapport"}
+        Me.lblGevalideerd = New System.Windows.Forms.Label With {.Name = "lblGevalideerd"}
+        Me.pnlGevalideerd = New System.Windows.Forms.Panel With {.Name = "pnlGevalideerd"}
+        Me.lstTypeShadow = New System.Windows.Forms.ListBox With {.Name = "lstTypeShadow", .Visible = False}
+        Me.treeOverzicht.SetBounds(12, 12, 536, 150)
+        Me.cmbType.SetBounds(12, 170, 536, 24)
+        Me.txtTitel.SetBounds(12, 198, 536, 24)
+        Me.lblDocument.SetBounds(12, 226, 536, 24)
+        Me.lblDocument.Text = "lblDocument"
+        Me.txtDocument.SetBounds(12, 254, 536, 24)
+        Me.btnSelectDocument.SetBounds(12, 282, 536, 24)
+        Me.btnSelectDocument.Text = "btnSelectDocument"
+        Me.btnOpenDocument.SetBounds(12, 310, 536, 24)
+        Me.btnOpenDocument.Text = "btnOpenDocument"
+        Me.btnTakePicture.SetBounds(12, 338, 536, 24)
+        Me.btnTakePicture.Text = "btnTakePicture"
+        Me.btnEditRALVORIAMarker.SetBounds(12, 366, 536, 24)
+        Me.btnEditRALVORIAMarker.Text = "btnEditRALVORIAMarker"
+        Me.lblHerkomstDocument.SetBounds(12, 394, 536, 24)
+        Me.lblHerkomstDocument.Text = "lblHerkomstDocument"
+        Me.txtHerkomstDocument.SetBounds(12, 422, 536, 24)
+        Me.lblNaamGeinterviewde.SetBounds(12, 450, 536, 24)
+        Me.lblNaamGeinterviewde.Text = "lblNaamGeinterviewde"
+        Me.txtNaamGeinterviewde.SetBounds(12, 478, 536, 24)
+        Me.lblFunctie.SetBounds(12, 506, 536, 24)
+        Me.lblFunctie.Text = "lblFunctie"
+        Me.txtFunctie.SetBounds(12, 534, 536, 24)
+        Me.lblTelefoonnummer.SetBounds(12, 562, 536, 24)
+        Me.lblTelefoonnummer.Text = "lblTelefoonnummer"
+        Me.txtTelefoonnummer.SetBounds(12, 590, 536, 24)
+        Me.lblLocatieOpname.SetBounds(12, 618, 536, 24)
+        Me.lblLocatieOpname.Text = "lblLocatieOpname"
+        Me.txtLocatieOpname.SetBounds(12, 646, 536, 24)
+        Me.lblJaar.SetBounds(12, 674, 536, 24)
+        Me.lblJaar.Text = "lblJaar"
+        Me.txtJaar.SetBounds(12, 702, 536, 24)
+        Me.lblConclusie.SetBounds(12, 730, 536, 24)
+        Me.lblConclusie.Text = "lblConclusie"
+        Me.txtConclusie.SetBounds(12, 758, 536, 24)
+        Me.lblbgverbouwingsjaar.SetBounds(12, 786, 536, 24)
+        Me.lblbgverbouwingsjaar.Text = "lblbgverbouwingsjaar"
+        Me.txtbgVerbouwingsJaar.SetBounds(12, 814, 536, 24)
+        Me.lblbgMogelijkeAsbest.SetBounds(12, 842, 536, 24)
+        Me.lblbgMogelijkeAsbest.Text = "lblbgMogelijkeAsbest"
+        Me.txtbgMogelijkeAsbest.SetBounds(12, 870, 536, 24)
+        Me.lblbgPlannen.SetBounds(12, 898, 536, 24)
+        Me.lblbgPlannen.Text = "lblbgPlannen"
+        Me.txtbgPlannen.SetBounds(12, 926, 536, 24)
+        Me.lblbgEerdereInventarisatie.SetBounds(12, 954, 536, 24)
+        Me.lblbgEerdereInventarisatie.Text = "lblbgEerdereInventarisatie"
+        Me.txtbgEerdereInventarisatie.SetBounds(12, 982, 536, 24)
+        Me.btnStandaardTekstenEerdereInventarisatie.SetBounds(12, 1010, 536, 24)
+        Me.btnStandaardTekstenEerdereInventarisatie.Text = "btnStandaardTekstenEerdereInventarisatie"
+        Me.lblbgEerdereSanering.SetBounds(12, 1038, 536, 24)
+        Me.lblbgEerdereSanering.Text = "lblbgEerdereSanering"
+        Me.txtbgEerdereSanering.SetBounds(12, 1066, 536, 24)
+        Me.btnStandaardTekstenEerdereSanering.SetBounds(12, 1094, 536, 24)
+        Me.btnStandaardTekstenEerdereSanering.Text = "btnStandaardTekstenEerdereSanering"
+        Me.lblbgGeenInfo.SetBounds(12, 1122, 536, 24)
+        Me.lblbgGeenInfo.Text = "lblbgGeenInfo"
+        Me.chkbbgGeenInfo.SetBounds(12, 1150, 536, 24)
+        Me.chkbbgGeenInfo.Text = "chkbbgGeenInfo"
+        Me.lblInRapportage.SetBounds(12, 1178, 536, 24)
+        Me.lblInRapportage.Text = "lblInRapportage"
+        Me.chkOpnemenRapport.SetBounds(12, 1206, 536, 24)
+        Me.chkOpnemenRapport.Text = "chkOpnemenRapport"
+        Me.lblGevalideerd.SetBounds(12, 1234, 536, 24)
+        Me.lblGevalideerd.Text = "lblGevalideerd"
+        Me.pnlGevalideerd.SetBounds(12, 1262, 536, 24)
+        Me.lstTypeShadow.SetBounds(12, 1290, 536, 80)
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.treeOverzicht, Me.cmbType, Me.txtTitel, Me.lblDocument, Me.txtDocument, Me.btnSelectDocument, Me.btnOpenDocument, Me.btnTakePicture, Me.btnEditRALVORIAMarker, Me.lblHerkomstDocument, Me.txtHerkomstDocument, Me.lblNaamGeinterviewde, Me.txtNaamGeinterviewde, Me.lblFunctie, Me.txtFunctie, Me.lblTelefoonnummer, Me.txtTelefoonnummer, Me.lblLocatieOpname, Me.txtLocatieOpname, Me.lblJaar, Me.txtJaar, Me.lblConclusie, Me.txtConclusie, Me.lblbgverbouwingsjaar, Me.txtbgVerbouwingsJaar, Me.lblbgMogelijkeAsbest, Me.txtbgMogelijkeAsbest, Me.lblbgPlannen, Me.txtbgPlannen, Me.lblbgEerdereInventarisatie, Me.txtbgEerdereInventarisatie, Me.btnStandaardTekstenEerdereInventarisatie, Me.lblbgEerdereSanering, Me.txtbgEerdereSanering, Me.btnStandaardTekstenEerdereSanering, Me.lblbgGeenInfo, Me.chkbbgGeenInfo, Me.lblInRapportage, Me.chkOpnemenRapport, Me.lblGevalideerd, Me.pnlGevalideerd, Me.lstTypeShadow})
+        Me.ClientSize = New System.Drawing.Size(560, 900)
+        Me.AutoScroll = True
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Name = "Deskresearchbronnen"
+    End Sub
+
+End Class

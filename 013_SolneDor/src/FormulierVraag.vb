@@ -1,0 +1,164 @@
+''' <summary>
+''' One question of an own form: its answer, presence, where it occurs, further research, notes.
+''' OK answers OK, Volgende Yes, Vorige No, Stoppen Cancel.
+''' </summary>
+Public Class FormulierVraag
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lblVraag As System.Windows.Forms.Label
+    Friend WithEvents lblVraagTekst As System.Windows.Forms.Label
+    Friend WithEvents lblAanwezigJaNee As System.Windows.Forms.Label
+    Friend WithEvents pnlAanwezigJaNee As System.Windows.Forms.Panel
+    Friend WithEvents optAanwezigJa As System.Windows.Forms.RadioButton
+    Friend WithEvents optAanwezigNee As System.Windows.Forms.RadioButton
+    Friend WithEvents optAanwezigNVT As System.Windows.Forms.RadioButton
+    Friend WithEvents pnlBronInspecteerbaar As System.Windows.Forms.Panel
+    Friend WithEvents lblAntwoord As System.Windows.Forms.Label
+    Friend WithEvents lstAntwoorden As System.Windows.Forms.ListBox
+    Friend WithEvents txtAntwoord As System.Windows.Forms.TextBox
+    Friend WithEvents lblKomtVoorIn As System.Windows.Forms.Label
+    Friend WithEvents lstKomtVoorIn As System.Windows.Forms.ListBox
+    Friend WithEvents txtKomtVoorIn As System.Windows.Forms.TextBox
+    Friend WithEvents lblAanvullendOnderzoek As System.Windows.Forms.Label
+    Friend WithEvents optAanvullendOnderzoekJa As System.Windows.Forms.RadioButton
+    Friend WithEvents optAanvullendOnderzoekNee As System.Windows.Forms.RadioButton
+    Friend WithEvents lblToelichting As System.Windows.Forms.Label
+    Friend WithEvents txtToelichting As System.Windows.Forms.TextBox
+    Friend WithEvents lblToelichtingInformatie As System.Windows.Forms.Label
+    Friend WithEvents lblToelichtingExtensieStandaardteksten As System.Windows.Forms.Label
+    Friend WithEvents btnInformatieTonenToelichting As System.Windows.Forms.Button
+    Friend WithEvents btnStandaardTekstenToelichting As System.Windows.Forms.Button
+    Friend WithEvents lblOpmerking As System.Windows.Forms.Label
+    Friend WithEvents txtOpmerking As System.Windows.Forms.TextBox
+    Friend WithEvents lblOpmerkingInformatie As System.Windows.Forms.Label
+    Friend WithEvents lblOpmerkingExtensieStandaardteksten As System.Windows.Forms.Label
+    Friend WithEvents btnInformatieTonenOpmerking As System.Windows.Forms.Button
+    Friend WithEvents btnStandaardTekstenOpmerking As System.Windows.Forms.Button
+    Friend WithEvents btnPrev As System.Windows.Forms.Button
+    Friend WithEvents btnNext As System.Windows.Forms.Button
+    Friend WithEvents btnOK As System.Windows.Forms.Button
+    Friend WithEvents btnQuit As System.Windows.Forms.Button
+
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    Private Sub InitializeComponent()
+        Me.lblVraag = New System.Windows.Forms.Label With {.Name = "lblVraag"}
+        Me.lblVraagTekst = New System.Windows.Forms.Label With {.Name = "lblVraagTekst"}
+        Me.lblAanwezigJaNee = New System.Windows.Forms.Label With {.Name = "lblAanwezigJaNee"}
+        Me.pnlAanwezigJaNee = New System.Windows.Forms.Panel With {.Name = "pnlAanwezigJaNee"}
+        Me.optAanwezigJa = New System.Windows.Forms.RadioButton With {.Name = "optAanwezigJa"}
+        Me.optAanwezigNee = New System.Windows.Forms.RadioButton With {.Name = "optAanwezigNee"}
+        Me.optAanwezigNVT = New System.Windows.Forms.RadioButton With {.Name = "optAanwezigNVT"}
+        Me.pnlBronInspecteerbaar = New System.Windows.Forms.Panel With {.Name = "pnlBronInspecteerbaar"}
+        Me.lblAntwoord = New System.Windows.Forms.Label With {.Name = "lblAntwoord"}
+        Me.lstAntwoorden = New System.Windows.Forms.ListBox With {.Name = "lstAntwoorden", .SelectionMode = SelectionMode.MultiExtended}
+        Me.txtAntwoord = New System.Windows.Forms.TextBox With {.Name = "txtAntwoord", .Multiline = True}
+        Me.lblKomtVoorIn = New System.Windows.Forms.Label With {.Name = "lblKomtVoorIn"}
+        Me.lstKomtVoorIn = New System.Windows.Forms.ListBox With {.Name = "lstKomtVoorIn", .SelectionMode = SelectionMode.MultiExtended}
+        Me.txtKomtVoorIn = New System.Windows.Forms.TextBox With {.Name = "txtKomtVoorIn", .Multiline = True}
+        Me.lblAanvullendOnderzoek = New System.Windows.Forms.Label With {.Name = "lblAanvullendOnderzoek"}
+        Me.optAanvullendOnderzoekJa = New System.Windows.Forms.RadioButton With {.Name = "optAanvullendOnderzoekJa"}
+        Me.optAanvullendOnderzoekNee = New System.Windows.Forms.RadioButton With {.Name = "optAanvullendOnderzoekNee"}
+        Me.lblToelichting = New System.Windows.Forms.Label With {.Name = "lblToelichting"}
+        Me.txtToelichting = New System.Windows.Forms.TextBox With {.Name = "txtToelichting", .Multiline = True}
+        Me.lblToelichtingInformatie = New System.Windows.Forms.Label With {.Name = "lblToelichtingInformatie"}
+        Me.lblToelichtingExtensieStandaardteksten = New System.Windows.Forms.Label With {.Name = "lblToelichtingExtensieStandaardteksten"}
+        Me.btnInformatieTonenToelichting = New System.Windows.Forms.Button With {.Name = "btnInformatieTonenToelichting"}
+        Me.btnStandaardTekstenToelichting = New System.Windows.Forms.Button With {.Name = "btnStandaardTekstenToelichting"}
+        Me.lblOpmerking = New System.Windows.Forms.Label With {.Name = "lblOpmerking"}
+        Me.txtOpmerking = New System.Windows.Forms.TextBox With {.Name = "txtOpmerking", .Multiline = True}
+        Me.lblOpmerkingInformatie = New System.Windows.Forms.Label With {.Name = "lblOpmerkingInformatie"}
+        Me.lblOpmerkingExtensieStandaardteksten = New System.Windows.Forms.Label With {.Name = "lblOpmerkingExtensieStandaardteksten"}
+        Me.btnInformatieTonenOpmerking = New System.Windows.Forms.Button With {.Name = "btnInformatieTonenOpmerking"}
+        Me.btnStandaardTekstenOpmerking = New System.Windows.Forms.Button With {.Name = "btnStandaardTekstenOpmerking"}
+        Me.btnPrev = New System.Windows.Forms.Button With {.Name = "btnPrev"}
+        Me.btnNext = New System.Windows.Forms.Button With {.Name = "btnNext"}
+        Me.btnOK = New System.Windows.Forms.Button With {.Name = "btnOK"}
+        Me.btnQuit = New System.Windows.Forms.Button With {.Name = "btnQuit"}
+        Me.lblVraag.SetBounds(12, 12, 536, 24)
+        Me.lblVraag.Text = "lblVraag"
+        Me.lblVraagTekst.SetBounds(12, 40, 536, 24)
+        Me.lblVraagTekst.Text = "lblVraagTekst"
+        Me.lblAanwezigJaNee.SetBounds(12, 68, 536, 24)
+        Me.lblAanwezigJaNee.Text = "lblAanwezigJaNee"
+        Me.pnlAanwezigJaNee.SetBounds(12, 96, 536, 24)
+        Me.optAanwezigJa.SetBounds(12, 124, 536, 24)
+        Me.optAanwezigJa.Text = "optAanwezigJa"
+        Me.optAanwezigNee.SetBounds(12, 152, 536, 24)
+        Me.optAanwezigNee.Text = "optAanwezigNee"
+        Me.optAanwezigNVT.SetBounds(12, 180, 536, 24)
+        Me.optAanwezigNVT.Text = "optAanwezigNVT"
+        Me.pnlBronInspecteerbaar.SetBounds(12, 208, 536, 24)
+        Me.lblAntwoord.SetBounds(12, 236, 536, 24)
+        Me.lblAntwoord.Text = "lblAntwoord"
+        Me.lstAntwoorden.SetBounds(12, 264, 536, 80)
+        Me.txtAntwoord.SetBounds(12, 352, 536, 24)
+        Me.lblKomtVoorIn.SetBounds(12, 380, 536, 24)
+        Me.lblKomtVoorIn.Text = "lblKomtVoorIn"
+        Me.lstKomtVoorIn.SetBounds(12, 408, 536, 80)
+        Me.txtKomtVoorIn.SetBounds(12, 496, 536, 24)
+        Me.lblAanvullendOnderzoek.SetBounds(12, 524, 536, 24)
+        Me.lblAanvullendOnderzoek.Text = "lblAanvullendOnderzoek"
+        Me.optAanvullendOnderzoekJa.SetBounds(12, 552, 536, 24)
+        Me.optAanvullendOnderzoekJa.Text = "optAanvullendOnderzoekJa"
+        Me.optAanvullendOnderzoekNee.SetBounds(12, 580, 536, 24)
+        Me.optAanvullendOnderzoekNee.Text = "optAanvullendOnderzoekNee"
+        Me.lblToelichting.SetBounds(12, 608, 536, 24)
+        Me.lblToelichting.Text = "lblToelichting"
+        Me.txtToelichting.SetBounds(12, 636, 536, 24)
+        Me.lblToelichtingInformatie.SetBounds(12, 664, 536, 24)
+        Me.lblToelichtingInformatie.Text = "lblToelichtingInformatie"
+        Me.lblToelichtingExtensieStandaardteksten.SetBounds(12, 692, 536, 24)
+        Me.lblToelichtingExtensieStandaardteksten.Text = "lblToelichtingExtensieStandaardteksten"
+        Me.btnInformatieTonenToelichting.SetBounds(12, 720, 536, 24)
+        Me.btnInformatieTonenToelichting.Text = "btnInformatieTonenToelichting"
+        Me.btnStandaardTekstenToelichting.SetBounds(12, 748, 536, 24)
+        Me.btnStandaardTekstenToelichting.Text = "btnStandaardTekstenToelichting"
+        Me.lblOpmerking.SetBounds(12, 776, 536, 24)
+        Me.lblOpmerking.Text = "lblOpmerking"
+        Me.txtOpmerking.SetBounds(12, 804, 536, 24)
+        Me.lblOpmerkingInformatie.SetBounds(12, 832, 536, 24)
+        Me.lblOpmerkingInformatie.Text = "lblOpmerkingInformatie"
+        Me.lblOpmerkingExtensieStandaardteksten.SetBounds(12, 860, 536, 24)
+        Me.lblOpmerkingExtensieStandaardteksten.Text = "lblOpmerkingExtensieStandaardteksten"
+        Me.btnInformatieTonenOpmerking.SetBounds(12, 888, 536, 24)
+        Me.btnInformatieTonenOpmerking.Text = "btnInformatieTonenOpmerking"
+        Me.btnStandaardTekstenOpmerking.SetBounds(12, 916, 536, 24)
+        Me.btnStandaardTekstenOpmerking.Text = "btnStandaardTekstenOpmerking"
+        Me.btnPrev.SetBounds(12, 944, 536, 24)
+        Me.btnPrev.Text = "btnPrev"
+        Me.btnNext.SetBounds(12, 972, 536, 24)
+        Me.btnNext.Text = "btnNext"
+        Me.btnOK.SetBounds(12, 1000, 536, 24)
+        Me.btnOK.Text = "btnOK"
+        Me.btnQuit.SetBounds(12, 1028, 536, 24)
+        Me.btnQuit.Text = "btnQuit"
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblVraag, Me.lblVraagTekst, Me.lblAanwezigJaNee, Me.pnlAanwezigJaNee, Me.optAanwezigJa, Me.optAanwezigNee, Me.optAanwezigNVT, Me.pnlBronInspecteerbaar, Me.lblAntwoord, Me.lstAntwoorden, Me.txtAntwoord, Me.lblKomtVoorIn, Me.lstKomtVoorIn, Me.txtKomtVoorIn, Me.lblAanvullendOnderzoek, Me.optAanvullendOnderzoekJa, Me.optAanvullendOnderzoekNee, Me.lblToelichting, Me.txtToelichting, Me.lblToelichtingInformatie, Me.lblToelichtingExtensieStandaardteksten, Me.btnInformatieTonenToelichting, Me.btnStandaardTekstenToelichting, Me.lblOpmerking, Me.txtOpmerking, Me.lblOpmerkingInformatie, Me.lblOpmerkingExtensieStandaardteksten, Me.btnInformatieTonenOpmerking, Me.btnStandaardTekstenOpmerking, Me.btnPrev, Me.btnNext, Me.btnOK, Me.btnQuit})
+        Me.ClientSize = New System.Drawing.Size(560, 900)
+        Me.AutoScroll = True
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Name = "FormulierVraag"
+    End Sub
+
+    Public TypeVraag As String = ""
+
+    Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
+        Me.DialogResult = DialogResult.OK
+    End Sub
+
+    Private Sub btnNext_Click(sender As Object, e As EventArgs) Handles btnNext.Click
+        Me.DialogResult = If(btnNext.Text = btnOK.Text, DialogResult.OK, DialogResult.Yes)
+    End Sub
+
+    Private Sub btnPrev_Click(sender As Object, e As EventArgs) Handles btnPrev.Click
+        Me.DialogResult = DialogResult.No
+    End Sub
+
+    Private Sub btnQuit_Click(sender As Object, e As EventArgs) Handles btnQuit.Click
+        Me.DialogResult = DialogResult.Cancel
+    End Sub
+
+End Class

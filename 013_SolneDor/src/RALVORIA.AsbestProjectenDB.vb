@@ -1,0 +1,669 @@
+Imports System.IO
+Imports System.Reflection
+Imports MySql.Data.MySqlClient
+Imports Newtonsoft.Json
+
+Namespace Global.RALVORIA.AsbestProjectenDB
+
+    ''' <summary>
+    ''' Projects and KIS customers kept in a MySQL database (cloud mode, -DB). The connection comes
+    ''' from [AsbestProjectenDB] ConnectionString in ConfigAlgemeen.ini; the tables are those of
+    ''' AsbestProjectenDB.sql in the configuration folder. Each save of a project adds a version
+    ''' (ProjectVersies) whose parts are kept as JSON (ProjectDelen); the files of the project
+    ''' folder are kept in ProjectBestanden.
+    ''' </summary>
+    Public Class RALVORIA_AsbestProjectenDB_Functions
+        Public Const APRGetLocationAddress_Adress As RALVORIA.Asbestos.RALVORIA_Asbestos_Functions.GetLocationAddress_Return = RALVORIA.Asbestos.RALVORIA_Asbestos_Functions.GetLocationAddress_Return.Address
+        Public Const APRGetLocationAddress_Plaatsnaam As RALVORIA.Asbestos.RALVORIA_Asbestos_Functions.GetLocationAddress_Return = RALVORIA.Asbestos.RALVORIA_Asbestos_Functions.GetLocationAddress_Return.Place
+
+        Public Event ProgresssEvent(ByVal sender As Object, ByVal message As String, ByVal rubriek As String)
+        Public Event ErrorEvent(ByVal sender As Object, ByVal source As String, ByVal message As String, ByVal rubriek As String)
+
+        Private ReadOnly msConnectionString As String
+        Private moConnection As MySqlConnection
+        Private mbToonVoortgang As Boolean
+
+        Public Sub New(ByVal ActivationCode As String, ByRef ResultActivation As Boolean, ByVal ConfigCentralFolder As String)
+            Dim loIni As New RALVORIA.General.iniFile(ConfigCentralFolder & "ConfigAlgemeen.ini")
+            msConnectionString = loIni.GetAppSetting("AsbestProjectenDB", "ConnectionString", "server=127.0.0.1;user id=asbest;password=asbest;database=asbestprojecten")
+        End Sub
+
+        Public Sub StartSQL(ByVal ShowProgress As Boolean, ByVal ForWriting As Boolean)
+            mbToonVoortgang = ShowProgress
+            Try
+                moConnection = New MySqlConnection(msConnectionString)
+                moConnection.Open()
+            Catch ex As Exception
+                RaiseEvent ErrorEvent(Me, "StartSQL", ex.Message, "")
+            End Try
+        End Sub
+
+        Public Sub stopSQL()
+            If moConnection IsNot Nothing Then moConnection.Close()
+            moConnection = Nothing
+        End Sub
+
+        Private Sub Voortgang(ByVal lsTekst As String, ByVal lsRubriek As String)
+            If mbToonVoortgang Then RaiseEvent ProgresssEvent(Me, lsTekst, lsRubriek)
+        End Sub
+
+        Private Function Opdracht(ByVal lsSql As String, ParamArray laWaarden() As Object) As MySqlCommand
+            Dim loCommand As New MySqlCommand(lsSql, moConnection)
+            For liParameter As Integer = 0 To laWaarden.Length - 1
+                loCommand.Parameters.AddWithValue("@p" & liParameter, laWaarden(liParameter))
+            Next
+            Return loCommand
+        End Function
+
+        Private Function Tabel(ByVal lsSql As String, ParamArray laWaarden() As Object) As DataTable
+            Dim loTabel As New DataTable("Tabel")
+            Try
+                Using loAdapter As New MySqlDataAdapter(Opdracht(lsSql, laWaarden))
+                    loAdapter.Fill(loTabel)
+                End Using
+            Catch ex As Exception
+                RaiseEvent ErrorEvent(Me, "Tabel", ex.Message, lsSql)
+            End Try
+            Return loTabel
+        End Function
+
+        Private Sub Uitvoeren(ByVal lsSql As String, ParamArray laWaarden() As Object)
+            Try
+                Opdracht(lsSql, laWaarden).ExecuteNonQuery()
+            Catch ex As Exception
+                RaiseEvent ErrorEvent(Me, "Uitvoeren", ex.Message, lsSql)
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' Lists the projects of archive state lsArchief ("0" active, "1" archived) in the grid and
+        ''' selects lsLastSelected when it is there.
+        ''' </summary>
+        Public Sub LoadCloudItems(ByVal lsLastSelected As String, ByVal lsDatagrid As DataGridView, ByVal lsArchief As String, ByVal Projnaam As String, ByVal lsFase As String)
+            Voortgang("Projecten ophalen", "Projecten")
+            lsDatagrid.DataSource = Tabel("SELECT * FROM Projecten WHERE Archief=@p0 ORDER BY ProjectCode", lsArchief)
+            For Each loRij As DataGridViewRow In lsDatagrid.Rows
+                If loRij.Cells("ProjectCode").Value.ToString = lsLastSelected Then
+                    lsDatagrid.CurrentCell = loRij.Cells(1)
+                    loRij.Selected = True
+                End If
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Adds the project's row to the list of projects; a row with the same code is replaced.
+        ''' </summary>
+        Public Sub SaveNewProjecttoCloud(ByVal ProjectList As AsbestProjectenDBProjectList)
+            Dim loVelden() As FieldInfo = GetType(AsbestProjectenDBProjectList).GetFields()
+            Dim laWaarden As New List(Of Object)
+            For Each loVeld As FieldInfo In loVelden
+                laWaarden.Add(If(loVeld.GetValue(ProjectList), ""))
+            Next
+            Uitvoeren("DELETE FROM Projecten WHERE ProjectCode=@p0", ProjectList.ProjectCode)
+            Uitvoeren("INSERT INTO Projecten (" & String.Join(",", loVelden.Select(Function(v) v.Name)) & ") VALUES (" & String.Join(",", loVelden.Select(Function(v, i) "@p" & i)) & ")", laWaarden.ToArray)
+        End Sub
+
+        ''' <summary>
+        ''' Archive 1 archives the project, 0 brings it back, 2 deletes it.
+        ''' </summary>
+        Public Sub ArchiveProject(ByVal ProjectCode As String, ByVal Archive As Integer)
+            If Archive = 2 Then
+                Uitvoeren("DELETE FROM Projecten WHERE ProjectCode=@p0", ProjectCode)
+            Else
+                Uitvoeren("UPDATE Projecten SET Archief=@p1 WHERE ProjectCode=@p0", ProjectCode, If(Archive = 1, "1", "0"))
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' Starts a new version of the project with the whole structure; returns the version's id.
+        ''' </summary>
+        Public Function saveProjectInfo(ByVal APR As APRDataStructure_TOTAL) As Integer
+            Voortgang(APR.lsProject.ProjectCode, "Opslaan")
+            Uitvoeren("INSERT INTO ProjectVersies (ProjectCode, Opgeslagen) VALUES (@p0, NOW())", APR.lsProject.ProjectCode)
+            Dim liId As Integer = CInt(Opdracht("SELECT MAX(ID) FROM ProjectVersies WHERE ProjectCode=@p0", APR.lsProject.ProjectCode).ExecuteScalar())
+            SaveDeel(liId, "TOTAL", APR)
+            Return liId
+        End Function
+
+        Public Function saveComplex(ByVal Complex As APRDataStructure_Complex, ByVal id As Integer) As Integer
+            SaveDeel(id, "Complex", Complex)
+            Return id
+        End Function
+
+        Public Sub saveSubComplex(ByVal APR As APRDataStructure_TOTAL, ByVal SubComplexIndex As Integer, ByVal id As Integer)
+            SaveDeel(id, "SubComplex", APR.lsAPRDataSubComplex)
+        End Sub
+
+        Public Sub saveSubLocation(ByVal APR As APRDataStructure_TOTAL, ByVal id As Integer)
+            SaveDeel(id, "SubLocation", APR.lsAPRDataSubLocation)
+        End Sub
+
+        Public Sub SaveSourcesMatrix(ByVal APR As APRDataStructure_TOTAL, ByVal id As Integer)
+            SaveDeel(id, "SourcesMatrix", APR.SourcesMatrix)
+        End Sub
+
+        Private Sub SaveDeel(ByVal id As Integer, ByVal lsDeel As String, ByVal loData As Object)
+            Uitvoeren("INSERT INTO ProjectDelen (VersieID, Deel, Data) VALUES (@p0, @p1, @p2)", id, lsDeel, JsonConvert.SerializeObject(loData))
+        End Sub
+
+        ''' <summary>
+        ''' The last saved version of the project.
+        ''' </summary>
+        Public Function GetLastVersionProject(ByVal ProjectCode As String) As APRDataStructure_TOTAL
+            Dim loDelen As DataTable = Tabel("SELECT Data FROM ProjectDelen WHERE Deel='TOTAL' AND VersieID=(SELECT MAX(ID) FROM ProjectVersies WHERE ProjectCode=@p0)", ProjectCode)
+            If loDelen.Rows.Count = 0 Then Return New APRDataStructure_TOTAL
+            Return JsonConvert.DeserializeObject(Of APRDataStructure_TOTAL)(loDelen.Rows(0)("Data").ToString)
+        End Function
+
+        ''' <summary>
+        ''' Makes the project folder and the stored files the same: a file that is newer here, or
+        ''' not stored yet, is stored; one that is newer in the database, or missing here, is
+        ''' written here.
+        ''' </summary>
+        Public Sub SyncFolder(ByVal ProjectCode As String, ByVal Folder As String, ByVal Rubriek As String)
+            Voortgang(ProjectCode, Rubriek)
+            Directory.CreateDirectory(Folder)
+            Dim loOpgeslagen As DataTable = Tabel("SELECT Naam, Gewijzigd FROM ProjectBestanden WHERE ProjectCode=@p0", ProjectCode)
+            For Each lsBestand As String In Directory.GetFiles(Folder)
+                Dim lsNaam As String = Path.GetFileName(lsBestand)
+                Dim loRijen() As DataRow = loOpgeslagen.Select("Naam='" & lsNaam.Replace("'", "''") & "'")
+                Dim ldGewijzigd As Date = File.GetLastWriteTime(lsBestand)
+                If loRijen.Length = 0 OrElse CDate(loRijen(0)("Gewijzigd")) < ldGewijzigd.AddSeconds(-1) Then
+                    Uitvoeren("DELETE FROM ProjectBestanden WHERE ProjectCode=@p0 AND Naam=@p1", ProjectCode, lsNaam)
+                    Uitvoeren("INSERT INTO ProjectBestanden (ProjectCode, Naam, Gewijzigd, Inhoud) VALUES (@p0, @p1, @p2, @p3)", ProjectCode, lsNaam, ldGewijzigd, File.ReadAllBytes(lsBestand))
+                End If
+            Next
+            For Each loRij As DataRow In loOpgeslagen.Rows
+                Dim lsBestand As String = Path.Combine(Folder, loRij("Naam").ToString)
+                If Not File.Exists(lsBestand) OrElse File.GetLastWriteTime(lsBestand).AddSeconds(1) < CDate(loRij("Gewijzigd")) Then
+                    HaalBestand(ProjectCode, loRij("Naam").ToString, lsBestand)
+                End If
+            Next
+        End Sub
+
+        Private Sub HaalBestand(ByVal ProjectCode As String, ByVal lsNaam As String, ByVal lsBestand As String)
+            Dim loRijen As DataTable = Tabel("SELECT Inhoud, Gewijzigd FROM ProjectBestanden WHERE ProjectCode=@p0 AND Naam=@p1", ProjectCode, lsNaam)
+            If loRijen.Rows.Count = 0 Then Exit Sub
+            File.WriteAllBytes(lsBestand, CType(loRijen.Rows(0)("Inhoud"), Byte()))
+            File.SetLastWriteTime(lsBestand, CDate(loRijen.Rows(0)("Gewijzigd")))
+        End Sub
+
+        ''' <summary>
+        ''' Writes each stored photo of the project's images that the folder lacks.
+        ''' </summary>
+        Public Sub SyncProjectPhotos(ByVal ProjectCode As String, ByVal Folder As String, ByVal Rubriek As String, ByVal APR As APRDataStructure_TOTAL, ByVal Records10() As String, ByVal NrRecords10 As Integer)
+            Voortgang(ProjectCode, Rubriek)
+            Directory.CreateDirectory(Folder)
+            For Each loFoto As AdditionalFilesInfo In If(APR.lsAPRDataPhotoInfo, New AdditionalFilesInfo() {})
+                Dim lsNaam As String = Path.GetFileName(If(loFoto.Filename, ""))
+                If lsNaam <> "" AndAlso Not File.Exists(Path.Combine(Folder, lsNaam)) Then HaalBestand(ProjectCode, lsNaam, Path.Combine(Folder, lsNaam))
+            Next
+        End Sub
+
+        Public Function LoadKIS() As DataSet
+            Dim loSet As New DataSet
+            loSet.Tables.Add(Tabel("SELECT * FROM Klanten"))
+            Return loSet
+        End Function
+
+        Public Structure APRDataStructure_TOTAL
+            Public Invoice As APRDataStructure_Invoice
+            Public lsAPRDataDeskresearch As APRDataStructure_Deskresearch
+            Public lsAPRDataLAVS As APRDataStructure_LAVS
+            Public lsAPRDataThirdparties As APRDataStructure_ThirdParties
+            Public lsProject As APRDataStructure_Project
+            Public lstAPRDataInventory As List(Of APRDataStructure_Inventory)
+            Public lsAPRDataComplex As APRDataStructure_Complex
+            Public lsAPRDataSubComplex() As APRDataStructure_SubComplex
+            Public lsAPRDataLocation() As APRDataStructure_Location
+            Public lsAPRDataLocationUsage As APRDataStructure_LocationUsage
+            Public lsAPRDataSubLocation() As APRDataStructure_SubLocation
+            Public SourcesMatrix() As APRDataStructure_Source
+            Public SourceTemplates() As APRDataStructure_Source
+            Public lsAnalyseProjecten() As IxdeRa.AnalyseResultaten.DefAnalyseprojecten
+            Public lsAnalyseMonsters() As IxdeRa.AnalyseResultaten.DefAnalysemonsters
+            Public lsAnalyseResultaten() As IxdeRa.AnalyseResultaten.DefAnalyseResultaten
+            Public lsAPRDataDeskResearchSources() As APRDataStructure_DeskResearchSources
+            Public lsAPRDataInterviews() As APRDataStructure_Interviews
+            Public lsAPRDataAnswerExtraQuestions() As APRDataStructure_AnswerExtraQuestions
+            Public lsMatrix() As APRDataStructure_Matrix
+            Public lsAPRDataOwner As APRDataStructure_CompanyData
+            Public lsAPRDataClient As APRDataStructure_CompanyData
+            Public lsAPRDataOrder As APRDataStructure_OrderInformation
+            Public lsAPRDataPrevInventarisations() As APRDataStructure_PreviousInventory
+            Public lsAPRDataExclusions() As APRDataStructure_LimitationExclusion
+            Public lsAPRDataLimitations() As APRDataStructure_LimitationExclusion
+            Public lsAPRDataSuspectedMaterials() As APRDataStructure_LimitationExclusion
+            Public lsAPRDataAnalysisOrders() As APRDataStructure_AnalysisOrders
+            Public lsAPRDataPhotoInfo() As AdditionalFilesInfo
+        End Structure
+        Public Structure APRDataStructure_AnalysisOrders
+            Public ClientCode As String
+            Public DateOrder As String
+            Public FileName As String
+            Public IDOrder As String
+            Public IDSamplesInOrder As String
+            Public Laboratory As String
+            Public SamplesInOrder As String
+            Public SamplesInOrderRaw As String
+            Public Sent As String
+            Public Status As String
+        End Structure
+        Public Structure APRDataStructure_AnswerExtraQuestions
+            Public AdditionalResearch As String
+            Public Answer As String
+            Public Available As String
+            Public DescriptionOfLocation As String
+            Public NameOfVariable As String
+            Public Question As String
+            Public TypeOfQuestion As String
+        End Structure
+        Public Structure APRDataStructure_CompanyData
+            Public Address As String
+            Public ClientNumber As String
+            Public ContactPerson_Initials As String
+            Public ContactPerson_Lastname As String
+            Public ContactPerson_SirMadam As String
+            Public Department As String
+            Public Email As String
+            Public Name As String
+            Public Phone As String
+            Public Town As String
+            Public ZIPCode As String
+        End Structure
+        Public Structure APRDataStructure_DeskResearchSources
+            Public ConclusionRemarks As String
+            Public DateOfRecording As String
+            Public Document As String
+            Public RecordingPlace As String
+            Public ShowInReport As String
+            Public SourceOfData As String
+            Public Title As String
+            Public TypeOfDeskresearch As String
+            Public TypeOfDeskresearchIndex As String
+            Public Validated As String
+            Public Year As String
+        End Structure
+        Public Structure APRDataStructure_Deskresearch
+            Public IsComplete As String
+            Public IsCompleteDescription As String
+            Public Summary As String
+        End Structure
+        Public Structure APRDataStructure_ImageInfo
+            Public FileName As String
+        End Structure
+        Public Structure APRDataStructure_Interviews
+            Public ConclusionRemarks As String
+            Public DateOfRecording As String
+            Public RecordingPlace As String
+            Public ShowInReport As String
+            Public Title As String
+            Public TypeOfDeskresearch As String
+            Public TypeOfDeskresearchIndex As String
+            Public Validated As String
+            Public Year As String
+        End Structure
+        Public Structure APRDataStructure_Inventory
+            Public AdditionalAirResearch As String
+            Public AdditionalAirResearchOption As String
+            Public AdditionalResearch As String
+            Public AdditionalResearchOption As String
+            Public AdviceLongTerms As String
+            Public AdviceShortTerms As String
+            Public AdviceType0Inventory As String
+            Public AdviceTypeBInventory As String
+            Public AnalyseresultatenBijlageMode As String
+            Public AnalyseresultatenBijlageNrEmptyPages As String
+            Public AuthorisationDate As String
+            Public CompleteIncomplete As String
+            Public ConclusionSummary As String
+            Public DangerousSituations As String
+            Public DangerousSituationsOption As String
+            Public DestructiveWorkDone As String
+            Public DestructiveWorkRemarks As String
+            Public DiscrepanciesAndIrregularities As String
+            Public DocumentsInfo() As AdditionalFilesInfo
+            Public ExplanationAdviceType0Inventory As String
+            Public ExplanationAdviceTypeBInventory As String
+            Public ExtraFieldsComplexAddresses As String
+            Public GUID As String
+            Public GeneralRemarks As String
+            Public InspectionDateGeneral As String
+            Public InspectionTimeGeneral As String
+            Public InspectorsGeneral As String
+            Public MotivationIncompleteInventory As String
+            Public NotificationCICalamities As String
+            Public NotificationCIConditionsOfAccess As String
+            Public NotificationCIObject As String
+            Public NotificationCIOther As String
+            Public PersonalSafetyEquipmentAvailable As String
+            Public PersonalSafetyEquipmentAvailableDescription As String
+            Public PlanningCalamiteit As String
+            Public PlanningEndDate As String
+            Public PlanningEndTime As String
+            Public PlanningInspectors As String
+            Public PlanningStartDate As String
+            Public PlanningStartTime As String
+            Public ProjectPhase As String
+            Public ProjectSpecificRestrictions As String
+            Public PurposeOfInventory As String
+            Public PurposeOfReport As String
+            Public PurposeOfReportDescription As String
+            Public ReasonForInventory As String
+            Public RemarksSubjectOfInventory As String
+            Public RemediationConclusionEnd As String
+            Public RemediationConclusionEndRemarks As String
+            Public Report As String
+            Public ReportDate As String
+            Public ReportExpirationDate As String
+            Public ReportReference As String
+            Public ReportStatus As String
+            Public ReportVersionNumber As String
+            Public ResearchScale As String
+            Public ResearchScaleDescription As String
+            Public ResearchScaleNamely As String
+            Public ResearchScaleSummary As String
+            Public RiskAssessment As String
+            Public SMARTBijlageMode As String
+            Public SMARTBijlageNrEmptyPages As String
+            Public SafetyPrecautions As String
+            Public SafetyPrecautionsRemarks As String
+            Public SecondReader As String
+            Public StartDateProject As String
+            Public SubjectOfInventory As String
+            Public TechnicalResponsible As String
+            Public ToplaagInspectie As String
+            Public TypeOfInventoryUniqueID As String
+            Public WorkPlanInAccordance As String
+            Public WorkPlanInAccordanceDescription As String
+            Public reportScriptType As String
+        End Structure
+        Public Structure APRDataStructure_Invoice
+            Public AddressedAdress As String
+            Public AddressedContact1 As String
+            Public AddressedContact2 As String
+            Public AddressedContact3 As String
+            Public AddressedName As String
+            Public AddressedPostCodeCity As String
+            Public AmmountExVat As String
+            Public AmmountInclVat As String
+            Public DebitorNumber As String
+            Public Details() As APRDataStructure_InvoiceDetails
+            Public DueDate As String
+            Public InvoiceNumber As String
+            Public Reference As String
+            Public Vatpct As String
+        End Structure
+        Public Structure APRDataStructure_InvoiceDetails
+            Public Ammount As String
+            Public AmmountPerUnit As String
+            Public Description As String
+            Public Explanation As String
+            Public Unit As String
+            Public quantity As String
+        End Structure
+        Public Structure APRDataStructure_LAVS
+            Public ActivationCode As String
+            Public CaseNumber As String
+            Public DateOfAcceptance As String
+            Public DateOfEndDelivery As String
+            Public DateOfExport As String
+            Public DateOfNotificationCI As String
+            Public ExportToComplexModule As String
+            Public LAVSMessages() As APRDataStructure_LAVSMessages
+            Public ProjectCode As String
+            Public Report As String
+            Public Status As String
+        End Structure
+        Public Structure APRDataStructure_LAVSMessages
+            Public Action As String
+            Public ActionDescription As String
+            Public DateSent As String
+            Public IDOfMessage As String
+            Public IDOfNotification As String
+            Public Result As String
+            Public ResultOfMessage As String
+            Public Status As String
+        End Structure
+        Public Structure APRDataStructure_LimitationExclusion
+            Public AdditionalResearch As String
+            Public Description As String
+            Public Material As String
+            Public Title As String
+            Public UniqueIndex As String
+        End Structure
+        Public Structure APRDataStructure_Location
+            Public DescriptionComplexPart As String
+            Public IDSubComplex2 As String
+            Public LocationAddress As String
+            Public LocationCodeShort As String
+            Public LocationExplanation As String
+            Public LocationID As String
+            Public LocationNumber As String
+            Public LocationNumberAddition As String
+            Public LocationNumberLetter As String
+            Public LocationTown As String
+            Public LocationUser As String
+            Public LocationUserAddress As String
+            Public LocationUserAddressZipcode As String
+            Public LocationUserAdressPlace As String
+            Public LocationZIPCode As String
+            Public Sublocations() As APRDataStructure_SubLocation
+        End Structure
+        Public Structure APRDataStructure_LocationUsage
+            Public BuildingHistory As String
+            Public BuildingType As String
+            Public CadastralData As String
+            Public Ceiling As String
+            Public Cellar As String
+            Public Complexcode As String
+            Public DescriptionLocation As String
+            Public FunctionLocation As String
+            Public FutureUse As String
+            Public LocationEmail As String
+            Public LocationInUse As String
+            Public LocationMunicipality As String
+            Public LocationPhone As String
+            Public PossiblyPresentAsbestosSources As String
+            Public PreviousInventorySummary As String
+            Public RecentRemediations As String
+            Public RecentRemediationsRemarks As String
+            Public Surface As String
+            Public SurfaceBuilt As String
+            Public TechnicalRoom As String
+            Public TypeOfObject As String
+            Public YearOfConstruction As String
+            Public numberOfFloors As String
+        End Structure
+        Public Structure APRDataStructure_Matrix
+            Public Line As String
+            Public Type As String
+        End Structure
+        Public Structure APRDataStructure_OrderInformation
+            Public OrderDescription As String
+            Public OrderNumber As String
+        End Structure
+        Public Structure APRDataStructure_PreviousInventory
+            Public DIA As String
+            Public DIACode As String
+            Public Explanation As String
+            Public PerformedBy As String
+            Public ReleaseDate As String
+            Public ReportNumber As String
+            Public ReportTitle As String
+            Public SCACode As String
+            Public ShowInReport As String
+            Public Type As String
+            Public UpdateOfExistingReport As String
+        End Structure
+        Public Structure APRDataStructure_Project
+            Public ProjectCode As String
+            Public ShortDescription As String
+        End Structure
+        Public Structure APRDataStructure_Complex
+            Public ComplexAddress As String
+            Public ComplexCode As String
+            Public ComplexDescription As String
+            Public ComplexName As String
+            Public ComplexPlace As String
+            Public ComplexZipcode As String
+            Public IsComplex As String
+        End Structure
+        Public Structure APRDataStructure_Sample
+            Public ActiveMetering As String
+            Public BarcodePacking As String
+            Public Code19 As String
+            Public Code2 As String
+            Public Code20 As String
+            Public Code21 As String
+            Public DateSample As String
+            Public DateTimeStampEnd As String
+            Public DegreeOfAdherence As String
+            Public DescriptionMaterial As String
+            Public FlowEnd As String
+            Public FlowStart As String
+            Public PackingMaterial As String
+            Public Remarks As String
+            Public SampleCode As String
+            Public Time As String
+            Public Type As String
+        End Structure
+        Public Structure APRDataStructure_Source
+            Public AddToLAVS As String
+            Public AdditionalInventoryTypeA As String
+            Public AdditionalInventoryTypeB As String
+            Public Aspect As String
+            Public Barcode As String
+            Public ConcernsTechnicalInstallation As String
+            Public ContainingAsbestos As String
+            Public ContinuationApproach As String
+            Public DegreeOfAdherence As String
+            Public Description As String
+            Public ExternalInfluence As String
+            Public Floor As String
+            Public FunctionOfSource As String
+            Public IDOrg As String
+            Public InsideOutsideRemediation As String
+            Public Inspectable As String
+            Public InspectionDate As String
+            Public Intechnium As String
+            Public KindOfAsbestos As String
+            Public LocationID As String
+            Public LocationOfProduct As String
+            Public MainGroup As String
+            Public Name As String
+            Public NameInspector As String
+            Public ProposalApproach As String
+            Public ProposalDemarcationArea As String
+            Public QuantityDimension As String
+            Public QuantityMethodOfDetermining As String
+            Public QuantityNumber As String
+            Public QuantityValue As String
+            Public RUBR38 As String
+            Public RUBR41 As String
+            Public RUBR51 As String
+            Public RUBR52 As String
+            Public RUBR53 As String
+            Public RUBR64 As String
+            Public RUBR65 As String
+            Public RUBR66 As String
+            Public RUBR68 As String
+            Public RUBR69 As String
+            Public RUBR70 As String
+            Public RUBR75 As String
+            Public RUBR76 As String
+            Public Reachability As String
+            Public ReasonNoSampling As String
+            Public ReasonNotInspectable As String
+            Public RemarksConclusion As String
+            Public RemediationUrgency As String
+            Public RemediationUrgencyRemark As String
+            Public RiskAssessment As String
+            Public RiskClass As String
+            Public RiskClassFooterText As String
+            Public RiskClassRemark As String
+            Public Samples() As APRDataStructure_Sample
+            Public ShortCode As String
+            Public SourceNumber As String
+            Public StatusInComplex As String
+            Public SubLocationID As String
+            Public SurfaceCondition As String
+            Public SurfaceStructure As String
+            Public TypeOfAsbestos As String
+            Public TypeOfAttaching As String
+            Public TypeOfRemediation As String
+            Public WaardeGebruiktVoorBRLRisicobeoordeling As String
+            Public WorkedDestructive As String
+            Public WorkedDestructiveRemarks As String
+            Public YearOfConstruction As String
+        End Structure
+        Public Structure APRDataStructure_SubComplex
+            Public ID As String
+            Public Index As String
+            Public Name As String
+        End Structure
+        Public Structure APRDataStructure_SubLocation
+            Public Barcode As String
+            Public Conclusion As String
+            Public ConclusionStandard As String
+            Public Description As String
+            Public Floor As String
+            Public IDOrg As String
+            Public MinimumNumberAirSamples As String
+            Public MinimumNumberKleefSamples As String
+            Public Name As String
+            Public NumberOfRooms As String
+            Public Remarks As String
+            Public ShortCode As String
+            Public Sources() As APRDataStructure_Source
+            Public SpecialCircumstances As String
+            Public SurfaceArea As String
+            Public SuspectedPresenceOfAsbestos As String
+            Public VisualFindings As String
+            Public VisualFindingsPotentialRisk As String
+        End Structure
+        Public Structure APRDataStructure_ThirdParties
+            Public AsbestDisposalCompany As String
+            Public AsbestInventoryCompany As String
+            Public AsbestInventoryCompanyAscertCode As String
+            Public DirectionManager As String
+            Public LaboClearance As String
+            Public ProjectSupervision As String
+        End Structure
+        Public Structure AdditionalFilesInfo
+            Public DescriptionLong As String
+            Public Code As String
+            Public Concerns As String
+            Public Description As String
+            Public Filename As String
+            Public OrgRecordNr As String
+            Public ProjectPhoto As String
+            Public ShowInReport As String
+        End Structure
+    End Class
+
+    ''' <summary>
+    ''' One row of the list of projects (table Projecten).
+    ''' </summary>
+    Public Class AsbestProjectenDBProjectList
+        Public APRFile As String
+        Public APRFileLocation As String
+        Public Archief As String
+        Public ArchiefFolder As String
+        Public Complex As String
+        Public Inspecteur As String
+        Public InvPlan As String
+        Public InvPlanCode As String
+        Public LAVSZaaknummer As String
+        Public Locatie As String
+        Public Opdrachtgever As String
+        Public Plaatsnaam As String
+        Public Pre2017 As String
+        Public ProjectCode As String
+        Public Rapportagedatum As String
+        Public Rapporteur As String
+        Public Startdatum As String
+        Public Status As String
+        Public Type As String
+    End Class
+End Namespace

@@ -1,0 +1,311 @@
+Imports System.IO
+
+Partial Public Class Rapportage
+    Inherits System.Windows.Forms.Form
+
+    Private ReadOnly gcColorNodeDisabled As Color = Color.Gray
+
+    Private Property IniFileShowHideRapportage As iniFile
+        Get
+            Return Opstarten.IniFileShowHideRapportage
+        End Get
+        Set(value As iniFile)
+            Opstarten.IniFileShowHideRapportage = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The PDF attachment lists: the sender's name ends in Add, Delete, Up, Down or Show. A list
+    ''' with a shadow list shows "name (folder)" and keeps the full path in the shadow.
+    ''' </summary>
+    Private Sub PDFLijst(ByVal sender As Object, ByVal lst As ListBox, ByVal lstShadow As ListBox)
+        Dim lsActie As String = CType(sender, Control).Name
+        Dim liIndex As Integer = lst.SelectedIndex
+        Dim loLijsten() As ListBox = If(lstShadow Is Nothing, {lst}, {lst, lstShadow})
+        If lsActie.EndsWith("Add") Then
+            Using loDialog As New OpenFileDialog With {.Filter = "PDF|*.pdf", .InitialDirectory = gsDirProjectAktueel, .Multiselect = True}
+                If loDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
+                For Each lsBestand As String In loDialog.FileNames
+                    lst.Items.Add(If(lstShadow Is Nothing, lsBestand, Path.GetFileName(lsBestand) & " (" & Path.GetDirectoryName(lsBestand) & "\)"))
+                    If lstShadow IsNot Nothing Then lstShadow.Items.Add(lsBestand)
+                Next
+            End Using
+        ElseIf liIndex < 0 Then
+            Exit Sub
+        ElseIf lsActie.EndsWith("Delete") Then
+            For Each loLijst As ListBox In loLijsten
+                loLijst.Items.RemoveAt(liIndex)
+            Next
+        ElseIf lsActie.EndsWith("Up") Or lsActie.EndsWith("Down") Then
+            Dim liNaar As Integer = If(lsActie.EndsWith("Up"), liIndex - 1, liIndex + 1)
+            If liNaar < 0 Or liNaar >= lst.Items.Count Then Exit Sub
+            For Each loLijst As ListBox In loLijsten
+                Dim loItem As Object = loLijst.Items(liIndex)
+                loLijst.Items.RemoveAt(liIndex)
+                loLijst.Items.Insert(liNaar, loItem)
+            Next
+            lst.SelectedIndex = liNaar
+        ElseIf lsActie.EndsWith("Show") Then
+            Process.Start(loLijsten(loLijsten.Length - 1).Items(liIndex).ToString)
+            Exit Sub
+        End If
+        SetControlsProjectChange(True, 0)
+    End Sub
+
+    Private Sub PDFKnoppen(ByVal lst As ListBox, ByVal lsKnop As String)
+        For Each lsActie As String In {"Delete", "Up", "Down", "Show"}
+            Dim loKnop() As Control = Me.Controls.Find(lsKnop & lsActie, True)
+            If loKnop.Length > 0 Then loKnop(0).Enabled = lst.SelectedIndex > -1
+        Next
+    End Sub
+
+    Private Sub btnSituatieschetsPDF_Click(sender As Object, e As EventArgs) Handles btnSituatieschetsPDFAdd.Click, btnSituatieschetsPDFDelete.Click, btnSituatieschetsPDFUp.Click, btnSituatieschetsPDFDown.Click, btnSituatieschetsPDFShow.Click
+        PDFLijst(sender, lstSituatieschetsPDFs, lstSituatieschetsPDFsShadow)
+        lstPDFFiles_Click(sender, e)
+    End Sub
+
+    Private Sub btnKadasterkaartPDF_Click(sender As Object, e As EventArgs) Handles btnKadasterkaartPDFAdd.Click, btnKadasterkaartPDFDelete.Click, btnKadasterkaartPDFUp.Click, btnKadasterkaartPDFDown.Click, btnKadasterkaartPDFShow.Click
+        PDFLijst(sender, lstKadasterkaartPDFs, lstKadasterkaartPDFsShadow)
+        lstKadasterkaartPDFs_Click(sender, e)
+    End Sub
+
+    Private Sub btnAnalyseresultatenBijlagePDF_Click(sender As Object, e As EventArgs) Handles btnAnalyseresultatenBijlagePDFAdd.Click, btnAnalyseresultatenBijlagePDFDelete.Click, btnAnalyseresultatenBijlagePDFUp.Click, btnAnalyseresultatenBijlagePDFDown.Click, btnAnalyseresultatenBijlagePDFShow.Click
+        PDFLijst(sender, lstAnalyseresultatenBijlagePDFs, Nothing)
+        lstAnalyseresultatenBijlagePDFs_Click(sender, e)
+    End Sub
+
+    Private Sub btnSMARTBijlagePDF_Click(sender As Object, e As EventArgs) Handles btnSMARTBijlagePDFAdd.Click, btnSMARTBijlagePDFDelete.Click, btnSMARTBijlagePDFUp.Click, btnSMARTBijlagePDFDown.Click, btnSMARTBijlagePDFShow.Click
+        PDFLijst(sender, lstSMARTBijlagePDFs, Nothing)
+        lstSMARTBijlagePDFs_Click(sender, e)
+    End Sub
+
+    Friend Sub lstPDFFiles_Click(sender As Object, e As EventArgs) Handles lstSituatieschetsPDFs.Click
+        PDFKnoppen(lstSituatieschetsPDFs, "btnSituatieschetsPDF")
+    End Sub
+
+    Friend Sub lstKadasterkaartPDFs_Click(sender As Object, e As EventArgs) Handles lstKadasterkaartPDFs.Click
+        PDFKnoppen(lstKadasterkaartPDFs, "btnKadasterkaartPDF")
+    End Sub
+
+    Friend Sub lstAnalyseresultatenBijlagePDFs_Click(sender As Object, e As EventArgs) Handles lstAnalyseresultatenBijlagePDFs.Click
+        PDFKnoppen(lstAnalyseresultatenBijlagePDFs, "btnAnalyseresultatenBijlagePDF")
+    End Sub
+
+    Friend Sub lstSMARTBijlagePDFs_Click(sender As Object, e As EventArgs) Handles lstSMARTBijlagePDFs.Click
+        PDFKnoppen(lstSMARTBijlagePDFs, "btnSMARTBijlagePDF")
+    End Sub
+
+    ''' <summary>
+    ''' Exports the inventory case to LAVS (from the menu and from ExporttoLAVS).
+    ''' </summary>
+    Private Sub mnLAVSExport_Click(sender As Object, e As EventArgs) Handles mnLAVSExport.Click
+        Dim lsToelichting As String = ""
+        SaveProjectgegevens()
+        Dim loVoortgang As New RALVORIA.General.Voortgang()
+        Dim lsResultaat As String = LAVS.LAVSBijwerkenInventarisatieZaak("LAVSBijwerkenInventarisatieZaak", txtLAVSZaaknummerProject.Text.ToUpper.Trim, lsToelichting, True, loVoortgang, gbComplex, New BRABEVIO.BRABEVIO_Export.StructureComplexPart)
+        loVoortgang.Close()
+        If lsResultaat <> "OK" AndAlso lsResultaat <> "" Then MsgBox(lsResultaat, MsgBoxStyle.Information, gsSoftwareNaam)
+    End Sub
+
+    ''' <summary>
+    ''' The checked categories are the indexes in lsLijst (separated by "," or "|").
+    ''' </summary>
+    Private Sub SetSelectedCaegorienCheckedbox(ByVal clb As CheckedListBox, ByVal lsLijst As String)
+        For Each lsIndex As String In lsLijst.Split(","c, "|"c)
+            If IsNumeric(lsIndex) AndAlso CInt(lsIndex) < clb.Items.Count Then clb.SetItemChecked(CInt(lsIndex), True)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The per-source tabs show for one source; for a complex address they make way for the
+    ''' per-address tab.
+    ''' </summary>
+    Private Sub SetControlsOfBronTabs(ByVal lbPerBron As Boolean)
+        tabpageBronKenmerken.Enabled = lbPerBron
+        If lbPerBron AndAlso tabBronnenSub.TabPages.Contains(tabpageBronPerAddress) Then tabBronnenSub.TabPages.Remove(tabpageBronPerAddress)
+    End Sub
+
+    ''' <summary>
+    ''' The project tree: the tab groups N1 to N9, and below N5 the rooms (N5R&lt;room&gt;) with their
+    ''' sources (N5R&lt;room&gt;B&lt;source&gt;).
+    ''' </summary>
+    Public Sub FillTreeview()
+        treeProject.BeginUpdate()
+        treeProject.Nodes.Clear()
+        For liGroep As Integer = 1 To 9
+            treeProject.Nodes.Add("N" & liGroep, TabGroepNaam(liGroep))
+        Next
+        For liRuimte As Integer = 1 To giNrRecord1
+            Dim loRuimte As TreeNode = treeProject.Nodes("N5").Nodes.Add("N5R" & liRuimte, gsRuimteNaam(liRuimte))
+            For liBron As Integer = 1 To giNrRecord2(liRuimte)
+                loRuimte.Nodes.Add("N5R" & liRuimte & "B" & liBron, gsObjectNaam(liRuimte, liBron))
+            Next
+        Next
+        treeProject.ExpandAll()
+        treeProject.EndUpdate()
+    End Sub
+
+    Private Function TabGroepNaam(ByVal liGroep As Integer) As String
+        Select Case liGroep
+            Case 1 : Return tabProjectgegevens.Text
+            Case 5 : Return TabPageRuimte.Text
+            Case Else : Return "N" & liGroep
+        End Select
+    End Function
+
+    ''' <summary>
+    ''' Adds a per-address quantity (field 28 of a 5-record) to dbTotaal; a quantity in another
+    ''' unit (field 27) than the source's is reported in lsMelding and left out.
+    ''' </summary>
+    Private Sub SMARTAddHoeveelheid(ByRef dbTotaal As Double, ByVal lsHoeveelheid As String, ByVal lsDimensie As String, ByVal lsEenheid As String, ByVal lsEenheidBron As String, ByVal lsLogFile As String, ByVal lsExtra As String, ByRef lsMelding As String)
+        If Not IsNumeric(lsHoeveelheid) Then Exit Sub
+        If lsEenheid <> "" AndAlso lsEenheidBron <> "" AndAlso lsEenheid.ToLower <> lsEenheidBron.ToLower Then
+            lsMelding &= lsHoeveelheid & " " & lsEenheid & " <> " & lsEenheidBron & vbCrLf
+            Exit Sub
+        End If
+        If dbTotaal < 0 Then dbTotaal = 0
+        dbTotaal += CDbl(lsHoeveelheid)
+        If lsLogFile <> "" Then gsRALVORIASmartKoppeling.ToLogSmart("Hoeveelheid adres " & lsHoeveelheid & " " & lsEenheid)
+    End Sub
+
+    ''' <summary>
+    ''' The risk class of pass liPass (1 first removal method, 2 second) goes into the per-address
+    ''' record: field 29 or 30.
+    ''' </summary>
+    Private Sub SMARTSetRisicoklasseComplexAdres(ByVal liRecord As Integer, ByVal liPass As Integer, ByVal lsRisicoklasse As String)
+        gsRALVORIAGeneral.SetField(gs5Records(liRecord), If(liPass <= 1, 29, 30), lsRisicoklasse)
+    End Sub
+
+    ''' <summary>
+    ''' The analysed samples of the source (its samples named in
+    ''' gsObjectMonstergeanalyseerd): "GEENMONSTERS" without samples, "GEENANALYSES" when none has a
+    ''' result, else "OK" with the certificate number.
+    ''' </summary>
+    Private Function SmartBepaalAnalyseresultaten(ByVal lsLogFile As String, ByRef loVoortgang As RALVORIA.General.Voortgang, ByVal lsBronIndex As String, ByVal lsModus As String,
+                                                  ByRef lsCertificaatnummer As String, ByRef lsPercentageAmfibool As String, ByRef lsPercentageChrysotiel As String,
+                                                  ByRef lsCertificaatnummerVerontreiniging As String, ByRef lsVerontreinigingAmfibool As String, ByRef lsVerontreinigingChrysotiel As String) As String
+        Dim liRuimte As Integer = CInt(Val(lblRuimteTreeviewIndex.Text))
+        Dim liBron As Integer = CInt(Val(lblBronTreeviewIndex.Text.Substring(lblBronTreeviewIndex.Text.IndexOf("B") + 1)))
+        Dim lsMonsters As String = gsObjectMonstergeanalyseerd(liRuimte, liBron)
+        If String.IsNullOrEmpty(lsMonsters) Then Return "GEENMONSTERS"
+        Dim lbGevonden As Boolean = False
+        If gsAnalyseMonsters IsNot Nothing Then
+            For Each loMonster As IxdeRa.AnalyseResultaten.DefAnalysemonsters In gsAnalyseMonsters
+                If loMonster.AnlMons <> "" AndAlso Array.IndexOf(lsMonsters.Split("|"c, ","c), loMonster.AnlMons) > -1 Then
+                    lbGevonden = True
+                    lsCertificaatnummer = loMonster.AnlMonsCertificaatNummer
+                End If
+            Next
+        End If
+        If lsLogFile <> "" Then gsRALVORIASmartKoppeling.ToLogSmart("Analyseresultaten bron " & lsBronIndex & ": " & lsMonsters)
+        Return If(lbGevonden, "OK", "GEENANALYSES")
+    End Function
+
+    ''' <summary>
+    ''' Asks the SMART service the risk-class report of the source(s) and lists the PDF it writes.
+    ''' </summary>
+    Private Sub btnRisicoKlasseSmartGetPDFSub(ByRef ProjectData As RALVORIA.Smart.RALVORIA_Smart_Functions.SmartProjectData, ByRef loVoortgang As RALVORIA.General.Voortgang, ByVal lsLogFile As String, ByVal lsMode As String)
+        Dim lsPDF As String = gsDirProjectAktueel & "SMART_" & gsProjnaam & ".pdf"
+        Dim loResult = gsRALVORIASmartKoppeling.GetRisicoklasseSmart(ProjectData, loVoortgang, giNr45Records, gs45Records, lsPDF)
+        If loResult.Code <> 0 Then
+            MsgBox(loResult.Message, MsgBoxStyle.Information, gsSoftwareNaam)
+        ElseIf File.Exists(lsPDF) AndAlso Not lstSMARTBijlagePDFs.Items.Contains(lsPDF) Then
+            lstSMARTBijlagePDFs.Items.Add(lsPDF)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' A status of the complex context menus (Tag "Status...|number|R,G,B") colours the selected
+    ''' rows of the complex overview.
+    ''' </summary>
+    Private Sub mnuCplxStatAdressenItem_Clicked(sender As Object, e As EventArgs)
+        ZetStatusKleur(CType(sender, ToolStripMenuItem).Tag.ToString)
+    End Sub
+
+    Private Sub mnuCplxStatRuimteBronItem_Clicked(sender As Object, e As EventArgs)
+        ZetStatusKleur(CType(sender, ToolStripMenuItem).Tag.ToString)
+    End Sub
+
+    Private Sub ZetStatusKleur(ByVal lsTag As String)
+        Dim lsRGB() As String = Split(lsTag, "|")(2).Split(","c)
+        For Each loRij As DataGridViewRow In dgvComplexInventory.SelectedRows
+            loRij.DefaultCellStyle.ForeColor = Color.FromArgb(CInt(lsRGB(0)), CInt(lsRGB(1)), CInt(lsRGB(2)))
+        Next
+        SetControlsProjectChange(True, 0)
+    End Sub
+
+    ''' <summary>
+    ''' Fills the samples list of the source (room j, source i): its analysed samples.
+    ''' </summary>
+    Private Sub FillMonstersEnAnalyses(ByVal j As Integer, ByVal i As Integer)
+        lstMonsterToonAanvullendeInformatie.Items.Clear()
+        For Each lsMonster As String In If(gsObjectMonstergeanalyseerd(j, i), "").Split("|"c, ","c)
+            If lsMonster <> "" Then lstMonsterToonAanvullendeInformatie.Items.Add(lsMonster)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A node with a form of its own (goNodeFormAction) opens that form first; True when it was
+    ''' filled out, so the node can be shown.
+    ''' </summary>
+    Private Function FillOutMandatoryForm(ByVal lsNode As String) As Boolean
+        Dim lsFormulier As String = goNodeFormAction(lsNode)
+        For liFormulier As Integer = 1 To giNrFormulierData
+            If gsFormulierData(liFormulier).UniekeCode = lsFormulier AndAlso gsFormulierData(liFormulier).nrData > 0 Then Return True
+        Next
+        treeProject.SelectedNode.ForeColor = gcColorNodeDisabled
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' The fields that ShowHideRapportage.ini marks mandatory ([Section] Mandatory=1) must be
+    ''' filled before the project closes.
+    ''' </summary>
+    Private Function ValideerInvoerConformShowHideRapportage(ByVal lsModus As String) As Boolean
+        Return ValidateControlsInvoerShowHide(Me)
+    End Function
+
+    Private Function ValidateControlsInvoerShowHide(ByVal frm As Form) As Boolean
+        For Each lsControl As String In {"txtLocatieOmschrijving", "txtBouwgeschiedenis", "txtAfwOnregelm", "txtMotOnvol", "txtRed0Onderzoek"}
+            Dim loControl() As Control = frm.Controls.Find(lsControl, True)
+            If loControl.Length > 0 AndAlso loControl(0).Visible AndAlso IniFileShowHideRapportage.GetString(lsControl, "Mandatory", "0") = "1" AndAlso loControl(0).Text.Trim = "" Then
+                MsgBox(TEKST(108) & ": " & lsControl, MsgBoxStyle.Information, gsSoftwareNaam)
+                loControl(0).Focus()
+                Return False
+            End If
+        Next
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' The exclusions and limitations of type B hang on an inventory of type B.
+    ''' </summary>
+    Private Sub SetTypeBAfhankelijkUitsluitingBeperking()
+        btnBeperkingenSepEdit.Enabled = InStr(gsTypenInventarisatieUitgevoerd, "3") = 1
+    End Sub
+
+    ''' <summary>
+    ''' Stores the source shown in the form back in its arrays: name, description and remarks.
+    ''' NameChanged tells whether the name changed; AddressField stays -1.
+    ''' </summary>
+    Private Function SaveBrongegevens(ByVal lsTreeIndex As String, ByRef NameChanged As Boolean, ByRef AddressField As Integer) As Boolean
+        Dim liRuimte As Integer = CInt(Val(lsTreeIndex))
+        Dim liBron As Integer = CInt(Val(lsTreeIndex.Substring(lsTreeIndex.IndexOf("B") + 1)))
+        NameChanged = gsObjectNaam(liRuimte, liBron) <> txtBronNaam.Text
+        gsObjectNaam(liRuimte, liBron) = txtBronNaam.Text
+        gsObjectOmschrijving(liRuimte, liBron) = txtBeschrijving.Text
+        gsObjectOpmerkingConclusie(liRuimte, liBron) = txtOpmerkingen.Text
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Refreshes the complex overview from the address records (3-records) after a source
+    ''' changed.
+    ''' </summary>
+    Public Sub ComplexAddressesLoadFrom3RecordSub(ByVal lsModus As String, ByVal liVeld As Integer)
+        lstComplexAddresses.Items.Clear()
+        For liAdres As Integer = 1 To giNr3Records
+            lstComplexAddresses.Items.Add(GetField(gs3Records(liAdres), 3))
+        Next
+    End Sub
+End Class
