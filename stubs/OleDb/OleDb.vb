@@ -210,6 +210,9 @@ Namespace Global.System.Data.OleDb
         Public Function AddWithValue(parameterName As String, value As Object) As OleDbParameter
             Return Add(New OleDbParameter(parameterName, value))
         End Function
+        Public Overloads Function Add(parameterName As String, oleDbType As OleDbType, Optional size As Integer = 0) As OleDbParameter
+            Return Add(New OleDbParameter(parameterName, Nothing))
+        End Function
         Public Overloads Function Add(value As OleDbParameter) As OleDbParameter
             moItems.Add(value)
             Return value
