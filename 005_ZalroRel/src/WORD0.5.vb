@@ -3,6 +3,8 @@ Imports Microsoft.Office.Interop
 Partial Module WORD0
 
     Private SUBSCTNUM As Integer
+    ' Set by INHOUD: 0 no table of contents, 1 one, 2 one with RUBRIEK(4) "1". WWGO fills it in last.
+    Private liInhoud As Integer
 
     ''' <summary>
     ''' Splits one script line into RUBRIEK(1) to RUBRIEK(n) and returns n. Only text that ends in
@@ -124,7 +126,7 @@ L2:
         Dim ISEP, FNR As Integer
 
         IFout = 0
-        HSNUM = 0 : SCTNUM = 0 : SUBSCTNUM = 0
+        HSNUM = 0 : SCTNUM = 0 : SUBSCTNUM = 0 : liInhoud = 0
         objWdApp = New Word.Application
         objWdDoc = objWdApp.Documents.Add()
 
@@ -147,6 +149,7 @@ L2:
             Next
         Loop
         FileClose(FNR)
+        If liInhoud > 0 Then WWINH2(liInhoud = 2)
 
         lsDoc = gsDocNameFromCommandline
         If Trim(lsDoc) = "" Then lsDoc = ProperPath(gsDirProject) & PROJSTEM & ".docx"
@@ -182,7 +185,7 @@ L2:
             Case "GEMEENTE" : PlaatsSimple(gsGemeente, RUBRIEK)
             Case "AUTEUR" : PlaatsSimple(gsAuteur, RUBRIEK)
             Case "REPORTDATE" : PlaatsSimple(gsRepdate, RUBRIEK)
-            Case "DATUMUITVOERING" : PlaatsSimple(STARTDATE, RUBRIEK)
+            Case "DATUMUITVOERING" : PlaatsDatumUitvoering(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4))
             Case "DATUMVANDAAG" : PlaatsSimple(Format(Now, "dd-MM-yyyy"), RUBRIEK)
             Case "KLANTNAAM" : PlaatsSimple(gsKlantBedNaam, RUBRIEK)
             Case "KLANTADRES" : PlaatsSimple(gsKlantAdres, RUBRIEK)
@@ -231,6 +234,207 @@ L2:
             Case "FOTOPROJECT" : FotoProjectWW("", RUBRIEK, WAIT)
             Case "FOTOPROJECTALL" : FotoProjectWW("ALL", RUBRIEK, WAIT)
             Case "MACRO" : LKE("[ToolsMacro .Name=""" & Trim(RUBRIEK(2)) & """, .Run]")
+            Case "SECTIENIEUW" : NieuweSectie(WAIT)
+            Case "PAGINAORIENTATIE" : PaginaOrientatie(RUBRIEK(2), WAIT)
+            Case "INHOUD"
+                WWINH1(RUBRIEK(2), RUBRIEK(3))
+                liInhoud = If(RUBRIEK(4) = "1", 2, 1)
+            Case "PROJECTTABEL" : WWPROJTAB(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), RUBRIEK(6), WAIT)
+            Case "SYMBOOLINVOEGEN" : SetSymbolWW("1", RUBRIEK(4), RUBRIEK(2), RUBRIEK(3), "")
+            ' Values of the company, the author and the project.
+            Case "MIJNBEDRIJF" : PlaatsSimple(gsNaamMijnBedrijf, RUBRIEK)
+            Case "MIJNADRES" : PlaatsSimple(gsAdresMijnBedrijf, RUBRIEK)
+            Case "MIJNPLAATS" : PlaatsSimple(gsPostcodeMijnBedrijf, RUBRIEK)
+            Case "TELEFOON" : PlaatsSimple(gsTelefoonMijnBedrijf, RUBRIEK)
+            Case "MIJNFAX" : PlaatsSimple(gsFaxMijnBedrijf, RUBRIEK)
+            Case "MIJNEMAIL" : PlaatsSimple(gsEmail, RUBRIEK)
+            Case "WEBSITE" : PlaatsSimple(gsWebsite, RUBRIEK)
+            Case "MIJNCERTIFICAAT" : PlaatsSimple(gsCertificaatNummer, RUBRIEK)
+            Case "AUTEUREMAIL" : PlaatsSimple(gsEmailAuteur, RUBRIEK)
+            Case "TELEFOONAUTEUR" : PlaatsSimple(gsAuteurToestel, RUBRIEK)
+            Case "PROJECTLEIDER" : PlaatsSimple(gsProjectleider, RUBRIEK)
+            Case "PROJECTLEIDERTELEFOON" : PlaatsSimple(gsProjectleiderToestel, RUBRIEK)
+            Case "PROJECTLEIDEREMAIL" : PlaatsSimple(gsProjectleiderEmail, RUBRIEK)
+            Case "AUTORISATIEDATUM" : PlaatsSimple(gsAutorisatie, RUBRIEK)
+            Case "POSTCODELOCATIE" : PlaatsSimple(gsPostcodeLokatie, RUBRIEK)
+            Case "CONTACTTITEL" : OUTSTR(Trim(ContactToText(gsContTitle, RUBRIEK)), WAIT)
+            Case "CONTACTVOORLETTERS" : PlaatsSimple(gsContFore, RUBRIEK)
+            Case "CONTACTACHTERNAAM" : PlaatsSimple(gsContLast, RUBRIEK)
+            Case "KLANTAFDELING" : PlaatsSimple(gsKlantAfdeling, RUBRIEK)
+            Case "KLANTRECHTSPERSOON" : PlaatsSimple(gsKlantRp, RUBRIEK)
+            Case "KLANTLAND" : PlaatsSimple(gsKlantLand, RUBRIEK)
+            Case "KLANTTELEFOON" : PlaatsSimple(gsTelefoon, RUBRIEK)
+            Case "KLANTFAX" : PlaatsSimple(gsFax, RUBRIEK)
+            Case "KLANTNUMMER" : PlaatsSimple(gsKlantNummer, RUBRIEK)
+            Case "KLANTEMAIL" : PlaatsSimple(gsKlantEmail, RUBRIEK)
+            Case "FACTUURDEBITEURENNUMMER" : PlaatsSimple(gsFactuurDebNummer, RUBRIEK)
+            Case "FACTUURVERVALDATUM" : PlaatsSimple(gsFactuurVervaldatum, RUBRIEK)
+            Case "FACTUURREFERENTIE" : PlaatsSimple(gsfactuurReferentie, RUBRIEK)
+            Case "VERVALDATUMRAPPORT", "DATUMVERVALRAPPORT" : PlaatsSimple(gsVervalDatumRapport, RUBRIEK)
+            Case "OMVANGONDERZOEKKORT" : PlaatsSimple(gsOmvangOnderzoekKort, RUBRIEK)
+            Case "TOEKOMSTIGGEBRUIK" : PlaatsSimple(gsToekomstigGebruik, RUBRIEK)
+            Case "LOCATIEINGEBRUIK" : PlaatsSimple(gsLocatieInGebruik, RUBRIEK)
+            Case "DIRECTIEVOERDER" : PlaatsSimple(gsDerdePartijDirectieVoerder, RUBRIEK)
+            Case "PROJECTBEGELEIDING" : PlaatsSimple(gsDerdePartijProjectbegeleiding, RUBRIEK)
+            Case "ASBESTVERWIJDERINGSBEDRIJF" : PlaatsSimple(gsDerdePartijAsbestverwijderingsbedrijf, RUBRIEK)
+            Case "LABORATORIUMVOORVRIJGAVE" : PlaatsSimple(gsDerdePartijLaboVrijgave, RUBRIEK)
+            Case "ASBESTINVENTARISATIEBEDRIJFEXTERN" : PlaatsSimple(gsDerdePartijAsbestInventarisatieBedrijf, RUBRIEK)
+            Case "ASBESTINVENTARISATIEBEDRIJFEXTERNASCERTCODE" : PlaatsSimple(gsDerdePartijAsbestInventarisatieBedrijfAscert, RUBRIEK)
+            Case "ORDERNUMMER" : PlaatsSimple(gsOrdernummer, RUBRIEK)
+            Case "MOGELIJKAANWEZIGETOEPASSINGEN" : PlaatsSimple(gsMogelijkAanwezigeToepassingen, RUBRIEK)
+            Case "BOUWJAAR" : PlaatsSimple(gsBouwjaar, RUBRIEK)
+            Case "BOUWWERK" : PlaatsSimple(gsBouwwerk, RUBRIEK)
+            Case "AANLEIDINGINVENTARISATIE" : PlaatsSimple(gsAanleidingInventarisatie, RUBRIEK)
+            Case "OPDRACHTOMSCHRIJVING" : PlaatsSimple(gsOpdrachtOmschrijving, RUBRIEK)
+            Case "ONDERWERPINVENTARISATIE", "INVENTARISATIEONDERWERP" : PlaatsSimple(gsOnderwerpInspectie, RUBRIEK)
+            Case "PROJECTSPECIFIEKEBEPERKINGENINSPECTIE" : PlaatsSimple(gsProjectSpecifiekeBeperkingen, RUBRIEK)
+            Case "TYPE0ONDERZOEKREDEN" : PlaatsSimple(gs0Onderzoek, RUBRIEK)
+            Case "TYPEBONDERZOEKREDEN" : PlaatsSimple(gsToelBOnderzoek, RUBRIEK)
+            Case "AANVULLENDLUCHTONDERZOEK" : PlaatsSimple(gsAanvullendLuchtonderzoek, RUBRIEK)
+            Case "GEVAARLIJKESITUATIES" : PlaatsSimple(gsGevaarlijkeSituaties, RUBRIEK)
+            Case "AANVULLENDONDERZOEK" : PlaatsSimple(gsAanvullendOnderzoek, RUBRIEK)
+            Case "ADVIESKORTETERMIJN" : PlaatsSimple(gsAdviesKorteTermijn, RUBRIEK)
+            Case "ADVIESLANGETERMIJN" : PlaatsSimple(gsAdviesLangereTermijn, RUBRIEK)
+            Case "VERSIENUMMERRAPPORT", "RAPPORTVERSIENUMMER" : PlaatsSimple(gsRapportVersienummer, RUBRIEK)
+            Case "RAPPORTSTATUS", "STATUSRAPPORT" : PlaatsSimple(gsRapportStatus, RUBRIEK)
+            Case "BOUWLAGEN" : PlaatsSimple(gsProjectAantalBouwlagen, RUBRIEK)
+            Case "KELDER" : PlaatsSimple(gsProjectKelder, RUBRIEK)
+            Case "ZOLDER" : PlaatsSimple(gsProjectZolder, RUBRIEK)
+            Case "FUNCTIELOCATIE" : PlaatsSimple(gsProjectFunctie, RUBRIEK)
+            Case "EIGENAARADRES" : PlaatsSimple(gsEigenaarAdres, RUBRIEK)
+            Case "EIGENAARPOSTCODE" : PlaatsSimple(gsEigenaarPostcode, RUBRIEK)
+            Case "EIGENAARPLAATS" : PlaatsSimple(gsEigenaarPlaats, RUBRIEK)
+            Case "EIGENAARTELEFOON" : PlaatsSimple(gsEigenaarTelefoon, RUBRIEK)
+            Case "EIGENAAREMAIL" : PlaatsSimple(gsEigenaarEmail, RUBRIEK)
+            Case "RAPPORTREFERENTIENUMMER", "REFERENTIENUMMERRAPPORT" : PlaatsSimple(gsRapportReferentieNummer, RUBRIEK)
+            Case "KADASTRALEGEGEVENS" : PlaatsSimple(gsKadastraleGegevens, RUBRIEK)
+            Case "GEBRUIKERSVANONDERZOCHTOBJECT", "GEBRUIKERSNAAM" : PlaatsSimple(gsGebruikersVanOnderzochteObject, RUBRIEK)
+            Case "GEBRUIKERSADRES" : PlaatsSimple(gsGebruikersVanOnderzochteObjectAdres, RUBRIEK)
+            Case "GEBRUIKERSPLAATS" : PlaatsSimple(Trim(gsGebruikersVanOnderzochteObjectPostcode & " " & gsGebruikersVanOnderzochteObjectPlaats), RUBRIEK)
+            Case "VOORONDERZOEKSAMENVATTING" : PlaatsSimple(gsVooronderzoekSamenvatting, RUBRIEK)
+            Case "EERDERUITGEVOERDONDERZOEKSAMENVATTING" : PlaatsSimple(gsEerderUitgevoerdOnderzoekSamenvatting, RUBRIEK)
+            Case "EERDERUITGEVOERDONDERZOEKBUREAU" : PlaatsSimple(gsEerderUitgeverDoor, RUBRIEK)
+            Case "EERDERUITGEVOERDONDERZOEKRAPPORTNUMMER" : PlaatsSimple(gsEerderUitgeverRapportnummer, RUBRIEK)
+            Case "COMPLEXCODE" : PlaatsSimple(gsComplexcode, RUBRIEK)
+            Case "TWEEDELEZER" : PlaatsSimple(gsTweedeLezer, RUBRIEK)
+            Case "LAVSZAAKNUMMER" : PlaatsSimple(gsLAVSZaaknummer, RUBRIEK)
+            Case "LAVSPROJECTCODE" : PlaatsSimple(gsLAVSProjectcode, RUBRIEK)
+            Case "LAVSACTIVERINGSCODE" : PlaatsSimple(gsLAVSActiveringscode, RUBRIEK)
+            Case "LOCATIETELEFOON" : PlaatsSimple(gsLocatieTelefoon, RUBRIEK)
+            Case "LOCATIEEMAIL" : PlaatsSimple(gsLocatieEmail, RUBRIEK)
+            Case "LOCATIETOEGANGSVOORWAARDEN" : PlaatsSimple(gsLocatieToegangsvoorwaarden, RUBRIEK)
+            Case "PLANNINGSTART" : PlaatsSimple(gsPlanningStart, RUBRIEK)
+            Case "PLANNINGSTARTTIJD" : PlaatsSimple(gsPlanningStartTijd, RUBRIEK)
+            Case "PLANNINGEIND" : PlaatsSimple(gsPlanningEindeVerwacht, RUBRIEK)
+            Case "PLANNINGEINDTIJD" : PlaatsSimple(gsPlanningEindeVerwachtTijd, RUBRIEK)
+            Case "PLANNINGCALAMITEIT" : PlaatsSimple(gsPlanningCalamiteit, RUBRIEK)
+            Case "TIJDSTIPUITVOERING" : PlaatsSimple(gsInspectieTijdstip, RUBRIEK)
+            Case "REIKWIJDTEONDERZOEKTOELICHTING" : PlaatsSimple(gsReikwijdteOnderzoekToelichting, RUBRIEK)
+            Case "GESCHIKTHEIDONDERZOEKTOELICHTING" : PlaatsSimple(gsGeschiktheidOnderzoekToelichting, RUBRIEK)
+            Case "CONCLUSIESAMENVATTING" : PlaatsSimple(gsConclusionSummary, RUBRIEK)
+            Case "RISICOBEOORDELINGTEKST" : PlaatsSimple(gsRisicoBeoordeling, RUBRIEK)
+            ' The final inspection of a removal.
+            Case "EINDCONTROLESTART" : PlaatsSimple(Trim(gsECDateStart & " " & gsECTimeStart), RUBRIEK)
+            Case "EINDCONTROLEEIND" : PlaatsSimple(Trim(gsECDateEnd & " " & gsECTimeEnd), RUBRIEK)
+            Case "EINDCONTROLEDOCUMENTEN" : PlaatsSimple(gsECDocumentsApproved, RUBRIEK)
+            Case "VEILIGHEIDSMAATREGELEN" : PlaatsSimple(gsSafetyPrecautions, RUBRIEK)
+            Case "SANERINGBEDRIJF" : PlaatsSimple(gsECRemediationCompany, RUBRIEK)
+            Case "SANERINGBEDRIJFADRES" : PlaatsSimple(gsECRemediationCompanyAddress, RUBRIEK)
+            Case "SANERINGBEDRIJFPLAATS" : PlaatsSimple(gsECRemediationCompanyTown, RUBRIEK)
+            Case "SANERINGBEDRIJFCONTACTPERSOON" : PlaatsSimple(gsECRemediationCompanyContact, RUBRIEK)
+            Case "SANERINGBEDRIJFSC530CERTIFICAAT" : PlaatsSimple(gsCERemediationCompanySC530, RUBRIEK)
+            Case "SANERINGHANDBOEKCODE" : PlaatsSimple(gsECRemediationHandbookCode, RUBRIEK)
+            Case "SANERINGHANDBOEKTOELICHTING" : PlaatsSimple(gsECRemediationHandbookRemarks, RUBRIEK)
+            Case "SANERINGINVENTARISATIERAPPORTNUMMER" : PlaatsSimple(gsECRemediationInventoryCode, RUBRIEK)
+            Case "SANERINGEINDCONCLUSIE" : PlaatsSimple(gsRemediationConclusionEnd, RUBRIEK)
+            Case "SANERINGTOELICHTINGUITVOERING" : PlaatsSimple(gsECRemediationExplanation, RUBRIEK)
+            Case "SANERINGRISICOKLASSE" : PlaatsSimple(gsECRemediationRiskClass, RUBRIEK)
+            Case "SANERINGWEEROMSTANDIGHEDEN" : PlaatsSimple(gsECRemediationWeather, RUBRIEK)
+            Case "SANERINGWEEROMSTANDIGHEDENTEMPERATUUR" : PlaatsSimple(gsECRemediationWeatherTemperature, RUBRIEK)
+            Case "SANERINGSITUATIE" : PlaatsSimple(gsECRemediationSituation, RUBRIEK)
+            Case "SANERINGDTAAANWEZIG" : PlaatsSimple(gsECRemediationDTAOnSite, RUBRIEK)
+            Case "SANERINGVRIJGEGEVENDOORDTA" : PlaatsSimple(gsCERemediationVrijgaveDTA, RUBRIEK)
+            Case "SANERINGSLOOPMELDINGAANWEZIG" : PlaatsSimple(gsCERemediationSloopmeldingAanwezig, RUBRIEK)
+            Case "SANERINGOPPERVLAKTEINSPECTIEGEBIED" : PlaatsSimple(gsCEOppervlakteInspectiegebied, RUBRIEK)
+            Case "SANERINGNIETGEINSPECTEERDEDELEN" : PlaatsSimple(gsCENietGeinspecteerdeGebieden, RUBRIEK)
+            ' Yes/no options with their remark.
+            Case "AANVULLENDLUCHTONDERZOEKJANEE" : ToonJaNeeOptieMetToelichting(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), gsAanvullendLuchtonderzoekOptie, gsAanvullendLuchtonderzoek)
+            Case "GEVAARLIJKESITUATIESJANEE" : ToonJaNeeOptieMetToelichting(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), gsGevaarlijkeSituatiesOptie, gsGevaarlijkeSituaties)
+            Case "AANVULLENDONDERZOEKJANEE" : ToonJaNeeOptieMetToelichting(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), gsAanvullendOnderzoekOptie, gsAanvullendOnderzoek)
+            Case "VOORONDERZOEKVOLDOET" : ToonJaNeeOptieMetToelichting(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), gsVooronderzoekVoldoet, gsVooronderzoekVoldoetToelichting)
+            Case "ARBOMIDDELENVOLDOEN" : ToonJaNeeOptieMetToelichting(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), gsArbeidsmiddelenVoldoet, gsArbeidsmiddelenVoldoetToelichting)
+            Case "SITUATIECONFORMWERKPLAN" : ToonJaNeeOptieMetToelichting(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), gsConformWerkplan, gsConformWerkplanToelichting)
+            Case "DESTRUCTIEFONDERZOEKTOEGESTAAN" : ToonJaNeeOptieMetToelichting(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), gsOpdrachtDestructiefWerkenToegestaan, "")
+            Case "TOPLAAGINSPECTIE" : ToonJaNeeOptieMetToelichting(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), gsToplaagInspectie, "")
+            Case "KERAMISCHEWOL" : ToonJaNeeOptieMetToelichting(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), gsKeramischeWol, "")
+            Case "TYPE0ONDERZOEKADVIES" : Type0OnderzoekAdvies(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5))
+            Case "TYPEBONDERZOEKADVIES" : TypeBOnderzoekAdvies(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5))
+            Case "AANVULLENDONDERZOEKADVIES" : AanvullendOnderzoekAdvies(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5))
+            Case "DESTRUCTIEFONDERZOEKGEDAANALGEMEEN" : DestructiefOnderzoekGedaanAlgemeen(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), RUBRIEK(6))
+            Case "ONVOORZIENOBJECTEN" : OnvoorzienObjecten(RUBRIEK(2), RUBRIEK(3))
+            Case "RECENTESANERINGEN" : RecenteSaneringenWW(RUBRIEK(2), RUBRIEK(3), WAIT)
+            Case "BEPALINGSMETHODERISICOPUNTEN" : BepalingsMethodeRisicopunten(RUBRIEK(2), RUBRIEK(3), WAIT)
+            Case "NIETINSPECTEERBAREOBJECTENZIN" : NietInspecteerbareObjectenZin(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), WAIT)
+            Case "AANVULLENDEINFORMATIEINSPECTIE" : AanvullendeInformatieInspec(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), WAIT)
+            ' People: the names, or their certificate codes or birth dates.
+            Case "NAAMUITVOERDER", "SCAUITVOERDER", "GEBOORTEDATUMUITVOERDER"
+                Dim lsNamen As String = "", lsDatums As String = "", lsCodes As String = ""
+                BepaalUitvoerdersDatumsSca(lsNamen, lsDatums, lsCodes, RUBRIEK, RUBRIEK(6))
+                OUTSTR(Trim(If(lsKey = "NAAMUITVOERDER", lsNamen, If(lsKey = "SCAUITVOERDER", lsCodes, lsDatums))), WAIT)
+            Case "TECHNISCHVERANTWOORDELIJKE", "TECHNISCHVERANTWOORDELIJKEDIACODE"
+                Dim lsNamen As String = "", lsDatums As String = "", lsCodes As String = ""
+                BepaalTechnischVerantwoordelijke(lsNamen, lsDatums, lsCodes, RUBRIEK)
+                OUTSTR(Trim(If(lsKey = "TECHNISCHVERANTWOORDELIJKE", lsNamen, lsCodes)), WAIT)
+            Case "LABAANKOMST", "LABUITVOERING", "LABPROJECTNUMMER", "LABCERTIFICAATNUMMER", "LABCOORDINATOR", "LABPROJECTBESCHRIJVINGSREGEL"
+                Dim lsLab As String = ""
+                BEPAALDATALAB(lsLab, Array.Find({"LABAANKOMST|AANKOMST", "LABUITVOERING|UITVOERING", "LABPROJECTNUMMER|PROJEKT", "LABCERTIFICAATNUMMER|CERTIFICAAT",
+                    "LABCOORDINATOR|LABCOORDINATOR", "LABPROJECTBESCHRIJVINGSREGEL|LABPROJECTBESCHRIJVINGSREGEL"}, Function(s) s.StartsWith(lsKey & "|")).Split("|"c)(1), RUBRIEK, WAIT)
+                OUTSTR(Trim(lsLab), WAIT)
+            ' Chapters and tables of the survey.
+            Case "TYPEINVENTARISATIE" : TypeInventarisatieWW(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), RUBRIEK(6), RUBRIEK(7), RUBRIEK(8), RUBRIEK(9), WAIT)
+            Case "ONDERZOCHTERUIMTEN" : OnderzochteRuimtenWW(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), RUBRIEK, WAIT)
+            Case "NIETINSPECTEERBAREOBJECTEN"
+                Dim liVan, liTot As Short
+                liVan = 1 : liTot = giNrRecord1
+                NietInspObjectenTekstueel(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), liVan, liTot, RUBRIEK(5), RUBRIEK(6))
+            Case "AANGETROFFENASBESTSAMENVATTING", "AANGETROFFENASBESTSAMENVATTINGKORT"
+                Dim liVan, liTot As Short
+                liVan = 1 : liTot = giNrRecord1
+                AangAsbSamTekstueel(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), liVan, liTot, RUBRIEK(5), RUBRIEK(6), RUBRIEK(7), RUBRIEK(8), RUBRIEK(9), RUBRIEK(10), HSNUM, SCTNUM, SUBSCTNUM, RUBRIEK(11), RUBRIEK)
+            Case "AANGETROFFENASBESTFOTO", "AANGETROFFENASBESTFOTOVARIANT1"
+                AangetroffenAsbestFotoVlgsFindWW(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), RUBRIEK(6), RUBRIEK(7), RUBRIEK(8), RUBRIEK(9), RUBRIEK(10), RUBRIEK(11), RUBRIEK(12), RUBRIEK(13),
+                    RUBRIEK(14), RUBRIEK(15), RUBRIEK(16), RUBRIEK(17), RUBRIEK(18), RUBRIEK(19), RUBRIEK(20), RUBRIEK(21), RUBRIEK(22), RUBRIEK(23), RUBRIEK(24), RUBRIEK(25), RUBRIEK(26),
+                    RUBRIEK(27), RUBRIEK(28), RUBRIEK(29), RUBRIEK, WAIT)
+            Case "CONCLUSIES" : ConclusiesPresenterenWW(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), RUBRIEK(6), RUBRIEK(7), RUBRIEK(8), RUBRIEK(9), HSNUM, SCTNUM, SUBSCTNUM, WAIT)
+            Case "GENOMENMONSTERSTEKST" : GenomenAsbestMonstersTextueel(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), RUBRIEK(6), RUBRIEK(7), RUBRIEK(8), RUBRIEK, WAIT)
+            Case "RESULTATENANALYSESTABEL" : AnalyseResultatenPresenterenWW(0, RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), RUBRIEK(6), RUBRIEK(7), RUBRIEK(8), RUBRIEK(9), RUBRIEK(10), WAIT)
+            Case "RESEARCHBRONNEN", "RESEARCHAANDACHTSPUNTEN", "RESEARCHNIETAANDACHTSPUNTEN"
+                ResearchResultatenWW(RUBRIEK(2), RUBRIEK(3), If(lsKey = "RESEARCHBRONNEN", "BRONNEN", If(lsKey = "RESEARCHAANDACHTSPUNTEN", "ITEMS", "ITEMSNIET")), RUBRIEK(4), RUBRIEK(5), RUBRIEK(6), RUBRIEK(7), RUBRIEK(8))
+            Case "FOTOSBIJLAGEN", "FOTOSMONSTERS"
+                FotosBijlagenWW(If(lsKey = "FOTOSMONSTERS", "MONSTERS", ""), RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), RUBRIEK(6), RUBRIEK(7), RUBRIEK(8), RUBRIEK(9), RUBRIEK(10), RUBRIEK(11),
+                    RUBRIEK(12), RUBRIEK(13), RUBRIEK(14), RUBRIEK, HSNUM, SCTNUM, SUBSCTNUM, WAIT)
+            Case "RISICOBEOORDELINGTABEL" : RisicoBeoordelingTabelWW(RUBRIEK, WAIT)
+            Case "UITSLUITINGENTABEL", "BEPERKINGENTABEL" : UitsluitingenEnBeperkingenTabelWW(RUBRIEK)
+            Case "AANPAKVERVOLG" : VervolgAanpakWW(RUBRIEK)
+            Case "DESKRESEARCHBRONNENTABEL1" : DeskresearchBronnenTabelWW_EXT(RUBRIEK, WAIT)
+            Case "EERDERUITGEVOERDONDERZOEKRESULTATENTABEL" : EerderuitgevoerdonderzoekResultatenTabelWW(RUBRIEK)
+            Case "EINDCONTROLEVISUELEINSPECTIETABEL" : EindcontroleVisueleInspectieTabelWW(RUBRIEK)
+            Case "COMPLEXSAMENSTELLINGTABEL" : ComplexSamenstellingTabelWW(RUBRIEK, WAIT)
+            Case "EIGENFORMULIERTABEL" : EigenformulierTabelWW(RUBRIEK)
+            Case "NOTITIESENAFSPRAKENTABEL" : NotitiesEnAfsprakentabelWW(RUBRIEK, WAIT)
+            Case "INVOEGENCOMPLEXXLSX" : ComplexMatrixXLSX(RUBRIEK, WAIT)
+            Case "AFBEELDINGINVOEGEN", "HANDTEKENINGINVOEGEN" : AfbeeldingInvoegen(RUBRIEK, WAIT)
+            ' Documents that go with the project: drawings, lab reports, SMART documents.
+            Case "SITUATIESCHETS", "BIJLAGE_SITUATIESCHETS" : ConverteerEnPlaatsPDF(giSituatieschetsNrPDF, gsSituatieschetsPDF, RUBRIEK)
+            Case "ANALYSERESULTATEN", "BIJLAGE_ANALYSERESULTATEN" : ConverteerEnPlaatsPDF(giAnalyseresultatenNrPDF, gsAnalyseresultatenPDF, RUBRIEK)
+            Case "SMARTDOCUMENTEN", "BIJLAGE_SMARTDOCUMENTEN" : ConverteerEnPlaatsPDF(giSMARTNrPDF, gsSMARTPDF, RUBRIEK)
+            Case "KADASTRALETEKENING" : ConverteerEnPlaatsPDF(giKadasterkaartNrPDF, gsKadasterkaartPDF, RUBRIEK)
+            ' The exposure register.
+            Case "BLOOTSTELLINGSREGISTRATIETABEL" : BlootstellingsRegiestratietabelWW(RUBRIEK, WAIT)
+            Case "BLOOTSTELLINGSREGISTRATIEBEGINDATUM" : BlootstellingsRegiestratieBegindatumWW(RUBRIEK, WAIT)
+            Case "BLOOTSTELLINGSREGISTRATIEEINDDATUM" : BlootstellingsRegiestratieEinddatumWW(RUBRIEK, WAIT)
+            Case "BLOOTSTELLINGSREGISTRATIETITEL" : BlootstellingsRegiestratieTitelWW(RUBRIEK, WAIT)
+            Case "BLOOTSTELLINGSREGISTRATIEINSPECTEURS" : BlootstellingsRegiestratieInspecteursWW(RUBRIEK, WAIT)
         End Select
     End Sub
 

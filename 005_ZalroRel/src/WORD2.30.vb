@@ -1,9 +1,12 @@
 Partial Module WORD2
 
     ''' <summary>
-    ''' Writes the fields of one source into the table that the caller has just made, one field a
-    ''' cell, starting in the first cell: each field lsBronVeldNN whose flag lsToonNN is not "0"
-    ''' or empty. lbFotoAanwezig tells whether the source has photo numbers.
+    ''' Writes the fields of one source into the table that the caller has just made, one row a
+    ''' field whose flag shows it, in the order of lsVolgorde and then by flag number: the value in
+    ''' the field column, past the photo column of layouts 2, 4 and 5. Flags and values come by
+    ''' name and in lsParameters (flag 27 in slot 1, flag 55 in slot 77, the photo settings in
+    ''' slots 4 to 20). It sets the source's photo numbers, their count and lbFotoAanwezig, and
+    ''' with flag 28 "1" or "2" places the photos in the rows that follow.
     ''' </summary>
     Public Sub AangetroffenAsbestFotoVlgsFindPlaatsen(ByRef lsVolgorde As String, ByRef liRecord1 As Short, ByRef liRecord2 As Short, ByRef lsMacroData As String, ByRef lsFotoNummers As String,
             ByRef lsFototekst As String, ByRef lsToon18 As String, ByRef lsToon19 As String, ByRef lsToon01 As String, ByRef lsToon02 As String, ByRef lsToon04 As String, ByRef lsToon05 As String,
@@ -18,20 +21,64 @@ Partial Module WORD2
             ByRef lsBronVeld23 As String, ByRef lsToon23 As String, ByRef lbFotoAanwezig As Boolean, ByRef liFotoTeller As Short, ByRef liFontSizeGroot As Short, ByRef liAantalFotos As Short,
             ByRef liFontSizeGrootVol As Short, ByRef lsBronVeld16 As String, ByRef lsParameters() As String, ByRef lsSamenNummeren As String, ByRef lsRubriek39 As String)
 
-        Dim lsVelden(,) As String = {{lsToon01, lsBronVeld01}, {lsToon02, lsBronVeld02}, {lsToon04, lsBronVeld04}, {lsToon05, lsBronVeld05}, {lsToon06, lsBronVeld06},
-            {lsToon07, lsBronVeld07}, {lsToon08, lsBronVeld08}, {lsToon09, lsBronVeld09}, {lsToon10, lsBronVeld10}, {lsToon11, lsBronVeld11}, {lsToon12, lsBronVeld12},
-            {lsToon14, lsBronVeld14}, {lsToon15, lsBronVeld15}, {lsToon16, lsBronVeld16}, {lsToon21, lsBronVeld21}, {lsToon22, lsBronVeld22}, {lsToon23, lsBronVeld23}}
-        Dim liVeld As Integer
-        Dim lbEerste As Boolean = True
+        ' Value of each flag 1 to 55: the fields handed in by name, then those in lsParameters,
+        ' where each flag is followed by its value (slots 1-3 and 21-77).
+        Dim lsFlag(55), lsWaarde(55) As String
+        Dim lsNaam() As String = {lsToon01, lsBronVeld01, lsToon02, lsBronVeld02, lsToon04, lsBronVeld04, lsToon05, lsBronVeld05, lsToon06, lsBronVeld06,
+            lsToon07, lsBronVeld07, lsToon08, lsBronVeld08, lsToon09, lsBronVeld09, lsToon10, lsBronVeld10, lsToon11, lsBronVeld11, lsToon12, lsBronVeld12,
+            lsToon13, lsParameters(3), lsToon14, lsBronVeld14, lsToon15, lsBronVeld15, lsToon16, lsBronVeld16, lsToon18, lsBronVeld18, lsToon19, lsBronVeld17,
+            lsToon20, lsSoortAsbest, lsToon21, lsBronVeld21, lsToon22, lsBronVeld22, lsToon23, lsBronVeld23}
+        Dim liNummers() As Integer = {1, 2, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 18, 19, 20, 21, 22, 23}
+        Dim liVeld, liSlot, liRij As Integer
+        For liVeld = 0 To liNummers.Length - 1
+            lsFlag(liNummers(liVeld)) = lsNaam(2 * liVeld) : lsWaarde(liNummers(liVeld)) = lsNaam(2 * liVeld + 1)
+        Next
+        ' The slots of lsParameters that hold a flag, and that flag's number. A flag's value is in
+        ' the next slot, unless that slot holds another flag.
+        Dim liFlagSlots() As Integer = {1, 21, 22, 24, 25, 29, 31, 32, 33, 34, 35, 36, 38, 40, 43, 45, 47, 49, 51, 53, 55, 57, 59, 61, 63, 65, 67, 69, 72, 77}
+        Dim liFlagNrs() As Integer = {27, 24, 25, 29, 30, 31, 32, 33, 34, 35, 36, 37, 38, 39, 40, 41, 42, 43, 44, 45, 46, 47, 48, 49, 50, 51, 52, 53, 54, 55}
+        For liVeld = 0 To liFlagSlots.Length - 1
+            liSlot = liFlagSlots(liVeld)
+            lsFlag(liFlagNrs(liVeld)) = lsParameters(liSlot)
+            If liSlot < 77 AndAlso Array.IndexOf(liFlagSlots, liSlot + 1) < 0 Then lsWaarde(liFlagNrs(liVeld)) = lsParameters(liSlot + 1)
+        Next
 
-        lbFotoAanwezig = Trim(lsFotoNummers) <> ""
-        For liVeld = 0 To lsVelden.GetUpperBound(0)
-            If lsVelden(liVeld, 0) <> "0" And lsVelden(liVeld, 0) <> "" Then
+        ' One row a shown flag, as the caller counted the rows: "A" shows any value but "0",
+        ' a digit the values "1" up to it; flag 15 "2" takes a second row for the remark.
+        Const lsTonen As String = "130AAAA4AAAAAAA40AA111112130131111112111111311211113113"
+        Dim loVolgorde As New List(Of Integer)
+        For Each lsNr In Split(Replace(lsVolgorde, "|", "#"), "#")
+            If Val(lsNr) >= 1 And Val(lsNr) <= 55 AndAlso Not loVolgorde.Contains(CInt(Val(lsNr))) Then loVolgorde.Add(CInt(Val(lsNr)))
+        Next
+        For liVeld = 1 To 55
+            If Not loVolgorde.Contains(liVeld) Then loVolgorde.Add(liVeld)
+        Next
+        Dim lbEerste As Boolean = True
+        For Each liVeld In loVolgorde
+            Dim lsF As String = If(lsFlag(liVeld), ""), lsMax As String = Mid(lsTonen, liVeld, 1)
+            If Not (If(lsMax = "A", lsF <> "0", lsF >= "1" And lsF <= lsMax And Len(lsF) = 1)) Then Continue For
+            For liRij = 1 To If(liVeld = 15 And lsF = "2", 2, 1)
                 If Not lbEerste Then LKE("[NextCell]")
                 lbEerste = False
-                OUTSTR(Trim(lsVelden(liVeld, 1)), WAIT)
-            End If
+                If lsLayout = "2" Or lsLayout = "5" Then LKE("[NextCell]")
+                LKE("[NextCell]")
+                OUTSTR(Trim(If(liRij = 1, If(lsWaarde(liVeld), ""), lsOpmerking)), WAIT)
+                If lsLayout = "4" Then LKE("[NextCell]")
+            Next
         Next
+
+        ' The source's photo numbers, as "3, 5 en 8"; flag 28 "1" or "2" puts them beside the fields.
+        lsFotoNummers = GetFotoNummersObject(gsObjectIndex(liRecord1, liRecord2))
+        liAantalFotos = CShort(If(lsFotoNummers = "", 0, Split(lsFotoNummers, ", ").Length))
+        lbFotoAanwezig = liAantalFotos > 0
+        If InStrRev(lsFotoNummers, ", ") > 0 Then lsFotoNummers = Left(lsFotoNummers, InStrRev(lsFotoNummers, ", ") - 1) & " en " & Mid(lsFotoNummers, InStrRev(lsFotoNummers, ", ") + 2)
+        If lbFotoAanwezig And (lsParameters(13) = "1" Or lsParameters(13) = "2") Then
+            LKE("[NextCell]")
+            AangetroffenAsbestFotoVlgsFindPlaatsFoto(lbFotoAanwezig, lsLayout, lsVolgorde, lsToon15, lsMacroData, liRecord1, liRecord2, lsParameters(4), lsParameters(5), lsParameters(6),
+                lsParameters(7), lsParameters(8), liFotoTeller, lsParameters(9), lsParameters(10), lsFototekst, lsParameters(14), lsParameters(15), lsParameters(16), lsParameters(17),
+                lsParameters(18), liFontSizeGroot, lsParameters(19), lsParameters(20), liAantalFotos, liFontSizeGrootVol, lsParameters(13), lsParameters(23), lsParameters(28),
+                If(lsSamenNummeren = "1", lsBronAdresID(liRecord1, liRecord2), -1), lsSamenNummeren, "", lsParameters(74), lsParameters(75))
+        End If
     End Sub
 
 End Module

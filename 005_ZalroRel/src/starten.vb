@@ -1713,12 +1713,12 @@ ErrorLoadTitsConfig:
     End Sub
 
     ''' <summary>
-    ''' A path containing ":\" is returned unchanged. Otherwise the central config folder comes
+    ''' A full path (with ":\" or from "/") is returned unchanged. Otherwise the central config folder comes
     ''' before CFDIR. When the file is in neither, the CFDIR path is still returned, so callers must
     ''' check that it exists.
     ''' </summary>
     Function CheckCfgMap(ByRef lsFile As String) As String
-        If InStr(lsFile, ":\") > 0 Then Return lsFile
+        If InStr(lsFile, ":\") > 0 Or lsFile.StartsWith("/") Then Return lsFile
 
         If Dir(gsDirConfigCentraal & lsFile, vbNormal) <> "" Then
             Return ProperPath(gsDirConfigCentraal) & lsFile

@@ -3,7 +3,8 @@
 ' "[InsertPicture .Name=...]") over its DDE link; LinkExecute stands for that link. This stand-in
 ' keeps the text, tables and pictures in the order they come and writes them as a plain .docx
 ' (WordprocessingML in a zip) to the file name given. Layout commands (fonts, borders, tabs,
-' styles, macros, selections) are taken and have no effect.
+' styles, macros) are taken and have no effect; of the selections, only a CharLeft out of a
+' selected table or row moves the cursor, to its first cell.
 Imports System.IO
 Imports System.IO.Compression
 Imports System.Text
@@ -47,6 +48,7 @@ Namespace Global.Microsoft.Office.Interop.Word
         Private ReadOnly Body As New List(Of Object)
         Private Table As List(Of List(Of List(Of String)))
         Private Row, Col As Integer
+        Private Selected As String = ""
         Private Bold As Boolean
         Private ReadOnly Pictures As New List(Of String)
         Public Property FullName As String = ""
@@ -101,7 +103,16 @@ Namespace Global.Microsoft.Office.Interop.Word
             If Not m.Success Then Throw New ArgumentException("Not a WordBasic command: " & Command)
             Dim args = m.Groups(2).Value
             Dim n = Val(args)
+            Dim lsSelected = Selected
+            Selected = ""
             Select Case m.Groups(1).Value.ToLowerInvariant()
+                Case "tableselecttable" : Selected = "table"
+                Case "tableselectrow" : Selected = "row"
+                Case "charleft"
+                    If Table IsNot Nothing AndAlso lsSelected <> "" Then
+                        Col = 0
+                        If lsSelected = "table" Then Row = 0
+                    End If
                 Case "insert"
                     Dim q = Regex.Match(args, "^""((?:[^""]|"""")*)""")
                     InsertText(If(q.Success, q.Groups(1).Value.Replace("""""", """"), args))

@@ -45,30 +45,76 @@ Public Class ReportTests
     ''' <summary>Sets up a config folder from the shipped files and loads it as VerwerkRapportSub does.</summary>
     Private Shared Function LoadConfigFolder() As String
         Dim cfg = NewDir()
-        For Each f In {"Asbestto.lst", "ASBINV.WW"}
-            IO.File.Copy(Path.Combine(RepoDir(), "013_SolneDor", "config", f), Path.Combine(cfg, f))
+        Dim lbActivated As Boolean
+        ' Sets up the shared functions as the start does; the module itself stays not activated.
+        Dim loStart As New ZalroRel_Functions("", lbActivated)
+        For Each f In {"Asbestto.lst", "ASBINV.WW", "Centraal/Blootstellingregistratie Rapporttype.lst", "Centraal/BLOOTST.WW"}
+            IO.File.Copy(Path.Combine(RepoDir(), "013_SolneDor", "config", f), Path.Combine(cfg, Path.GetFileName(f)))
         Next
         IO.File.WriteAllText(Path.Combine(cfg, "Asbestrp.ini"), "[Directories]" & vbCrLf & "Project=" & cfg & vbCrLf & "ConfigCentraal=" & cfg & vbCrLf)
         starten.CFDIR = cfg
         starten.gsNameAsbestINI = "Asbestrp.ini"
         starten.LoadGlobals()
         starten.LoadConfig()
+        VERTAAL.LAADTEKST(0, "asbestrp.tra")
         VERTAAL.TRANSSCRPT()
         Return cfg
     End Function
 
-    <Fact>
-    Public Sub Report_FromProjectFile_WritesTheProjectTextsInScriptOrder()
+    ''' <summary>Loads the test project P100 into the module as the start does, and returns the config folder.</summary>
+    Private Shared Function LoadProject() As String
         Dim cfg = LoadConfigFolder()
-        Global5.NTOZ = 1
-        Global5.TOZ(1) = "Asbestinventarisatie"
-        Global5.TOZREPSCR(1) = "ASBINV"
         Dim apr = Path.Combine(cfg, "P100.apr")
         IO.File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "P100.apr"), apr)
         Global5.PROJECT = apr
         Global5.PROJSTEM = "P100"
         Global1.gsDirProject = cfg & "\"
         ALGEMEE1.READAPR()
+        Return cfg
+    End Function
+
+    ''' <summary>Runs script lines through the interpreter and returns the document: "|" ends a cell, "/" a row.</summary>
+    Private Shared Function RunScript(ByVal cfg As String, ParamArray lsRegels() As String) As String
+        Global5.SCRFILE = Path.Combine(cfg, "T.WW")
+        IO.File.WriteAllLines(Global5.SCRFILE, lsRegels)
+        starten.gsDocNameFromCommandline = Path.Combine(cfg, "T.docx")
+        WORD0.WWGO(0, True)
+        Using zip = ZipFile.OpenRead(starten.gsDocNameFromCommandline), r As New StreamReader(zip.GetEntry("word/document.xml").Open())
+            Return System.Text.RegularExpressions.Regex.Replace(r.ReadToEnd().Replace("</w:tc>", "|").Replace("</w:tr>", "/"), "<[^>]+>", "")
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub Script_Keys_ReachTheRoutinesTheyName()
+        Dim cfg = LoadProject()
+        Global5.gsProjectleider = "P. Bakker"
+        Global5.gsGevaarlijkeSituatiesOptie = "1"
+        Global5.gsGevaarlijkeSituaties = "Losse platen"
+        Dim lsDoc = RunScript(cfg, "PROJECTLEIDER|", "GEVAARLIJKESITUATIESJANEE|||1|1|", "NIETINSPECTEERBAREOBJECTEN|Niet inspecteerbaar:|3|3|||")
+        Assert.Contains("P. Bakker", lsDoc)
+        Assert.Contains("Ja Losse platen", lsDoc)
+        Assert.Contains("Niet inspecteerbaar:Golfplaten dak.", lsDoc)
+    End Sub
+
+    ''' <summary>
+    ''' The source table of the photo layout: one row a shown field (flags 9 and 11 of RUBRIEK(15)),
+    ''' in the order of RUBRIEK(22), each value in the field column.
+    ''' </summary>
+    <Fact>
+    Public Sub SourceTable_ShowsTheFlaggedFieldsInTheGivenOrder()
+        Dim cfg = LoadProject()
+        Global1.gsObjectOmschrijving(1, 1) = "Dakbeschot"
+        Dim lsTonen = New String("0"c, 8) & "101" & New String("0"c, 44)
+        Dim lsDoc = RunScript(cfg, "AANGETROFFENASBESTFOTO|Asbest|||||||||||||" & lsTonen & "|||||||11#9#|")
+        Assert.EndsWith("Asbest|Golfplaten dak|/|Dakbeschot|/", lsDoc)
+    End Sub
+
+    <Fact>
+    Public Sub Report_FromProjectFile_WritesTheProjectTextsInScriptOrder()
+        Dim cfg = LoadProject()
+        Global5.NTOZ = 1
+        Global5.TOZ(1) = "Asbestinventarisatie"
+        Global5.TOZREPSCR(1) = "ASBINV"
         ' The whole V22 file is read in step: a room with one source, and the last fields.
         Assert.Equal("Golfplaten dak", Global1.gsObjectNaam(1, 1))
         Assert.Equal("J. de Vries", ALGEMEE1.gsTechnischVerantwoordelijke)
@@ -81,6 +127,44 @@ Public Class ReportTests
         Assert.True(liKlant > lsText.IndexOf("Inleiding") And liLocatie > liKlant And liNummer > liLocatie, lsText)
         Assert.Contains("15-02-2024", lsText)
         Assert.Contains("Dak is niet bereikbaar.", lsText)
+    End Sub
+
+    ''' <summary>
+    ''' The exposure register overview as 013 starts it ("-BLO|cfg|file.BLR|lst|ini|"): the data file
+    ''' that 013 writes, the report type list named by full path, and the script of the layout that
+    ''' the data file's header names.
+    ''' </summary>
+    <Fact>
+    Public Sub ExposureOverview_FromDataFile_TotalsEachInspector()
+        Dim cfg = LoadConfigFolder()
+        Dim blr = Path.Combine(cfg, "BlootstellingsData.BLR")
+        Dim lsNul = String.Concat(Enumerable.Repeat("0|", 72))
+        IO.File.WriteAllLines(blr, {"1|Blootstelling 2024|20240101|20241231|Overzicht blootstelling|",
+            "2|J. de Vries|P100|20240301|" & lsNul & "30|15|45|2|1|3|", "2|A. Smit|P101|20240402|" & lsNul & "0|20|20|0|2|2|",
+            "2|J. de Vries|P102|20240503|" & lsNul & "10|5|15|1|1|2|"})
+        starten.gsRapRax = "-BLO"
+        Global5.ObjAprName = blr
+        Global5.NTOZ = 0
+        For Each lsRegel In IO.File.ReadAllLines(starten.CheckCfgMap(Path.Combine(cfg, "Blootstellingregistratie Rapporttype.lst")))
+            Global5.NTOZ += 1
+            Global5.TOZ(Global5.NTOZ) = ZalroRel.General.GetField(lsRegel, 1)
+            Global5.TOZREPSCR(Global5.NTOZ) = ZalroRel.General.GetField(lsRegel, 2)
+        Next
+        starten.gsDocNameFromCommandline = Path.Combine(cfg, "B.docx")
+        Dim IFout As Integer
+        Try
+            ALGEMEE1.READAPR()
+            Assert.Equal("Overzicht blootstelling", Global5.TYPEONDERZOEK)
+            STARTRAP.AANMAAKRAPPORT(IFout)
+        Finally
+            starten.gsRapRax = ""
+        End Try
+
+        Dim lsText = DocumentText(starten.gsDocNameFromCommandline)
+        Assert.Contains("Overzicht Blootstelling 2024", lsText)
+        Assert.Matches("01-01-2024\s+tot en met\s+31-12-2024", lsText)
+        ' Each inspector once, with the sums of his lines: minutes with asbestos, all minutes, samples.
+        Assert.Matches("J\. de Vries\s+40\s+60\s+5\s+A\. Smit\s+0\s+20\s+2", lsText)
     End Sub
 
     <Fact>
