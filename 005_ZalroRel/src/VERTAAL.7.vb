@@ -104,7 +104,7 @@ Partial Module VERTAAL
                             ' The "#" placeholders print the figure with no group separators. For
                             ' example, a built-up area of "850" gives ", waarvan circa 850 m"
                             ' before the superscript marker and closing words.
-                            TMPSTR = ", waarvan circa " & Format$(gsOppervlakBebouwd, "############") & " m"
+                            TMPSTR = ", waarvan circa " & Format$(Val(gsOppervlakBebouwd), "############") & " m"
                             ' The marker around the "2" of m2 depends on the text mode in
                             ' TEXTVERW. Modes 2 and 5 wrap it in backquotes, mode 3 adds a bare
                             ' "2", and every other mode wraps it in "+^=". With mode 3 the full
@@ -129,7 +129,7 @@ Partial Module VERTAAL
                             TMPSTR = ", of which all is built up."
                         Else
                             ' The English wording has no "circa", unlike the Dutch text.
-                            TMPSTR = ", of which " & Format$(gsOppervlakBebouwd, "############") & " m"
+                            TMPSTR = ", of which " & Format$(Val(gsOppervlakBebouwd), "############") & " m"
                             ' Only mode 3 is told apart here. All other modes, 2 and 5 included,
                             ' get the "+^=" wrapping, so changing the modes in one language branch
                             ' does not change the other.

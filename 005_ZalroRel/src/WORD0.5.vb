@@ -5,6 +5,10 @@ Partial Module WORD0
     Private SUBSCTNUM As Integer
     ' Set by INHOUD: 0 no table of contents, 1 one, 2 one with RUBRIEK(4) "1". WWGO fills it in last.
     Private liInhoud As Integer
+    ' The repeat block of WWGOREGEL.
+    Private lsRepeatFlag As String = "0", lsRepeatModus As String = ""
+    Private liNrRepeat, liRepeatVolgnummerRegel As Short, liRepeatVolgnummerTekening As Short = 1
+    Private lsRepeatTekeningWerk(1) As String, gsRepeat(0) As String
 
     ''' <summary>
     ''' Splits one script line into RUBRIEK(1) to RUBRIEK(n) and returns n. Only text that ends in
@@ -29,9 +33,10 @@ Partial Module WORD0
     ''' <summary>
     ''' Checks a "|"-separated script file. IPASS 4 checks each line's key against RECCODE and
     ''' RECCODEUK and its number of fields against REQRUB; IPASS 3 validates the data each key
-    ''' needs with VALIDEERSCRCOMS. IERR on return: 0 ok, 1 more than MAXFLD fields or a failed
-    ''' validation, 2 unknown key or unsupported pass, 3 more fields than REQRUB allows, 4 the
-    ''' script could not be opened. Blank lines and lines starting with "'" are skipped.
+    ''' needs with VALIDEERSCRCOMS. IERR on return: 0 ok, 1 more than MAXFLD fields, a failed
+    ''' validation, or an INPUTBOX that repeats a question or variable or a VARIABELE with no
+    ''' INPUTBOX before it, 2 unknown key or unsupported pass, 3 more fields than REQRUB allows, 4
+    ''' the script could not be opened. Blank lines and lines starting with "'" are skipped.
     ''' </summary>
     Public Sub WWSCRIPT(ByVal IPASS As Integer, ByVal SCRFILE As String, ByRef IERR As Integer, ByVal WAIT As Boolean)
         Const MAXLEN As Integer = 400
@@ -41,6 +46,7 @@ Partial Module WORD0
         Dim ISEP As Integer
         Dim IRGKEY As Integer
         Dim FNR As Integer
+        Dim lsVragen As New List(Of String), lsVariabelen As New List(Of String), lsVar As String
 
         IERR = 0
         FNR = FreeFile()
@@ -89,6 +95,27 @@ Partial Module WORD0
                             FileClose(FNR)
                             Exit Sub
                         End If
+                        ' INPUTBOX defines its question and variable once, at most MAXNSCRVAR of them;
+                        ' VARIABELE uses a variable that an INPUTBOX line before it defines.
+                        Dim liMsg As Integer = 0
+                        If RECCODE(Iy) = "INPUTBOX" Then
+                            lsVar = If(ISEP >= 3, UCase(Trim(CRDMSG(3))), "")
+                            If lsVragen.Contains(Trim(CRDMSG(2))) Or lsVariabelen.Contains(lsVar) Then
+                                liMsg = 192
+                            ElseIf lsVariabelen.Count >= MAXNSCRVAR Then
+                                liMsg = 193
+                            End If
+                            lsVragen.Add(Trim(CRDMSG(2)))
+                            lsVariabelen.Add(lsVar)
+                        ElseIf RECCODE(Iy) = "VARIABELE" Then
+                            If Not lsVariabelen.Contains(If(ISEP >= 2, UCase(Trim(CRDMSG(2))), "")) Then liMsg = 190
+                        End If
+                        If liMsg > 0 Then
+                            Call TRANSMSG(liMsg, SCRFILE, Str(IRGKEY), Str(MAXNSCRVAR))
+                            IERR = 1
+                            FileClose(FNR)
+                            Exit Sub
+                        End If
                         lbFound = True
                         Exit For
                     End If
@@ -121,32 +148,20 @@ L2:
     ''' read or Word fails.
     ''' </summary>
     Public Sub WWGO(ByRef IFout As Integer, ByRef WAIT As Boolean)
-        Dim RUBRIEK(51) As String
-        Dim R1, lsDoc As String
-        Dim ISEP, FNR As Integer
+        Dim lsDoc As String
+        Dim FNR As Integer
 
         IFout = 0
         HSNUM = 0 : SCTNUM = 0 : SUBSCTNUM = 0 : liInhoud = 0
+        lsRepeatFlag = "0" : lsRepeatModus = "" : liNrRepeat = 0 : liRepeatVolgnummerTekening = 1
+        NSCRVAR = 0
         objWdApp = New Word.Application
         objWdDoc = objWdApp.Documents.Add()
 
         FNR = FreeFile()
         FileOpen(FNR, SCRFILE, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
         Do While Not EOF(FNR)
-            R1 = Trim(LineInput(FNR))
-            If R1 = "" Or Left$(R1, 1) = "'" Then Continue Do
-            Array.Clear(RUBRIEK, 0, RUBRIEK.Length)
-            ISEP = SplitScriptRegel(R1, RUBRIEK, 50)
-            For Iy As Integer = 1 To 400
-                If RUBRIEK(1) = RECCODE(Iy) Or (RUBRIEK(1) <> "" And RUBRIEK(1) = RECCODEUK(Iy)) Then
-                    For Iz As Integer = 0 To RUBRIEK.Length - 1
-                        If RUBRIEK(Iz) Is Nothing Then RUBRIEK(Iz) = ""
-                    Next
-                    If gbMakeDataDump Then ToDump("WWGO " & R1)
-                    WWREGEL(RECCODE(Iy), RUBRIEK)
-                    Exit For
-                End If
-            Next
+            WWGOREGEL(Trim(LineInput(FNR)))
         Loop
         FileClose(FNR)
         If liInhoud > 0 Then WWINH2(liInhoud = 2)
@@ -159,6 +174,54 @@ L2:
         objWdApp.Quit()
         objWdDoc = Nothing
         objWdApp = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' Carries out one script line. The lines between REPEATSTART (HERHALENSTART) and REPEATEIND
+    ''' (HERHALENEIND) of an attachment with more than one PDF are kept in gsRepeat and carried out
+    ''' again for each further PDF (RepeatVerwerkExtraRegels).
+    ''' </summary>
+    Private Sub WWGOREGEL(ByVal R1 As String)
+        Dim RUBRIEK(51) As String
+        If R1 = "" Or Left$(R1, 1) = "'" Then Exit Sub
+        SplitScriptRegel(R1, RUBRIEK, 50)
+        For Iz As Integer = 0 To RUBRIEK.Length - 1
+            If RUBRIEK(Iz) Is Nothing Then RUBRIEK(Iz) = ""
+        Next
+        For Iy As Short = 1 To 400
+            If RUBRIEK(1) = RECCODE(Iy) Or (RUBRIEK(1) <> "" And RUBRIEK(1) = RECCODEUK(Iy)) Then
+                If gbMakeDataDump Then ToDump("WWGO " & R1)
+                If Iy = 234 Or Iy = 236 Then
+                    RepeatVerwerkExtraRegels(Iy, RUBRIEK(2), lsRepeatFlag, lsRepeatModus, liNrRepeat, lsRepeatTekeningWerk, gsRepeat, liRepeatVolgnummerRegel, liRepeatVolgnummerTekening)
+                ElseIf Iy = 235 Or Iy = 237 Then
+                    Do While RepeatVerwerkExtraRegels(Iy, RUBRIEK(2), lsRepeatFlag, lsRepeatModus, liNrRepeat, lsRepeatTekeningWerk, gsRepeat, liRepeatVolgnummerRegel, liRepeatVolgnummerTekening) = "HERHAAL" And lsRepeatFlag = "2"
+                        For liRegel As Integer = 1 To liNrRepeat
+                            WWGOREGEL(gsRepeat(liRegel))
+                        Next
+                    Loop
+                Else
+                    If lsRepeatFlag = "1" Then
+                        liNrRepeat = liNrRepeat + 1
+                        ReDim Preserve gsRepeat(liNrRepeat)
+                        gsRepeat(liNrRepeat) = R1
+                    End If
+                    WWREGEL(RECCODE(Iy), RUBRIEK)
+                End If
+                Exit For
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Places the PDFs of an attachment; inside a repeat block of that attachment only the PDF of
+    ''' the current pass.
+    ''' </summary>
+    Private Sub PlaatsBijlagePDF(ByVal lsModus As String, ByVal liNrPDF As Short, ByRef lsPDF() As String, ByRef RUBRIEK() As String)
+        If lsRepeatModus = lsModus Then
+            ConverteerEnPlaatsPDF(1, lsRepeatTekeningWerk, RUBRIEK)
+        Else
+            ConverteerEnPlaatsPDF(liNrPDF, lsPDF, RUBRIEK)
+        End If
     End Sub
 
     ''' <summary>
@@ -178,8 +241,61 @@ L2:
                 OPMAAKKOPJESWW("1", If(lsKey = "HOOFDSTUK", "1", If(lsKey = "SECTIE", "2", "3")), HSNUM, SCTNUM, SUBSCTNUM)
                 OUTSTR(Trim(RUBRIEK(2)) & "~", WAIT)
                 LKE("[Style ""Normal""]")
-            Case "VET"
-                LKE("[Bold " & If(Trim(RUBRIEK(2)) = "0", "0", "1") & "]")
+            ' Formatting: each a single WordBasic command. The character formats switch on and off.
+            Case "VET" : LKE("[Bold]")
+            Case "CURSIEF" : LKE("[Italic]")
+            Case "ONDERSTREPEN" : LKE("[Underline]")
+            Case "CENTREREN" : LKE("[CenterPara]")
+            Case "LINKSUITLIJNEN" : LKE("[LeftPara]")
+            Case "RECHTSUITLIJNEN" : LKE("[RightPara]")
+            Case "TABEL" : LKE("[TableInsertTable .NumColumns=" & Str(Math.Max(1, Val(RUBRIEK(2)))) & ", .NumRows=" & Str(Math.Max(1, Val(RUBRIEK(3)))) & "]")
+            Case "VOLGENDECEL" : DoTab()
+            Case "EINDETABEL" : LKE("[EndOfDocument]")
+            Case "TABELKOLOMBREEDTE" : LKE("[TableColumnWidth .ColumnWidth=""" & Trim(RUBRIEK(2)) & """" & If(Trim(RUBRIEK(3)) <> "", ", .SpaceBetweenCols=""" & Trim(RUBRIEK(3)) & """", "") & "]")
+            Case "FONT"
+                LKE("[Font """ & Trim(RUBRIEK(2)) & """]")
+                If Val(RUBRIEK(3)) > 0 Then LKE("[FontSize " & Trim(RUBRIEK(3)) & "]")
+            Case "LETTERTYPEVERVANGEN"
+                LKE("[EditFindClearFormatting]")
+                LKE("[EditReplaceClearFormatting]")
+                LKE("[EditFindFont .Font=""" & Trim(RUBRIEK(2)) & """]")
+                LKE("[EditReplaceFont .Font=""" & Trim(RUBRIEK(3)) & """]")
+                LKE("[EditReplace .Find="""", .Replace="""", .Format=1, .ReplaceAll]")
+            Case "INVOEGENWORDDOC" : LKE("[InsertFile .Name=""" & Trim(RUBRIEK(2)) & """]")
+            ' INPUTBOX|question|variable|default| asks the user once; VARIABELE|variable| writes the answer.
+            Case "INPUTBOX"
+                NSCRVAR = NSCRVAR + 1
+                SCRTXT(NSCRVAR) = Trim(RUBRIEK(2))
+                SCRVAR(NSCRVAR) = UCase(Trim(RUBRIEK(3)))
+                SCRVAL(NSCRVAR) = InputBox(SCRTXT(NSCRVAR), , Trim(RUBRIEK(4)))
+            Case "VARIABELE"
+                For liVar As Integer = 1 To NSCRVAR
+                    If SCRVAR(liVar) = UCase(Trim(RUBRIEK(2))) Then OUTSTR(SCRVAL(liVar), WAIT)
+                Next
+            ' Counts, sentences and address blocks.
+            Case "AANTALBRONNEN" : AantalBronnenWW(RUBRIEK)
+            Case "AANTALMONSTERS", "AANTALMONSTERSRESULTATEN"
+                Dim liNrMonsters As Short, lsBronnen As String = ""
+                Dim ICOLS(giNrAnalyseMonsters + 1) As Object
+                BepaalNMONS(If(lsKey = "AANTALMONSTERS", -1, 0), Val(RUBRIEK(2)), liNrMonsters, ICOLS, RUBRIEK(3), "0", lsBronnen)
+                OUTSTR(CStr(liNrMonsters), WAIT)
+            Case "EIGENDOMZIN" : OUTSTR(VERTAAL.TRANSOUT("10") & " " & Trim(gsEigenaar) & ".", WAIT)
+            Case "OPPERVLAKTEZIN"
+                OUTSTR(VERTAAL.TRANSOUT("13") & " " & VERTAAL.TRANSOUT("14") & " " & Trim(gsOppervlak) & " m" & If(TEXTVERW = "3", "2", "+^=2+^=") & VERTAAL.TRANSOUT("15"), WAIT)
+                If Trim(RUBRIEK(2)) = "1" Then OUTSTR("~", WAIT)
+            Case "ADRESERING" : AdresBlok(gsKlantBedNaam, gsContTitle, gsContFore, gsContLast, gsKlantAdres, gsKlantPostcode)
+            Case "ADRESERINGFACTUUR", "FACTUURADRESERING" : AdresBlok(gsFactuurBedNaam, gsFactuurContTitle, gsFactuurContFore, gsFactuurContLast, gsFactuurAdres, gsFactuurPostcode)
+            Case "AANHEF" : OUTSTR(VERTAAL.TRANSOUT2(390) & " " & Trim(gsContLast) & ",", WAIT)
+            ' Tables of the sources and samples.
+            Case "RESULTATENSAMENVATTING" : ResultatenSamenvattingWW()
+            Case "AANGETROFFENASBESTTABEL", "AANGETROFFENASBESTTABEL1" : AangetroffenAsbestTabelWW(RUBRIEK)
+            Case "GENOMENMONSTERS", "GENOMENMONSTERS1" : GenomenMonstersWW()
+            ' The complex: the "4|" record holds name, address, description, place, postcode.
+            Case "COMPLEXNAAM" : PlaatsSimple(gsRALVORIAGeneral.GetField(gs4Records, 2), RUBRIEK)
+            Case "COMPLEXADRES" : PlaatsSimple(gsRALVORIAGeneral.GetField(gs4Records, 3), RUBRIEK)
+            Case "COMPLEXOMSCHRIJVING" : PlaatsSimple(Replace(gsRALVORIAGeneral.GetField(gs4Records, 4), "##", "~"), RUBRIEK)
+            Case "COMPLEXPLAATSNAAM" : PlaatsSimple(gsRALVORIAGeneral.GetField(gs4Records, 5), RUBRIEK)
+            Case "COMPLEXPOSTCODE" : PlaatsSimple(gsRALVORIAGeneral.GetField(gs4Records, 6), RUBRIEK)
             Case "LOCATIE" : PlaatsSimple(gsLokatieAdres, RUBRIEK)
             Case "PLAATSNAAM" : PlaatsSimple(gsPlaatsnaam, RUBRIEK)
             Case "GEMEENTE" : PlaatsSimple(gsGemeente, RUBRIEK)
@@ -367,6 +483,8 @@ L2:
             Case "DESTRUCTIEFONDERZOEKTOEGESTAAN" : ToonJaNeeOptieMetToelichting(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), gsOpdrachtDestructiefWerkenToegestaan, "")
             Case "TOPLAAGINSPECTIE" : ToonJaNeeOptieMetToelichting(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), gsToplaagInspectie, "")
             Case "KERAMISCHEWOL" : ToonJaNeeOptieMetToelichting(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5), gsKeramischeWol, "")
+            ' Complete unless gsInventarisatieVolledig is "0" or "2" (incomplete A or G).
+            Case "INVENTARISATIEAGVOLLEDIG", "INVENTARISATIEVOLLEDIG" : ToonJaNeeOptieMetToelichting(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), "", If(gsInventarisatieVolledig <> "0" And gsInventarisatieVolledig <> "2", "1", "0"), "")
             Case "TYPE0ONDERZOEKADVIES" : Type0OnderzoekAdvies(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5))
             Case "TYPEBONDERZOEKADVIES" : TypeBOnderzoekAdvies(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5))
             Case "AANVULLENDONDERZOEKADVIES" : AanvullendOnderzoekAdvies(RUBRIEK(2), RUBRIEK(3), RUBRIEK(4), RUBRIEK(5))
@@ -425,10 +543,10 @@ L2:
             Case "INVOEGENCOMPLEXXLSX" : ComplexMatrixXLSX(RUBRIEK, WAIT)
             Case "AFBEELDINGINVOEGEN", "HANDTEKENINGINVOEGEN" : AfbeeldingInvoegen(RUBRIEK, WAIT)
             ' Documents that go with the project: drawings, lab reports, SMART documents.
-            Case "SITUATIESCHETS", "BIJLAGE_SITUATIESCHETS" : ConverteerEnPlaatsPDF(giSituatieschetsNrPDF, gsSituatieschetsPDF, RUBRIEK)
-            Case "ANALYSERESULTATEN", "BIJLAGE_ANALYSERESULTATEN" : ConverteerEnPlaatsPDF(giAnalyseresultatenNrPDF, gsAnalyseresultatenPDF, RUBRIEK)
-            Case "SMARTDOCUMENTEN", "BIJLAGE_SMARTDOCUMENTEN" : ConverteerEnPlaatsPDF(giSMARTNrPDF, gsSMARTPDF, RUBRIEK)
-            Case "KADASTRALETEKENING" : ConverteerEnPlaatsPDF(giKadasterkaartNrPDF, gsKadasterkaartPDF, RUBRIEK)
+            Case "SITUATIESCHETS", "BIJLAGE_SITUATIESCHETS" : PlaatsBijlagePDF("SITUATIESCHETS", giSituatieschetsNrPDF, gsSituatieschetsPDF, RUBRIEK)
+            Case "ANALYSERESULTATEN", "BIJLAGE_ANALYSERESULTATEN" : PlaatsBijlagePDF("ANALYSERESULTATEN", giAnalyseresultatenNrPDF, gsAnalyseresultatenPDF, RUBRIEK)
+            Case "SMARTDOCUMENTEN", "BIJLAGE_SMARTDOCUMENTEN" : PlaatsBijlagePDF("SMARTDOCUMENTEN", giSMARTNrPDF, gsSMARTPDF, RUBRIEK)
+            Case "KADASTRALETEKENING" : PlaatsBijlagePDF("KADASTRALETEKENING", giKadasterkaartNrPDF, gsKadasterkaartPDF, RUBRIEK)
             ' The exposure register.
             Case "BLOOTSTELLINGSREGISTRATIETABEL" : BlootstellingsRegiestratietabelWW(RUBRIEK, WAIT)
             Case "BLOOTSTELLINGSREGISTRATIEBEGINDATUM" : BlootstellingsRegiestratieBegindatumWW(RUBRIEK, WAIT)
@@ -436,6 +554,114 @@ L2:
             Case "BLOOTSTELLINGSREGISTRATIETITEL" : BlootstellingsRegiestratieTitelWW(RUBRIEK, WAIT)
             Case "BLOOTSTELLINGSREGISTRATIEINSPECTEURS" : BlootstellingsRegiestratieInspecteursWW(RUBRIEK, WAIT)
         End Select
+    End Sub
+
+
+    ''' <summary>
+    ''' Counts the sources as RisicoKlassenAantalWW does, without the class: presumed sources
+    ''' (confirmation "2") only with RUBRIEK(4) "1", and each source number once with RUBRIEK(5)
+    ''' "1". RUBRIEK(2) is written instead of a count of 0.
+    ''' </summary>
+    Private Sub AantalBronnenWW(ByRef RUBRIEK() As String)
+        Dim N As Integer, RESTANT As String = "|"
+        For J As Integer = 1 To giNrRecord1
+            For K As Integer = 1 To giNrRecord2(J)
+                If gsObjectBevestigingVermoedenAsbest(J, K) = "2" And RUBRIEK(4) <> "1" Then Continue For
+                If RUBRIEK(5) <> "1" Or InStr(RESTANT, "|" & UCase(gsObjectBronnummer(J, K)) & "|") = 0 Then N = N + 1
+                RESTANT = RESTANT & UCase(gsObjectBronnummer(J, K)) & "|"
+            Next
+        Next
+        OUTSTR(If(N = 0 And Trim(RUBRIEK(2)) <> "", Trim(RUBRIEK(2)), CStr(N)), WAIT)
+    End Sub
+
+    ''' <summary>
+    ''' Writes an address block: the company, "t.a.v." (TRANSOUT2 389) with the contact, the address
+    ''' and the postcode with the place, each on its own line.
+    ''' </summary>
+    Private Sub AdresBlok(ByVal lsNaam As String, ByVal lsTitel As String, ByVal lsVoorletters As String, ByVal lsAchternaam As String, ByVal lsAdres As String, ByVal lsPostcode As String)
+        If Trim(lsNaam) <> "" Then OUTSTR(Trim(lsNaam) & "~", WAIT)
+        OUTSTR(VERTAAL.TRANSOUT2(389) & " " & Trim(Trim(lsTitel & " " & lsVoorletters) & " " & lsAchternaam) & "~", WAIT)
+        OUTSTR(Trim(lsAdres) & "~", WAIT)
+        OUTSTR(Trim(lsPostcode) & "~", WAIT)
+    End Sub
+    ''' <summary>
+    ''' Writes rows of cells as a table, the first row being the header, and leaves the table. A
+    ''' cell is a text or an Action that writes the cell.
+    ''' </summary>
+    Private Sub TabelWW(ByVal loRijen As List(Of Object()))
+        LKE("[TableInsertTable .NumColumns=" & Str(loRijen(0).Length) & ", .NumRows=" & Str(loRijen.Count) & "]")
+        For liRij As Integer = 0 To loRijen.Count - 1
+            For liKol As Integer = 0 To loRijen(liRij).Length - 1
+                If liRij + liKol > 0 Then DoTab()
+                If TypeOf loRijen(liRij)(liKol) Is Action Then
+                    CType(loRijen(liRij)(liKol), Action)()
+                Else
+                    OUTSTR(Trim(CStr(loRijen(liRij)(liKol))), WAIT)
+                End If
+            Next
+        Next
+        LKE("[EndOfDocument]")
+    End Sub
+
+    ''' <summary>
+    ''' The results per room in short: room, source, risk class and its remark (TEKST 290 to 293)
+    ''' for each source whose asbestos is confirmed, or TEKST(294) when there is none.
+    ''' </summary>
+    Private Sub ResultatenSamenvattingWW()
+        Dim loRijen As New List(Of Object()) From {New Object() {TEKST(290), TEKST(291), TEKST(292), TEKST(293)}}
+        For J As Integer = 1 To giNrRecord1
+            For K As Integer = 1 To giNrRecord2(J)
+                If gsObjectBevestigingVermoedenAsbest(J, K) <> "2" Then loRijen.Add({gsRuimteNaam(J), gsObjectNaam(J, K), gsRisicoklasse(J, K), gsObjectRisicoKlasseToel(J, K)})
+            Next
+        Next
+        If loRijen.Count = 1 Then OUTSTR(TEKST(294) & "~", WAIT) Else TabelWW(loRijen)
+    End Sub
+
+    ''' <summary>
+    ''' The found asbestos per source (TEKST 403 to 415): number, room, source, asbestos type and
+    ''' kind, the samples with their lab results, quantity and risk class; TEKST(420) when no
+    ''' source has confirmed asbestos. RUBRIEK(2) and (3) choose how the lab results show, as in
+    ''' AangetroffenAsbestTabelLayout5WWSetCertificaat.
+    ''' </summary>
+    Private Sub AangetroffenAsbestTabelWW(ByRef RUBRIEK() As String)
+        Dim loRijen As New List(Of Object()) From {New Object() {TEKST(403), TEKST(404), TEKST(405), TEKST(406), TEKST(407), TEKST(409), TEKST(410), TEKST(415)}}
+        For J As Integer = 1 To giNrRecord1
+            For K As Integer = 1 To giNrRecord2(J)
+                If gsObjectBevestigingVermoedenAsbest(J, K) <> "2" Then
+                    loRijen.Add({gsObjectBronnummer(J, K), gsRuimteNaam(J), gsObjectNaam(J, K), gsObjectTypeAsbest(J, K), gsObjectSoortAsbest(J, K),
+                        MonsterCel(J, K, RUBRIEK(2), RUBRIEK(3)), Trim(gsObjectHoeveelheidGetal(J, K) & " " & gsObjectHoeveelheidEenheid(J, K)), gsRisicoklasse(J, K)})
+                End If
+            Next
+        Next
+        If loRijen.Count = 1 Then OUTSTR(TEKST(420) & "~", WAIT) Else TabelWW(loRijen)
+    End Sub
+
+    Private Function MonsterCel(ByVal liRuimte As Integer, ByVal liObject As Integer, ByVal lsLabo As String, ByVal lsMetCodes As String) As Action
+        Return Sub() AangetroffenAsbestTabelLayout5WWSetCertificaat(liRuimte, liObject, lsLabo, lsMetCodes)
+    End Function
+
+    ''' <summary>
+    ''' The samples taken (TEKST 450 to 456): room, source, sample names, their types (M, L, K, V)
+    ''' and the description of each source that has samples. Nothing when no source has one.
+    ''' </summary>
+    Private Sub GenomenMonstersWW()
+        Dim loRijen As New List(Of Object()) From {New Object() {TEKST(451), TEKST(452), TEKST(453), TEKST(454), TEKST(456)}}
+        Dim lsTypen As String = "", lsNamen As String
+        For J As Short = 1 To giNrRecord1
+            For K As Short = 1 To giNrRecord2(J)
+                lsNamen = Trim(GetMonsterNamen14Record(J, K, lsTypen, True, ""))
+                If lsNamen <> "" Then
+                    Dim lsType As New List(Of String)
+                    For Each lsSoort In Split(Trim(lsTypen), "|")
+                        If lsSoort <> "" Then lsType.Add(If(Val(lsSoort) >= 1 And Val(lsSoort) <= 4, TEKST(457 + Val(lsSoort)), lsSoort))
+                    Next
+                    loRijen.Add({gsRuimteNaam(J), gsObjectNaam(J, K), lsNamen, Join(lsType.ToArray(), "; "), gsObjectOmschrijving(J, K)})
+                End If
+            Next
+        Next
+        If loRijen.Count = 1 Then Exit Sub
+        OUTSTR(TEKST(450), WAIT)
+        TabelWW(loRijen)
     End Sub
 
 End Module

@@ -70,12 +70,13 @@ Namespace Global.Microsoft.Office.Interop.Word
         End Sub
 
         Private Sub InsertText(ByVal Text As String)
-            For Each part In Regex.Split(Text, "(\r\n|[\r\n\t\v\f])")
+            For Each part In Regex.Split(Text, "(\r\n|[\r\n\t\v\f\x1f])")
                 Select Case part
                     Case vbCr, vbLf, vbCrLf : NewParagraph()
                     Case vbTab : AddRun("<w:r><w:tab/></w:r>")
                     Case vbVerticalTab : AddRun("<w:r><w:br/></w:r>")
                     Case vbFormFeed : AddRun("<w:r><w:br w:type=""page""/></w:r>")
+                    Case ChrW(31) : AddRun("<w:r><w:softHyphen/></w:r>")
                     Case "" : Continue For
                     Case Else
                         AddRun("<w:r>" & If(Bold, "<w:rPr><w:b/></w:rPr>", "") & "<w:t xml:space=""preserve"">" & Security.SecurityElement.Escape(part) & "</w:t></w:r>")
@@ -118,7 +119,7 @@ Namespace Global.Microsoft.Office.Interop.Word
                     InsertText(If(q.Success, q.Groups(1).Value.Replace("""""", """"), args))
                 Case "insertpara" : NewParagraph()
                 Case "insertpagebreak", "insertbreak" : InsertText(vbFormFeed)
-                Case "bold" : Bold = (n <> 0)
+                Case "bold" : Bold = If(args.Trim() = "", Not Bold, n <> 0)
                 Case "tableinserttable"
                     LeaveTable()
                     Dim cols = Math.Max(1, CInt(Val(Arg(args, "NumColumns")))), rows = Math.Max(1, CInt(Val(Arg(args, "NumRows"))))

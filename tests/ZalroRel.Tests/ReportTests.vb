@@ -183,11 +183,72 @@ Public Class ReportTests
         Assert.Equal(3, IERR)
         WORD0.WWSCRIPT(4, Path.Combine(cfg, "GEEN.WW"), IERR, True)
         Assert.Equal(4, IERR)
+        ' A script variable is used only after the INPUTBOX that asks for it, and asked once.
+        IO.File.WriteAllLines(scr, {"VARIABELE|naam|", "INPUTBOX|Naam?|naam||"})
+        WORD0.WWSCRIPT(4, scr, IERR, True)
+        Assert.Equal(1, IERR)
+        IO.File.WriteAllLines(scr, {"INPUTBOX|Naam?|naam||", "VARIABELE|naam|", "INPUTBOX|Adres?|naam||"})
+        WORD0.WWSCRIPT(4, scr, IERR, True)
+        Assert.Equal(1, IERR)
         ' Pass 3 checks the data a key needs: LOCATIE without a location address fails.
         Global1.gsLokatieAdres = ""
         IO.File.WriteAllLines(scr, {"LOCATIE|1|"})
         WORD0.WWSCRIPT(3, scr, IERR, True)
         Assert.Equal(1, IERR)
+    End Sub
+
+    ''' <summary>The formatting keys: a table of the given columns, filled cell by cell, and text after it.</summary>
+    <Fact>
+    Public Sub Script_TableKeys_BuildTheTableAndLeaveIt()
+        Dim cfg = LoadProject()
+        Dim lsDoc = RunScript(cfg, "TABEL|2|1|", "TEKST|Ruimte|", "VOLGENDECEL|", "TEKST|Dak|", "VOLGENDECEL|", "TEKST|Kelder|", "EINDETABEL|", "TEKST|Einde|")
+        Assert.EndsWith("Ruimte|Dak|/Kelder||/Einde", lsDoc)
+    End Sub
+
+    ''' <summary>A repeat block runs once for each drawing of the attachment.</summary>
+    <Fact>
+    Public Sub Script_RepeatBlock_RunsOnceForEachDrawing()
+        Dim cfg = LoadProject()
+        Global5.gsSituatieschetsMode = 2
+        Global5.giSituatieschetsNrPDF = 2
+        Global5.gsSituatieschetsPDF = {"", "a.pdf", "b.pdf"}
+        Try
+            Dim lsDoc = RunScript(cfg, "TEKST|Voor|", "REPEATSTART|1|", "TEKST|Tekening|", "REPEATEIND|1|", "TEKST|Na|")
+            Assert.Equal("VoorTekeningTekeningNa", lsDoc)
+        Finally
+            Global5.giSituatieschetsNrPDF = 0
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A count, the sentences and the address block from the project data. (The complex fields read
+    ''' the "4|" record through the General library, which gives nothing before its activation.)
+    ''' </summary>
+    <Fact>
+    Public Sub Script_CountAndSentences_WriteTheProjectData()
+        Dim cfg = LoadProject()
+        Global5.gsEigenaar = "Gemeente Utrecht"
+        Global1.gsContTitle = "Dhr." : Global1.gsContFore = "P." : Global1.gsContLast = "Jansen"
+        Global1.gsKlantAdres = "Markt 3" : Global1.gsKlantPostcode = "3511 AB Utrecht"
+        Global5.gsOppervlak = "500" : Global5.gsOppervlakBebouwd = "200"
+        Dim lsDoc = RunScript(cfg, "AANTALBRONNEN||", "TEKST|bron|", "EIGENDOMZIN|", "OPPERVLAKTEZIN|", "AANHEF|", "ADRESERING|")
+        Assert.StartsWith("1bronDe onderzoekslocatie is eigendom van Gemeente Utrecht.De onderzoekslocatie heeft een oppervlakte van circa 500 m2, waarvan circa 200 m2 bebouwd is.Geachte heer Jansen,", lsDoc)
+        Assert.EndsWith("t.a.v. Dhr. P. JansenMarkt 33511 AB Utrecht", lsDoc)
+    End Sub
+
+    ''' <summary>The source tables: the results in short and the found asbestos, one row a confirmed source.</summary>
+    <Fact>
+    Public Sub Script_SourceTables_ListTheConfirmedSources()
+        Dim cfg = LoadProject()
+        Global1.gsObjectBevestigingVermoedenAsbest(1, 1) = "1"
+        Global1.gsRisicoklasse(1, 1) = "2"
+        Global5.giNr14Records = 1
+        Global5.gs14Records = {"", "14|" & Global1.gsObjectIndex(1, 1) & "|1|M1|"}
+        Dim lsDoc = RunScript(cfg, "RESULTATENSAMENVATTING|", "AANGETROFFENASBESTTABEL|", "GENOMENMONSTERS|")
+        Assert.Equal("Ruimte|Bron|Risico-klasse|Toelichting|/Zolder|Golfplaten dak|2||/" &
+            "BronNr.|Ruimte|Bron|Type asbest|Soort asbest|Monster|Hoeveelheid|RisicoKlasse|/B1|Zolder|Golfplaten dak|||N.v.t.||2|/" &
+            "In de volgende tabel is een overzicht gepresenteerd van de genomen asbestmonsters, monstertypen en omschrijvingen:" &
+            "Naam ruimte|Bron|Monster|Type|Omschrijving|/Zolder|Golfplaten dak|M1|M||/", lsDoc)
     End Sub
 
     <Fact>
