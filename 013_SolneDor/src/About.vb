@@ -1,3 +1,5 @@
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("SolneDor.Forms.Tests")>
+
 ''' <summary>
 ''' Information screen from the main menu (Help, Informatie): product name, version, licence
 ''' holder and serial number.

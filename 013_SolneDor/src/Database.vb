@@ -397,7 +397,7 @@ Partial Module Database
                     ' A three-letter extension pattern also matches longer extensions that
                     ' start with it, such as ".aprx", so the loop below checks the exact
                     ' ".apr" ending again.
-                    lDir = loDir.GetFiles("*.APR", System.IO.SearchOption.AllDirectories)
+                    lDir = loDir.GetFiles("*.apr", System.IO.SearchOption.AllDirectories)
                     If gbMakeDataDump Then ToDump("CreateProjectDatabase aantal=" & lDir.Length)
 
                     lsErrorString = ""

@@ -172,7 +172,7 @@ COMMFOUT:
             End If
             ' The search recurses into every subfolder. A missing or unreadable folder makes
             ' GetFiles throw, and nothing in this method catches it.
-            lFilesFound.AddRange(Directory.GetFiles(lPath, "*.APR", System.IO.SearchOption.AllDirectories))
+            lFilesFound.AddRange(Directory.GetFiles(lPath, "*.apr", System.IO.SearchOption.AllDirectories))
         Next
         ReDim lDBprojectFound(0)
         If gbMakeDataDump Then ToDump("mnFileOverzichtControleren_Click call BepaalAantalProjectenDatabase")

@@ -25,19 +25,19 @@ Partial Public Class Hoofdmenu
     End Sub
 
     ''' <summary>
-    ''' Opens the selected project: reads its .apr, shows it in the project form and unlocks the
-    ''' file again when the form closes.
+    ''' Opens the selected project: reads its .apr (with -DB its last version in the project
+    ''' database), shows it in the project form and unlocks the file again when the form closes.
     ''' </summary>
     Private Sub btnOpenen_Click(sender As Object, e As EventArgs) Handles btnOpenen.Click, mnProjectOpenen.Click, tstrpMnProjectOpenen.Click
         Dim lsProjectdir As String = "", lsProjectFileName As String = "", lsProjectName As String = "", lsArchiefDir As String = ""
         Dim liIndex As Integer = -1
         Dim lsResult As String = ""
 
+        If gbrapportagesFromCloud Then LoadAPRFromDB() : Exit Sub
         If Not CheckAndGetProjectInfoSelectedRow(lsProjectdir, lsProjectFileName, lsProjectName, liIndex, grdvInventarisaties, "OPEN", lsArchiefDir) Then Exit Sub
         gsProjnaam = lsProjectName
         gsDirProjectAktueel = lsProjectdir
         gsAPRFilenaam = lsProjectdir & lsProjectFileName
-        If gbrapportagesFromCloud Then LoadAPRFromDB()
         Call READAPR(gsAPRFilenaam, "EDIT", True, lsResult)
         If lsResult = "ERROR" Then Exit Sub
         FillInspectieForm()
@@ -46,8 +46,8 @@ Partial Public Class Hoofdmenu
     End Sub
 
     ''' <summary>
-    ''' Adds a project: asks its code, writes an empty .apr in its own folder, registers it in the
-    ''' index and opens it.
+    ''' Adds a project: asks its code, makes its folder and opens it empty in the project form; when
+    ''' that form saves it (OK), the project is registered in the index.
     ''' </summary>
     Private Sub btnNieuw_Click(sender As Object, e As EventArgs) Handles btnNieuw.Click, mnProjectNieuw.Click, tstrpMnProjectToevoegen.Click
         Dim frmNieuw As New InputbNewProject
@@ -66,18 +66,10 @@ Partial Public Class Hoofdmenu
         gsProjnaam = lsNaam
         gsDirProjectAktueel = lsDir
         gsAPRFilenaam = lsDir & lsNaam & ".apr"
-        PRINTAPR(gsAPRFilenaam, "NIEUW", "")
+        gbNieuwProject = True
+        If FillInspectieForm() Then AddRecordToProjectDatabase(gsDirDatabase & "AsbestRapportageProjecten.mdb")
+        gbNieuwProject = False
         Call LockAprFile("UNLOCK", gsAPRFilenaam)
-        AddRecordToProjectDatabase(gsDirDatabase & "AsbestRapportageProjecten.mdb")
         LoadDbItems(gsDirDatabase & "AsbestRapportageProjecten.mdb", gsProjnaam, grdvInventarisaties, "0", "")
-        For Each loRow As DataGridViewRow In grdvInventarisaties.Rows
-            If loRow.Cells("ProjectCode").Value.ToString = lsNaam Then
-                grdvInventarisaties.ClearSelection()
-                grdvInventarisaties.CurrentCell = loRow.Cells(1)
-                loRow.Selected = True
-                btnOpenen_Click(sender, e)
-                Exit For
-            End If
-        Next
     End Sub
 End Class

@@ -64,7 +64,7 @@ Public Class KisModify
         Me.Email_bedrijfTextBox = New System.Windows.Forms.TextBox With {.Name = "Email_bedrijfTextBox"}
         Me.Fax_BedrijfTextBox = New System.Windows.Forms.TextBox With {.Name = "Fax_BedrijfTextBox"}
         Me.GeslachtComboBox = New System.Windows.Forms.ComboBox With {.Name = "GeslachtComboBox"}
-        Me.GeslachtComboBox.Items.AddRange(New Object() {"M", "V", "X"})
+        Me.GeslachtComboBox.Items.AddRange(New Object() {"Dhr.", "Mevr."})
         Me.GeslachtLabel = New System.Windows.Forms.Label With {.Name = "GeslachtLabel"}
         Me.InitialenLabel = New System.Windows.Forms.Label With {.Name = "InitialenLabel"}
         Me.InitialenTextBox = New System.Windows.Forms.TextBox With {.Name = "InitialenTextBox"}

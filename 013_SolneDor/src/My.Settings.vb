@@ -1,3 +1,5 @@
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("SolneDor.Tests")>
+
 Namespace My
     ''' <summary>
     ''' The project's settings: the standard font of the lists.

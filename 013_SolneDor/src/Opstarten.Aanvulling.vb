@@ -39,14 +39,14 @@ Partial Module Opstarten
     End Structure
 
     ''' <summary>
-    ''' Reads the customer database settings from the [KIS] section of ConfigAlgemeen.ini. KISMODE
-    ''' stays -1 (the KIS buttons disabled) when the database is not there and the customers are
-    ''' not kept in the cloud.
+    ''' Reads the customer database settings from the [KIS] section of KISCFG.INI (central
+    ''' configuration first, as the report generator reads it). KISMODE stays -1 (the KIS buttons
+    ''' disabled) when the database is not there and the customers are not kept in the cloud.
     ''' </summary>
     Public Sub CheckKis()
-        Dim loIni As New iniFile(gsDirConfigCentraal & "ConfigAlgemeen.ini")
-        gsKISDatabase = loIni.GetAppSetting("KIS", "Database", gsDirDatabase & "KIS.mdb")
-        gsKISTabelnaam = loIni.GetAppSetting("KIS", "Tabelnaam", "Klanten")
+        Dim loIni As New iniFile(If(File.Exists(gsDirConfigCentraal & "KISCFG.INI"), gsDirConfigCentraal, gsDirConfig) & "KISCFG.INI")
+        gsKISDatabase = loIni.GetAppSetting("KIS", "Database", gsDirDatabase & "kis.mdb")
+        gsKISTabelnaam = loIni.GetAppSetting("KIS", "Tabelnaam", "Relaties")
         gsKISVeldenTonen = loIni.GetAppSetting("KIS", "VeldenTonen", "")
         gsKISVeldenNamen = loIni.GetAppSetting("KIS", "VeldenNamen", "")
         gsKISVeldenBreedte = loIni.GetAppSetting("KIS", "VeldenBreedte", "")

@@ -1,3 +1,4 @@
+Imports RALVORIA.APEX.RALVORIA_ApeX_Functions
 Imports System.IO
 Imports System.Reflection
 Imports MySql.Data.MySqlClient
@@ -7,10 +8,10 @@ Namespace Global.RALVORIA.AsbestProjectenDB
 
     ''' <summary>
     ''' Projects and KIS customers kept in a MySQL database (cloud mode, -DB). The connection comes
-    ''' from [AsbestProjectenDB] ConnectionString in ConfigAlgemeen.ini; the tables are those of
-    ''' AsbestProjectenDB.sql in the configuration folder. Each save of a project adds a version
-    ''' (ProjectVersies) whose parts are kept as JSON (ProjectDelen); the files of the project
-    ''' folder are kept in ProjectBestanden.
+    ''' from [AsbestProjectenDB] ConnectionString in AsbestProjectenDB.ini of the central
+    ''' configuration folder; the tables are those of AsbestProjectenDB.sql beside it. Each save of
+    ''' a project adds a version (ProjectVersies) whose parts are kept as JSON (ProjectDelen); the
+    ''' files of the project folder are kept in ProjectBestanden.
     ''' </summary>
     Public Class RALVORIA_AsbestProjectenDB_Functions
         Public Const APRGetLocationAddress_Adress As RALVORIA.Asbestos.RALVORIA_Asbestos_Functions.GetLocationAddress_Return = RALVORIA.Asbestos.RALVORIA_Asbestos_Functions.GetLocationAddress_Return.Address
@@ -24,8 +25,8 @@ Namespace Global.RALVORIA.AsbestProjectenDB
         Private mbToonVoortgang As Boolean
 
         Public Sub New(ByVal ActivationCode As String, ByRef ResultActivation As Boolean, ByVal ConfigCentralFolder As String)
-            Dim loIni As New RALVORIA.General.iniFile(ConfigCentralFolder & "ConfigAlgemeen.ini")
-            msConnectionString = loIni.GetAppSetting("AsbestProjectenDB", "ConnectionString", "server=127.0.0.1;user id=asbest;password=asbest;database=asbestprojecten")
+            Dim loIni As New RALVORIA.General.iniFile(ConfigCentralFolder & "AsbestProjectenDB.ini")
+            msConnectionString = loIni.GetAppSetting("AsbestProjectenDB", "ConnectionString", "")
         End Sub
 
         Public Sub StartSQL(ByVal ShowProgress As Boolean, ByVal ForWriting As Boolean)
@@ -115,12 +116,17 @@ Namespace Global.RALVORIA.AsbestProjectenDB
         End Sub
 
         ''' <summary>
-        ''' Starts a new version of the project with the whole structure; returns the version's id.
+        ''' Starts a new version of the project with the structure but for the parts that the
+        ''' save calls after it store; returns the version's id.
         ''' </summary>
         Public Function saveProjectInfo(ByVal APR As APRDataStructure_TOTAL) As Integer
             Voortgang(APR.lsProject.ProjectCode, "Opslaan")
             Uitvoeren("INSERT INTO ProjectVersies (ProjectCode, Opgeslagen) VALUES (@p0, NOW())", APR.lsProject.ProjectCode)
             Dim liId As Integer = CInt(Opdracht("SELECT MAX(ID) FROM ProjectVersies WHERE ProjectCode=@p0", APR.lsProject.ProjectCode).ExecuteScalar())
+            APR.lsAPRDataComplex = Nothing
+            APR.lsAPRDataSubComplex = Nothing
+            APR.lsAPRDataSubLocation = Nothing
+            APR.SourcesMatrix = Nothing
             SaveDeel(liId, "TOTAL", APR)
             Return liId
         End Function
@@ -147,12 +153,21 @@ Namespace Global.RALVORIA.AsbestProjectenDB
         End Sub
 
         ''' <summary>
-        ''' The last saved version of the project.
+        ''' The last saved version of the project, put together from its parts in the order of saving.
         ''' </summary>
         Public Function GetLastVersionProject(ByVal ProjectCode As String) As APRDataStructure_TOTAL
-            Dim loDelen As DataTable = Tabel("SELECT Data FROM ProjectDelen WHERE Deel='TOTAL' AND VersieID=(SELECT MAX(ID) FROM ProjectVersies WHERE ProjectCode=@p0)", ProjectCode)
-            If loDelen.Rows.Count = 0 Then Return New APRDataStructure_TOTAL
-            Return JsonConvert.DeserializeObject(Of APRDataStructure_TOTAL)(loDelen.Rows(0)("Data").ToString)
+            Dim loAPR As New APRDataStructure_TOTAL
+            For Each loDeel As DataRow In Tabel("SELECT Deel, Data FROM ProjectDelen WHERE VersieID=(SELECT MAX(ID) FROM ProjectVersies WHERE ProjectCode=@p0) ORDER BY ID", ProjectCode).Rows
+                Dim lsData As String = loDeel("Data").ToString
+                Select Case loDeel("Deel").ToString
+                    Case "TOTAL" : loAPR = JsonConvert.DeserializeObject(Of APRDataStructure_TOTAL)(lsData)
+                    Case "Complex" : loAPR.lsAPRDataComplex = JsonConvert.DeserializeObject(Of APRDataStructure_Complex)(lsData)
+                    Case "SubComplex" : loAPR.lsAPRDataSubComplex = JsonConvert.DeserializeObject(Of APRDataStructure_SubComplex())(lsData)
+                    Case "SubLocation" : loAPR.lsAPRDataSubLocation = JsonConvert.DeserializeObject(Of APRDataStructure_SubLocation())(lsData)
+                    Case "SourcesMatrix" : loAPR.SourcesMatrix = JsonConvert.DeserializeObject(Of APRDataStructure_Source())(lsData)
+                End Select
+            Next
+            Return loAPR
         End Function
 
         ''' <summary>
@@ -237,146 +252,8 @@ Namespace Global.RALVORIA.AsbestProjectenDB
             Public lsAPRDataAnalysisOrders() As APRDataStructure_AnalysisOrders
             Public lsAPRDataPhotoInfo() As AdditionalFilesInfo
         End Structure
-        Public Structure APRDataStructure_AnalysisOrders
-            Public ClientCode As String
-            Public DateOrder As String
-            Public FileName As String
-            Public IDOrder As String
-            Public IDSamplesInOrder As String
-            Public Laboratory As String
-            Public SamplesInOrder As String
-            Public SamplesInOrderRaw As String
-            Public Sent As String
-            Public Status As String
-        End Structure
-        Public Structure APRDataStructure_AnswerExtraQuestions
-            Public AdditionalResearch As String
-            Public Answer As String
-            Public Available As String
-            Public DescriptionOfLocation As String
-            Public NameOfVariable As String
-            Public Question As String
-            Public TypeOfQuestion As String
-        End Structure
-        Public Structure APRDataStructure_CompanyData
-            Public Address As String
-            Public ClientNumber As String
-            Public ContactPerson_Initials As String
-            Public ContactPerson_Lastname As String
-            Public ContactPerson_SirMadam As String
-            Public Department As String
-            Public Email As String
-            Public Name As String
-            Public Phone As String
-            Public Town As String
-            Public ZIPCode As String
-        End Structure
-        Public Structure APRDataStructure_DeskResearchSources
-            Public ConclusionRemarks As String
-            Public DateOfRecording As String
-            Public Document As String
-            Public RecordingPlace As String
-            Public ShowInReport As String
-            Public SourceOfData As String
-            Public Title As String
-            Public TypeOfDeskresearch As String
-            Public TypeOfDeskresearchIndex As String
-            Public Validated As String
-            Public Year As String
-        End Structure
-        Public Structure APRDataStructure_Deskresearch
-            Public IsComplete As String
-            Public IsCompleteDescription As String
-            Public Summary As String
-        End Structure
         Public Structure APRDataStructure_ImageInfo
             Public FileName As String
-        End Structure
-        Public Structure APRDataStructure_Interviews
-            Public ConclusionRemarks As String
-            Public DateOfRecording As String
-            Public RecordingPlace As String
-            Public ShowInReport As String
-            Public Title As String
-            Public TypeOfDeskresearch As String
-            Public TypeOfDeskresearchIndex As String
-            Public Validated As String
-            Public Year As String
-        End Structure
-        Public Structure APRDataStructure_Inventory
-            Public AdditionalAirResearch As String
-            Public AdditionalAirResearchOption As String
-            Public AdditionalResearch As String
-            Public AdditionalResearchOption As String
-            Public AdviceLongTerms As String
-            Public AdviceShortTerms As String
-            Public AdviceType0Inventory As String
-            Public AdviceTypeBInventory As String
-            Public AnalyseresultatenBijlageMode As String
-            Public AnalyseresultatenBijlageNrEmptyPages As String
-            Public AuthorisationDate As String
-            Public CompleteIncomplete As String
-            Public ConclusionSummary As String
-            Public DangerousSituations As String
-            Public DangerousSituationsOption As String
-            Public DestructiveWorkDone As String
-            Public DestructiveWorkRemarks As String
-            Public DiscrepanciesAndIrregularities As String
-            Public DocumentsInfo() As AdditionalFilesInfo
-            Public ExplanationAdviceType0Inventory As String
-            Public ExplanationAdviceTypeBInventory As String
-            Public ExtraFieldsComplexAddresses As String
-            Public GUID As String
-            Public GeneralRemarks As String
-            Public InspectionDateGeneral As String
-            Public InspectionTimeGeneral As String
-            Public InspectorsGeneral As String
-            Public MotivationIncompleteInventory As String
-            Public NotificationCICalamities As String
-            Public NotificationCIConditionsOfAccess As String
-            Public NotificationCIObject As String
-            Public NotificationCIOther As String
-            Public PersonalSafetyEquipmentAvailable As String
-            Public PersonalSafetyEquipmentAvailableDescription As String
-            Public PlanningCalamiteit As String
-            Public PlanningEndDate As String
-            Public PlanningEndTime As String
-            Public PlanningInspectors As String
-            Public PlanningStartDate As String
-            Public PlanningStartTime As String
-            Public ProjectPhase As String
-            Public ProjectSpecificRestrictions As String
-            Public PurposeOfInventory As String
-            Public PurposeOfReport As String
-            Public PurposeOfReportDescription As String
-            Public ReasonForInventory As String
-            Public RemarksSubjectOfInventory As String
-            Public RemediationConclusionEnd As String
-            Public RemediationConclusionEndRemarks As String
-            Public Report As String
-            Public ReportDate As String
-            Public ReportExpirationDate As String
-            Public ReportReference As String
-            Public ReportStatus As String
-            Public ReportVersionNumber As String
-            Public ResearchScale As String
-            Public ResearchScaleDescription As String
-            Public ResearchScaleNamely As String
-            Public ResearchScaleSummary As String
-            Public RiskAssessment As String
-            Public SMARTBijlageMode As String
-            Public SMARTBijlageNrEmptyPages As String
-            Public SafetyPrecautions As String
-            Public SafetyPrecautionsRemarks As String
-            Public SecondReader As String
-            Public StartDateProject As String
-            Public SubjectOfInventory As String
-            Public TechnicalResponsible As String
-            Public ToplaagInspectie As String
-            Public TypeOfInventoryUniqueID As String
-            Public WorkPlanInAccordance As String
-            Public WorkPlanInAccordanceDescription As String
-            Public reportScriptType As String
         End Structure
         Public Structure APRDataStructure_Invoice
             Public AddressedAdress As String
@@ -402,54 +279,6 @@ Namespace Global.RALVORIA.AsbestProjectenDB
             Public Unit As String
             Public quantity As String
         End Structure
-        Public Structure APRDataStructure_LAVS
-            Public ActivationCode As String
-            Public CaseNumber As String
-            Public DateOfAcceptance As String
-            Public DateOfEndDelivery As String
-            Public DateOfExport As String
-            Public DateOfNotificationCI As String
-            Public ExportToComplexModule As String
-            Public LAVSMessages() As APRDataStructure_LAVSMessages
-            Public ProjectCode As String
-            Public Report As String
-            Public Status As String
-        End Structure
-        Public Structure APRDataStructure_LAVSMessages
-            Public Action As String
-            Public ActionDescription As String
-            Public DateSent As String
-            Public IDOfMessage As String
-            Public IDOfNotification As String
-            Public Result As String
-            Public ResultOfMessage As String
-            Public Status As String
-        End Structure
-        Public Structure APRDataStructure_LimitationExclusion
-            Public AdditionalResearch As String
-            Public Description As String
-            Public Material As String
-            Public Title As String
-            Public UniqueIndex As String
-        End Structure
-        Public Structure APRDataStructure_Location
-            Public DescriptionComplexPart As String
-            Public IDSubComplex2 As String
-            Public LocationAddress As String
-            Public LocationCodeShort As String
-            Public LocationExplanation As String
-            Public LocationID As String
-            Public LocationNumber As String
-            Public LocationNumberAddition As String
-            Public LocationNumberLetter As String
-            Public LocationTown As String
-            Public LocationUser As String
-            Public LocationUserAddress As String
-            Public LocationUserAddressZipcode As String
-            Public LocationUserAdressPlace As String
-            Public LocationZIPCode As String
-            Public Sublocations() As APRDataStructure_SubLocation
-        End Structure
         Public Structure APRDataStructure_LocationUsage
             Public BuildingHistory As String
             Public BuildingType As String
@@ -466,7 +295,7 @@ Namespace Global.RALVORIA.AsbestProjectenDB
             Public LocationPhone As String
             Public PossiblyPresentAsbestosSources As String
             Public PreviousInventorySummary As String
-            Public RecentRemediations As String
+            Public RecentRemediations As Boolean
             Public RecentRemediationsRemarks As String
             Public Surface As String
             Public SurfaceBuilt As String
@@ -478,167 +307,6 @@ Namespace Global.RALVORIA.AsbestProjectenDB
         Public Structure APRDataStructure_Matrix
             Public Line As String
             Public Type As String
-        End Structure
-        Public Structure APRDataStructure_OrderInformation
-            Public OrderDescription As String
-            Public OrderNumber As String
-        End Structure
-        Public Structure APRDataStructure_PreviousInventory
-            Public DIA As String
-            Public DIACode As String
-            Public Explanation As String
-            Public PerformedBy As String
-            Public ReleaseDate As String
-            Public ReportNumber As String
-            Public ReportTitle As String
-            Public SCACode As String
-            Public ShowInReport As String
-            Public Type As String
-            Public UpdateOfExistingReport As String
-        End Structure
-        Public Structure APRDataStructure_Project
-            Public ProjectCode As String
-            Public ShortDescription As String
-        End Structure
-        Public Structure APRDataStructure_Complex
-            Public ComplexAddress As String
-            Public ComplexCode As String
-            Public ComplexDescription As String
-            Public ComplexName As String
-            Public ComplexPlace As String
-            Public ComplexZipcode As String
-            Public IsComplex As String
-        End Structure
-        Public Structure APRDataStructure_Sample
-            Public ActiveMetering As String
-            Public BarcodePacking As String
-            Public Code19 As String
-            Public Code2 As String
-            Public Code20 As String
-            Public Code21 As String
-            Public DateSample As String
-            Public DateTimeStampEnd As String
-            Public DegreeOfAdherence As String
-            Public DescriptionMaterial As String
-            Public FlowEnd As String
-            Public FlowStart As String
-            Public PackingMaterial As String
-            Public Remarks As String
-            Public SampleCode As String
-            Public Time As String
-            Public Type As String
-        End Structure
-        Public Structure APRDataStructure_Source
-            Public AddToLAVS As String
-            Public AdditionalInventoryTypeA As String
-            Public AdditionalInventoryTypeB As String
-            Public Aspect As String
-            Public Barcode As String
-            Public ConcernsTechnicalInstallation As String
-            Public ContainingAsbestos As String
-            Public ContinuationApproach As String
-            Public DegreeOfAdherence As String
-            Public Description As String
-            Public ExternalInfluence As String
-            Public Floor As String
-            Public FunctionOfSource As String
-            Public IDOrg As String
-            Public InsideOutsideRemediation As String
-            Public Inspectable As String
-            Public InspectionDate As String
-            Public Intechnium As String
-            Public KindOfAsbestos As String
-            Public LocationID As String
-            Public LocationOfProduct As String
-            Public MainGroup As String
-            Public Name As String
-            Public NameInspector As String
-            Public ProposalApproach As String
-            Public ProposalDemarcationArea As String
-            Public QuantityDimension As String
-            Public QuantityMethodOfDetermining As String
-            Public QuantityNumber As String
-            Public QuantityValue As String
-            Public RUBR38 As String
-            Public RUBR41 As String
-            Public RUBR51 As String
-            Public RUBR52 As String
-            Public RUBR53 As String
-            Public RUBR64 As String
-            Public RUBR65 As String
-            Public RUBR66 As String
-            Public RUBR68 As String
-            Public RUBR69 As String
-            Public RUBR70 As String
-            Public RUBR75 As String
-            Public RUBR76 As String
-            Public Reachability As String
-            Public ReasonNoSampling As String
-            Public ReasonNotInspectable As String
-            Public RemarksConclusion As String
-            Public RemediationUrgency As String
-            Public RemediationUrgencyRemark As String
-            Public RiskAssessment As String
-            Public RiskClass As String
-            Public RiskClassFooterText As String
-            Public RiskClassRemark As String
-            Public Samples() As APRDataStructure_Sample
-            Public ShortCode As String
-            Public SourceNumber As String
-            Public StatusInComplex As String
-            Public SubLocationID As String
-            Public SurfaceCondition As String
-            Public SurfaceStructure As String
-            Public TypeOfAsbestos As String
-            Public TypeOfAttaching As String
-            Public TypeOfRemediation As String
-            Public WaardeGebruiktVoorBRLRisicobeoordeling As String
-            Public WorkedDestructive As String
-            Public WorkedDestructiveRemarks As String
-            Public YearOfConstruction As String
-        End Structure
-        Public Structure APRDataStructure_SubComplex
-            Public ID As String
-            Public Index As String
-            Public Name As String
-        End Structure
-        Public Structure APRDataStructure_SubLocation
-            Public Barcode As String
-            Public Conclusion As String
-            Public ConclusionStandard As String
-            Public Description As String
-            Public Floor As String
-            Public IDOrg As String
-            Public MinimumNumberAirSamples As String
-            Public MinimumNumberKleefSamples As String
-            Public Name As String
-            Public NumberOfRooms As String
-            Public Remarks As String
-            Public ShortCode As String
-            Public Sources() As APRDataStructure_Source
-            Public SpecialCircumstances As String
-            Public SurfaceArea As String
-            Public SuspectedPresenceOfAsbestos As String
-            Public VisualFindings As String
-            Public VisualFindingsPotentialRisk As String
-        End Structure
-        Public Structure APRDataStructure_ThirdParties
-            Public AsbestDisposalCompany As String
-            Public AsbestInventoryCompany As String
-            Public AsbestInventoryCompanyAscertCode As String
-            Public DirectionManager As String
-            Public LaboClearance As String
-            Public ProjectSupervision As String
-        End Structure
-        Public Structure AdditionalFilesInfo
-            Public DescriptionLong As String
-            Public Code As String
-            Public Concerns As String
-            Public Description As String
-            Public Filename As String
-            Public OrgRecordNr As String
-            Public ProjectPhoto As String
-            Public ShowInReport As String
         End Structure
     End Class
 

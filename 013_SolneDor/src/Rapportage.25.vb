@@ -27,6 +27,10 @@ Partial Public Class Rapportage
 
 #Region "Inspecteur Menu"
 
+    Private Sub tstrpMnCompletionWizard_Click(sender As Object, e As EventArgs) Handles tstrpMnCompletionWizard.Click, tstrpMnCompletionWizard2.Click
+        ShowWizard()
+    End Sub
+
 
     Private Sub mnExportAPEX_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnExportAPEX.Click
 

@@ -612,8 +612,8 @@ Module modCompletionWizard
     End Function
 
     ''' <summary>
-    ''' Parameters: 0 body template in gsDirConfigCentraal, 1 subject template, 2 To (also passed as
-    ''' the SMTP subject argument), 3 CC, 4 passed as both the file name and sender arguments, 5
+    ''' Parameters: 0 body template in gsDirConfigCentraal, 1 subject template, 2 To, 3 CC (sent as
+    ''' blind copy), 4 the sender's name, 5
     ''' "order[;order]" of the report step and an optional second document, 6 "1" to attach them, 7
     ''' an optional sender and reply address.
     ''' </summary>
@@ -797,10 +797,10 @@ Module modCompletionWizard
         'send email
         Try
 
-            Smtpres = AutEmail.SendMailSMTPDirect(EmailSubject, EmailBody, EmailFrom, EmailReturnAdress, EmailFileName,
-                                                  gsEmailSMTP, gsEmailSMTPPort, EmailTo, EmailCC, SmtpSubject, gsEmailUseSSL,
+            Smtpres = AutEmail.SendMailSMTPDirect(EmailSubject, EmailBody, EmailTo, "", EmailFileName,
+                                                  gsEmailSMTP, gsEmailSMTPPort, EmailFrom, SmtpSender, EmailReturnAdress, gsEmailUseSSL,
                                                   gsEmailUseAuthentication, gsEmailCredentialsAccount, gsEmailCredentialsPassword,
-                                                  SmtpFilename, SmtpSender, EmailCopyFolder)
+                                                  EmailCC, "", EmailCopyFolder)
 
         Catch ex As Exception
             llvoortgang.Close()
@@ -997,10 +997,10 @@ Module modCompletionWizard
         'send email
         Try
 
-            Smtpres = AutEmail.SendMailSMTPDirect(EmailSubject, EmailBody, EmailFrom, EmailReturnAdress, EmailFileName,
-                                                  gsEmailSMTP, gsEmailSMTPPort, EmailTo, EmailCC, SmtpSubject, gsEmailUseSSL,
+            Smtpres = AutEmail.SendMailSMTPDirect(EmailSubject, EmailBody, EmailTo, "", EmailFileName,
+                                                  gsEmailSMTP, gsEmailSMTPPort, EmailFrom, SmtpSender, EmailReturnAdress, gsEmailUseSSL,
                                                   gsEmailUseAuthentication, gsEmailCredentialsAccount, gsEmailCredentialsPassword,
-                                                  SmtpFilename, SmtpSender, EmailProjectRootFolder)
+                                                  EmailCC, "", EmailProjectRootFolder)
 
         Catch ex As Exception
             llvoortgang.Close()

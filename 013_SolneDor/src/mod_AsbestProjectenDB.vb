@@ -782,7 +782,7 @@ MyErrH:
                 gsObjectOpnemenLAVSExport(liLooper, liTel) = lsAPRDataSource.AddToLAVS
                 gsObjectOppStructuur(liLooper, liTel) = lsAPRDataSource.SurfaceStructure
                 gsObjectOppConditie(liLooper, liTel) = lsAPRDataSource.SurfaceCondition
-                gsRisicoklasseVoettekst(liLooper, liTel) = lsAPRDataSource.RiskClassFooterText
+                gsRisicoklasseVoettekst(liLooper, liTel) = Boolean2String(lsAPRDataSource.RiskClassFooterText)
                 gsObjectRisicoKlasseIntechnium(liLooper, liTel) = Boolean2String(lsAPRDataSource.Intechnium)
                 gsObjectRisicoKlasseToel(liLooper, liTel) = lsAPRDataSource.RiskClassRemark
                 gsObjectIndex(liLooper, liTel) = lsAPRDataSource.IDOrg
@@ -961,7 +961,7 @@ MyErrH:
                 gsRALVORIAGeneral.SetField(gs14Records(giNr14Records), 13, lsAPRDataSample.DateSample)
                 gsRALVORIAGeneral.SetField(gs14Records(giNr14Records), 14, lsAPRDataSample.Time)
                 gsRALVORIAGeneral.SetField(gs14Records(giNr14Records), 15, lsAPRDataSample.BarcodePacking)
-                gsRALVORIAGeneral.SetField(gs14Records(giNr14Records), 15, lsAPRDataSample.PackingMaterial)
+                gsRALVORIAGeneral.SetField(gs14Records(giNr14Records), 16, lsAPRDataSample.PackingMaterial)
                 gsRALVORIAGeneral.SetField(gs14Records(giNr14Records), 17, Boolean2String(lsAPRDataSample.ActiveMetering))
                 gsRALVORIAGeneral.SetField(gs14Records(giNr14Records), 2, lsAPRDataSample.Code2)
                 gsRALVORIAGeneral.SetField(gs14Records(giNr14Records), 19, lsAPRDataSample.Code19)
@@ -1649,7 +1649,7 @@ MyErrH:
                 SetField(gs17Records(liTellerHulp), 7, APRDataAnalysisOrderItem.IDSamplesInOrder)
                 SetField(gs17Records(liTellerHulp), 8, APRDataAnalysisOrderItem.FileName)
                 SetField(gs17Records(liTellerHulp), 10, APRDataAnalysisOrderItem.Laboratory)
-                SetField(gs17Records(liTellerHulp), 11, APRDataAnalysisOrderItem.Sent)
+                SetField(gs17Records(liTellerHulp), 11, Boolean2String(APRDataAnalysisOrderItem.Sent))
                 SetField(gs17Records(liTellerHulp), 12, APRDataAnalysisOrderItem.SamplesInOrderRaw)
                 liTellerHulp += 1
             End If
