@@ -130,7 +130,7 @@ Partial Public Class Algemeen
                     End If
                     If Not IsNothing(txTextbox) Then
                         ' The input control sits 2 pixels above its label's top.
-                        txTextbox.Top = liTop - 2
+                        If TypeOf txTextbox Is Control Then txTextbox.Top = liTop - 2
                         txTextbox.Visible = True
                         If (Not lbModusVoorbereiding) And lbSetFontInventarisatie Then
                             If txTextbox.GetType().FullName.ToLower().ToString().EndsWith(".checkbox") Then

@@ -4,6 +4,8 @@ Imports System.Reflection
 Imports MySql.Data.MySqlClient
 Imports Newtonsoft.Json
 
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("SolneDor.Cloud.Tests")>
+
 Namespace Global.RALVORIA.AsbestProjectenDB
 
     ''' <summary>

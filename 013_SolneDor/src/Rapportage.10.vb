@@ -208,7 +208,7 @@ Partial Public Class Rapportage
                                                          txtArboMiddelenVoldoenToel.KeyPress, txtWerkplanVoldoetToel.KeyPress, cmbTechVerantwoordelijke1.KeyPress, _
                                                          txtDoelRapportToelichting.KeyPress, txtVooronderzoekVoldoetToel.KeyPress, txtOmvangToelichting.KeyPress, txtComplexCode1.KeyPress, _
                                                          txtComplexPlace.KeyPress, txtComplexZip.KeyPress, txtComplexDescription.KeyPress, txtComplexAddressDescription.KeyPress, txtComplexName.KeyPress, _
-                                                         txtOmvangNamelijk.KeyPress, txtRuimteVisueleWaarnemingen.KeyPress, txtLAVSActiveringscode.KeyPress
+                                                         txtOmvangNamelijk.KeyPress, txtRuimteVisueleWaarnemingen.KeyPress, txtLAVSActiveringscode.KeyPress, txtEigenvariabelen1Line.KeyPress, txtEigenvariabelenMulti.KeyPress, txtEindrapport.KeyPress
 
 
         ' '|' and '#' are blocked in every listed field; the inspector list above splits on both.

@@ -14,7 +14,7 @@ Partial Public Class Rapportage
     ''' HTML are refused on the named photo and PDF controls and accepted elsewhere. The two name
     ''' lists must stay identical.
     ''' </summary>
-    Private Sub DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tabpageBronFoto.DragEnter, TabPageRuimte.DragEnter, tabpageAlgemeenProjectfoto.DragEnter, txtEindrapport.DragEnter, ANLCMD.DragEnter, lstvAnalyseresultatenBestanden.DragEnter, lstSituatieschetsPDFs.DragEnter, txtLAVSRapportdocument.DragEnter, lstKadasterkaartPDFs.DragEnter, lstDeskresearchbron.DragEnter, lstAnalyseresultatenBijlagePDFs.DragEnter, lstSMARTBijlagePDFs.DragEnter, tabpageBronPerAddress.DragEnter
+    Private Sub DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tabpageBronFoto.DragEnter, TabPageRuimte.DragEnter, tabpageAlgemeenProjectfoto.DragEnter, txtEindrapport.DragEnter, ANLCMD.DragEnter, lstvAnalyseresultatenBestanden.DragEnter, lstSituatieschetsPDFs.DragEnter, txtLAVSRapportdocument.DragEnter, lstKadasterkaartPDFs.DragEnter, lstDeskresearchbron.DragEnter, lstAnalyseresultatenBijlagePDFs.DragEnter, lstSMARTBijlagePDFs.DragEnter, tabpageBronPerAddress.DragEnter, txtRisicoklasseSmartDocument.DragEnter
 
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
             e.Effect = DragDropEffects.Copy

@@ -79,7 +79,7 @@ Partial Public Class Rapportage
         lstSMARTBijlagePDFs_Click(sender, e)
     End Sub
 
-    Friend Sub lstPDFFiles_Click(sender As Object, e As EventArgs) Handles lstSituatieschetsPDFs.Click
+    Friend Sub lstPDFFiles_Click(sender As Object, e As EventArgs) Handles lstSituatieschetsPDFs.Click, lstSituatieschetsPDFs.SelectedIndexChanged
         PDFKnoppen(lstSituatieschetsPDFs, "btnSituatieschetsPDF")
     End Sub
 
@@ -108,11 +108,16 @@ Partial Public Class Rapportage
     End Sub
 
     ''' <summary>
-    ''' The checked categories are the indexes in lsLijst (separated by "," or "|").
+    ''' Checks the categories that the 79-record of own form lsLijst ("79|code|cat|cat|") holds.
     ''' </summary>
     Private Sub SetSelectedCaegorienCheckedbox(ByVal clb As CheckedListBox, ByVal lsLijst As String)
-        For Each lsIndex As String In lsLijst.Split(","c, "|"c)
-            If IsNumeric(lsIndex) AndAlso CInt(lsIndex) < clb.Items.Count Then clb.SetItemChecked(CInt(lsIndex), True)
+        Dim lsCode As String = gsFormulierData(CInt(lsLijst)).UniekeCode
+        For liRecord As Integer = 1 To giNr79Records
+            If GetField(gs79Records(liRecord), 2) = lsCode Then
+                For liItem As Integer = 0 To clb.Items.Count - 1
+                    clb.SetItemChecked(liItem, InStr(gs79Records(liRecord), "|" & clb.Items(liItem).ToString & "|") > 0)
+                Next
+            End If
         Next
     End Sub
 
@@ -126,32 +131,54 @@ Partial Public Class Rapportage
     End Sub
 
     ''' <summary>
-    ''' The project tree: the tab groups N1 to N9, and below N5 the rooms (N5R&lt;room&gt;) with their
-    ''' sources (N5R&lt;room&gt;B&lt;source&gt;).
+    ''' The project tree: a node per tab group (N1 to N9, as treeProject_AfterSelect reads them),
+    ''' below it a node per tab page (NxTy, the keys AfterSelect selects on), below N5 the rooms
+    ''' (N5R&lt;room&gt;) with their sources (N5R&lt;room&gt;B&lt;source&gt;) and below N9 the own forms
+    ''' (N9L&lt;form&gt;).
     ''' </summary>
     Public Sub FillTreeview()
+        Dim lsGeselecteerd As String = If(treeProject.SelectedNode Is Nothing, "", treeProject.SelectedNode.Name)
         treeProject.BeginUpdate()
         treeProject.Nodes.Clear()
-        For liGroep As Integer = 1 To 9
-            treeProject.Nodes.Add("N" & liGroep, TabGroepNaam(liGroep))
+        Dim loGroep As TreeNode
+        loGroep = treeProject.Nodes.Add("N1", tabpageInlezenASB.Text)
+        If tabInlezenInventarisatieGegevens.TabPages.Contains(tabpageLAVSKoppeling) Then loGroep.Nodes.Add("N1T7", tabpageLAVSKoppeling.Text)
+        If tabInlezenInventarisatieGegevens.TabPages.Contains(tabpageExportMilestones) Then loGroep.Nodes.Add("N1T24", tabpageExportMilestones.Text)
+        If gbComplex Then loGroep.Nodes.Add("N1T22", tabpageComplex.Text)
+        loGroep = treeProject.Nodes.Add("N2", tabpageMonsters.Text)
+        loGroep.Nodes.Add("N2T1", tabpageMonsters.Text)
+        loGroep.Nodes.Add("N2T4", tabpageAnalyseresultaten.Text)
+        If gbComplex Then loGroep.Nodes.Add("N2T22", tabpageComplexInventory.Text)
+        loGroep = treeProject.Nodes.Add("N3", tabpageProjectidentificatie.Text)
+        Dim laPaginas() As TabPage = {tabpageProjectidentificatie, tabpageNAWGegevens, tabpageFactuur, TabPageOverige, tabpageLocatie, tabpageGebruik, tabpageDeskresearchBronnen}
+        For liPagina As Integer = 0 To laPaginas.Length - 1
+            If tabProjectgegevens.TabPages.Contains(laPaginas(liPagina)) Then loGroep.Nodes.Add("N3T" & (liPagina + 1), laPaginas(liPagina).Text)
         Next
+        loGroep = treeProject.Nodes.Add("N5", TabpageAlgemeenConclusie.Text)
+        loGroep.Nodes.Add("N5T1", TabpageAlgemeenConclusie.Text)
+        loGroep.Nodes.Add("N5T5", tabpageUitsluitingenEnBeperkingen.Text)
         For liRuimte As Integer = 1 To giNrRecord1
-            Dim loRuimte As TreeNode = treeProject.Nodes("N5").Nodes.Add("N5R" & liRuimte, gsRuimteNaam(liRuimte))
+            Dim loRuimte As TreeNode = loGroep.Nodes.Add("N5R" & liRuimte, gsRuimteNaam(liRuimte))
             For liBron As Integer = 1 To giNrRecord2(liRuimte)
                 loRuimte.Nodes.Add("N5R" & liRuimte & "B" & liBron, gsObjectNaam(liRuimte, liBron))
             Next
         Next
+        loGroep = treeProject.Nodes.Add("N6", tabpageSituatieschets.Text)
+        laPaginas = {tabpageSituatieschets, tabpageKadastraleKaarten, tabpageAnalyseresultatenBijlage, tabpageSmartdocumenten, tabpageDigInformatiedragers, tabpageValidatiemetingen, tabpageGegenereerdeRapporten}
+        For liPagina As Integer = 0 To laPaginas.Length - 1
+            If tabBijlagen.TabPages.Contains(laPaginas(liPagina)) Then loGroep.Nodes.Add("N6T" & (liPagina + 1), laPaginas(liPagina).Text)
+        Next
+        treeProject.Nodes.Add("N7", tabpageEigenVariabelen.Text)
+        If tabVeldwerk.TabPages.Contains(tabpageVeldwerk) Then treeProject.Nodes.Add("N8", tabpageVeldwerk.Text)
+        loGroep = treeProject.Nodes.Add("N9", tabpageEigenformulier.Text)
+        For liFormulier As Integer = 1 To giNrFormulierData
+            loGroep.Nodes.Add("N9L" & liFormulier, gsFormulierData(liFormulier).NaamLang)
+        Next
         treeProject.ExpandAll()
         treeProject.EndUpdate()
+        Dim loNode() As TreeNode = treeProject.Nodes.Find(lsGeselecteerd, True)
+        If loNode.Length > 0 Then treeProject.SelectedNode = loNode(0)
     End Sub
-
-    Private Function TabGroepNaam(ByVal liGroep As Integer) As String
-        Select Case liGroep
-            Case 1 : Return tabProjectgegevens.Text
-            Case 5 : Return TabPageRuimte.Text
-            Case Else : Return "N" & liGroep
-        End Select
-    End Function
 
     ''' <summary>
     ''' Adds a per-address quantity (field 28 of a 5-record) to dbTotaal; a quantity in another
@@ -285,7 +312,7 @@ Partial Public Class Rapportage
     End Sub
 
     ''' <summary>
-    ''' Stores the source shown in the form back in its arrays: name, description and remarks.
+    ''' Stores the source shown in the form back in its arrays, as FillBrongegevens reads them.
     ''' NameChanged tells whether the name changed; AddressField stays -1.
     ''' </summary>
     Private Function SaveBrongegevens(ByVal lsTreeIndex As String, ByRef NameChanged As Boolean, ByRef AddressField As Integer) As Boolean
@@ -295,6 +322,17 @@ Partial Public Class Rapportage
         gsObjectNaam(liRuimte, liBron) = txtBronNaam.Text
         gsObjectOmschrijving(liRuimte, liBron) = txtBeschrijving.Text
         gsObjectOpmerkingConclusie(liRuimte, liBron) = txtOpmerkingen.Text
+        gsObjectBereikbaarheid(liRuimte, liBron) = cmbBronBereikbaarheid.Text
+        gsObjectBevestiging(liRuimte, liBron) = cmbBronBevestiging.Text
+        gsObjectOppStructuur(liRuimte, liBron) = cmbBronOppervlakteStructuur.Text
+        gsObjectOppConditie(liRuimte, liBron) = cmbBronConditieOppervlakte.Text
+        gsObjectRisicoKlasseToel(liRuimte, liBron) = txtRisicoklasseToelichting.Text
+        gsObjectVoorstelAfTeBakenenGebied(liRuimte, liBron) = txtBronAfTeBakenenGebied.Text.Replace(vbCrLf, "##")
+        gsObjectSaneringsUrgentieTekst(liRuimte, liBron) = txtSaneringsurgentieTekst.Text
+        gsObjectHoeveelheidAantal(liRuimte, liBron) = txtBronHoevNumAantal.Text
+        gsObjectHoeveelheidGetal(liRuimte, liBron) = txtBronHoevNumHoeveelheid.Text
+        gsObjectHoeveelheidEenheid(liRuimte, liBron) = cmbBronHoevNumEenheid.Text
+        gsObjectOnvoorzien(liRuimte, liBron) = If(optOnvoorzienJa.Checked, "1", "0")
         Return True
     End Function
 

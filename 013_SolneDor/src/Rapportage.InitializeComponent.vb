@@ -1713,6 +1713,7 @@ Partial Class Rapportage
         Me.btnDeselctAll.Name = "btnDeselctAll"
         Me.btnSelectAll.Name = "btnSelectAll"
         Me.clbCategorieen.Name = "clbCategorieen"
+        Me.clbCategorieen.CheckOnClick = True
         Me.mnProject.Name = "mnProject"
         Me.mnProjectConverteer.Name = "mnProjectConverteer"
         Me.mnProjectConverteerAdres.Name = "mnProjectConverteerAdres"

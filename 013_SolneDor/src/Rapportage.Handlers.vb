@@ -1,0 +1,177 @@
+Imports System.IO
+
+Partial Public Class Rapportage
+    Inherits System.Windows.Forms.Form
+
+    Private Sub BlancoTXT_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtKadasterNBLANCO.KeyPress, txtAnalyseresultatenBlanco.KeyPress, txtSmartBlanco.KeyPress
+        ValideerGetalVeld(e, False, 0, False, CType(sender, TextBox).Text)
+    End Sub
+
+    ''' <summary>
+    ''' The attachment groups (Kadasterkaart, AnalyseresultatenBijlage, SMARTBijlage) as
+    ''' optSituatieschets_CheckedChanged does it: the checked option shows its page count or its
+    ''' PDF list with its buttons.
+    ''' </summary>
+    Private Sub optBijlage_CheckedChanged(sender As Object, e As EventArgs) Handles optKadasterkaartPDF.CheckedChanged, optKadasterkaartLegepaginas.CheckedChanged, optAnalyseresultatenBijlagePDF.CheckedChanged, optAnalyseresultatenBijlageLegepaginas.CheckedChanged, optSMARTBijlagePDF.CheckedChanged, optSMARTBijlageLegepaginas.CheckedChanged
+        Dim lsNaam As String = CType(sender, RadioButton).Name
+        Dim lsGroep As String = lsNaam.Substring(3).Replace("Legepaginas", "").Replace("PDF", "")
+        Dim loBlanco As TextBox = If(lsGroep = "Kadasterkaart", txtKadasterNBLANCO, If(lsGroep = "SMARTBijlage", txtSmartBlanco, txtAnalyseresultatenBlanco))
+        Dim loPDF As RadioButton = CType(Me.Controls.Find("opt" & lsGroep & "PDF", True)(0), RadioButton)
+        Dim loLeeg As RadioButton = CType(Me.Controls.Find("opt" & lsGroep & "Legepaginas", True)(0), RadioButton)
+        ZetZichtbaar(loLeeg.Checked, "lbl" & lsGroep & "Paginas")
+        loBlanco.Visible = loLeeg.Checked
+        ZetZichtbaar(loPDF.Checked, "lbl" & lsGroep & "PDFs", "lst" & lsGroep & "PDFs", "btn" & lsGroep & "PDFAdd", "btn" & lsGroep & "PDFDelete", "btn" & lsGroep & "PDFUp", "btn" & lsGroep & "PDFDown", "btn" & lsGroep & "PDFShow")
+        ZetZichtbaar(loPDF.Checked Or loLeeg.Checked, "lbl" & lsGroep & "Header", "lbl" & lsGroep & "HeaderLine")
+        Call SetControlsProjectChange(True, 0)
+    End Sub
+
+    Private Sub ZetZichtbaar(ByVal lbZichtbaar As Boolean, ByVal ParamArray lsNamen() As String)
+        For Each lsNaam As String In lsNamen
+            For Each loControl As Control In Me.Controls.Find(lsNaam, True)
+                loControl.Visible = lbZichtbaar
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Shows the own variable selected in OWNVLST: its text, and its value in the one-line or the
+    ''' multi-line editor as its row count asks.
+    ''' </summary>
+    Private Sub OWNVLST_SelectedIndexChanged(sender As Object, e As EventArgs) Handles OWNVLST.SelectedIndexChanged
+        Dim liVar As Integer = OWNVLST.SelectedIndex + 1
+        If liVar < 1 Or liVar > NVARSTORED Then Exit Sub
+        lblEigenvariabelen1.Text = VBLENAME(liVar)
+        lblEigenvariabelen2.Text = VBLETEXT(liVar)
+        Dim lbMulti As Boolean = Val(VBLENrRows(liVar)) > 1
+        txtEigenvariabelen1Line.Visible = Not lbMulti
+        txtEigenvariabelenMulti.Visible = lbMulti
+        If lbMulti Then txtEigenvariabelenMulti.Text = VBLEVAL(liVar) Else txtEigenvariabelen1Line.Text = VBLEVAL(liVar)
+    End Sub
+
+    Private Sub txtRisicoklasseSmartDocument_DragDrop(sender As Object, e As DragEventArgs) Handles txtRisicoklasseSmartDocument.DragDrop
+        If e.Data.GetDataPresent(DataFormats.FileDrop) Then txtRisicoklasseSmartDocument.Text = CType(e.Data.GetData(DataFormats.FileDrop), String())(0)
+    End Sub
+
+    ''' <summary>
+    ''' The checked categories of the own form are kept in its 79-record, "79|code|cat|cat|", and
+    ''' the form list shows only their questions.
+    ''' </summary>
+    Private Sub clbCategorieen_Changed(sender As Object, e As EventArgs) Handles clbCategorieen.MouseClick, clbCategorieen.SelectedIndexChanged, btnSelectAll.Click, btnDeselctAll.Click
+        If sender Is btnSelectAll Or sender Is btnDeselctAll Then
+            For liItem As Integer = 0 To clbCategorieen.Items.Count - 1
+                clbCategorieen.SetItemChecked(liItem, sender Is btnSelectAll)
+            Next
+        End If
+        If lstFormulier.Tag Is Nothing Then Exit Sub
+        Dim lsRecord As String = "79|" & clbCategorieen.Tag & "|"
+        For Each loItem As Object In clbCategorieen.CheckedItems
+            lsRecord &= loItem.ToString & "|"
+        Next
+        Dim liRecord As Integer
+        For liRecord = 1 To giNr79Records
+            If GetField(gs79Records(liRecord), 2) = clbCategorieen.Tag Then Exit For
+        Next
+        If liRecord > giNr79Records Then
+            giNr79Records += 1
+            ReDim Preserve gs79Records(giNr79Records)
+        End If
+        gs79Records(liRecord) = lsRecord
+        FillEigenFormulierLijst(CInt(lstFormulier.Tag), True)
+        SetControlsProjectChange(True, 0)
+    End Sub
+
+    Private Sub lstGegenereerdeRapporten_Click(sender As Object, e As EventArgs) Handles lstGegenereerdeRapporten.Click
+        btnGegenereerdeRapportenShow.Enabled = lstGegenereerdeRapporten.SelectedIndex > -1
+        btnGegenereerdeRapportenBijlageDelete.Enabled = lstGegenereerdeRapporten.SelectedIndex > -1
+    End Sub
+
+    ''' <summary>
+    ''' Opens the generated report (a name in the project folder or a full path).
+    ''' </summary>
+    Private Sub btnGegenereerdeRapportenShow_Click(sender As Object, e As EventArgs) Handles btnGegenereerdeRapportenShow.Click, lstGegenereerdeRapporten.DoubleClick
+        If lstGegenereerdeRapporten.SelectedIndex < 0 Then Exit Sub
+        Dim lsBestand As String = lstGegenereerdeRapportenSchaduw.Items(lstGegenereerdeRapporten.SelectedIndex).ToString
+        If Not File.Exists(lsBestand) Then lsBestand = gsDirProjectAktueel & lsBestand
+        If File.Exists(lsBestand) Then Process.Start(lsBestand) Else MsgBox(lsBestand, MsgBoxStyle.Information, gsSoftwareNaam)
+    End Sub
+
+    Private Sub btnGegenereerdeRapportenBijlageDelete_Click(sender As Object, e As EventArgs) Handles btnGegenereerdeRapportenBijlageDelete.Click
+        Dim liIndex As Integer = lstGegenereerdeRapporten.SelectedIndex + 1
+        If liIndex < 1 Then Exit Sub
+        For liRapport As Integer = liIndex To giNrGegenereerdeRapporten - 1
+            gsGegenereerdeRapporten(liRapport) = gsGegenereerdeRapporten(liRapport + 1)
+        Next
+        giNrGegenereerdeRapporten -= 1
+        ReDim Preserve gsGegenereerdeRapporten(giNrGegenereerdeRapporten)
+        FillGegenereerdeRapporten()
+        SetControlsProjectChange(True, 0)
+    End Sub
+
+    Private Sub mnValideerInvoerConformShowHideRapportage_Click(sender As Object, e As EventArgs) Handles mnValideerInvoerConformShowHideRapportage.Click, tstrpValideerInvoerConformShowHide.Click
+        ValideerInvoerConformShowHideRapportage("MENU")
+    End Sub
+
+    Private Sub tstrpMnSaveDB_Click(sender As Object, e As EventArgs) Handles tstrpMnSaveDB.Click
+        SaveAPRToDB(Me)
+    End Sub
+
+    Private Sub OpenProjectfolderToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles OpenProjectfolderToolStripMenuItem1.Click
+        Process.Start(gsDirProjectAktueel)
+    End Sub
+
+    Private Sub ExporteerMatrixToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExporteerMatrixToolStripMenuItem.Click
+        ExportMatrix(dgvComplexInventory)
+    End Sub
+
+    Private Sub ExporteerNaarExcelToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExporteerNaarExcelToolStripMenuItem.Click
+        ExportToExcel()
+    End Sub
+
+    Private Sub toolstripExportSnelstart_Click(sender As Object, e As EventArgs) Handles toolstripExportSnelstart.Click
+        ExportSnelstart(Me)
+    End Sub
+
+    Private Sub lstBeperkingenSep_DoubleClick(sender As Object, e As EventArgs) Handles lstBeperkingenSep.DoubleClick
+        btnBeperkingenSepEdit.PerformClick()
+    End Sub
+
+    Private Sub lstComplexAddresses_DoubleClick(sender As Object, e As EventArgs) Handles lstComplexAddresses.DoubleClick
+        btnComplexAddressesEdit.PerformClick()
+    End Sub
+    Private Sub optRuimteVisueleWaarnemingenPotRisico_CheckedChanged(sender As Object, e As EventArgs) Handles optRuimteVisueleWaarnemingenPotRisicoJa.CheckedChanged, optRuimteVisueleWaarnemingenPotRisicoNee.CheckedChanged
+        SetControlsRuimteChange(True, 1)
+    End Sub
+
+    Private Sub chkLAVSOpnemenInComplex_CheckedChanged(sender As Object, e As EventArgs) Handles chkLAVSOpnemenInComplex.CheckedChanged
+        SetControlsProjectChange(True, 0)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the breakdown of the source's risk assessment (the points per factor).
+    ''' </summary>
+    Private Sub lblRisicobeoordelingBRL_Click(sender As Object, e As EventArgs) Handles lblRisicobeoordelingBRL.Click, btnInformatieTonenToelichting.Click
+        Dim laBestand() As String = {"TypeAsbest.DAT", "SoortAsbest.dat", "OppervlakteStructuur.dat", "OppervlakteConditie.dat"}
+        If giInvestigationPlanSelected > -1 Then
+            Dim laPlan() As String = {gsInvestigationPlan(giInvestigationPlanSelected).TypeAsbestFile, gsInvestigationPlan(giInvestigationPlanSelected).SoortAsbestFile, gsInvestigationPlan(giInvestigationPlanSelected).OppervlakteStructuurFile, gsInvestigationPlan(giInvestigationPlanSelected).OppervlakteConditieFile}
+            For liBestand As Integer = 0 To 3
+                If File.Exists(gsDirConfigCentraal & laPlan(liBestand)) Then laBestand(liBestand) = laPlan(liBestand)
+            Next
+        End If
+        gsRALVORIAAsbestos.StelRisicoklasseIn("MSGDGV", Color.Black, False, gsFlagRisicobeoordelingBRL, IniFileShowHideRapportage, cmbBronTypeAsbest.Text, cmbBronSoortAsbest.Text, cmbBronOppervlakteStructuur.Text, cmbBronConditieOppervlakte.Text, gsDirConfigCentraal, gsDirConfig, laBestand(0), laBestand(1), laBestand(2), laBestand(3), Nothing, Nothing)
+    End Sub
+
+    Private Sub btnEindrapportSelecteer_Click(sender As Object, e As EventArgs) Handles btnEindrapportSelecteer.Click
+        Using loDialog As New OpenFileDialog With {.Filter = "PDF|*.pdf", .InitialDirectory = gsDirProjectAktueel}
+            If loDialog.ShowDialog() = DialogResult.OK Then txtEindrapport.Text = loDialog.FileName
+        End Using
+    End Sub
+
+    Private Sub lblInspectieTypeInventarisaties_Click(sender As Object, e As EventArgs) Handles lblInspectieTypeInventarisaties.Click
+        MsgBox(lblInspectieTypeInventarisaties.Text, MsgBoxStyle.Information, gsSoftwareNaam)
+    End Sub
+
+    Private Sub lstAnalyseopdrachten_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lstAnalyseopdrachten.SelectedIndexChanged
+        mnOpdrachtenEnResultatenResetNietMeerLezen.Enabled = lstAnalyseopdrachten.SelectedItems.Count > 0
+        mnOpdrachtenEnResultatenVerwijderOpdracht.Enabled = lstAnalyseopdrachten.SelectedItems.Count > 0
+    End Sub
+End Class

@@ -1,0 +1,147 @@
+Imports System.Reflection
+Imports System.Runtime.CompilerServices
+Imports MySql.Data.MySqlClient
+
+''' <summary>
+''' Cloud mode (-DB) against the project database of AsbestProjectenDB.sql on this machine's
+''' MariaDB, set up as .ci/run does (mysql -uroot &lt; 013_SolneDor/config/Centraal/AsbestProjectenDB.sql).
+''' </summary>
+Public Class CloudTests
+    Private Const Verbinding As String = "server=127.0.0.1;user id=asbest;password=asbest;database=asbestprojecten;SslMode=none"
+
+    Private Shared Sub Uitvoeren(lsSql As String, ParamArray laWaarden() As Object)
+        Using loVerbinding As New MySqlConnection(Verbinding)
+            loVerbinding.Open()
+            Dim loOpdracht As New MySqlCommand(lsSql, loVerbinding)
+            For i As Integer = 0 To laWaarden.Length - 1
+                loOpdracht.Parameters.AddWithValue("@p" & i, laWaarden(i))
+            Next
+            loOpdracht.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    ''' <summary>The program's global values, by name, as text.</summary>
+    Private Shared Function Globalen() As Dictionary(Of String, String)
+        Dim loWaarden As New Dictionary(Of String, String)
+        For Each loType In GetType(Hoofdmenu).Assembly.GetTypes()
+            If loType.GetCustomAttributes(GetType(Microsoft.VisualBasic.CompilerServices.StandardModuleAttribute), False).Length = 0 Then Continue For
+            For Each loVeld In loType.GetFields(BindingFlags.Public Or BindingFlags.Static)
+                Dim loWaarde = loVeld.GetValue(Nothing)
+                If TypeOf loWaarde Is String OrElse TypeOf loWaarde Is Integer OrElse TypeOf loWaarde Is Short OrElse TypeOf loWaarde Is Boolean Then
+                    loWaarden(loVeld.Name) = loWaarde.ToString.TrimEnd("|"c, " "c)
+                ElseIf TypeOf loWaarde Is String() OrElse TypeOf loWaarde Is String(,) OrElse TypeOf loWaarde Is Integer() Then
+                    Dim laTekst As New List(Of String)
+                    For Each loDeel In CType(loWaarde, Array)
+                        laTekst.Add(If(loDeel, "").ToString.TrimEnd("|"c, " "c))
+                    Next
+                    loWaarden(loVeld.Name) = String.Join("¦", laTekst).TrimEnd("¦"c)
+                End If
+            Next
+        Next
+        Return loWaarden
+    End Function
+
+    ''' <summary>Selects the project in the main menu's list and opens it; loActie runs while its form is shown.</summary>
+    Private Shared Sub Openen(lsProject As String, loActie As Action(Of Rapportage))
+        For Each loRij As DataGridViewRow In frmHoofdmenu.grdvInventarisaties.Rows
+            If loRij.Cells("ProjectCode").Value.ToString = lsProject Then
+                frmHoofdmenu.grdvInventarisaties.CurrentCell = loRij.Cells(1)
+                loRij.Selected = True
+            End If
+        Next
+        Dim loFout As Exception = Nothing
+        Dim lbGedaan As Boolean = False
+        Dim loTimer As New Timer With {.Interval = 200}
+        AddHandler loTimer.Tick, Sub()
+                                     If frmInspectie Is Nothing OrElse Not frmInspectie.Visible Then Exit Sub
+                                     loTimer.Stop()
+                                     Try
+                                         loActie(frmInspectie)
+                                     Catch ex As Exception
+                                         loFout = ex
+                                     End Try
+                                     lbGedaan = True
+                                     frmInspectie.DialogResult = DialogResult.Cancel
+                                     frmInspectie.Dispose()
+                                 End Sub
+        loTimer.Start()
+        frmHoofdmenu.btnOpenen.PerformClick()
+        loTimer.Dispose()
+        If loFout IsNot Nothing Then Throw New Exception(loFout.ToString)
+        Assert.True(lbGedaan)
+    End Sub
+
+    <Fact(Skip:="Not yet passing: the run through the project form crashes or blocks the test host (issue 21 notes)")>
+    Public Sub ProjectSavedFromRapportageIsListedAndLoadsBackTheSame()
+        Start()
+        gbFlagEigenFormulierenIngelezen = True
+        frmHoofdmenu.Show()
+        Application.DoEvents()
+        Dim loOpgeslagen As Dictionary(Of String, String) = Nothing
+        Openen("VOORBEELD", Sub(frm)
+                                loOpgeslagen = Globalen()
+                                gbrapportagesFromCloud = True
+                                Assert.True(frm.ProjectValideerEnSlaOp("OPSLAANDOORGAAN"))
+                            End Sub)
+        Dim laCodes As New List(Of String)
+        For Each loRij As DataGridViewRow In frmHoofdmenu.grdvInventarisaties.Rows
+            laCodes.Add(loRij.Cells("ProjectCode").Value.ToString)
+        Next
+        Assert.Contains("VOORBEELD", laCodes)
+
+        File.Delete(gsDirProjectAktueel & "VOORBEELD.apr")
+        Dim loGeladen As Dictionary(Of String, String) = Nothing
+        Openen("VOORBEELD", Sub(frm) loGeladen = Globalen())
+        frmHoofdmenu.Hide()
+        Assert.True(File.Exists(gsDirProjectAktueel & "VOORBEELD.apr"))
+        gbrapportagesFromCloud = False
+        For Each lsNaam In {"gsProjnaam", "gsProjectOmschrijvingKort", "gsLocationStreet", "gsLocationNumber", "gsPlaatsnaam", "gsPostcodeLokatie", "giNrRecord1", "gsRuimteNaam",
+                            "gsRuimteOmschrijving", "gsObjectNaam", "gsObjectBronnummer", "gsObjectOmschrijving", "gsRisicoklasse", "gs14Records", "gsRepdate", "STARTDATE", "gsNaamInspecteurs",
+                            "gsLAVSZaaknummer", "gsKlantBedNaam", "gsEigenaarNaam", "gsOrdernummer", "gsBouwjaar", "gsProjectFase", "gsDeskresearchRecords", "gsUitslBepZBE",
+                            "gsEerderUitgevoerdOnderzoek", "gs10Records", "gs19Records", "gs16Records", "gs17Records", "gs32Records", "gsVooronderzoekSamenvatting", "gsBouwwerk"}
+            Assert.True(loOpgeslagen(lsNaam) = loGeladen(lsNaam), lsNaam & ": [" & loOpgeslagen(lsNaam) & "] <> [" & loGeladen(lsNaam) & "]")
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub KisCustomersLoadFromTheDatabase()
+        Start()
+        Uitvoeren("DELETE FROM Klanten WHERE Bedrijf=@p0", "Cloudtest BV")
+        Uitvoeren("INSERT INTO Klanten (Bedrijf, Plaats) VALUES (@p0, @p1)", "Cloudtest BV", "Utrecht")
+        gbKISFromCloud = True
+        frmKis = New KisForm
+        frmKis.Show()
+        Application.DoEvents()
+        Dim laBedrijven As New List(Of String)
+        For Each loRij As DataGridViewRow In frmKis.grdKlanten.Rows
+            laBedrijven.Add(loRij.Cells("Bedrijf").Value.ToString)
+        Next
+        frmKis.Close()
+        gbKISFromCloud = False
+        Assert.Contains("Cloudtest BV", laBedrijven)
+    End Sub
+
+    <Fact>
+    Public Sub ArchivedProjectMovesToTheArchiveListAndBack()
+        Start()
+        Uitvoeren("DELETE FROM Projecten WHERE ProjectCode=@p0", "ARCHIEFTEST")
+        Uitvoeren("INSERT INTO Projecten (ProjectCode, Archief) VALUES (@p0, '0')", "ARCHIEFTEST")
+        gbrapportagesFromCloud = True
+        frmHoofdmenu.Show()
+        Dim loLijsten = {frmHoofdmenu.grdvInventarisaties, frmHoofdmenu.grdvInventarisatiesArchief}
+        LoadDbItems("", "", loLijsten(0), "0", "")
+        Dim Codes = Function(loLijst As DataGridView) loLijst.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("ProjectCode").Value.ToString).ToList
+        For Each liRichting In {1, 0}
+            Dim loVan = loLijsten(1 - liRichting)
+            loVan.ClearSelection()
+            Dim loRij = loVan.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("ProjectCode").Value.ToString = "ARCHIEFTEST")
+            loVan.CurrentCell = loRij.Cells("ProjectCode")
+            loRij.Selected = True
+            mod_AsbestProjectenDB.ArchiveProject(loVan, liRichting.ToString)
+            Assert.Contains("ARCHIEFTEST", Codes(loLijsten(liRichting)))
+            Assert.DoesNotContain("ARCHIEFTEST", Codes(loLijsten(1 - liRichting)))
+        Next
+        frmHoofdmenu.Hide()
+        gbrapportagesFromCloud = False
+    End Sub
+End Class

@@ -1,0 +1,155 @@
+Imports SolneDor
+
+' Windows Forms under Mono wants one UI thread: the tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Class JobsTests
+
+    ''' <summary>A fresh folder (ending in a separator) under the temp folder.</summary>
+    Private Shared Function NewFolder(ByVal lsName As String) As String
+        Dim lsFolder = Path.Combine(Path.GetTempPath(), lsName & "_" & Guid.NewGuid.ToString("N")) & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(lsFolder)
+        Return lsFolder
+    End Function
+
+    ''' <summary>Closes each message box that a job shows (inside its modal loop), keeping its text.</summary>
+    Private Shared Function CloseMessageBoxes(ByVal lsShown As List(Of String)) As Timer
+        Dim tmr As New Timer With {.Interval = 200}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f As Form In Application.OpenForms
+                                     If f.GetType().Name.Contains("MessageBox") AndAlso f.Visible Then
+                                         For Each c As Control In f.Controls
+                                             If TypeOf c Is Label OrElse c.GetType.Name.Contains("Label") Then lsShown.Add(c.Text)
+                                         Next
+                                         lsShown.Add(f.Text)
+                                         f.Close()
+                                         Exit For
+                                     End If
+                                 Next
+                             End Sub
+        tmr.Start()
+        Return tmr
+    End Function
+
+    <Fact>
+    Public Sub WizardSendsTheReportToTheConfiguredRecipientAndKeepsItsState()
+        Dim lsCentraal = NewFolder("centraal")
+        Dim lsProject = NewFolder("P-001")
+        Directory.CreateDirectory(lsProject & "Rapport")
+        Directory.CreateDirectory(lsProject & "E-mail")
+        File.WriteAllText(lsProject & "Rapport" & Path.DirectorySeparatorChar & "Rapport_P-001.pdf", "rapport")
+        File.WriteAllText(lsCentraal & "mail.txt", "Geachte [aanhef] [contactachternaam], hierbij het rapport van [adres].")
+        File.WriteAllLines(lsCentraal & "CompletionWizardSteps.ini", {
+            "[STEPSSET1]", "Condition=opdrachtgever|Andere klant", "Title=Anders", "step1=AskforFile|Kies||",
+            "[STEPSSET2]", "Condition=opdrachtgever|Klant BV", "Title=Afsluiten",
+            "step1=AskforFile|Rapport kiezen|Gereed||Kies het rapport",
+            "step2=SendEmail|Rapport e-mailen|||mail.txt|Rapport [projectcode]|klant@example.nl|archief@example.nl|Inventarisatie BV|1|1|"})
+        gsDirConfigCentraal = lsCentraal
+        gsDirConfig = lsCentraal
+        gsDirDatabase = lsCentraal
+        gsKlantBedNaam = "Klant BV"
+        gsKlantEmail = "inventarisatie@example.nl"
+        gsProjnaam = "P-001"
+        gsProjectOmschrijvingKort = "Kantoor"
+        gsContTitle = "dhr." : gsContFore = "Jan" : gsContLast = "jansen"
+        gsLocationStreet = "Dorpsstraat" : gsLocationNumber = "12" : gsLocationNumberLetter = "a" : gsLocationNumberAddition = "" : gsPlaatsnaam = "Utrecht"
+        gsOGEnummer = ""
+        gsEmailUseSSL = "0" : gsEmailUseAuthentication = "0" : gsEmailCredentialsAccount = "" : gsEmailCredentialsPassword = ""
+        gbTranslationShowNumbers = True
+        ' The project's 81 records: step 1 done with its report, step 2 still to do.
+        giNr81Records = 2
+        ' Paths in the project keep their Windows separators (MONO_IOMAP=all).
+        gs81Records = {"", "81|1|1|1|" & lsProject.Replace("/", "\") & "Rapport\Rapport_P-001.pdf", "81|2|1|0|"}
+
+        Dim lSteps = ReadStepsConfig()
+        Assert.Equal({"AskforFile", "SendEmail"}, lSteps.ConvertAll(Function(s) s.procedure).ToArray)
+        Assert.True(lSteps(0).Completed)
+        Assert.False(lSteps(1).Completed)
+        Assert.Equal({"mail.txt", "Rapport [projectcode]", "klant@example.nl"}, lSteps(1).Parameters.GetRange(0, 3).ToArray)
+
+        ' The wizard is started as the project form's button does; "Uitvoeren" runs the open step.
+        frmInspectie = New Rapportage
+        Dim lbGereed As Boolean
+        Dim lsShown As New List(Of String)
+        Using smtp As New SmtpServer
+            gsEmailSMTP = "127.0.0.1"
+            gsEmailSMTPPort = smtp.Port.ToString
+            Dim tmrWizard As New Timer With {.Interval = 300}
+            AddHandler tmrWizard.Tick, Sub()
+                                           For Each f As Form In Application.OpenForms
+                                               If TypeOf f Is frmCompletionWizard AndAlso f.Visible Then
+                                                   tmrWizard.Stop()
+                                                   Dim w = CType(f, frmCompletionWizard)
+                                                   w.btnUitvoeren.PerformClick()
+                                                   lbGereed = CBool(w.grdStappen.Rows(1).Cells("ok").Value)
+                                                   w.Close()
+                                                   Exit For
+                                               End If
+                                           Next
+                                       End Sub
+            tmrWizard.Start()
+            Using tmr = CloseMessageBoxes(lsShown)
+                ShowWizard()
+            End Using
+            Assert.Equal(1, smtp.Messages.Count)
+            Dim m = smtp.Messages(0)
+            Assert.Equal("inventarisatie@example.nl", m.From)
+            Assert.Equal({"klant@example.nl", "archief@example.nl"}, m.Recipients.ToArray)
+            Assert.Contains("Subject: Rapport P-001", m.Data)
+            Assert.Contains("Rapport_P-001.pdf", m.Data)
+        End Using
+        Assert.True(lbGereed)
+        Assert.NotEmpty(Directory.GetFiles(lsProject & "E-mail"))
+        ' Closing the wizard puts the state back into the 81 records.
+        Assert.StartsWith("81|2|1|1|", gs81Records(2))
+        Assert.True(ReadStepsConfig()(1).Completed)
+    End Sub
+
+    <Fact>
+    Public Sub SnelstartExportReplacesTheLinesOfAnInvoiceAndKeepsItsBookingCode()
+        Dim lsCentraal = NewFolder("centraal")
+        Dim lsExport = NewFolder("snelstart")
+        File.WriteAllLines(lsCentraal & "SnelstartExport.ini", {"[Directories]", "SnelstartExport=" & lsExport,
+            "[ExportSnelstart]", "ExportFilename=boekingen.csv", "DelimiterChar=;", "fldDagboek=VK"})
+        gsDirConfigCentraal = lsCentraal
+        gbTranslationShowNumbers = True
+        gsRALVORIAGeneral = New RALVORIA.General.RALVORIA_General_Functions("GENERAL_FUNCTIONS_KEY_PLACEHOLDER", False)
+        gs32Records = {"", "32|Inventarisatie|1|||450,00||8000", "32|Analyse|1|||75,50||8010"}
+        Dim frm As New Rapportage
+        frm.lstFactuurPrijzen.Items.AddRange({"Inventarisatie", "Analyse"})
+        frm.txtFactuurDebiteurnummer.Text = "D100"
+        For Each lsFactuur In {"F001", "F002", "F001"}
+            frm.txtFactuurNummer.Text = lsFactuur
+            ExportSnelstart(frm)
+        Next
+        Dim lsRegels = File.ReadAllLines(lsExport & "boekingen.csv")
+        Assert.Equal(5, lsRegels.Length)
+        Assert.StartsWith("fldDagboek;fldBoekingcode;Datum;", lsRegels(0))
+        Assert.Equal({"VK", "2", Now.ToString("dd-MM-yyyy"), "8000", "450,00", "0,00", "", "", "", "Inventarisatie", "D100", "F002", ""}, lsRegels(1).Split(";"c))
+        ' F001 was exported again: its lines come last and keep booking code 1.
+        Assert.Equal({"1|8000|F001", "1|8010|F001"}, {lsRegels(3), lsRegels(4)}.Select(Function(r) String.Join("|", r.Split(";"c)(1), r.Split(";"c)(3), r.Split(";"c)(11))).ToArray)
+        frm.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ComplexMatrixSplitsEachSourceIntoAsbestosAndNonAsbestosColumns()
+        gsDirProjectAktueel = NewFolder("matrix")
+        gsProjnaam = "P-002"
+        gsExcelDelimiter = ";"
+        gs3Records = {"", "3|1|Dorpsstraat|12|a", "3|2|Kerkweg|3|"}
+        Dim grid As New DataGridView
+        grid.Columns.Add("adres", "adres")
+        grid.Columns.Add(New DataGridViewTextBoxColumn With {.Name = "b", .Tag = "5|1|1|1|Keuken|2"})
+        grid.Rows.Add("A1", "Ja")
+        grid.Rows.Add("A2", "Nee")
+        grid.Rows(0).Cells(0).Tag = "1"
+        grid.Rows(1).Cells(0).Tag = "2"
+        grid.Rows(0).Cells(1).Style.BackColor = Drawing.Color.FromArgb(255, 0, 0)
+        grid.AllowUserToAddRows = False
+        Using tmr = CloseMessageBoxes(New List(Of String))
+            ExportMatrix(grid)
+        End Using
+        Assert.Equal({"Adres;Code;Keuken (Bron 2);Keuken (Bron 2);", ";;asbesthoudend;niet asbesthoudend;", "Dorpsstraat 12a;A1;Ja;;", "Kerkweg 3;A2;;Nee;"},
+                     File.ReadAllLines(gsDirProjectAktueel & "P-002 Complexmatrix.csv"))
+    End Sub
+End Class

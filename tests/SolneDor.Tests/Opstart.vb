@@ -1,0 +1,53 @@
+''' <summary>
+''' The program's start behind its licence check, the steps Sub Main takes after BBI and
+''' BBICryptolicensing, on a copy of the shipped configuration folder, up to the main menu.
+''' </summary>
+Public Module Opstart
+    Private mbGestart As Boolean
+    Public DirConfig As String
+
+    Public Sub Start()
+        If mbGestart Then Exit Sub
+        mbGestart = True
+        Dim lsRepo As String = AppDomain.CurrentDomain.BaseDirectory
+        While Not Directory.Exists(Path.Combine(lsRepo, "013_SolneDor"))
+            lsRepo = Path.GetDirectoryName(lsRepo.TrimEnd("/"c))
+        End While
+        DirConfig = Path.Combine(Path.GetTempPath(), "solnedor-" & Guid.NewGuid().ToString("N")) & "/"
+        KopieerMap(Path.Combine(lsRepo, "013_SolneDor/config"), DirConfig)
+        File.WriteAllText(DirConfig & "Asbestrp.ini", File.ReadAllText(DirConfig & "Asbestrp.ini").Replace("./013_SolneDor/config/", DirConfig))
+        gsRALVORIAGeneral = New RALVORIA.General.RALVORIA_General_Functions("GENERAL_FUNCTIONS_KEY_PLACEHOLDER", False)
+        gsDirConfig = DirConfig
+        gsDirProgram = ProperPath(Path.GetDirectoryName(GetType(Hoofdmenu).Assembly.Location))
+        gbModusCloud = False
+        StelDefaultsIn()
+        gsDirConfigCentraal = ProperPath(IniFileAsbestIni.GetAppSetting("Directories", "ConfigCentraal", ""))
+        gsTranslationTable = "TaldaTo_Asbest_Rapportage_translation.dat"
+        Dim liFout As Integer
+        LAADTEKST(liFout)
+        Assert.True(LoadInstanceApplicationDLL(gsDirConfigCentraal))
+        ReadIni("START")
+        ReadLijsten()
+        Assert.True(LoadInstanceAsbestosDLL(gsDirConfigCentraal))
+        Assert.True(gsRALVORIAAsbestos.ReadInvestigationPlans(giNrInvestigationPlans, gsInvestigationPlan))
+        IniFileShowHideRapportage = New RALVORIA.General.iniFile(gsDirConfigCentraal & "ShowHideRapportage.ini")
+        gsRALVORIAAlgemeen.ShowHideRapportageIni = IniFileShowHideRapportage
+        gsRALVORIAAlgemeen.DirConfigCentraal = gsDirConfigCentraal
+        gsRALVORIAAlgemeen.ReadIniAlgemeen()
+        Assert.True(ControleerMappen("START"))
+        CheckKis()
+        Database.dbSetConnection(gsDirDatabase & "AsbestRapportageProjecten.mdb")
+        frmHoofdmenu.Show()
+        Application.DoEvents()
+    End Sub
+
+    Private Sub KopieerMap(lsVan As String, lsNaar As String)
+        Directory.CreateDirectory(lsNaar)
+        For Each lsBestand In Directory.GetFiles(lsVan)
+            File.Copy(lsBestand, Path.Combine(lsNaar, Path.GetFileName(lsBestand)))
+        Next
+        For Each lsMap In Directory.GetDirectories(lsVan)
+            KopieerMap(lsMap, Path.Combine(lsNaar, Path.GetFileName(lsMap)))
+        Next
+    End Sub
+End Module
