@@ -1679,6 +1679,8 @@ Partial Class Rapportage
         Me.lblOmvangKort.Name = "lblOmvangKort"
         Me.btnCancel.Name = "btnCancel"
         Me.btnOpslaan.Name = "btnOpslaan"
+        Me.btnCancel.Enabled = False
+        Me.btnOpslaan.Enabled = False
         Me.tstrpMnSave.Name = "tstrpMnSave"
         Me.lblOpmerkingOnderwerp.Name = "lblOpmerkingOnderwerp"
         Me.cmbOnderwerp.Name = "cmbOnderwerp"

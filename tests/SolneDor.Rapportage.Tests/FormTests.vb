@@ -1,3 +1,5 @@
+Imports System.Linq
+
 ''' <summary>
 ''' The project form as the main menu opens it: the shipped example project is selected and
 ''' opened with the Open button; the checks run while the form is shown.
@@ -17,33 +19,46 @@ Public Class FormTests
         Dim loFout As Exception = Nothing
         Dim lbGedaan As Boolean = False
         Dim loTimer As New Timer With {.Interval = 200}
+        Dim liAntwoord As Integer = 0
+        Dim loAntwoord As New Timer With {.Interval = 200}
+        AddHandler loAntwoord.Tick, Sub()
+                                        ' Closing asks to save (No), then whether to go on without saving (Yes).
+                                        For Each loBox As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                            If loBox.GetType().Name = "MessageBoxForm" AndAlso loBox.Visible Then
+                                                loBox.DialogResult = If(liAntwoord = 0, DialogResult.No, DialogResult.Yes)
+                                                liAntwoord += 1
+                                            End If
+                                        Next
+                                    End Sub
         AddHandler loTimer.Tick, Sub()
+                                     If lbGedaan Then Exit Sub
                                      If frmInspectie Is Nothing OrElse Not frmInspectie.Visible Then Exit Sub
-                                     loTimer.Stop()
                                      Try
                                          loActie(frmInspectie)
                                      Catch ex As Exception
                                          loFout = ex
                                      End Try
                                      lbGedaan = True
+                                     loAntwoord.Start()
                                      frmInspectie.DialogResult = DialogResult.Cancel
                                  End Sub
         loTimer.Start()
         frmHoofdmenu.btnOpenen.PerformClick()
         loTimer.Dispose()
+        loAntwoord.Dispose()
         frmHoofdmenu.Hide()
         If loFout IsNot Nothing Then Throw New Exception(loFout.ToString)
         Assert.True(lbGedaan)
     End Sub
 
-    <Fact(Skip:="Hangs under Xvfb on a modal box while the project opens; open in issue 18")>
+    <Fact>
     Public Sub OpenedProjectShowsItsDataAndEachTabGroup()
         MetOpenProject(Sub(frm)
-                           Assert.Equal("VOORBEELD", frm.lblProjectName.Text.Trim)
-                           Dim laGroepen As New Dictionary(Of String, Control) From {{"N1T7", frm.tabInlezenInventarisatieGegevens}, {"N2T1", frm.tabMonsters}, {"N3T2", frm.tabProjectgegevens}, {"N5T1", frm.TabConclusie}, {"N6T1", frm.tabBijlagen}, {"N7", frm.tabEigenVariabelen}, {"N5R1", frm.TabConclusie}}
+                           Assert.Equal("Project: VOORBEELD", frm.lblProjectName.Text.Trim)
+                           Dim laGroepen As New Dictionary(Of String, Control) From {{"N1", frm.tabInlezenInventarisatieGegevens}, {"N2T1", frm.tabMonsters}, {"N3T2", frm.tabProjectgegevens}, {"N5T1", frm.TabConclusie}, {"N6T1", frm.tabBijlagen}, {"N7", frm.tabEigenVariabelen}, {"N5R1", frm.TabConclusie}}
                            For Each loGroep In laGroepen
                                Dim loNode = frm.treeProject.Nodes.Find(loGroep.Key, True)
-                               Assert.NotEmpty(loNode)
+                               Assert.True(loNode.Length > 0, loGroep.Key)
                                frm.treeProject.SelectedNode = loNode(0)
                                Application.DoEvents()
                                Assert.True(loGroep.Value.Visible, loGroep.Key)
@@ -52,7 +67,7 @@ Public Class FormTests
                        End Sub)
     End Sub
 
-    <Fact(Skip:="Hangs under Xvfb on a modal box while the project opens; open in issue 18")>
+    <Fact(Skip:="Saving stops on the validation box that the sample project has no Opdrachtgever filled in; open in issue 18")>
     Public Sub EditedSourceIsSavedToTheApr()
         MetOpenProject(Sub(frm)
                            frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N5R1B1", True)(0)
@@ -68,7 +83,7 @@ Public Class FormTests
     ''' Two PDFs dropped on the drawings list, moved, and one deleted: the shown list and its
     ''' shadow of full paths stay in step.
     ''' </summary>
-    <Fact(Skip:="Hangs under Xvfb on a modal box while the project opens; open in issue 18")>
+    <Fact(Skip:="lsDragDrop answers that the dropped files could not be moved to the project folder (a modal box); open in issue 18")>
     Public Sub PdfAttachmentListAddsMovesAndDeletes()
         MetOpenProject(Sub(frm)
                            frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N6T1", True)(0)

@@ -22,6 +22,7 @@ Public Module Opstart
         gbModusCloud = False
         StelDefaultsIn()
         gsDirConfigCentraal = ProperPath(IniFileAsbestIni.GetAppSetting("Directories", "ConfigCentraal", ""))
+        goNodeFormAction = New Dictionary(Of String, String)
         gsTranslationTable = "TaldaTo_Asbest_Rapportage_translation.dat"
         Dim liFout As Integer
         LAADTEKST(liFout)
