@@ -11,10 +11,10 @@ Partial Class TcpVoortgang
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents ProgressBarDownload As System.Windows.Forms.ProgressBar
-    Friend WithEvents TimeoutTimer As System.Windows.Forms.Timer
-    Friend WithEvents lblTekstSub As System.Windows.Forms.Label
-    Friend WithEvents lblTekst As System.Windows.Forms.Label
+    Public WithEvents ProgressBarDownload As System.Windows.Forms.ProgressBar
+    Public WithEvents TimeoutTimer As System.Windows.Forms.Timer
+    Public WithEvents lblTekstSub As System.Windows.Forms.Label
+    Public WithEvents lblTekst As System.Windows.Forms.Label
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  

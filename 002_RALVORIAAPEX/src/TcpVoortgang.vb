@@ -1,4 +1,4 @@
-Friend Class TcpVoortgang
+Public Class TcpVoortgang
     Public Sub New()
         MyBase.New()
 
