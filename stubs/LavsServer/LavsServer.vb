@@ -35,10 +35,14 @@ Public Class LavsServer
         Threading.Thread.Sleep(Threading.Timeout.Infinite)
     End Sub
 
+    Private t As Threading.Thread
+    Private gestopt As Boolean
+
     Public Sub Start()
         listener.Start()
-        Dim t As New Threading.Thread(Sub()
-                                          While listener.IsListening
+        ' Mono's listener still says IsListening after Close, so the loop ends on its own flag.
+        t = New Threading.Thread(Sub()
+                                          While Not gestopt
                                               Try
                                                   Handle(listener.GetContext())
                                               Catch ex As Exception
@@ -50,7 +54,9 @@ Public Class LavsServer
     End Sub
 
     Public Sub [Stop]()
+        gestopt = True
         listener.Close()
+        t.Join()
     End Sub
 
     Private Sub Handle(ByVal ctx As HttpListenerContext)

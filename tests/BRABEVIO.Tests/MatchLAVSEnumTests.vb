@@ -1,6 +1,9 @@
 Imports System.Windows.Forms
 Imports BRABEVIO
 
+' Two of the tests open forms; Mono's WinForms is not safe for forms on two threads at once.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class MatchLAVSEnumTests
     <Fact>
     Public Sub ValueIsMappedByTheListThenByTheUsersSavedChoice()
