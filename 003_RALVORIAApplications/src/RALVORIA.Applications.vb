@@ -1799,9 +1799,9 @@ Partial Public Class RALVORIA_Applications_Functions
                                                                                     lsInspNickname = iniDoel.GetString("Inspector" & icount4Insp, "NickName", "")
                                                                                     If lsInspNickname = "" Then Exit Do
                                                                                     lblProtectedInspector = True
-                                                                                    If icount7 > 0 Then
+                                                                                    If icount7 > -1 Then
 
-                                                                                        For iSelectionInsp = 1 To icount7
+                                                                                        For iSelectionInsp = 1 To icount7 + 1
                                                                                             If DataConnections.DatabaseConnectionExtraData.ExtraDataInterfaceSettings(NrExtraDataInterfaceSettings).ColumnLayout(icount4).Selections(iSelectionInsp - 1).Name.ToLower = lsInspNickname.ToLower Then
                                                                                                 lblProtectedInspector = False
                                                                                                 Exit For
@@ -2651,7 +2651,7 @@ Partial Public Class RALVORIA_Applications_Functions
 
         If Not IO.File.Exists(lsFotonaamThumb) Then
             Try
-                Dim oImg As System.Drawing.Image = System.Drawing.Image.FromFile(lsFile)
+                Dim oImg As System.Drawing.Image = System.Drawing.Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(lsFile)))
                 Dim lidivaster As Double = 1
                 Dim liImgWidht As Integer = oImg.Width
                 Dim liImgHeigth As Integer = oImg.Height
@@ -2677,7 +2677,9 @@ Partial Public Class RALVORIA_Applications_Functions
                 'Save Thumb
                 Dim ResizedImage As Bitmap = New Bitmap(oImg, liNewWidht, liNewHeigth)
                 ' The thumb is always saved as JPEG, whatever the source extension.
-                ResizedImage.Save(lsFotonaamThumb, System.Drawing.Imaging.ImageFormat.Jpeg)
+                Using ThumbStream As New IO.FileStream(lsFotonaamThumb, IO.FileMode.Create)
+                    ResizedImage.Save(ThumbStream, System.Drawing.Imaging.ImageFormat.Jpeg)
+                End Using
 
                 oImg.Dispose()
                 ResizedImage.Dispose()

@@ -770,8 +770,8 @@ Partial Module ALGEMEE1
         gsECRemediationCompanyContact = LineInput(FNR)
         gsECRemediationriskclass = LineInput(FNR)
         gsECRemediationweather = LineInput(FNR)
-        TMPSTR = LineInput(FNR)
-        TMPSTR = LineInput(FNR)
+        gsCERemediationVrijgaveDTA = LineInput(FNR)
+        gsCERemediationSloopmeldingAanwezig = LineInput(FNR)
         TMPSTR = LineInput(FNR)
         gsECRemediationHandbookRemarks = LineInput(FNR)
         gsConclusionSummary = LineInput(FNR)
@@ -820,7 +820,7 @@ Partial Module ALGEMEE1
         gsCEWerkplanInOvereenstemming = LineInput(FNR)
         gsECRemediationWeatherTemperature = LineInput(FNR)
         gsECRemediationSituation = LineInput(FNR)
-        TMPSTR = LineInput(FNR)
+        gsCENietGeinspecteerdeGebieden = LineInput(FNR)
         If giNrRecord1 > 0 Then
             For liCounter1 = 1 To giNrRecord1
                 If giNrRecord2(liCounter1) > 0 Then

@@ -331,7 +331,8 @@ L2:
             Case "DESKRESEARCHBIJLAGEFORMULIER" : DeskresearchBijlageFormulierWW(RUBRIEK, WAIT)
             Case "DESKRESEARCHBRONNEN" : DeskresearchBronnenWW(RUBRIEK, WAIT)
             Case "DESKRESEARCHBRONNENTABEL" : DeskresearchBronnenTabelWW(RUBRIEK, WAIT)
-            Case "EERDERUITGEVOERDONDERZOEKTABEL" : EerderUitgevoerdOnderzoekTabelWW(RUBRIEK, WAIT)
+            Case "EERDERUITGEVOERDONDERZOEK" : EerderUitgevoerdOnderzoekTabelWW(RUBRIEK, WAIT)
+            Case "EERDERUITGEVOERDONDERZOEKTABEL" : EerderUitgevoerdOnderzoekTabelWW_EXT(RUBRIEK, WAIT)
             Case "FACTUURPRIJZENTABEL" : FactuurPrijzenTabelWW(RUBRIEK, WAIT)
             Case "DOELVANHETONDERZOEK" : DoelVanHetOnderzoekTabelWW(RUBRIEK, WAIT)
             Case "DIGITALEINFORMATIEDRAGERS" : DigitaleInformatieDragersTabelWW(RUBRIEK, WAIT)
@@ -431,6 +432,9 @@ L2:
             Case "EERDERUITGEVOERDONDERZOEKSAMENVATTING" : PlaatsSimple(gsEerderUitgevoerdOnderzoekSamenvatting, RUBRIEK)
             Case "EERDERUITGEVOERDONDERZOEKBUREAU" : PlaatsSimple(gsEerderUitgeverDoor, RUBRIEK)
             Case "EERDERUITGEVOERDONDERZOEKRAPPORTNUMMER" : PlaatsSimple(gsEerderUitgeverRapportnummer, RUBRIEK)
+            Case "EERDERUITGEVOERDONDERZOEKDATUMRAPPORT" : PlaatsSimple(EerderOnderzoekVeld(7), RUBRIEK)
+            Case "EERDERUITGEVOERDONDERZOEKACTUALISATIE" : PlaatsSimple(EerderOnderzoekVeld(11), RUBRIEK)
+            Case "EERDERUITGEVOERDONDERZOEKINVENTARISATIETYPE" : PlaatsSimple(EerderOnderzoekVeld(13), RUBRIEK)
             Case "COMPLEXCODE" : PlaatsSimple(gsComplexcode, RUBRIEK)
             Case "TWEEDELEZER" : PlaatsSimple(gsTweedeLezer, RUBRIEK)
             Case "LAVSZAAKNUMMER" : PlaatsSimple(gsLAVSZaaknummer, RUBRIEK)
@@ -439,6 +443,7 @@ L2:
             Case "LOCATIETELEFOON" : PlaatsSimple(gsLocatieTelefoon, RUBRIEK)
             Case "LOCATIEEMAIL" : PlaatsSimple(gsLocatieEmail, RUBRIEK)
             Case "LOCATIETOEGANGSVOORWAARDEN" : PlaatsSimple(gsLocatieToegangsvoorwaarden, RUBRIEK)
+            Case "DATUMSTARTPROJECT" : PlaatsSimple(STARTDATE, RUBRIEK)
             Case "PLANNINGSTART" : PlaatsSimple(gsPlanningStart, RUBRIEK)
             Case "PLANNINGSTARTTIJD" : PlaatsSimple(gsPlanningStartTijd, RUBRIEK)
             Case "PLANNINGEIND" : PlaatsSimple(gsPlanningEindeVerwacht, RUBRIEK)
@@ -533,6 +538,10 @@ L2:
                     RUBRIEK(12), RUBRIEK(13), RUBRIEK(14), RUBRIEK, HSNUM, SCTNUM, SUBSCTNUM, WAIT)
             Case "RISICOBEOORDELINGTABEL" : RisicoBeoordelingTabelWW(RUBRIEK, WAIT)
             Case "UITSLUITINGENTABEL", "BEPERKINGENTABEL" : UitsluitingenEnBeperkingenTabelWW(RUBRIEK)
+            ' The same table of the suspected materials outside the scope, unless RUBRIEK(7) chooses.
+            Case "ASBESTVERDACHTEMATERIALENBUITENTOEPASSINGSGEBIEDTABEL"
+                If Trim(RUBRIEK(7)) = "" Then RUBRIEK(7) = "BUITENTOEPASSINGSGEBIED"
+                UitsluitingenEnBeperkingenTabelWW(RUBRIEK)
             Case "AANPAKVERVOLG" : VervolgAanpakWW(RUBRIEK)
             Case "DESKRESEARCHBRONNENTABEL1" : DeskresearchBronnenTabelWW_EXT(RUBRIEK, WAIT)
             Case "EERDERUITGEVOERDONDERZOEKRESULTATENTABEL" : EerderuitgevoerdonderzoekResultatenTabelWW(RUBRIEK)
@@ -573,6 +582,21 @@ L2:
         Next
         OUTSTR(If(N = 0 And Trim(RUBRIEK(2)) <> "", Trim(RUBRIEK(2)), CStr(N)), WAIT)
     End Sub
+
+    ''' <summary>
+    ''' A field of the earlier surveys chosen for the report (field 10 "1"), as the survey table
+    ''' shows it: 7 the date, 11 the actualisation ("Ja" for "1", else "Nee"), 13 the type of
+    ''' inventory. More surveys are joined with ", ".
+    ''' </summary>
+    Private Function EerderOnderzoekVeld(ByVal liVeld As Integer) As String
+        Dim loWaarden As New List(Of String)
+        For liOnderzoek As Integer = 1 To giNrEerderUitgevoerdOnderzoek
+            If GetField(gsEerderUitgevoerdOnderzoek(liOnderzoek), "10") <> "1" Then Continue For
+            Dim lsWaarde As String = GetField(gsEerderUitgevoerdOnderzoek(liOnderzoek), CStr(liVeld))
+            loWaarden.Add(If(liVeld = 11, If(lsWaarde = "1", "Ja", "Nee"), lsWaarde))
+        Next
+        Return Join(loWaarden.ToArray(), ", ")
+    End Function
 
     ''' <summary>
     ''' Writes an address block: the company, "t.a.v." (TRANSOUT2 389) with the contact, the address

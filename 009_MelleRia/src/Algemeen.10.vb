@@ -161,7 +161,7 @@ Partial Public Class Algemeen
             Try
                 Dim oDrawingImage As System.Drawing.Image
 
-                oDrawingImage = System.Drawing.Image.FromFile(lsFile)
+                oDrawingImage = System.Drawing.Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(lsFile)))
                 Dim ldDeler As Double = 1
                 Dim liWidth As Integer = CInt(oDrawingImage.Width)
                 Dim liHeight As Integer = CInt(oDrawingImage.Height)
@@ -189,7 +189,9 @@ Partial Public Class Algemeen
                 ' liThumbWidth the height. The result is saved as JPEG whatever the source
                 ' extension.
                 oBitmap = New System.Drawing.Bitmap(oDrawingImage, liThumbHeight, liThumbWidth)
-                oBitmap.Save(lsFotonaamThumb, System.Drawing.Imaging.ImageFormat.Jpeg)
+                Using ThumbStream As New System.IO.FileStream(lsFotonaamThumb, System.IO.FileMode.Create)
+                    oBitmap.Save(ThumbStream, System.Drawing.Imaging.ImageFormat.Jpeg)
+                End Using
                 oDrawingImage.Dispose()
                 oBitmap.Dispose()
                 oBitmap = Nothing

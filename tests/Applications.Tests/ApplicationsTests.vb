@@ -148,6 +148,24 @@ Public Class ApplicationsTests
     End Sub
 
     <Fact>
+    Public Sub ThumbOfAPhotoIsMadeInTheThumbFolderOfTheProject()
+        Dim app = NewApplications(NewFolder())
+        ' The program names its project folder with a backslash at the end.
+        Dim folder = NewFolder() & "P1"
+        Directory.CreateDirectory(folder)
+        Using photo As New Drawing.Bitmap(400, 300)
+            photo.Save(folder & "/photo.jpg", Drawing.Imaging.ImageFormat.Jpeg)
+        End Using
+        Dim project = folder & "\"
+        Dim thumb As String = ""
+        Assert.True(app.CreateThumbOfPicture(project & "photo.jpg", True, thumb, project))
+        Assert.Equal(project & "Thumb\photo_Thumb.jpg", thumb)
+        Using made = Drawing.Image.FromStream(New MemoryStream(File.ReadAllBytes(thumb)))
+            Assert.Equal(200, made.Width)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LicenceCheckRefusesWithoutAValidLicence()
         Dim folder = NewFolder()
         NewApplications(folder)

@@ -48,6 +48,51 @@ Public Class EditorDialogTests
     End Sub
 
     <Fact>
+    Public Sub SelectedPhotoIsCopiedIntoTheProjectAndShownWithTheAddress()
+        Dim dir As String = AsbestosFixture.NewConfigFolder()
+        Dim asbest = Instance(dir)
+        ' The program's project folder ends with a backslash.
+        Directory.CreateDirectory(dir & "P1")
+        asbest.DirProject = dir & "P1\"
+        asbest.ProjectNaam = "P1"
+        asbest.IniFileAsbest = New RALVORIA.General.iniFile(dir & "Asbest.ini")
+        Dim bron As String = dir & "gevel.png"
+        Using bmp As New Drawing.Bitmap(30, 20)
+            bmp.Save(bron, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Dim nr3 As Integer = 1, nr5 As Integer = 0, nr6 As Integer = 1, nr10 As Integer = 0
+        Dim r3() As String = {"", "3|1|Kerkstraat|12|||1234AB|Utrecht||uitleg|A1|1|U1|"}
+        Dim r5() As String = {""}, r6() As String = {"", "6|1|Hoofdcomplex|"}, r10() As String = {""}
+        Dim changed As Boolean
+        Dim duimnagels As Integer = -1
+        ' The file dialog: the photo's name is typed and Open clicked.
+        Dim kies As EventHandler = Sub(s, e)
+                                       Dim dialoog = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.Modal AndAlso Not TypeOf f Is ComplexAddresses)
+                                       If dialoog Is Nothing Then Exit Sub
+                                       Dim alle = dialoog.Controls.OfType(Of Control).SelectMany(Function(c) c.Controls.OfType(Of Control).Concat({c})).ToList
+                                       alle.OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = bron
+                                       alle.OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
+                                   End Sub
+        Dim h = OnDialog(Of ComplexAddresses)(Sub(f)
+                                                  AddHandler Application.Idle, kies
+                                                  CType(f.Controls.Find("btnSelectFotoComplexAddress", True)(0), Button).PerformClick()
+                                                  RemoveHandler Application.Idle, kies
+                                                  duimnagels = f.Controls.Find("flowpanelFotoComplexAddress", True)(0).Controls.Count
+                                              End Sub)
+        AddHandler Application.Idle, h
+        Try
+            asbest.EditComplexAddresses(nr3, r3, nr5, r5, nr6, r6, nr10, r10, 1, False, changed, "0", Nothing, -1)
+        Finally
+            RemoveHandler Application.Idle, h
+        End Try
+        Assert.Equal(1, duimnagels)
+        Assert.True(changed)
+        Assert.Equal(1, nr10)
+        Assert.Equal("10|ComplexAddress|P1_ComplAddr.png|||1||||U1|", r10(1))
+        Assert.True(File.Exists(dir & "P1/P1_ComplAddr.png"))
+    End Sub
+
+    <Fact>
     Public Sub ProjectDrawingIsAddedWithNameAndImage()
         Dim dir As String = AsbestosFixture.NewConfigFolder()
         Dim asbest = Instance(dir)

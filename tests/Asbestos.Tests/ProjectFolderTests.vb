@@ -72,6 +72,49 @@ Public Class ProjectFolderTests
     End Sub
 
     <Fact>
+    Public Sub DearchivedProjectComesBackFromTheArchiveAndIsUnmarked()
+        Dim dir As String = AsbestosFixture.NewConfigFolder()
+        Dim asbest = AsbestosFixture.NewInstance(dir)
+        asbest.RALVORIAAlgemeen = New MelleRia.Algemeen
+        Dim oud As String = Project(dir, "1")
+        Dim terug As String = dir & "werk" & Path.DirectorySeparatorChar & "P1" & Path.DirectorySeparatorChar
+        Dim res = asbest.ArchiveProject(terug, dir, dir, "P1", dir & "leeg.ini", False, "DEARCHIVE", oud)
+        Assert.Equal(R.ResultCode_General.OK, res.Code)
+        Assert.True(File.Exists(terug & "foto.jpg"))
+        Assert.False(Directory.Exists(oud))
+        ' The header says where the project lives now, where it came from, and that it is not archived.
+        Assert.Equal("78|" & terug & "|" & oud & "|0|", File.ReadAllLines(terug & "P1.asb")(1))
+        Assert.Equal("0", Archief(dir))
+    End Sub
+
+    <Fact>
+    Public Sub DeletedProjectKeepsItsFilesAsBackupsAndLeavesTheDatabases()
+        Dim dir As String = AsbestosFixture.NewConfigFolder()
+        Dim asbest = AsbestosFixture.NewInstance(dir)
+        Dim map As String = Project(dir, "1")
+        File.WriteAllText(map & "P1.apr", "apr")
+        File.AppendAllText(dir & "AsbestRapportageProjecten.mdb", vbLf & "INSERT INTO Rapportages (ProjectCode) VALUES ('P1');")
+        Dim archief As String = dir & "archief" & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(archief)
+        File.WriteAllText(archief & "P1.asb", "nieuw")
+        File.WriteAllText(archief & "P1.backasb_DEL", "ouder")
+        Dim res = asbest.ArchiveDeleteProject(map, dir, "P1", "", False, archief)
+        Assert.Equal(R.ResultCode_General.OK, res.Code)
+        Assert.Equal("apr", File.ReadAllText(map & "P1.backapr_DEL"))
+        Assert.True(File.Exists(map & "P1.backasb_DEL"))
+        Assert.False(File.Exists(map & "P1.asb"))
+        Assert.Equal("nieuw", File.ReadAllText(archief & "P1.backasb_DEL"))
+        For Each db In {"AsbestProjecten.mdb|Inventarisaties", "AsbestRapportageProjecten.mdb|Rapportages"}
+            Using con As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & dir & db.Split("|"c)(0))
+                con.Open()
+                Dim cmd = con.CreateCommand()
+                cmd.CommandText = "SELECT COUNT(*) FROM " & db.Split("|"c)(1)
+                Assert.Equal(0L, cmd.ExecuteScalar())
+            End Using
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ArchivingWithoutAConfiguredPlaceIsRefused()
         Dim dir As String = AsbestosFixture.NewConfigFolder()
         Dim asbest = AsbestosFixture.NewInstance(dir)

@@ -251,6 +251,42 @@ Public Class ReportTests
             "Naam ruimte|Bron|Monster|Type|Omschrijving|/Zolder|Golfplaten dak|M1|M||/", lsDoc)
     End Sub
 
+    ''' <summary>
+    ''' Values of the project file: its start date, the earlier survey chosen for the report and
+    ''' the final inspection of the removal, each written by its key.
+    ''' </summary>
+    <Fact>
+    Public Sub Script_ProjectFileKeys_WriteTheirValues()
+        Dim cfg = LoadProject()
+        ' The final inspection keys are known in a -RAX run.
+        starten.gbFlagRAXMode = True
+        VERTAAL.TRANSSCRPT()
+        starten.gbFlagRAXMode = False
+        Dim lsDoc = RunScript(cfg, "DATUMSTARTPROJECT|", "EERDERUITGEVOERDONDERZOEKDATUMRAPPORT|", "EERDERUITGEVOERDONDERZOEKACTUALISATIE|",
+            "EERDERUITGEVOERDONDERZOEKINVENTARISATIETYPE|", "SANERINGVRIJGEGEVENDOORDTA|", "SANERINGSLOOPMELDINGAANWEZIG|", "SANERINGNIETGEINSPECTEERDEDELEN|")
+        Assert.Equal("01-02-202412-03-2019JaType ANeeJaKruipruimte", lsDoc)
+    End Sub
+
+    ''' <summary>The earlier survey: the single survey as a table, and the surveys of the project file as a table.</summary>
+    <Fact>
+    Public Sub Script_EarlierSurveyTables_ShowTheSurvey()
+        Dim cfg = LoadProject()
+        Global5.gsEerderUitgeverDoor = "Bureau Zuid"
+        Dim lsDoc = RunScript(cfg, "EERDERUITGEVOERDONDERZOEK|", "EERDERUITGEVOERDONDERZOEKTABEL|")
+        Assert.StartsWith("Bedrijf:|Bureau Zuid|/SCA-code:||/", lsDoc)
+        Assert.Contains("/Titel|Opsteller|Ascert-code|Kenmerk|Datum|/Inventarisatie 2019|Asbestbureau Noord|SCA-123|R2019-04|", lsDoc)
+    End Sub
+
+    ''' <summary>The suspected materials outside the scope: only those rows of the exclusions and limitations.</summary>
+    <Fact>
+    Public Sub Script_SuspectedMaterialsOutsideScope_ListsOnlyThoseRows()
+        Dim cfg = LoadProject()
+        Global5.giNrUitslBepZBE = 2
+        Global5.gsUitslBepZBE = {"", "70|ALGEMEEN|0|Kelder|Niet bereikbaar|Leidingen|", "70|ALGEMEEN|3|Tuin|Buiten het bouwwerk|Bloembak|"}
+        Dim lsDoc = RunScript(cfg, "ASBESTVERDACHTEMATERIALENBUITENTOEPASSINGSGEBIEDTABEL|")
+        Assert.Equal("Type|Locatie|Materiaal|Waar te verwachten|Aanvullend onderzoek noodzakelijk|/Buiten toepassingsgebied|Tuin|Bloembak|Buiten het bouwwerk|Nee|/", lsDoc)
+    End Sub
+
     <Fact>
     Public Sub Text_Markers_BecomeWordCommands()
         Dim lsDoc = Path.Combine(NewDir(), "T.docx")
