@@ -77,7 +77,7 @@ Partial Module Database
             gsRecenteSaneringText = LeesTekst()
             CONCLOC(1) = LeesTekst()
             STDCONC(1) = LeesRegel()
-            lsCheckStr = LeesRegel()
+            lsCheckStr = Trim(LeesRegel())
             gsSituatieschetsMode = Val(Left(lsCheckStr, 1))
             giInspectie = Val(Mid(lsCheckStr, 2))
             LeesRegel()
@@ -841,19 +841,15 @@ Partial Module Database
                 Next
             End If
             lsTemp = LeesRegel()
-            For liCounter = 1 To giNrInvestigationPlans
+            For liCounter = 0 To giNrInvestigationPlans
                 If gsInvestigationPlan(liCounter).UniqueID = lsTemp Then giInvestigationPlanSelected = liCounter
             Next
             lsTemp = ""
-            If gsInvestigationPlan IsNot Nothing AndAlso giInvestigationPlanSelected <= UBound(gsInvestigationPlan) Then lsTemp = gsInvestigationPlan(giInvestigationPlanSelected).Pre2017
+            If gsInvestigationPlan IsNot Nothing AndAlso giInvestigationPlanSelected >= 0 AndAlso giInvestigationPlanSelected <= UBound(gsInvestigationPlan) Then lsTemp = gsInvestigationPlan(giInvestigationPlanSelected).Pre2017
             If lsTemp = "1" Then
                 LeesRegel()
             Else
-                If gbComplex = True Then
-                    LeesRegel()
-                Else
-                    LeesRegel()
-                End If
+                gbComplex = (LeesRegel() = "1")
             End If
             gsLocationNumber = LeesRegel()
             gsLocationNumberLetter = LeesRegel()

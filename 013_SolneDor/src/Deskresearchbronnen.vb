@@ -47,6 +47,9 @@ Public Class Deskresearchbronnen
     Friend WithEvents lblGevalideerd As System.Windows.Forms.Label
     Friend WithEvents pnlGevalideerd As System.Windows.Forms.Panel
     Friend WithEvents lstTypeShadow As System.Windows.Forms.ListBox
+    Friend WithEvents btnOpslaan As System.Windows.Forms.Button
+    Private liRecord As Integer = -1
+    Private lbChanged As Boolean = False
     Public StartupScreenIndex As Integer = -1
 
     Public Sub New()
@@ -96,6 +99,7 @@ Public Class Deskresearchbronnen
         Me.lblGevalideerd = New System.Windows.Forms.Label With {.Name = "lblGevalideerd"}
         Me.pnlGevalideerd = New System.Windows.Forms.Panel With {.Name = "pnlGevalideerd"}
         Me.lstTypeShadow = New System.Windows.Forms.ListBox With {.Name = "lstTypeShadow", .Visible = False}
+        Me.btnOpslaan = New System.Windows.Forms.Button With {.Name = "btnOpslaan", .Text = "Opslaan"}
         Me.treeOverzicht.SetBounds(12, 12, 536, 150)
         Me.cmbType.SetBounds(12, 170, 536, 24)
         Me.txtTitel.SetBounds(12, 198, 536, 24)
@@ -162,11 +166,70 @@ Public Class Deskresearchbronnen
         Me.lblGevalideerd.Text = "lblGevalideerd"
         Me.pnlGevalideerd.SetBounds(12, 1262, 536, 24)
         Me.lstTypeShadow.SetBounds(12, 1290, 536, 80)
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.treeOverzicht, Me.cmbType, Me.txtTitel, Me.lblDocument, Me.txtDocument, Me.btnSelectDocument, Me.btnOpenDocument, Me.btnTakePicture, Me.btnEditRALVORIAMarker, Me.lblHerkomstDocument, Me.txtHerkomstDocument, Me.lblNaamGeinterviewde, Me.txtNaamGeinterviewde, Me.lblFunctie, Me.txtFunctie, Me.lblTelefoonnummer, Me.txtTelefoonnummer, Me.lblLocatieOpname, Me.txtLocatieOpname, Me.lblJaar, Me.txtJaar, Me.lblConclusie, Me.txtConclusie, Me.lblbgverbouwingsjaar, Me.txtbgVerbouwingsJaar, Me.lblbgMogelijkeAsbest, Me.txtbgMogelijkeAsbest, Me.lblbgPlannen, Me.txtbgPlannen, Me.lblbgEerdereInventarisatie, Me.txtbgEerdereInventarisatie, Me.btnStandaardTekstenEerdereInventarisatie, Me.lblbgEerdereSanering, Me.txtbgEerdereSanering, Me.btnStandaardTekstenEerdereSanering, Me.lblbgGeenInfo, Me.chkbbgGeenInfo, Me.lblInRapportage, Me.chkOpnemenRapport, Me.lblGevalideerd, Me.pnlGevalideerd, Me.lstTypeShadow})
+        Me.btnOpslaan.SetBounds(12, 1290, 120, 30)
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.treeOverzicht, Me.cmbType, Me.txtTitel, Me.lblDocument, Me.txtDocument, Me.btnSelectDocument, Me.btnOpenDocument, Me.btnTakePicture, Me.btnEditRALVORIAMarker, Me.lblHerkomstDocument, Me.txtHerkomstDocument, Me.lblNaamGeinterviewde, Me.txtNaamGeinterviewde, Me.lblFunctie, Me.txtFunctie, Me.lblTelefoonnummer, Me.txtTelefoonnummer, Me.lblLocatieOpname, Me.txtLocatieOpname, Me.lblJaar, Me.txtJaar, Me.lblConclusie, Me.txtConclusie, Me.lblbgverbouwingsjaar, Me.txtbgVerbouwingsJaar, Me.lblbgMogelijkeAsbest, Me.txtbgMogelijkeAsbest, Me.lblbgPlannen, Me.txtbgPlannen, Me.lblbgEerdereInventarisatie, Me.txtbgEerdereInventarisatie, Me.btnStandaardTekstenEerdereInventarisatie, Me.lblbgEerdereSanering, Me.txtbgEerdereSanering, Me.btnStandaardTekstenEerdereSanering, Me.lblbgGeenInfo, Me.chkbbgGeenInfo, Me.lblInRapportage, Me.chkOpnemenRapport, Me.lblGevalideerd, Me.pnlGevalideerd, Me.lstTypeShadow, Me.btnOpslaan})
         Me.ClientSize = New System.Drawing.Size(560, 900)
         Me.AutoScroll = True
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Name = "Deskresearchbronnen"
+    End Sub
+
+    ''' <summary>
+    ''' Shows the "11|" record of the chosen node: 2 title, 4 type, 5 document, 6 in the report,
+    ''' 7 conclusion, 8 type code, 11 place, 12 function, 13 phone, 14 origin, 16 name, 18 year.
+    ''' </summary>
+    Private Sub treeOverzicht_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles treeOverzicht.AfterSelect
+        liRecord = If(e.Node.Name.StartsWith("N1I"), CInt(e.Node.Name.Substring(3)), -1)
+        Dim lsRecord As String = If(liRecord > 0, gsDeskresearchRecords(liRecord), "11|")
+        txtTitel.Text = GetField(lsRecord, 2)
+        cmbType.SelectedIndex = cmbType.Items.IndexOf(GetField(lsRecord, 4))
+        txtDocument.Text = GetField(lsRecord, 5)
+        chkOpnemenRapport.Checked = GetField(lsRecord, 6) <> "0"
+        txtConclusie.Text = GetField(lsRecord, 7).Replace("##", vbCrLf)
+        txtLocatieOpname.Text = GetField(lsRecord, 11)
+        txtFunctie.Text = GetField(lsRecord, 12)
+        txtTelefoonnummer.Text = GetField(lsRecord, 13)
+        txtHerkomstDocument.Text = GetField(lsRecord, 14)
+        txtNaamGeinterviewde.Text = GetField(lsRecord, 16)
+        txtJaar.Text = GetField(lsRecord, 18)
+    End Sub
+
+    ''' <summary>
+    ''' Writes the fields back into the chosen record, or into a new one when the root is chosen;
+    ''' fields this form does not show keep their value.
+    ''' </summary>
+    Private Sub btnOpslaan_Click(sender As Object, e As EventArgs) Handles btnOpslaan.Click
+        If txtTitel.Text.Trim = "" Or cmbType.SelectedIndex < 0 Then Exit Sub
+        If liRecord < 1 Then
+            giNrDeskresearchRecords += 1
+            ReDim Preserve gsDeskresearchRecords(giNrDeskresearchRecords)
+            liRecord = giNrDeskresearchRecords
+            gsDeskresearchRecords(liRecord) = "11||" & Now.ToString & "|"
+            treeOverzicht.Nodes("N0").Nodes.Add("N1I" & liRecord.ToString, txtTitel.Text)
+        End If
+        Dim lsRecord As String = gsDeskresearchRecords(liRecord)
+        SetField(lsRecord, 2, txtTitel.Text)
+        SetField(lsRecord, 4, cmbType.Text)
+        SetField(lsRecord, 5, txtDocument.Text)
+        SetField(lsRecord, 6, If(chkOpnemenRapport.Checked, "1", "0"))
+        SetField(lsRecord, 7, txtConclusie.Text.Replace(vbCrLf, "##"))
+        SetField(lsRecord, 8, lstTypeShadow.Items(cmbType.SelectedIndex).ToString)
+        SetField(lsRecord, 9, Now.ToString)
+        SetField(lsRecord, 11, txtLocatieOpname.Text)
+        SetField(lsRecord, 12, txtFunctie.Text)
+        SetField(lsRecord, 13, txtTelefoonnummer.Text)
+        SetField(lsRecord, 14, txtHerkomstDocument.Text)
+        SetField(lsRecord, 16, txtNaamGeinterviewde.Text)
+        SetField(lsRecord, 18, txtJaar.Text)
+        gsDeskresearchRecords(liRecord) = lsRecord
+        treeOverzicht.Nodes("N0").Nodes("N1I" & liRecord.ToString).Text = txtTitel.Text
+        lbChanged = True
+    End Sub
+
+    Private Sub Deskresearchbronnen_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        If Not lbChanged Then Exit Sub
+        frmInspectie.FillBronnenDeskresearch()
+        frmInspectie.SetControlsProjectChange(True, 0)
     End Sub
 
 End Class

@@ -82,16 +82,16 @@ Public Class FormulierVraag
         Me.lblVraag.Text = "lblVraag"
         Me.lblVraagTekst.SetBounds(12, 40, 536, 24)
         Me.lblVraagTekst.Text = "lblVraagTekst"
-        Me.lblAanwezigJaNee.SetBounds(12, 68, 536, 24)
+        Me.lblAanwezigJaNee.SetBounds(12, 68, 180, 24)
         Me.lblAanwezigJaNee.Text = "lblAanwezigJaNee"
-        Me.pnlAanwezigJaNee.SetBounds(12, 96, 536, 24)
-        Me.optAanwezigJa.SetBounds(12, 124, 536, 24)
+        Me.pnlAanwezigJaNee.SetBounds(200, 96, 336, 24)
+        Me.optAanwezigJa.SetBounds(0, 0, 100, 24)
         Me.optAanwezigJa.Text = "optAanwezigJa"
-        Me.optAanwezigNee.SetBounds(12, 152, 536, 24)
+        Me.optAanwezigNee.SetBounds(110, 0, 100, 24)
         Me.optAanwezigNee.Text = "optAanwezigNee"
-        Me.optAanwezigNVT.SetBounds(12, 180, 536, 24)
+        Me.optAanwezigNVT.SetBounds(220, 0, 100, 24)
         Me.optAanwezigNVT.Text = "optAanwezigNVT"
-        Me.pnlBronInspecteerbaar.SetBounds(12, 208, 536, 24)
+        Me.pnlBronInspecteerbaar.SetBounds(200, 208, 336, 24)
         Me.lblAntwoord.SetBounds(12, 236, 536, 24)
         Me.lblAntwoord.Text = "lblAntwoord"
         Me.lstAntwoorden.SetBounds(12, 264, 536, 80)
@@ -100,11 +100,11 @@ Public Class FormulierVraag
         Me.lblKomtVoorIn.Text = "lblKomtVoorIn"
         Me.lstKomtVoorIn.SetBounds(12, 408, 536, 80)
         Me.txtKomtVoorIn.SetBounds(12, 496, 536, 24)
-        Me.lblAanvullendOnderzoek.SetBounds(12, 524, 536, 24)
+        Me.lblAanvullendOnderzoek.SetBounds(12, 524, 180, 24)
         Me.lblAanvullendOnderzoek.Text = "lblAanvullendOnderzoek"
-        Me.optAanvullendOnderzoekJa.SetBounds(12, 552, 536, 24)
+        Me.optAanvullendOnderzoekJa.SetBounds(0, 0, 100, 24)
         Me.optAanvullendOnderzoekJa.Text = "optAanvullendOnderzoekJa"
-        Me.optAanvullendOnderzoekNee.SetBounds(12, 580, 536, 24)
+        Me.optAanvullendOnderzoekNee.SetBounds(110, 0, 100, 24)
         Me.optAanvullendOnderzoekNee.Text = "optAanvullendOnderzoekNee"
         Me.lblToelichting.SetBounds(12, 608, 536, 24)
         Me.lblToelichting.Text = "lblToelichting"
@@ -136,7 +136,10 @@ Public Class FormulierVraag
         Me.btnOK.Text = "btnOK"
         Me.btnQuit.SetBounds(12, 1028, 536, 24)
         Me.btnQuit.Text = "btnQuit"
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblVraag, Me.lblVraagTekst, Me.lblAanwezigJaNee, Me.pnlAanwezigJaNee, Me.optAanwezigJa, Me.optAanwezigNee, Me.optAanwezigNVT, Me.pnlBronInspecteerbaar, Me.lblAntwoord, Me.lstAntwoorden, Me.txtAntwoord, Me.lblKomtVoorIn, Me.lstKomtVoorIn, Me.txtKomtVoorIn, Me.lblAanvullendOnderzoek, Me.optAanvullendOnderzoekJa, Me.optAanvullendOnderzoekNee, Me.lblToelichting, Me.txtToelichting, Me.lblToelichtingInformatie, Me.lblToelichtingExtensieStandaardteksten, Me.btnInformatieTonenToelichting, Me.btnStandaardTekstenToelichting, Me.lblOpmerking, Me.txtOpmerking, Me.lblOpmerkingInformatie, Me.lblOpmerkingExtensieStandaardteksten, Me.btnInformatieTonenOpmerking, Me.btnStandaardTekstenOpmerking, Me.btnPrev, Me.btnNext, Me.btnOK, Me.btnQuit})
+        ' each pair of options is a group of its own, in the panel the caller shows or hides
+        Me.pnlAanwezigJaNee.Controls.AddRange(New System.Windows.Forms.Control() {Me.optAanwezigJa, Me.optAanwezigNee, Me.optAanwezigNVT})
+        Me.pnlBronInspecteerbaar.Controls.AddRange(New System.Windows.Forms.Control() {Me.optAanvullendOnderzoekJa, Me.optAanvullendOnderzoekNee})
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblVraag, Me.lblVraagTekst, Me.lblAanwezigJaNee, Me.pnlAanwezigJaNee, Me.pnlBronInspecteerbaar, Me.lblAntwoord, Me.lstAntwoorden, Me.txtAntwoord, Me.lblKomtVoorIn, Me.lstKomtVoorIn, Me.txtKomtVoorIn, Me.lblAanvullendOnderzoek, Me.lblToelichting, Me.txtToelichting, Me.lblToelichtingInformatie, Me.lblToelichtingExtensieStandaardteksten, Me.btnInformatieTonenToelichting, Me.btnStandaardTekstenToelichting, Me.lblOpmerking, Me.txtOpmerking, Me.lblOpmerkingInformatie, Me.lblOpmerkingExtensieStandaardteksten, Me.btnInformatieTonenOpmerking, Me.btnStandaardTekstenOpmerking, Me.btnPrev, Me.btnNext, Me.btnOK, Me.btnQuit})
         Me.ClientSize = New System.Drawing.Size(560, 900)
         Me.AutoScroll = True
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent

@@ -172,7 +172,8 @@ COMMFOUT:
             End If
             ' The search recurses into every subfolder. A missing or unreadable folder makes
             ' GetFiles throw, and nothing in this method catches it.
-            lFilesFound.AddRange(Directory.GetFiles(lPath, "*.apr", System.IO.SearchOption.AllDirectories))
+            ' The code below splits the found paths at "\", also where the system gives "/".
+            lFilesFound.AddRange(Directory.GetFiles(lPath, "*.apr", System.IO.SearchOption.AllDirectories).Select(Function(lsGevonden) lsGevonden.Replace("/", "\")))
         Next
         ReDim lDBprojectFound(0)
         If gbMakeDataDump Then ToDump("mnFileOverzichtControleren_Click call BepaalAantalProjectenDatabase")

@@ -186,8 +186,15 @@ Namespace Global.RALVORIA.AsbestProjectenDB
                 Dim loRijen() As DataRow = loOpgeslagen.Select("Naam='" & lsNaam.Replace("'", "''") & "'")
                 Dim ldGewijzigd As Date = File.GetLastWriteTime(lsBestand)
                 If loRijen.Length = 0 OrElse CDate(loRijen(0)("Gewijzigd")) < ldGewijzigd.AddSeconds(-1) Then
+                    Dim laInhoud() As Byte
+                    Try
+                        laInhoud = File.ReadAllBytes(lsBestand)
+                    Catch ex As IOException
+                        ' Held by the program's own lock (LockAprFile, the open project file): stored by a later sync.
+                        Continue For
+                    End Try
                     Uitvoeren("DELETE FROM ProjectBestanden WHERE ProjectCode=@p0 AND Naam=@p1", ProjectCode, lsNaam)
-                    Uitvoeren("INSERT INTO ProjectBestanden (ProjectCode, Naam, Gewijzigd, Inhoud) VALUES (@p0, @p1, @p2, @p3)", ProjectCode, lsNaam, ldGewijzigd, File.ReadAllBytes(lsBestand))
+                    Uitvoeren("INSERT INTO ProjectBestanden (ProjectCode, Naam, Gewijzigd, Inhoud) VALUES (@p0, @p1, @p2, @p3)", ProjectCode, lsNaam, ldGewijzigd, laInhoud)
                 End If
             Next
             For Each loRij As DataRow In loOpgeslagen.Rows

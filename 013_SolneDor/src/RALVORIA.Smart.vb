@@ -140,15 +140,15 @@ Namespace Global.RALVORIA.Smart
         End Function
 
         ''' <summary>
-        ''' Fetches the rule set and the SMART configuration files into the central configuration
-        ''' folder.
+        ''' Fetches the SMART configuration files (the enumerations and the product specifications)
+        ''' into the central configuration folder.
         ''' </summary>
         Public Function GetNewRegelsetAndConfigFilesSmart(ByVal Modus As String) As RisicoklasseSmart_ErrorStructure
             Dim loResult As New RisicoklasseSmart_ErrorStructure With {.Message = ""}
             Try
                 Using loClient As New WebClient
                     loClient.Headers("ApiKey") = SmartApiKey
-                    For Each lsBestand As String In {"SMART_ProductSpecificatie.dat", "SMART_Regelset.xml"}
+                    For Each lsBestand As String In {"SMART_Analysenamen.dat", "SMART_AnalyseresultatenKleef.dat", "SMART_AnalyseresultatenMateriaal.dat", "SMART_BevestigingsMethode.dat", "SMART_Handelingen.dat", "SMART_ProductSpecificatie.dat", "SMART_Verweerdheid.dat", "SMART_Beschadiging.dat", "SMART_Eenheid.dat", "SMART_Productspecifications.xml"}
                         loClient.DownloadFile(msUrl & lsBestand, msDirConfigCentral & lsBestand)
                     Next
                 End Using
@@ -161,7 +161,9 @@ Namespace Global.RALVORIA.Smart
 
         ''' <summary>
         ''' Asks the SMART web service the risk class of the sources in ProjectData; the answer,
-        ''' the same structure with each source's Smart(0) filled, replaces ProjectData.
+        ''' the same structure with each source's Smart(0) filled, replaces ProjectData. When
+        ''' PicturePath names a .pdf file, the service's report of the SMART codes of Records45
+        ''' (field 4, from 1 to Nr45Records) is written there instead.
         ''' </summary>
         Public Function GetRisicoklasseSmart(ByRef ProjectData As SmartProjectData, ByRef Voortgang As RALVORIA.General.Voortgang, ByRef Nr45Records As Integer, ByRef Records45() As String, ByRef PicturePath As String) As RisicoklasseSmart_ErrorStructure
             Dim loResult As New RisicoklasseSmart_ErrorStructure With {.Message = ""}
@@ -169,6 +171,14 @@ Namespace Global.RALVORIA.Smart
                 Using loClient As New WebClient
                     loClient.Headers("ApiKey") = SmartApiKey
                     loClient.Headers(HttpRequestHeader.ContentType) = "application/json"
+                    If PicturePath.ToLower.EndsWith(".pdf") Then
+                        Dim lsCodes As New List(Of String)
+                        For liRecord As Integer = 1 To Nr45Records
+                            lsCodes.Add(Records45(liRecord).Split("|"c)(3))
+                        Next
+                        File.WriteAllBytes(PicturePath, loClient.UploadData(msUrl & "rapport", System.Text.Encoding.UTF8.GetBytes(Newtonsoft.Json.JsonConvert.SerializeObject(lsCodes))))
+                        Return loResult
+                    End If
                     Dim lsAntwoord As String = loClient.UploadString(msUrl & "risicoklasse", Newtonsoft.Json.JsonConvert.SerializeObject(ProjectData))
                     ToLogSmart(lsAntwoord)
                     ProjectData = Newtonsoft.Json.JsonConvert.DeserializeObject(Of SmartProjectData)(lsAntwoord)

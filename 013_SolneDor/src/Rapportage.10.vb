@@ -561,7 +561,7 @@ Partial Public Class Rapportage
             Exit Sub
         End If
 
-        Dim sNodename As String = treeProject.SelectedNode.Name
+        Dim sNodename As String = treeProject.SelectedNode?.Name
         If gbNieuwProject Then gsVragenOpslaan = "1"
         If gsVragenOpslaan <> "2" Then If gbAnalyseresultatenIngelezen = True Then gsVragenOpslaan = "1"
         If gsVragenOpslaan <> "2" Then

@@ -227,7 +227,7 @@ Partial Class Rapportage
                             strSMTPPassword = clearTekst
                         End If
 
-                        strReturn = SendMail(Subj, Body, strEmailAdrTo, strEmailAdrTo, "", strSMTP, iSMTPPort, strReplyEmail, strAbsenderNaam, strReplyEmail, "", bSMTPUseSSL, bSMTPUseAuthentication, strSMTPAccount, strSMTPPassword)
+                        strReturn = SendMail(Subj, Body, strEmailAdrTo, strEmailAdrTo, "", strSMTP, Val(iSMTPPort), strReplyEmail, strAbsenderNaam, strReplyEmail, "", bSMTPUseSSL, bSMTPUseAuthentication, strSMTPAccount, strSMTPPassword)
                         ToDump("Metering CLOUD mail versturen uit=" & strReturn)
                         ' Any return other than "0" means the mail was not sent. The message is
                         ' then appended to a log file in the program folder, and errors while

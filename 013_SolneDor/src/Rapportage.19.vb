@@ -537,6 +537,19 @@ Partial Public Class Rapportage
 
     End Sub
 
+    ''' <summary>
+    ''' Reads every result file in the project folder again, as deleting one does.
+    ''' </summary>
+    Private Sub btnAnalyseresultatenAllesopnieuwinlezen_Click(sender As Object, e As EventArgs) Handles btnAnalyseresultatenAllesopnieuwinlezen.Click
+        If New IxdeRa.AnalyseResultaten().LeesAnalyseresultatenAll(gsSoftwareNaam, gsDirProjectAktueel, gsProjnaam, gsDirConfigCentraal, gsDirConfig, giNrAnalyseProjecten, gsAnalyseProjecten,
+                                                                  giNrAnalyseMonsters, gsAnalyseMonsters, giNrAnalyseResultaten, gsAnalyseResultaten) <> "OK" Then Exit Sub
+        ControleerMonstercodesAanAnalyseresultaten()
+        FillAnalyseresultatenOverzicht()
+        FillResultatenBestandenAnalyses()
+        SetControlsProjectChange(True, 0)
+        gbAnalyseresultatenIngelezen = True
+    End Sub
+
 #End Region 'Analysecertificaten
 
 End Class

@@ -35,7 +35,8 @@ Partial Public Class Rapportage
             For Each s In e.Data.GetData(DataFormats.FileDrop)
                 i = i + 1
                 ReDim Preserve bestand(i)
-                bestand(i) = s
+                ' Under Mono a dropped path has "/" separators; the code below splits on "\".
+                bestand(i) = s.Replace("/", "\")
             Next
             ' Processing below runs only when this flag is True and at least one file was
             ' collected; the other sources decide the flag themselves.

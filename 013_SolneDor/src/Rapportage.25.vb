@@ -12,6 +12,7 @@ Imports RALVORIA.APEX
 
 
 Imports System.IO
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("SolneDor.Services.Tests")>
 
 Partial Public Class Rapportage
 
@@ -34,6 +35,33 @@ Partial Public Class Rapportage
 
     Private Sub mnExportAPEX_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnExportAPEX.Click
 
+    End Sub
+
+    ''' <summary>
+    ''' Makes the QR code sticker of the project's GUID (settings QRCode1… in ConfigAlgemeen.ini),
+    ''' saved as &lt;project&gt;_QR.jpg in the project folder, and prints it with the location's address.
+    ''' </summary>
+    Private Sub btnGUIDPrintQRSticker_Click(sender As Object, e As EventArgs) Handles btnGUIDPrintQRSticker.Click
+        If lblGUID.Text.Trim = "" Then
+            MsgBox(TEKST(4158), MsgBoxStyle.Information, gsSoftwareNaam)
+            Exit Sub
+        End If
+        If txtLocatieStreet.Text.Trim = "" OrElse txtLocatiePlaats.Text.Trim = "" Then
+            MsgBox(TEKST(4150), MsgBoxStyle.Information, gsSoftwareNaam)
+            Exit Sub
+        End If
+        Dim lsIni As String = gsDirConfigCentraal & "ConfigAlgemeen.ini"
+        ' The image library writes the path as given, so it gets this system's separator.
+        Dim lsSticker As String = (gsDirProjectAktueel & gsProjnaam & "_QR.jpg").Replace("\", IO.Path.DirectorySeparatorChar)
+        Dim lrMaak = gsGCSQRDownload.CreateQRSticker(lblGUID.Text.Trim, lsIni, lsSticker, txtOpdrachtgeverNaam.Text)
+        If lrMaak = RALVORIA.Applications.RALVORIA_QRDownload_Functions.CreateQRSticket_Type.NOURL Then
+            MsgBox(TEKST(4147), MsgBoxStyle.Information, gsSoftwareNaam)
+        ElseIf lrMaak <> RALVORIA.Applications.RALVORIA_QRDownload_Functions.CreateQRSticket_Type.OK Then
+            MsgBox(TEKST(4148) & " " & lrMaak.ToString, MsgBoxStyle.Information, gsSoftwareNaam)
+        Else
+            Dim lrPrint = gsGCSQRDownload.PrintQRCodeSticker(lsIni, lsSticker, (txtLocatieStreet.Text & " " & txtNumber.Text & txtNumberLetter.Text & txtNumberAddition.Text).Trim & vbCrLf & (txtLocatiePostcode.Text & " " & txtLocatiePlaats.Text).Trim)
+            If lrPrint <> RALVORIA.Applications.RALVORIA_QRDownload_Functions.PrintQRCodeSticker_Type.OK Then MsgBox(TEKST(4149) & " " & lrPrint.ToString, MsgBoxStyle.Information, gsSoftwareNaam)
+        End If
     End Sub
 
 #End Region

@@ -103,7 +103,13 @@ Partial Public Class Rapportage
         SaveProjectgegevens()
         Dim loVoortgang As New RALVORIA.General.Voortgang()
         Dim lsResultaat As String = LAVS.LAVSBijwerkenInventarisatieZaak("LAVSBijwerkenInventarisatieZaak", txtLAVSZaaknummerProject.Text.ToUpper.Trim, lsToelichting, True, loVoortgang, gbComplex, New BRABEVIO.BRABEVIO_Export.StructureComplexPart)
-        loVoortgang.Close()
+        If lsResultaat = "OK" Then
+            ' Then the report, sketches, maps and photos go with the case as attachments.
+            Dim liRapport As Integer = 0
+            lsResultaat = LAVS.LAVSToevoegenBijlage("LAVSToevoegenBijlage", txtLAVSZaaknummerProject.Text.ToUpper.Trim, loVoortgang, gbComplex, New BRABEVIO.BRABEVIO_Export.StructureComplexPart, liRapport, 0, {})
+        End If
+        ' A refused or failed setup has closed the progress form already and handed back Nothing.
+        loVoortgang?.Close()
         If lsResultaat <> "OK" AndAlso lsResultaat <> "" Then MsgBox(lsResultaat, MsgBoxStyle.Information, gsSoftwareNaam)
     End Sub
 
@@ -233,7 +239,10 @@ Partial Public Class Rapportage
     ''' </summary>
     Private Sub btnRisicoKlasseSmartGetPDFSub(ByRef ProjectData As RALVORIA.Smart.RALVORIA_Smart_Functions.SmartProjectData, ByRef loVoortgang As RALVORIA.General.Voortgang, ByVal lsLogFile As String, ByVal lsMode As String)
         Dim lsPDF As String = gsDirProjectAktueel & "SMART_" & gsProjnaam & ".pdf"
-        Dim loResult = gsRALVORIASmartKoppeling.GetRisicoklasseSmart(ProjectData, loVoortgang, giNr45Records, gs45Records, lsPDF)
+        ' One source asks for the report of its own 45-records (field 2 is the source index), all for every one.
+        Dim ls45Records() As String = If(gs45Records, {}).Take(giNr45Records + 1).Where(Function(r, i) i = 0 OrElse lsMode = "PDFOPVRAGENALL" OrElse gsRALVORIAGeneral.GetField(r, 2) = lblBronIndexAlgemeen.Text).ToArray
+        Dim loResult = gsRALVORIASmartKoppeling.GetRisicoklasseSmart(ProjectData, loVoortgang, ls45Records.Length - 1, ls45Records, lsPDF)
+        loVoortgang?.Close()
         If loResult.Code <> 0 Then
             MsgBox(loResult.Message, MsgBoxStyle.Information, gsSoftwareNaam)
         ElseIf File.Exists(lsPDF) AndAlso Not lstSMARTBijlagePDFs.Items.Contains(lsPDF) Then

@@ -174,4 +174,90 @@ Partial Public Class Rapportage
         mnOpdrachtenEnResultatenResetNietMeerLezen.Enabled = lstAnalyseopdrachten.SelectedItems.Count > 0
         mnOpdrachtenEnResultatenVerwijderOpdracht.Enabled = lstAnalyseopdrachten.SelectedItems.Count > 0
     End Sub
+
+    Private Sub btnAddFactuurnummer_Click(sender As Object, e As EventArgs) Handles btnAddFactuurnummer.Click
+        Dim lsNummer As String = GetNextFactuurnummer()
+        If lsNummer <> "" Then txtFactuurNummer.Text = lsNummer
+    End Sub
+
+    ''' <summary>
+    ''' The project's general exclusions and limitations are edited in their own screen: its tree
+    ''' holds N0 with a node N1I&lt;record&gt; per item; it refreshes this list when it closes.
+    ''' </summary>
+    Private Sub btnBeperkingenSepEdit_Click(sender As Object, e As EventArgs) Handles btnBeperkingenSepEdit.Click
+        Using loScherm As New UitsluitingBeperkingAlgemeen
+            SetControlsUitsluitingenBeperkingen(loScherm)
+            Dim loHoofd As TreeNode = loScherm.treeOverzicht.Nodes.Add("N0", TEKST(2219))
+            For liItem As Integer = 0 To lstBeperkingenSep.Items.Count - 1
+                loHoofd.Nodes.Add("N1I" & lstBeperkingenSepShadow.Items(liItem).ToString, lstBeperkingenSep.Items(liItem).ToString)
+            Next
+            loHoofd.Expand()
+            If lstBeperkingenSep.SelectedIndex > -1 Then loScherm.treeOverzicht.SelectedNode = loHoofd.Nodes(lstBeperkingenSep.SelectedIndex)
+            loScherm.ShowDialog()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The drawing selected in the plan or cadastral list opens in the drawing editor, which keeps
+    ''' its marked-up version beside it (.jht).
+    ''' </summary>
+    Private Sub TekeningBewerken_Click(sender As Object, e As EventArgs) Handles btnTekeningenProjectOpenJHT.Click, btnTekeningenProjectGraphicsMarker.Click, btnKadasterkaartPDFShowJHT.Click, btnKadasterkaartPDFShowGraphicsMarker.Click
+        Dim lbKadaster As Boolean = CType(sender, Control).Name.StartsWith("btnKadaster")
+        Dim liIndex As Integer = If(lbKadaster, lstKadasterkaartPDFs, lstSituatieschetsPDFs).SelectedIndex
+        If liIndex < 0 Then Exit Sub
+        Dim loMarker As New RALVORIAGraphicsMarker.RALVORIA_Marker_functions With {.Activation = "<GRAPHICS_MARKER_ACTIVATION_CODE>", .DirConfigCentraal = gsDirConfigCentraal, .FilePath = gsDirProjectAktueel, .DatadumpFile = "", .Projectcode = gsProjnaam,
+            .Filename = If(lbKadaster, lstKadasterkaartPDFsShadow, lstSituatieschetsPDFsShadow).Items(liIndex).ToString, .Bronnaam = "", .Bronnummer = "", .Ruimtenaam = "", .Monstercode = "", .StartupScreenIndex = gsRALVORIAGeneral.StartUpPositionFormGetIndex(Me)}
+        loMarker.EditGraphic()
+        If loMarker.GetResult.Result <> "" AndAlso loMarker.GetResult.Result <> "OK" Then MsgBox(loMarker.GetResult.Result & " " & loMarker.GetResult.ErrorInfo, MsgBoxStyle.Information, gsSoftwareNaam)
+    End Sub
+
+    ''' <summary>
+    ''' The laboratory orders (17-records: 2 date, 3 status, 4 order ID, 8 file, 9 folder, 13 "1"
+    ''' when its results are no longer read). The list shows the records first, in their order.
+    ''' </summary>
+    Private Function GeselecteerdeOpdracht() As Integer
+        If lstAnalyseopdrachten.SelectedIndices.Count = 0 Then Return 0
+        Dim liRecord As Integer = lstAnalyseopdrachten.SelectedIndices(0) + 1
+        Return If(liRecord <= giNr17Records, liRecord, 0)
+    End Function
+
+    Private Sub mnOpdrachtenEnResultatenVoegHandmatigIDToe_Click(sender As Object, e As EventArgs) Handles mnOpdrachtenEnResultatenVoegHandmatigIDToe.Click
+        Dim lsID As String = Interaction.InputBox(mnOpdrachtenEnResultatenVoegHandmatigIDToe.Text, gsSoftwareNaam).Trim.Replace("|", "")
+        If lsID = "" Then Exit Sub
+        giNr17Records += 1
+        ReDim Preserve gs17Records(giNr17Records)
+        gs17Records(giNr17Records) = "17|" & Now.ToString & "|" & mnOpdrachtenEnResultatenVoegHandmatigIDToe.Text & "|" & lsID & "|"
+        FillAnalyseOpdrachten()
+        SetControlsProjectChange(True, 0)
+    End Sub
+
+    Private Sub mnOpdrachtenEnResultatenResetNietMeerLezen_Click(sender As Object, e As EventArgs) Handles mnOpdrachtenEnResultatenResetNietMeerLezen.Click
+        Dim liRecord As Integer = GeselecteerdeOpdracht()
+        If liRecord = 0 Then Exit Sub
+        SetField(gs17Records(liRecord), 13, "")
+        SetField(gs17Records(liRecord), 3, GetField(gs17Records(liRecord), 3).Replace(", resultaten worden niet meer ingelezen", ""))
+        FillAnalyseOpdrachten()
+        SetControlsProjectChange(True, 0)
+    End Sub
+
+    Private Sub mnOpdrachtenEnResultatenVerwijderOpdracht_Click(sender As Object, e As EventArgs) Handles mnOpdrachtenEnResultatenVerwijderOpdracht.Click
+        Dim liRecord As Integer = GeselecteerdeOpdracht()
+        If liRecord = 0 Then Exit Sub
+        If MsgBox(mnOpdrachtenEnResultatenVerwijderOpdracht.Text & ": " & GetField(gs17Records(liRecord), 4) & "?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, gsSoftwareNaam) <> MsgBoxResult.Yes Then Exit Sub
+        For liVolgende As Integer = liRecord To giNr17Records - 1
+            gs17Records(liVolgende) = gs17Records(liVolgende + 1)
+        Next
+        giNr17Records -= 1
+        ReDim Preserve gs17Records(giNr17Records)
+        FillAnalyseOpdrachten()
+        SetControlsProjectChange(True, 0)
+    End Sub
+
+    Private Sub lstAnalyseopdrachten_DoubleClick(sender As Object, e As EventArgs) Handles lstAnalyseopdrachten.DoubleClick
+        Dim liRecord As Integer = GeselecteerdeOpdracht()
+        If liRecord = 0 Then Exit Sub
+        Dim lsBestand As String = GetField(gs17Records(liRecord), 9) & GetField(gs17Records(liRecord), 8)
+        If Not File.Exists(lsBestand) Then lsBestand = gsDirProjectAktueel & GetField(gs17Records(liRecord), 8)
+        If File.Exists(lsBestand) Then Process.Start(lsBestand) Else MsgBox(gs17Records(liRecord).Replace("|", vbCrLf), MsgBoxStyle.Information, gsSoftwareNaam)
+    End Sub
 End Class

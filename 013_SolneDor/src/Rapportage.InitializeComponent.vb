@@ -1064,6 +1064,10 @@ Partial Class Rapportage
         Me.mnOpdrachtenEnResultatenResetNietMeerLezen.Name = "mnOpdrachtenEnResultatenResetNietMeerLezen"
         Me.mnOpdrachtenEnResultatenVoegHandmatigIDToe.Name = "mnOpdrachtenEnResultatenVoegHandmatigIDToe"
         Me.mnOpdrachtenEnResultatenVerwijderOpdracht.Name = "mnOpdrachtenEnResultatenVerwijderOpdracht"
+        Me.mnOpdrachtenEnResultaten.Text = "Opdrachten en resultaten"
+        Me.mnOpdrachtenEnResultatenResetNietMeerLezen.Text = "Resultaten weer inlezen"
+        Me.mnOpdrachtenEnResultatenVoegHandmatigIDToe.Text = "Handmatig ID toevoegen"
+        Me.mnOpdrachtenEnResultatenVerwijderOpdracht.Text = "Verwijder opdracht"
         Me.mnLAVSMain.Name = "mnLAVSMain"
         Me.mnLAVSExport.Name = "mnLAVSExport"
         Me.mnLAVSSluiten.Name = "mnLAVSSluiten"
@@ -2480,10 +2484,10 @@ Partial Class Rapportage
         Me.lstBeperkingenSepShadow.Size = New System.Drawing.Size(420, 80)
         Me.btnBeperkingenSepEdit.Location = New System.Drawing.Point(8, 94)
         Me.btnBeperkingenSepEdit.Size = New System.Drawing.Size(120, 22)
-        Me.lstBeperkingenSep.Location = New System.Drawing.Point(8, 122)
+        Me.lstBeperkingenSep.Location = New System.Drawing.Point(216, 8)
         Me.lstBeperkingenSep.Size = New System.Drawing.Size(420, 80)
-        Me.lblBeperkingenSep.Location = New System.Drawing.Point(8, 208)
-        Me.lblBeperkingenSep.Size = New System.Drawing.Size(200, 22)
+        Me.lblBeperkingenSep.Location = New System.Drawing.Point(8, 8)
+        Me.lblBeperkingenSep.Size = New System.Drawing.Size(200, 60)
         Me.btnStandaardTekstenBeperkingen.Location = New System.Drawing.Point(216, 208)
         Me.btnStandaardTekstenBeperkingen.Size = New System.Drawing.Size(120, 22)
         Me.txtBeperkingen.Location = New System.Drawing.Point(8, 236)
@@ -2528,7 +2532,8 @@ Partial Class Rapportage
         Me.cmbOnderwerp.Size = New System.Drawing.Size(300, 22)
         Me.lblOnderwerkInventarisatie.Location = New System.Drawing.Point(8, 814)
         Me.lblOnderwerkInventarisatie.Size = New System.Drawing.Size(200, 22)
-        Me.TabPageOverige.Controls.AddRange(New System.Windows.Forms.Control() {Me.lstBeperkingenSepShadow, Me.btnBeperkingenSepEdit, Me.lstBeperkingenSep, Me.lblBeperkingenSep, Me.btnStandaardTekstenBeperkingen, Me.txtBeperkingen, Me.lblBeperkingen, Me.lblOpdrachtDestructiefWerkToegestaan, Me.pnlOpdrachtDestructiefWerkToegestaan, Me.lblToplaagInspectie, Me.pnlToplaagInspectie, Me.lblPotentieelRisicovolMaatregelen, Me.lstPotentieelRisicovolMaatregelen, Me.pnlPotentieelRisicovol, Me.lblPotentieelRisicovol, Me.txtDoelvanhetOnderzoek, Me.lstDoelvanhetOnderzoek, Me.lblDoelvanhetOnderzoek, Me.txtOnderwerpOpmerking, Me.txtAanvullendeRubrieken, Me.lstAanvullendeRubrieken, Me.lblAanvullendeRubrieken1, Me.lblAanvullenderubriekLast, Me.lblOpmerkingOnderwerp, Me.cmbOnderwerp, Me.lblOnderwerkInventarisatie})
+        Me.tabpageUitsluitingenEnBeperkingen.Controls.AddRange(New System.Windows.Forms.Control() {Me.lstBeperkingenSepShadow, Me.btnBeperkingenSepEdit, Me.lstBeperkingenSep, Me.lblBeperkingenSep})
+        Me.TabPageOverige.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnStandaardTekstenBeperkingen, Me.txtBeperkingen, Me.lblBeperkingen, Me.lblOpdrachtDestructiefWerkToegestaan, Me.pnlOpdrachtDestructiefWerkToegestaan, Me.lblToplaagInspectie, Me.pnlToplaagInspectie, Me.lblPotentieelRisicovolMaatregelen, Me.lstPotentieelRisicovolMaatregelen, Me.pnlPotentieelRisicovol, Me.lblPotentieelRisicovol, Me.txtDoelvanhetOnderzoek, Me.lstDoelvanhetOnderzoek, Me.lblDoelvanhetOnderzoek, Me.txtOnderwerpOpmerking, Me.txtAanvullendeRubrieken, Me.lstAanvullendeRubrieken, Me.lblAanvullendeRubrieken1, Me.lblAanvullenderubriekLast, Me.lblOpmerkingOnderwerp, Me.cmbOnderwerp, Me.lblOnderwerkInventarisatie})
         Me.lstFormulierSchaduw.Location = New System.Drawing.Point(8, 8)
         Me.lstFormulierSchaduw.Size = New System.Drawing.Size(420, 80)
         Me.lblFormulier.Location = New System.Drawing.Point(8, 94)

@@ -148,9 +148,9 @@ L1:
         ' Errors while finding or selecting the node are ignored so the error return still
         ' completes.
         On Error Resume Next
-        TN = My.Forms.Rapportage.treeProject.Nodes.Find(lsKey, True)
+        TN = frmInspectie.treeProject.Nodes.Find(lsKey, True)
         If TN.Length > 0 Then
-            My.Forms.Rapportage.treeProject.SelectedNode = TN(0)
+            frmInspectie.treeProject.SelectedNode = TN(0)
             TN(0).EnsureVisible()
         End If
         On Error GoTo 0

@@ -252,7 +252,7 @@ Module mod_AsbestProjectenDB
         ' reading Index then throws.
         liSel = frmHoofdmenu.grdvInventarisaties.CurrentRow.Index
 
-        gsProjnaam = frmHoofdmenu.grdvInventarisaties.Item("Projectcode", liSel).Value
+        gsProjnaam = frmHoofdmenu.grdvInventarisaties.Item("ProjectCode", liSel).Value
         ' The project folder and file name come from the project code: code "P123" gives ...\P123\
         ' and ...\P123\P123.apr.
         gsDirProjectAktueel = ProperPath(gsDirProject) & gsProjnaam & "\"

@@ -13,6 +13,8 @@ Public Class FormTests
         For Each loRij As DataGridViewRow In frmHoofdmenu.grdvInventarisaties.Rows
             If loRij.Cells("ProjectCode").Value.ToString = "VOORBEELD" Then
                 frmHoofdmenu.grdvInventarisaties.CurrentCell = loRij.Cells(1)
+                ' The index points at the shipped project folder: open the copy.
+                loRij.Cells("APRFileLocation").Value = DirConfig & "Projecten/VOORBEELD\"
                 loRij.Selected = True
             End If
         Next
@@ -67,23 +69,146 @@ Public Class FormTests
                        End Sub)
     End Sub
 
-    <Fact(Skip:="Saving stops on the validation box that the sample project has no Opdrachtgever filled in; open in issue 18")>
-    Public Sub EditedSourceIsSavedToTheApr()
+    <Fact>
+    Public Sub ClosesBeforeATreeNodeIsSelected()
+        MetOpenProject(Sub(frm) Assert.Null(frm.treeProject.SelectedNode))
+    End Sub
+
+    ''' <summary>
+    ''' A room, a source, the layout and the client filled in as a user does, each saved, and a
+    ''' laboratory order for the samples added by hand; then the project saved.
+    ''' A message box on the way is answered and fails the test with its text.
+    ''' </summary>
+    <Fact>
+    Public Sub EditedRoomSourceAndSampleOrderAreSavedToTheApr()
         MetOpenProject(Sub(frm)
-                           frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N5R1B1", True)(0)
-                           Application.DoEvents()
+                           Dim loMeldingen As New List(Of String)
+                           Dim loBox As Timer = Beantwoord(loMeldingen)
+                           Kies(frm, "N1")
+                           frm.cmbTypeRapportage.SelectedIndex = 0
+                           Kies(frm, "N3T2")
+                           frm.txtOpdrachtgeverNaam.Text = "Opdrachtgever uit de test"
+                           Kies(frm, "N5R1")
+                           frm.txtRuimteVisueleWaarnemingen.Text = "Waarneming uit de test"
+                           frm.btnOpslaan.PerformClick()
+                           Kies(frm, "N5R1B1")
                            frm.txtOpmerkingen.Text = "Opmerking uit de test"
                            frm.btnOpslaan.PerformClick()
+                           Kies(frm, "N2T1")
+                           frm.mnOpdrachtenEnResultatenVoegHandmatigIDToe.PerformClick()
                            frm.tstrpMnSave.PerformClick()
-                           Assert.Contains("Opmerking uit de test", File.ReadAllText(gsAPRFilenaam, System.Text.Encoding.Default))
+                           loBox.Dispose()
+                           Assert.Empty(loMeldingen)
                        End Sub)
+        ' The open project is locked; it is read once the form has closed.
+        Dim lsApr As String = File.ReadAllText(gsAPRFilenaam, System.Text.Encoding.Default)
+        Assert.Contains("Opdrachtgever uit de test", lsApr)
+        Assert.Contains("Waarneming uit de test", lsApr)
+        Assert.Contains("Opmerking uit de test", lsApr)
+        Assert.Contains("|ORDER-UIT-TEST|", lsApr)
+    End Sub
+
+    ''' <summary>
+    ''' Answers each message box that opens with OK and keeps its text; another modal dialog gets
+    ''' the order ID in its text box and OK.
+    ''' </summary>
+    Private Shared Function Beantwoord(loMeldingen As List(Of String), Optional lAntwoord As DialogResult = DialogResult.OK) As Timer
+        Dim loBox As New Timer With {.Interval = 100}
+        AddHandler loBox.Tick, Sub()
+                                   For Each loForm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       If loForm.GetType().Name = "MessageBoxForm" AndAlso loForm.Visible Then
+                                           loMeldingen.Add(loForm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(loForm).ToString)
+                                           loForm.DialogResult = lAntwoord
+                                       ElseIf loForm.Modal AndAlso loForm.Visible AndAlso TypeOf loForm IsNot Rapportage Then
+                                           For Each loVeld As TextBox In loForm.Controls.OfType(Of TextBox)()
+                                               loVeld.Text = "ORDER-UIT-TEST"
+                                           Next
+                                           loForm.DialogResult = DialogResult.OK
+                                       End If
+                                   Next
+                               End Sub
+        loBox.Start()
+        Return loBox
+    End Function
+
+    ''' <summary>Report validation without a chosen layout points the open form at its tab group N1.</summary>
+    <Fact>
+    Public Sub ValidationWithoutLayoutSelectsItsNode()
+        MetOpenProject(Sub(frm)
+                           Dim loMeldingen As New List(Of String)
+                           Dim loBox As Timer = Beantwoord(loMeldingen)
+                           TYPEONDERZOEK = ""
+                           Dim liFout As Integer
+                           STARTVALIDATIE(liFout, "")
+                           loBox.Dispose()
+                           Assert.Equal(1, liFout)
+                           Assert.Single(loMeldingen)
+                           Assert.Equal("N1", frm.treeProject.SelectedNode.Name)
+                       End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' An order whose results are no longer read is read again (its flag and note go), and a
+    ''' confirmed delete removes only the selected order.
+    ''' </summary>
+    <Fact>
+    Public Sub LaboratoryOrderIsResetAndDeleted()
+        MetOpenProject(Sub(frm)
+                           Kies(frm, "N2T1")
+                           giNr17Records = 2
+                           gs17Records = {"", "17|1-12-2026|Verzonden, resultaten worden niet meer ingelezen|A1|||||||||1|", "17|2-12-2026|Verzonden|A2|"}
+                           frm.FillAnalyseOpdrachten()
+                           frm.lstAnalyseopdrachten.Items(0).Selected = True
+                           frm.mnOpdrachtenEnResultatenResetNietMeerLezen.PerformClick()
+                           Assert.Equal("Verzonden", gsRALVORIAGeneral.GetField(gs17Records(1), 3))
+                           Assert.Equal("", gsRALVORIAGeneral.GetField(gs17Records(1), 13))
+                           Dim loMeldingen As New List(Of String)
+                           Dim loBox As Timer = Beantwoord(loMeldingen, DialogResult.Yes)
+                           frm.lstAnalyseopdrachten.Items(0).Selected = True
+                           frm.mnOpdrachtenEnResultatenVerwijderOpdracht.PerformClick()
+                           loBox.Dispose()
+                           Assert.Single(loMeldingen)
+                           Assert.Equal(1, giNr17Records)
+                           Assert.Equal("A2", gsRALVORIAGeneral.GetField(gs17Records(1), 4))
+                       End Sub)
+    End Sub
+
+    ''' <summary>The edit button opens the exclusions screen on the item selected in the list.</summary>
+    <Fact>
+    Public Sub ExclusionsScreenOpensOnTheSelectedItem()
+        MetOpenProject(Sub(frm)
+                           Kies(frm, "N5T5")
+                           giNrUitslBepZBE = 2
+                           gsUitslBepZBE = {"", "13|BRON|1|Leiding|", "13|ALGEMEEN|1|Kruipruimte|"}
+                           frm.FillUitsluitingenBeperkingenProject()
+                           frm.lstBeperkingenSep.SelectedIndex = 0
+                           Dim lsGetoond As String = ""
+                           Dim loTimer As New Timer With {.Interval = 100}
+                           AddHandler loTimer.Tick, Sub()
+                                                        For Each loScherm In Application.OpenForms.OfType(Of UitsluitingBeperkingAlgemeen)().ToList()
+                                                            If loScherm.Visible Then
+                                                                lsGetoond = loScherm.treeOverzicht.SelectedNode.Name & " " & loScherm.txtBetreft.Text
+                                                                loScherm.DialogResult = DialogResult.Cancel
+                                                            End If
+                                                        Next
+                                                    End Sub
+                           loTimer.Start()
+                           frm.btnBeperkingenSepEdit.PerformClick()
+                           loTimer.Dispose()
+                           Assert.Equal("N1I2 Kruipruimte", lsGetoond)
+                       End Sub)
+    End Sub
+
+    Private Shared Sub Kies(frm As Rapportage, lsNode As String)
+        frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find(lsNode, True)(0)
+        Application.DoEvents()
     End Sub
 
     ''' <summary>
     ''' Two PDFs dropped on the drawings list, moved, and one deleted: the shown list and its
     ''' shadow of full paths stay in step.
     ''' </summary>
-    <Fact(Skip:="lsDragDrop answers that the dropped files could not be moved to the project folder (a modal box); open in issue 18")>
+    <Fact>
     Public Sub PdfAttachmentListAddsMovesAndDeletes()
         MetOpenProject(Sub(frm)
                            frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N6T1", True)(0)

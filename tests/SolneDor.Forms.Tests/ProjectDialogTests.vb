@@ -1,0 +1,266 @@
+''' <summary>
+''' The smaller dialogs of the project form, each opened by the project form's own handler while
+''' the shipped example project is open, filled and saved as a user does; the test then reads
+''' what the project form reads back.
+''' </summary>
+Public Class ProjectDialogTests
+    ''' <summary>Opens the example project from the main menu and runs lActie while its form is shown.</summary>
+    Private Shared Sub MetProject(lActie As Action(Of Rapportage))
+        Start()
+        If Not gbFlagEigenFormulierenIngelezen Then ReadOwnForms()
+        frmHoofdmenu.Show()
+        Application.DoEvents()
+        For Each loRij As DataGridViewRow In frmHoofdmenu.grdvInventarisaties.Rows
+            If loRij.Cells("ProjectCode").Value.ToString = "VOORBEELD" Then
+                frmHoofdmenu.grdvInventarisaties.CurrentCell = loRij.Cells(1)
+                loRij.Cells("APRFileLocation").Value = DirConfig & "Projecten/VOORBEELD\"
+                loRij.Selected = True
+            End If
+        Next
+        Dim loFout As Exception = Nothing
+        Dim lbGedaan As Boolean = False
+        Dim loTimer As New Timer With {.Interval = 200}
+        Dim liAntwoord As Integer = 0
+        Dim loAntwoord As New Timer With {.Interval = 200}
+        AddHandler loAntwoord.Tick, Sub()
+                                        ' closing asks to save (No), then to go on without saving (Yes)
+                                        For Each loBox As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                            If loBox.GetType().Name = "MessageBoxForm" AndAlso loBox.Visible Then
+                                                loBox.DialogResult = If(liAntwoord = 0, DialogResult.No, DialogResult.Yes)
+                                                liAntwoord += 1
+                                            End If
+                                        Next
+                                    End Sub
+        AddHandler loTimer.Tick, Sub()
+                                     If lbGedaan OrElse frmInspectie Is Nothing OrElse Not frmInspectie.Visible Then Exit Sub
+                                     lbGedaan = True
+                                     Try
+                                         lActie(frmInspectie)
+                                     Catch ex As Exception
+                                         loFout = ex
+                                     End Try
+                                     Answer(DialogResult.None)
+                                     loAntwoord.Start()
+                                     frmInspectie.DialogResult = DialogResult.Cancel
+                                 End Sub
+        loTimer.Start()
+        frmHoofdmenu.btnOpenen.PerformClick()
+        loTimer.Dispose()
+        loAntwoord.Dispose()
+        frmHoofdmenu.Hide()
+        If loFout IsNot Nothing Then Throw New Exception(loFout.ToString)
+        Assert.True(lbGedaan)
+    End Sub
+
+    <Fact>
+    Public Sub EerderUitgevoerdOnderzoekShowsTheEntryAndSavesTheChange()
+        MetProject(Sub(frm)
+                       giNrEerderUitgevoerdOnderzoek = 1
+                       ReDim gsEerderUitgevoerdOnderzoek(1)
+                       gsEerderUitgevoerdOnderzoek(1) = "29|Bureau A|SCA-1|||R-1|01-01-2020|toelichting|Onderzoek 2020|1|0|ID1|Inventarisatie|"
+                       frm.FillEerderUitgevoerdOnderzoek()
+                       frm.lstEerderUitgevoerdOnderzoek.SelectedIndex = 0
+                       Dim lsGetoond As String = ""
+                       Answer(DialogResult.OK, "EerderUitgevoerdOnderzoek", Sub(f)
+                                                                                Dim d As EerderUitgevoerdOnderzoek = f
+                                                                                lsGetoond = d.txtEerderOnderzoekDoor.Text
+                                                                                d.txtTitel.Text = "Onderzoek 2021"
+                                                                                d.btnOpslaan.PerformClick()
+                                                                            End Sub)
+                       frm.btnEerderUitgevoerdOnderzoek_Click(frm.btnEerderUitgevoerdOnderzoek, EventArgs.Empty)
+                       Answer(DialogResult.None)
+                       Assert.Equal("Bureau A", lsGetoond)
+                       Assert.Equal({"Onderzoek 2021"}, frm.lstEerderUitgevoerdOnderzoek.Items.Cast(Of String).ToArray())
+                       Assert.Equal("Bureau A", GetField(gsEerderUitgevoerdOnderzoek(1), 2))
+                   End Sub)
+    End Sub
+
+    ''' <summary>Raises a handler of the project form with the control the program passes as its sender.</summary>
+    Private Shared Sub Roep(frm As Rapportage, lsHandler As String, loSender As Object, Optional loArgs As EventArgs = Nothing)
+        GetType(Rapportage).GetMethod(lsHandler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(frm, {loSender, If(loArgs, EventArgs.Empty)})
+    End Sub
+
+    <Fact>
+    Public Sub DigitaleInformatiedragersShowsTheCarrierAndSavesTheChange()
+        MetProject(Sub(frm)
+                       giNrDigitaleInformatiedragers = 1
+                       ReDim gsDigitaleInformatiedragers(1)
+                       gsDigitaleInformatiedragers(1) = "33|USB-1|Foto's##tekeningen|2019|20200101000000|"
+                       frm.FillDigitaleInformatiedragers()
+                       frm.lstDigInformatiedragers.SelectedIndex = 0
+                       Dim lsGetoond As String = ""
+                       Answer(DialogResult.OK, "DigitaleInformatiedragers", Sub(f)
+                                                                                Dim d As DigitaleInformatiedragers = f
+                                                                                lsGetoond = d.txtOmschrijving.Text
+                                                                                d.txtCode.Text = "USB-2"
+                                                                                d.btnOpslaan.PerformClick()
+                                                                            End Sub)
+                       frm.btnDigInformatiedragers_Click(frm.btnDigInformatiedragers, EventArgs.Empty)
+                       Answer(DialogResult.None)
+                       Assert.Equal("Foto's" & vbCrLf & "tekeningen", lsGetoond)
+                       Assert.Equal({"USB-2"}, frm.lstDigInformatiedragers.Items.Cast(Of String).ToArray())
+                       Assert.Equal("33|USB-2|Foto's##tekeningen|2019|20200101000000|", gsDigitaleInformatiedragers(1))
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ValidatieMetingenShowsTheMeasurementAndSavesTheChange()
+        MetProject(Sub(frm)
+                       giNrValidatiemetingen = 1
+                       ReDim gsValidatiemetingen(1)
+                       gsValidatiemetingen(1) = "34|V-1|01-02-2024|Lab B|meting.pdf|Lucht na sanering|20240201000000|"
+                       frm.FillValidatiemetingen()
+                       frm.lstValidatieMetingen.SelectedIndex = 0
+                       Dim lsGetoond As String = ""
+                       Answer(DialogResult.OK, "ValidatieMetingen", Sub(f)
+                                                                        Dim d As ValidatieMetingen = f
+                                                                        lsGetoond = d.txtUitgevoerdDoor.Text
+                                                                        d.txtCode.Text = "V-2"
+                                                                        d.btnOpslaan.PerformClick()
+                                                                    End Sub)
+                       frm.btnValidatiemetingen_Click(frm.btnValidatiemetingen, EventArgs.Empty)
+                       Answer(DialogResult.None)
+                       Assert.Equal("Lab B", lsGetoond)
+                       Assert.Equal({"V-2"}, frm.lstValidatieMetingen.Items.Cast(Of String).ToArray())
+                       Assert.Equal("Lucht na sanering", GetField(gsValidatiemetingen(1), 6))
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FactuurPostShowsThePostAndSavesTheChange()
+        MetProject(Sub(frm)
+                       Dim lsOud As String = IniFileShowHideRapportage.GetString("ShowTab", "GegevensFactuur", "0")
+                       IniFileShowHideRapportage.WriteString("ShowTab", "GegevensFactuur", "2")
+                       giNr32Records = 1
+                       ReDim gs32Records(1)
+                       gs32Records(1) = "32|Inventarisatie|1|st|100|100|||"
+                       frm.FillFactuurPosten(True)
+                       frm.lstFactuurPrijzen.SelectedIndex = 0
+                       Dim lsGetoond As String = ""
+                       Answer(DialogResult.OK, "FactuurPost", Sub(f)
+                                                                  Dim d As FactuurPost = f
+                                                                  lsGetoond = d.cmbOmschrijving.Text
+                                                                  d.txtTotaalPrijs.Text = "150"
+                                                                  d.btnOpslaan.PerformClick()
+                                                              End Sub)
+                       frm.btnFactuurPrijzenAdd_Click(frm.btnFactuurPrijzenAdd, EventArgs.Empty)
+                       Answer(DialogResult.None)
+                       IniFileShowHideRapportage.WriteString("ShowTab", "GegevensFactuur", lsOud)
+                       Assert.Equal("Inventarisatie", lsGetoond)
+                       Assert.Equal({"Inventarisatie (€ 150)"}, frm.lstFactuurPrijzen.Items.Cast(Of Object).Select(Function(o) o.ToString).ToArray())
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MonstersExtraInfoShowsThePhotosOfTheSample()
+        MetProject(Sub(frm)
+                       Using loBeeld As New Bitmap(20, 20)
+                           loBeeld.Save(gsDirProjectAktueel & "monster.jpg", Imaging.ImageFormat.Jpeg)
+                       End Using
+                       frm.lblMonsterToonAanvullendeInformatieMonster.Text = "M01"
+                       frm.lstMonsterToonAanvullendeInformatie.Items.Clear()
+                       frm.lstMonsterToonAanvullendeInformatie.Items.Add("monster.jpg|Plaat in de kelder")
+                       Dim lsTitel As String = "", liFotos As Integer = -1
+                       Answer(DialogResult.OK, "MonstersExtraInfoClass", Sub(f)
+                                                                             Dim d As MonstersExtraInfoClass = f
+                                                                             lsTitel = d.Text
+                                                                             liFotos = d.giNrobjThumbMonster
+                                                                             d.btnNext.PerformClick()
+                                                                         End Sub)
+                       Roep(frm, "btnToonAanvullendeInformatie_Click", frm.btnMonsterToonAanvullendeInformatie)
+                       Answer(DialogResult.None)
+                       Assert.Equal("Foto's van monster M01", lsTitel)
+                       Assert.Equal(1, liFotos)
+                   End Sub)
+    End Sub
+
+    ''' <summary>A question of an own form: the answer, "present" and "further research" go into its 16 record.</summary>
+    <Fact>
+    Public Sub FormulierVraagGivesTheAnswerToTheForm()
+        MetProject(Sub(frm)
+                       Dim liData As Integer = gsFormulierData.Length
+                       ReDim Preserve gsFormulierData(liData)
+                       giNr16Records = 0
+                       ReDim gs16Records(0)
+                       frm.lstFormulier.Items.Clear()
+                       frm.lstFormulierSchaduw.Items.Clear()
+                       frm.lstFormulier.Tag = liData
+                       frm.lstFormulier.Items.Add(New ListViewItem({"Is er asbest?"}))
+                       frm.lstFormulierSchaduw.Items.Add("Is er asbest?|V1|1||1|0||1|")
+                       ' the list view selects only once its window exists
+                       Dim loHandle As IntPtr = frm.lstFormulier.Handle
+                       frm.lstFormulier.Items(0).Selected = True
+                       Dim lbGetoond As Boolean
+                       Answer(DialogResult.OK, "FormulierVraag", Sub(f)
+                                                                     Dim d As FormulierVraag = f
+                                                                     lbGetoond = d.pnlAanwezigJaNee.Visible And d.pnlBronInspecteerbaar.Visible
+                                                                     d.txtAntwoord.Text = "In de kelder"
+                                                                     d.optAanvullendOnderzoekJa.Checked = True
+                                                                     d.optAanwezigJa.Checked = True
+                                                                     d.btnOK.PerformClick()
+                                                                 End Sub)
+                       Roep(frm, "lstFormulier_MouseClick", frm.lstFormulier, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+                       Answer(DialogResult.None)
+                       Assert.True(lbGetoond)
+                       Assert.Equal(1, giNr16Records)
+                       Assert.StartsWith("16|V1|In de kelder|1|1|Is er asbest?|1|", gs16Records(1))
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub InvoerGrootEditsTheLongTextWithTheStandardTexts()
+        MetProject(Sub(frm)
+                       File.WriteAllText(gsDirConfigCentraal & "Sloop.OOP", "Sloop van de woning.")
+                       frm.txtOpdrachtomschrijving.Text = "Oude omschrijving"
+                       Dim lsGetoond As String = "", laTeksten As String() = Nothing
+                       Answer(DialogResult.OK, "InvoerGroot", Sub(f)
+                                                                  Dim d As InvoerGroot = f
+                                                                  lsGetoond = d.txtGroot.Text
+                                                                  laTeksten = d.filStandaardTeksten.Items.Cast(Of String).ToArray()
+                                                                  d.txtGroot.Text = " Nieuwe omschrijving "
+                                                                  d.cmdOK.PerformClick()
+                                                              End Sub)
+                       Roep(frm, "StandaardTeksten_Click", frm.btnStandaardTekstenOmschrijvingOpdracht)
+                       Assert.Equal("Nieuwe omschrijving", frm.txtOpdrachtomschrijving.Text)
+                       ' cancel keeps the text
+                       Answer(DialogResult.OK, "InvoerGroot", Sub(f)
+                                                                  Dim d As InvoerGroot = f
+                                                                  d.txtGroot.Text = "Niet bewaard"
+                                                                  d.cmdAnnuleren.PerformClick()
+                                                              End Sub)
+                       Roep(frm, "StandaardTeksten_Click", frm.btnStandaardTekstenOmschrijvingOpdracht)
+                       Answer(DialogResult.None)
+                       Assert.Equal("Oude omschrijving", lsGetoond)
+                       Assert.Equal({"Sloop.OOP"}, laTeksten)
+                       Assert.Equal("Nieuwe omschrijving", frm.txtOpdrachtomschrijving.Text)
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DeskresearchbronnenShowsTheSourceAndSavesTheChange()
+        MetProject(Sub(frm)
+                       giNrDeskresearchRecords = 1
+                       ReDim gsDeskresearchRecords(1)
+                       gsDeskresearchRecords(1) = "11|Tekening|01-01-2024|Documenten|tekening.pdf|1||10|01-01-2024||||||||0||"
+                       frm.FillBronnenDeskresearch()
+                       frm.lstDeskresearchbron.SelectedIndex = 0
+                       Dim lsType As String = "", lsDocument As String = ""
+                       Answer(DialogResult.OK, "Deskresearchbronnen", Sub(f)
+                                                                          Dim d As Deskresearchbronnen = f
+                                                                          lsType = d.cmbType.Text
+                                                                          lsDocument = d.txtDocument.Text
+                                                                          d.txtTitel.Text = "Bouwtekening"
+                                                                          d.cmbType.SelectedIndex = d.cmbType.Items.IndexOf("Interview bewoners")
+                                                                          d.txtNaamGeinterviewde.Text = "Bewoner"
+                                                                          d.btnOpslaan.PerformClick()
+                                                                      End Sub)
+                       frm.btnDeskresearchbron_Click(frm.btnDeskresearchbronEdit, EventArgs.Empty)
+                       Answer(DialogResult.None)
+                       Assert.Equal("Documenten", lsType)
+                       Assert.Equal("tekening.pdf", lsDocument)
+                       Assert.Equal({"Bouwtekening"}, frm.lstDeskresearchbron.Items.Cast(Of String).ToArray())
+                       Dim lsRecord As String = gsDeskresearchRecords(1)
+                       Assert.Equal({"Interview bewoners", "tekening.pdf", "1", "Bewoner", "0"}, {GetField(lsRecord, 4), GetField(lsRecord, 5), GetField(lsRecord, 8), GetField(lsRecord, 16), GetField(lsRecord, 17)})
+                   End Sub)
+    End Sub
+End Class

@@ -1,0 +1,269 @@
+''' <summary>
+''' The jobs of the project form, each started from the shipped example project opened from the
+''' main menu, as a user starts them.
+''' </summary>
+Public Class RapportageJobsTests
+
+    ''' <summary>
+    ''' Opens VOORBEELD from the main menu, runs the job while the form is shown (message boxes are
+    ''' answered with Yes/OK and their texts kept), then closes the form without saving.
+    ''' </summary>
+    Private Shared Function MetProject(loJob As Action(Of Rapportage)) As List(Of String)
+        Start()
+        ' The script keys, as Sub Main sets them at its start.
+        TRANSSCRPT()
+        If Not gbFlagEigenFormulierenIngelezen Then ReadOwnForms()
+        ' The project list of the copy points at the copy's project folder, not at the shipped one.
+        Using loDb As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & gsDirDatabase & "AsbestRapportageProjecten.mdb")
+            loDb.Open()
+            Dim loCmd = loDb.CreateCommand()
+            loCmd.CommandText = "UPDATE Rapportages SET APRFileLocation = @dir WHERE ProjectCode = 'VOORBEELD'"
+            loCmd.Parameters.AddWithValue("@dir", DirConfig & "Projecten/VOORBEELD\")
+            loCmd.ExecuteNonQuery()
+        End Using
+        LoadDbItems(gsDirDatabase & "AsbestRapportageProjecten.mdb", "", frmHoofdmenu.grdvInventarisaties, "0", "")
+        ' Each job starts from the project as shipped.
+        Dim lsProject = DirConfig & "Projecten/VOORBEELD/", lsOrigineel = DirConfig & "VOORBEELD.orig/"
+        If Not Directory.Exists(lsOrigineel) Then Directory.Move(lsProject, lsOrigineel)
+        If Directory.Exists(lsProject) Then Directory.Delete(lsProject, True)
+        Directory.CreateDirectory(lsProject)
+        For Each lsBestand In Directory.GetFiles(lsOrigineel)
+            File.Copy(lsBestand, lsProject & Path.GetFileName(lsBestand))
+        Next
+        frmHoofdmenu.Show()
+        Application.DoEvents()
+        For Each loRij As DataGridViewRow In frmHoofdmenu.grdvInventarisaties.Rows
+            If loRij.Cells("ProjectCode").Value.ToString = "VOORBEELD" Then frmHoofdmenu.grdvInventarisaties.CurrentCell = loRij.Cells(1)
+        Next
+        Dim laTeksten As New List(Of String)
+        Dim laJob As New List(Of String)
+        Dim loFout As Exception = Nothing
+        Dim loVakjes As New Timer With {.Interval = 100}
+        AddHandler loVakjes.Tick, Sub()
+                                      For Each loBox As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                          If loBox.GetType().Name = "MessageBoxForm" AndAlso loBox.Visible Then
+                                              laTeksten.Add(CStr(loBox.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(loBox)))
+                                              loBox.DialogResult = DialogResult.Yes
+                                          End If
+                                      Next
+                                  End Sub
+        Dim loStart As New Timer With {.Interval = 200}
+        AddHandler loStart.Tick, Sub()
+                                     If frmInspectie Is Nothing OrElse Not frmInspectie.Visible Then Exit Sub
+                                     loStart.Stop()
+                                     loVakjes.Start()
+                                     Try
+                                         loJob(frmInspectie)
+                                     Catch ex As Exception
+                                         loFout = ex
+                                     End Try
+                                     laJob.AddRange(laTeksten)
+                                     laTeksten.Clear()
+                                     ' Closing without saving, as the setting "2" does.
+                                     GetType(Rapportage).GetField("gsVragenOpslaan", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frmInspectie, "2")
+                                     If frmInspectie.treeProject.SelectedNode Is Nothing Then frmInspectie.treeProject.SelectedNode = frmInspectie.treeProject.Nodes(0)
+                                     frmInspectie.DialogResult = DialogResult.Cancel
+                                 End Sub
+        loStart.Start()
+        frmHoofdmenu.btnOpenen.PerformClick()
+        loVakjes.Dispose()
+        loStart.Dispose()
+        frmHoofdmenu.Hide()
+        If loFout IsNot Nothing Then Throw New Exception(loFout.ToString)
+        Return laJob
+    End Function
+
+    <Fact>
+    Public Sub GenerateReportSavesTheProjectRunsTheReportModuleAndLocksTheProjectAgain()
+        Dim lbZichtbaar As Boolean
+        Dim loSlot As Exception = Nothing
+        Dim laBoxes = MetProject(Sub(frm)
+                                     frm.txtOpdrachtgeverNaam.Text = "Klant BV"
+                                     frm.cmbTypeRapportage.SelectedIndex = 0
+                                     ' The program's folder, where asbestrpnet.exe stands (xunit runs a shadow copy).
+                                     gsDirProgram = ProperPath(AppDomain.CurrentDomain.BaseDirectory)
+                                     frm.mnRapportGenereer.PerformClick()
+                                     lbZichtbaar = frm.Visible
+                                     loSlot = Record.Exception(Sub() File.ReadAllText(gsAPRFilenaam))
+                                 End Sub)
+        ' The script validated, the module ran (it stops at its activation check) and the form is back.
+        Assert.Empty(laBoxes)
+        Assert.True(lbZichtbaar)
+        Assert.IsType(Of IOException)(loSlot)
+        Dim lsApr = File.ReadAllText(gsAPRFilenaam)
+        Assert.Contains("Klant BV", lsApr)
+        Assert.Contains("Asbestinventarisatie", lsApr)
+    End Sub
+
+    <Fact>
+    Public Sub SendMailDeliversToTheValidRecipientsAndKeepsTheHistoryInJet()
+        Dim lsDb = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".mdb")
+        File.WriteAllText(lsDb, "CREATE TABLE emailsent (ID INTEGER PRIMARY KEY AUTOINCREMENT, Date_Send VARCHAR(50), Aan VARCHAR(255), AanNaam VARCHAR(255), Onderwerp VARCHAR(255), Bericht TEXT, Inspecteur VARCHAR(50));")
+        gsDatabaseEmailType = "0"
+        gsDatabaseEmail = lsDb
+        Using smtp As New SmtpServer
+            Assert.Equal("1", SendMail("Onderwerp", "Tekst", "", "", "", "127.0.0.1", smtp.Port, "van@example.nl", "Van", "", "", "0", "0", "", ""))
+            Assert.Equal("3", SendMail("Onderwerp", "Tekst", "a@example.nl", "", "", "127.0.0.1", smtp.Port, "geen adres", "Van", "", "", "0", "0", "", ""))
+            Assert.Equal("2", SendMail("Onderwerp", "Tekst", "fout;ook fout", "", "", "127.0.0.1", smtp.Port, "van@example.nl", "Van", "", "", "0", "0", "", ""))
+            Assert.Empty(smtp.Messages)
+            Assert.Equal("0", SendMail("Rapport", "Regel 1" & Environment.NewLine & "Regel 2", "klant@example.nl;fout;archief@example.nl", "Klant", "", "127.0.0.1", smtp.Port, "van@example.nl", "Van", "", "Piet", "0", "0", "", ""))
+            Assert.Equal(1, smtp.Messages.Count)
+            Assert.Equal({"klant@example.nl", "archief@example.nl"}, smtp.Messages(0).Recipients.ToArray)
+            Assert.Contains("Regel 1<p>Regel 2", smtp.Messages(0).Data)
+        End Using
+        Using loDb As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & lsDb)
+            loDb.Open()
+            Dim loCmd = loDb.CreateCommand()
+            loCmd.CommandText = "SELECT Aan || '|' || Onderwerp || '|' || Inspecteur FROM emailsent"
+            Assert.Equal("klant@example.nl;fout;archief@example.nl|Rapport|Piet", loCmd.ExecuteScalar())
+        End Using
+    End Sub
+
+    ''' <summary>The repository's folder (the lab schemas of 010's tests stand there).</summary>
+    Private Shared Function Repo() As String
+        Dim lsRepo As String = AppDomain.CurrentDomain.BaseDirectory
+        While Not Directory.Exists(Path.Combine(lsRepo, "013_SolneDor"))
+            lsRepo = Path.GetDirectoryName(lsRepo.TrimEnd("/"c))
+        End While
+        Return lsRepo & "/"
+    End Function
+
+    <Fact>
+    Public Sub AnalysisResultFilesAreAddedReadAgainAndDeleted()
+        Dim laFasen As New List(Of String)
+        MetProject(Sub(frm)
+                       Dim lsStand = Function() String.Join(",", giNrAnalyseResultaten, frm.lstvAnalyseresultatenBestanden.Items.Count, Directory.GetFiles(gsDirProjectAktueel.TrimEnd("\"c), "R_VOORBEELD_*.xml").Length, Directory.GetFiles(gsDirProjectAktueel.TrimEnd("\"c), "*.XMDELETE").Length)
+                       SchrijfUitslag(gsDirProjectAktueel & "R_VOORBEELD_1.xml")
+                       frm.ANLCMDAddNew(gsDirProjectAktueel & "R_VOORBEELD_1.xml", "R_VOORBEELD_1.xml")
+                       laFasen.Add(lsStand() & "," & gsAnalyseResultaten(1).Meetwaarde)
+                       ' A second file put in the project folder is read with all the others.
+                       SchrijfUitslag(gsDirProjectAktueel & "R_VOORBEELD_2.xml")
+                       frm.btnAnalyseresultatenAllesopnieuwinlezen.PerformClick()
+                       laFasen.Add(lsStand())
+                       frm.lstvAnalyseresultatenBestanden.Items(0).Selected = True
+                       frm.ANLVERWIJDERCMD.PerformClick()
+                       laFasen.Add(lsStand())
+                   End Sub)
+        Assert.Equal({"1,1,1,0,2-5%", "2,2,2,0", "1,1,1,1"}, laFasen.ToArray)
+    End Sub
+
+    ''' <summary>A result file of the project as a lab writes it (with the lab schemas of 010's tests).</summary>
+    Private Shared Sub SchrijfUitslag(ByVal lsBestand As String)
+        File.WriteAllText(gsDirConfig & "LaboratoriumAlgemeen.ini", "[General]" & vbCrLf & "XSDBestanden=" & Repo() & "tests/IxdeRa.Tests/Data" & vbCrLf)
+        Dim loLab As New IxdeRa.AnalyseResultaten With {.Activation = "ACTIVATION_KEY_PLACEHOLDER"}
+        Dim laMonsters() As IxdeRa.AnalyseResultaten.DefAnalysemonsters = {Nothing, New IxdeRa.AnalyseResultaten.DefAnalysemonsters With {.Index = 1, .idAnlMons = "1", .idAnlMonsLaboratorium = "11", .AnlMons = "M1"}}
+        Dim laUitslagen() As IxdeRa.AnalyseResultaten.DefAnalyseResultaten = {Nothing, New IxdeRa.AnalyseResultaten.DefAnalyseResultaten With {.IndexKoppelAnalysemonsters = 1, .AnalyseNaam = "Chrysotiel", .Meetwaarde = "2-5%"}}
+        Assert.Equal("OK", loLab.SchrijfXMLAnalyseresultaten(New IxdeRa.AnalyseResultaten.DefAnalyseprojecten With {.IDOpdracht = "7", .IdOpdrachtLaboratorium = "8", .ProjectCode = "VOORBEELD", .Certificaatnummer = "C-1"},
+                                                              1, laMonsters, 1, laUitslagen, lsBestand, Repo() & "tests/IxdeRa.Tests/Data/ALXML-R_1_0_0.XSD"))
+    End Sub
+
+    <Fact>
+    Public Sub LabResultsAreFetchedFromTheLabsFtpServerReadAndSaved()
+        Dim lsFtp = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"), "resultaten") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(lsFtp)
+        Dim loServer As New FtpServer.LocalFtpServer(Path.GetDirectoryName(lsFtp.TrimEnd(Path.DirectorySeparatorChar)) & Path.DirectorySeparatorChar, "lab", "geheim")
+        Dim lsStand As String = ""
+        Dim laBoxes = MetProject(Sub(frm)
+                                     SchrijfUitslag(lsFtp & "R_VOORBEELD_1.xml")
+                                     File.WriteAllText(lsFtp & "R_VOORBEELD_1.pdf", "%PDF")
+                                     File.WriteAllText(gsDirConfig & "LaboratoriumLogin.ini", "[Laboratorium1]" & vbCrLf & "Naam=TestLab" & vbCrLf & "FTPPath=ftp://127.0.0.1:" & loServer.Port & "/" & vbCrLf &
+                                                       "FTPUser=lab" & vbCrLf & "FTPPassword=geheim" & vbCrLf & "CommunicatieMethode=2" & vbCrLf)
+                                     ' The project has taken a sample (the fetch asks for one).
+                                     giNr14Records = 1
+                                     gs14Records = {"", "14|1|1|M1"}
+                                     frm.txtOpdrachtgeverNaam.Text = "Klant BV"
+                                     frm.cmbTypeRapportage.SelectedIndex = 0
+                                     frm.cmdAnalyseresultatenCheckLabo.PerformClick()
+                                     lsStand = String.Join(",", giNrAnalyseResultaten, gsAnalyseResultaten(1).Meetwaarde, frm.lstvAnalyseresultatenBestanden.Items.Count, File.Exists(gsDirProjectAktueel & "R_VOORBEELD_1.xml"), File.Exists(lsFtp & "R_VOORBEELD_1.xml"))
+                                 End Sub)
+        loServer.Stop()
+        Assert.Equal("1,2-5%,1,True,False", lsStand)
+        Assert.Empty(laBoxes)
+        ' The results were saved with the project.
+        Assert.Contains("R_VOORBEELD_1.xml", File.ReadAllText(gsAPRFilenaam))
+    End Sub
+    <Fact>
+    Public Sub FieldworkAsbFileReplacesTheRoomsAndTheLocation()
+        Dim lsStand As String = ""
+        Dim laBoxes = MetProject(Sub(frm)
+                                     File.WriteAllLines(gsDirProjectAktueel & "veld.asb", {"0|Kantoor#Vleugel A|2|Kerkweg|1234AB|Utrecht|Piet|01-12-2026|Klant BV||Geen||||||3|", "1|Kelder|Stookruimte|Piet|01-12-2026|"})
+                                     frm.txtASBbestand.Text = gsDirProjectAktueel & "veld.asb"
+                                     frm.btnSelecteerASBBestand.PerformClick()
+                                     lsStand = String.Join(",", giNrRecord1, gsRuimteNaam(1), gsRuimteOmschrijving(1), frm.txtLocatieStreet.Text, frm.txtLocatiePlaats.Text, frm.txtOpdrachtgeverNaam.Text, frm.Enabled)
+                                 End Sub)
+        ' The project had a room already: the import asked before replacing it.
+        Assert.Single(laBoxes)
+        Assert.Equal("1,Kelder,Stookruimte,Kerkweg,Utrecht,Klant BV,True", lsStand)
+    End Sub
+
+    <Fact>
+    Public Sub ExcelExportStopsAtTheApexActivationCheck()
+        Dim laXlsx() As String = Nothing
+        Dim laBoxes = MetProject(Sub(frm)
+                                     File.WriteAllText(gsDirConfigCentraal & "Matrix.xlsx", "sjabloon")
+                                     File.AppendAllText(gsDirConfigCentraal & "ConfigAlgemeen.ini", vbCrLf & "[ApexReporter]" & vbCrLf & "template=Matrix.xlsx" & vbCrLf)
+                                     frm.ExporteerNaarExcelToolStripMenuItem.PerformClick()
+                                     laXlsx = Directory.GetFiles(gsDirProjectAktueel.TrimEnd("\"c), "*.xlsx")
+                                 End Sub)
+        ' 002's activation code does not match what the program hands it: the export says so and stops.
+        Assert.Equal({TEKST(3257)}, laBoxes.ToArray)
+        Assert.Empty(laXlsx)
+    End Sub
+    <Fact>
+    Public Sub InternalDatabaseExportWritesTheProjectOnceAndItsRooms()
+        Dim lsDb = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".mdb")
+        File.WriteAllText(lsDb, "CREATE TABLE Project (ID INTEGER PRIMARY KEY AUTOINCREMENT, ProjectNummer VARCHAR(50), Naam VARCHAR(50), Omschrijving VARCHAR(255), Gebruiker VARCHAR(50), Telefoon VARCHAR(50), Projectcode VARCHAR(50), Adres VARCHAR(50), AdresPostcode VARCHAR(50), Plaats VARCHAR(50), LocatieX VARCHAR(50), LocatieY VARCHAR(50), Gemeente VARCHAR(50));" &
+                          "CREATE TABLE Klant (ID_Klant INTEGER PRIMARY KEY AUTOINCREMENT, Klantnummer VARCHAR(50), Bedrijf VARCHAR(50), TelefoonBedrijf VARCHAR(50), Correspondentie_adres VARCHAR(50), Postcode VARCHAR(50), Plaats VARCHAR(50), Contactpersoon VARCHAR(50), Telefoon_Cont VARCHAR(50), Email_Cont VARCHAR(50));" &
+                          "CREATE TABLE Koppel_Klant_Project (ID INTEGER PRIMARY KEY AUTOINCREMENT, ID_Proj INTEGER, ID_Klant INTEGER);" &
+                          "CREATE TABLE Algemeen (ID INTEGER PRIMARY KEY AUTOINCREMENT, ID_Project INTEGER);" &
+                          "CREATE TABLE Ruimte (ID_Ruimte INTEGER PRIMARY KEY AUTOINCREMENT, ID_Project INTEGER, Naam VARCHAR(50));" &
+                          "CREATE TABLE Objecten (ID_Object INTEGER PRIMARY KEY AUTOINCREMENT, ID_Ruimte INTEGER, ID_Project INTEGER, Naam VARCHAR(50));" &
+                          "CREATE TABLE Monsters (ID_Monster INTEGER PRIMARY KEY AUTOINCREMENT, ID_Object INTEGER, ID_Project INTEGER, Monstercode VARCHAR(50), TypeMonster VARCHAR(50));" &
+                          "CREATE TABLE Analyseresultaten (ID INTEGER PRIMARY KEY AUTOINCREMENT, ID_Monster INTEGER, ID_Project INTEGER, Naam VARCHAR(50), Resultaat VARCHAR(50), Eenheid VARCHAR(10));")
+        ' The setting that names the export database (the menu item is enabled when it exists).
+        Start()
+        gsAsbestExporteerDatabaseResults = lsDb
+        Dim laBoxes = MetProject(Sub(frm)
+                                     ' Exported twice: the second run finds the project again through its link file.
+                                     frm.mnExportDatabaseIntern.PerformClick()
+                                     frm.mnExportDatabaseIntern.PerformClick()
+                                 End Sub)
+        Assert.Equal({"Export gereed!", "Export gereed!"}, laBoxes.ToArray)
+        Dim lsTabel = Function(lsSql As String)
+                          Using loDb As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & lsDb)
+                              loDb.Open()
+                              Dim loCmd = loDb.CreateCommand()
+                              loCmd.CommandText = lsSql
+                              Return CStr(loCmd.ExecuteScalar())
+                          End Using
+                      End Function
+        Assert.Equal("1|VOORBEELD|" & gsLocationStreet, lsTabel("SELECT COUNT(*) || '|' || MAX(Projectcode) || '|' || MAX(Adres) FROM Project"))
+        Assert.Equal("1|1|" & gsRuimteNaam(1), lsTabel("SELECT COUNT(*) || '|' || MAX(ID_Project) || '|' || MAX(Naam) FROM Ruimte"))
+        Assert.Equal("1|1", lsTabel("SELECT COUNT(*) || '|' || MAX(ID_Klant) FROM Koppel_Klant_Project"))
+    End Sub
+    <Fact>
+    Public Sub ResultOfAnUnknownSampleIsLinkedToTheTakenSampleChosenInGetLoc()
+        Dim lsStand As String = ""
+        Dim loKeuze As New Timer With {.Interval = 100}
+        AddHandler loKeuze.Tick, Sub()
+                                     For Each loForm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                         If TypeOf loForm Is GetLoc AndAlso loForm.Visible Then
+                                             CType(loForm.Controls.Find("BOORLOCLST", True)(0), ListBox).SelectedIndex = 0
+                                             CType(loForm.Controls.Find("OKCMD", True)(0), Button).PerformClick()
+                                         End If
+                                     Next
+                                 End Sub
+        loKeuze.Start()
+        MetProject(Sub(frm)
+                       ' Fieldwork with one source (index 7) and its sample K1; the lab reports sample M1.
+                       File.WriteAllLines(gsDirProjectAktueel & "veld.asb", {"0|Kantoor|2|Kerkweg|1234AB|Utrecht|Piet|01-12-2026|Klant BV||||||||3|", "1|Kelder|", "2|Plaat|" & New String("|"c, 35) & "7|", "14|7|1|K1|"})
+                       frm.txtASBbestand.Text = gsDirProjectAktueel & "veld.asb"
+                       frm.btnSelecteerASBBestand.PerformClick()
+                       SchrijfUitslag(gsDirProjectAktueel & "R_VOORBEELD_1.xml")
+                       frm.ANLCMDAddNew(gsDirProjectAktueel & "R_VOORBEELD_1.xml", "R_VOORBEELD_1.xml")
+                       lsStand = String.Join(",", gsAnalyseMonsters(1).AnlMons, giNrKoppelAnalysemonstersGenomenmonsters, gsKoppelAnalysemonstersGenomenmonsters(1).AnalyseMonsterNaam)
+                   End Sub)
+        loKeuze.Dispose()
+        Assert.Equal("K1,1,M1", lsStand)
+    End Sub
+End Class

@@ -1,0 +1,76 @@
+''' <summary>
+''' The SMART risk class of a source, asked from the project form of the running program of the
+''' SMART service's stand-in (stubs/SmartServer), which [SMART] Url in ConfigAlgemeen.ini names.
+''' The link is a licensed option: the test sets its flag and loads it as the start does.
+''' </summary>
+Public Class SmartTests
+    Private Shared Sub MetSmart(loActie As Action(Of Rapportage, SmartServer.SmartServer))
+        Start()
+        Dim loServer As New SmartServer.SmartServer(18095, gsDirConfigCentraal)
+        loServer.Start()
+        Try
+            Call New iniFile(gsDirConfigCentraal & "ConfigAlgemeen.ini").WriteString("SMART", "Url", loServer.Url)
+            gsFlagSMARTKoppeling = "1"
+            ' The job reads its quantities through 007, whose shared activation an earlier job may have reset (as LAVS does).
+            Dim loGeneral As New RALVORIA.General.RALVORIA_General_Functions("YUWBCQ029JFNRT712SD", False)
+            Assert.True(LoadInstanceSmartDLL(gsDirConfigCentraal))
+            MetOpenProject(Sub(frm)
+                               frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N5R1B1", True)(0)
+                               Application.DoEvents()
+                               frm.txtLocatieStreet.Text = "Kerkstraat"
+                               frm.txtNumber.Text = "12"
+                               frm.txtLocatiePlaats.Text = "Utrecht"
+                               frm.cmbBronTypeAsbest.Text = "Asbestcement"
+                               frm.cmbBronBevestiging.Text = "Geschroefd"
+                               frm.cmbBronHoevNumEenheid.Text = "m2"
+                               frm.txtBronHoevNumAantal.Text = "2"
+                               frm.txtBronHoevNumHoeveelheid.Text = "12,5"
+                               frm.optRisicoBinnensanering.Checked = True
+                               frm.cmbBronOppervlakteStructuur.Text = "Beschadigd"
+                               frm.cmbBronConditieOppervlakte.Text = "Niet verweerd"
+                               frm.cmbBronVerwijdermethode.Text = "Demonteren"
+                               frm.optBronHechtgebondenHechtgebonden.Checked = True
+                               loActie(frm, loServer)
+                           End Sub)
+        Finally
+            loServer.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RiskClassComesFromTheServiceIntoTheSource()
+        MetSmart(Sub(frm, loServer)
+                     Klik(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartBepalen)
+                     Dim lsVerzonden As String = loServer.Ontvangen.Single
+                     Assert.Contains("""ProductBusinessKey"":""PRD-AC-PLAAT""", lsVerzonden)
+                     Assert.Contains("""HandelingBusinessKey"":""HND-DEMONTEREN""", lsVerzonden)
+                     Assert.Equal("2A", frm.cmbBronRisicoklasse.Text)
+                     Assert.Contains("Risicoklasse 4", frm.txtRisicoklasseToelichting.Text)
+                     Assert.Contains(gs45Records.Skip(1), Function(r) r.Contains("|4|PRD-AC-PLAAT|"))
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ReportOfTheSourcesClassIsFetchedIntoTheSmartDocuments()
+        MetSmart(Sub(frm, loServer)
+                     Klik(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartBepalen)
+                     Klik(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartGetPDF)
+                     Dim lsPdf As String = frm.lstSMARTBijlagePDFs.Items.Cast(Of String).Single(Function(p) p.EndsWith("SMART_VOORBEELD.pdf"))
+                     Dim lsInhoud As String = File.ReadAllText(lsPdf)
+                     Assert.StartsWith("%PDF", lsInhoud)
+                     Assert.Contains(": Risicoklasse 4 \(hechtgebonden", lsInhoud)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RemovalMethodThatTheProductDoesNotAllowStopsBeforeTheService()
+        MetSmart(Sub(frm, loServer)
+                     frm.cmbBronVerwijdermethode.Text = "Schrapen"
+                     frm.cmbBronRisicoklasse.Text = ""
+                     Klik(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartBepalen)
+                     Assert.Empty(loServer.Ontvangen)
+                     Assert.Contains(Meldingen, Function(m) m.Contains("Schrapen"))
+                     Assert.Equal("", frm.cmbBronRisicoklasse.Text)
+                 End Sub)
+    End Sub
+End Class
