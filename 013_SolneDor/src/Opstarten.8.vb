@@ -259,6 +259,8 @@ Partial Module Opstarten
                 loIniFile.WriteString("Item" & i.ToString, "Omschrijving", lsTypeDeskresearchItems(i).Omschrijving)
                 loIniFile.WriteString("Item" & i.ToString, "Type", lsTypeDeskresearchItems(i).Type)
             Next
+            ' The defaults are read back below like a file that was there already.
+            liNrTypeDeskresearchItems = 0
 
         End If
         Call ToDump("ReadLijsten DeskresearchItemsType.ini B")
