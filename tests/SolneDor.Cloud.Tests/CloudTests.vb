@@ -42,53 +42,6 @@ Public Class CloudTests
     End Function
 
     ''' <summary>
-    ''' Selects the project in the main menu's list and opens it; loActie runs while its form is
-    ''' shown. A message box on the way is answered OK and fails the test with its text.
-    ''' </summary>
-    Private Shared Sub Openen(lsProject As String, loActie As Action(Of Rapportage))
-        For Each loRij As DataGridViewRow In frmHoofdmenu.grdvInventarisaties.Rows
-            If loRij.Cells("ProjectCode").Value.ToString = lsProject Then
-                frmHoofdmenu.grdvInventarisaties.CurrentCell = loRij.Cells(1)
-                ' The file index points at the shipped project folder: open the copy.
-                If Not gbrapportagesFromCloud Then loRij.Cells("APRFileLocation").Value = DirConfig & "Projecten/" & lsProject & "\"
-                loRij.Selected = True
-            End If
-        Next
-        Dim loFout As Exception = Nothing
-        Dim lbGedaan As Boolean = False
-        Dim laMeldingen As New List(Of String)
-        Dim lbSluiten As Boolean = False
-        Dim loAntwoord As New Timer With {.Interval = 200}
-        AddHandler loAntwoord.Tick, Sub()
-                                        For Each loBox As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType.Name = "MessageBoxForm" AndAlso f.Visible).ToList
-                                            If Not lbSluiten Then laMeldingen.Add(loBox.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(loBox).ToString)
-                                            loBox.DialogResult = DialogResult.OK
-                                        Next
-                                    End Sub
-        Dim loTimer As New Timer With {.Interval = 200}
-        AddHandler loTimer.Tick, Sub()
-                                     If lbGedaan OrElse frmInspectie Is Nothing OrElse Not frmInspectie.Visible Then Exit Sub
-                                     lbGedaan = True
-                                     Try
-                                         If laMeldingen.Count = 0 Then loActie(frmInspectie)
-                                     Catch ex As Exception
-                                         loFout = ex
-                                     End Try
-                                     lbSluiten = True
-                                     If frmInspectie.Visible Then frmInspectie.DialogResult = DialogResult.Cancel
-                                     frmInspectie.Dispose()
-                                 End Sub
-        loAntwoord.Start()
-        loTimer.Start()
-        frmHoofdmenu.btnOpenen.PerformClick()
-        loTimer.Dispose()
-        loAntwoord.Dispose()
-        If loFout IsNot Nothing Then Throw New Exception(loFout.ToString)
-        Assert.Empty(laMeldingen)
-        Assert.True(lbGedaan)
-    End Sub
-
-    ''' <summary>
     ''' The example project, opened from the project files (-SEL) and stored with the form's Save
     ''' to database button, is opened with -DB from the list, filled in as a user does and saved
     ''' from the project form; it is listed and, with its folder gone, loads back the same.
@@ -104,19 +57,21 @@ Public Class CloudTests
         gsSelectmode = True
         frmHoofdmenu.Show()
         Application.DoEvents()
-        Openen("VOORBEELD", Sub(frm) frm.tstrpMnSaveDB.PerformClick())
+        MetOpenProject(Sub(frm) frm.tstrpMnSaveDB.PerformClick(), DialogResult.OK)
+        Assert.Empty(Meldingen)
         gsSelectmode = False
 
         gbrapportagesFromCloud = True
         Uitvoeren("INSERT INTO Projecten (ProjectCode, Archief) VALUES (@p0, '0')", "VOORBEELD")
         LoadDbItems("", "", frmHoofdmenu.grdvInventarisaties, "0", "")
         Dim loOpgeslagen As Dictionary(Of String, String) = Nothing
-        Openen("VOORBEELD", Sub(frm)
-                                frm.txtOpdrachtgeverNaam.Text = "Cloudtest BV"
-                                frm.cmbTypeRapportage.SelectedIndex = 0
-                                frm.tstrpSaveAndClose.PerformClick()
-                                loOpgeslagen = Globalen()
-                            End Sub)
+        MetOpenProject(Sub(frm)
+                           frm.txtOpdrachtgeverNaam.Text = "Cloudtest BV"
+                           frm.cmbTypeRapportage.SelectedIndex = 0
+                           frm.tstrpSaveAndClose.PerformClick()
+                           loOpgeslagen = Globalen()
+                       End Sub, DialogResult.OK)
+        Assert.Empty(Meldingen)
         Dim laCodes As New List(Of String)
         For Each loRij As DataGridViewRow In frmHoofdmenu.grdvInventarisaties.Rows
             laCodes.Add(loRij.Cells("ProjectCode").Value.ToString)
@@ -126,7 +81,8 @@ Public Class CloudTests
 
         Directory.Delete(gsDirProjectAktueel, True)
         Dim loGeladen As Dictionary(Of String, String) = Nothing
-        Openen("VOORBEELD", Sub(frm) loGeladen = Globalen())
+        MetOpenProject(Sub(frm) loGeladen = Globalen(), DialogResult.OK)
+        Assert.Empty(Meldingen)
         frmHoofdmenu.Hide()
         Assert.True(File.Exists(gsDirProjectAktueel & "VOORBEELD.apr"))
         gbrapportagesFromCloud = False

@@ -4,57 +4,9 @@
 ''' what the project form reads back.
 ''' </summary>
 Public Class ProjectDialogTests
-    ''' <summary>Opens the example project from the main menu and runs lActie while its form is shown.</summary>
-    Private Shared Sub MetProject(lActie As Action(Of Rapportage))
-        Start()
-        If Not gbFlagEigenFormulierenIngelezen Then ReadOwnForms()
-        frmHoofdmenu.Show()
-        Application.DoEvents()
-        For Each loRij As DataGridViewRow In frmHoofdmenu.grdvInventarisaties.Rows
-            If loRij.Cells("ProjectCode").Value.ToString = "VOORBEELD" Then
-                frmHoofdmenu.grdvInventarisaties.CurrentCell = loRij.Cells(1)
-                loRij.Cells("APRFileLocation").Value = DirConfig & "Projecten/VOORBEELD\"
-                loRij.Selected = True
-            End If
-        Next
-        Dim loFout As Exception = Nothing
-        Dim lbGedaan As Boolean = False
-        Dim loTimer As New Timer With {.Interval = 200}
-        Dim liAntwoord As Integer = 0
-        Dim loAntwoord As New Timer With {.Interval = 200}
-        AddHandler loAntwoord.Tick, Sub()
-                                        ' closing asks to save (No), then to go on without saving (Yes)
-                                        For Each loBox As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                            If loBox.GetType().Name = "MessageBoxForm" AndAlso loBox.Visible Then
-                                                loBox.DialogResult = If(liAntwoord = 0, DialogResult.No, DialogResult.Yes)
-                                                liAntwoord += 1
-                                            End If
-                                        Next
-                                    End Sub
-        AddHandler loTimer.Tick, Sub()
-                                     If lbGedaan OrElse frmInspectie Is Nothing OrElse Not frmInspectie.Visible Then Exit Sub
-                                     lbGedaan = True
-                                     Try
-                                         lActie(frmInspectie)
-                                     Catch ex As Exception
-                                         loFout = ex
-                                     End Try
-                                     Answer(DialogResult.None)
-                                     loAntwoord.Start()
-                                     frmInspectie.DialogResult = DialogResult.Cancel
-                                 End Sub
-        loTimer.Start()
-        frmHoofdmenu.btnOpenen.PerformClick()
-        loTimer.Dispose()
-        loAntwoord.Dispose()
-        frmHoofdmenu.Hide()
-        If loFout IsNot Nothing Then Throw New Exception(loFout.ToString)
-        Assert.True(lbGedaan)
-    End Sub
-
     <Fact>
     Public Sub EerderUitgevoerdOnderzoekShowsTheEntryAndSavesTheChange()
-        MetProject(Sub(frm)
+        MetOpenProject(Sub(frm)
                        giNrEerderUitgevoerdOnderzoek = 1
                        ReDim gsEerderUitgevoerdOnderzoek(1)
                        gsEerderUitgevoerdOnderzoek(1) = "29|Bureau A|SCA-1|||R-1|01-01-2020|toelichting|Onderzoek 2020|1|0|ID1|Inventarisatie|"
@@ -75,14 +27,9 @@ Public Class ProjectDialogTests
                    End Sub)
     End Sub
 
-    ''' <summary>Raises a handler of the project form with the control the program passes as its sender.</summary>
-    Private Shared Sub Roep(frm As Rapportage, lsHandler As String, loSender As Object, Optional loArgs As EventArgs = Nothing)
-        GetType(Rapportage).GetMethod(lsHandler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(frm, {loSender, If(loArgs, EventArgs.Empty)})
-    End Sub
-
     <Fact>
     Public Sub DigitaleInformatiedragersShowsTheCarrierAndSavesTheChange()
-        MetProject(Sub(frm)
+        MetOpenProject(Sub(frm)
                        giNrDigitaleInformatiedragers = 1
                        ReDim gsDigitaleInformatiedragers(1)
                        gsDigitaleInformatiedragers(1) = "33|USB-1|Foto's##tekeningen|2019|20200101000000|"
@@ -105,7 +52,7 @@ Public Class ProjectDialogTests
 
     <Fact>
     Public Sub ValidatieMetingenShowsTheMeasurementAndSavesTheChange()
-        MetProject(Sub(frm)
+        MetOpenProject(Sub(frm)
                        giNrValidatiemetingen = 1
                        ReDim gsValidatiemetingen(1)
                        gsValidatiemetingen(1) = "34|V-1|01-02-2024|Lab B|meting.pdf|Lucht na sanering|20240201000000|"
@@ -128,7 +75,7 @@ Public Class ProjectDialogTests
 
     <Fact>
     Public Sub FactuurPostShowsThePostAndSavesTheChange()
-        MetProject(Sub(frm)
+        MetOpenProject(Sub(frm)
                        Dim lsOud As String = IniFileShowHideRapportage.GetString("ShowTab", "GegevensFactuur", "0")
                        IniFileShowHideRapportage.WriteString("ShowTab", "GegevensFactuur", "2")
                        giNr32Records = 1
@@ -153,7 +100,7 @@ Public Class ProjectDialogTests
 
     <Fact>
     Public Sub MonstersExtraInfoShowsThePhotosOfTheSample()
-        MetProject(Sub(frm)
+        MetOpenProject(Sub(frm)
                        Using loBeeld As New Bitmap(20, 20)
                            loBeeld.Save(gsDirProjectAktueel & "monster.jpg", Imaging.ImageFormat.Jpeg)
                        End Using
@@ -177,7 +124,7 @@ Public Class ProjectDialogTests
     ''' <summary>A question of an own form: the answer, "present" and "further research" go into its 16 record.</summary>
     <Fact>
     Public Sub FormulierVraagGivesTheAnswerToTheForm()
-        MetProject(Sub(frm)
+        MetOpenProject(Sub(frm)
                        Dim liData As Integer = gsFormulierData.Length
                        ReDim Preserve gsFormulierData(liData)
                        giNr16Records = 0
@@ -209,7 +156,7 @@ Public Class ProjectDialogTests
 
     <Fact>
     Public Sub InvoerGrootEditsTheLongTextWithTheStandardTexts()
-        MetProject(Sub(frm)
+        MetOpenProject(Sub(frm)
                        File.WriteAllText(gsDirConfigCentraal & "Sloop.OOP", "Sloop van de woning.")
                        frm.txtOpdrachtomschrijving.Text = "Oude omschrijving"
                        Dim lsGetoond As String = "", laTeksten As String() = Nothing
@@ -238,7 +185,7 @@ Public Class ProjectDialogTests
 
     <Fact>
     Public Sub DeskresearchbronnenShowsTheSourceAndSavesTheChange()
-        MetProject(Sub(frm)
+        MetOpenProject(Sub(frm)
                        giNrDeskresearchRecords = 1
                        ReDim gsDeskresearchRecords(1)
                        gsDeskresearchRecords(1) = "11|Tekening|01-01-2024|Documenten|tekening.pdf|1||10|01-01-2024||||||||0||"

@@ -5,23 +5,13 @@
 Public Class RapportageJobsTests
 
     ''' <summary>
-    ''' Opens VOORBEELD from the main menu, runs the job while the form is shown (message boxes are
-    ''' answered with Yes/OK and their texts kept), then closes the form without saving.
+    ''' Opens VOORBEELD, as shipped, from the main menu and runs the job while the form is shown
+    ''' (message boxes are answered with Yes and their texts returned), then closes the form.
     ''' </summary>
     Private Shared Function MetProject(loJob As Action(Of Rapportage)) As List(Of String)
         Start()
         ' The script keys, as Sub Main sets them at its start.
         TRANSSCRPT()
-        If Not gbFlagEigenFormulierenIngelezen Then ReadOwnForms()
-        ' The project list of the copy points at the copy's project folder, not at the shipped one.
-        Using loDb As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & gsDirDatabase & "AsbestRapportageProjecten.mdb")
-            loDb.Open()
-            Dim loCmd = loDb.CreateCommand()
-            loCmd.CommandText = "UPDATE Rapportages SET APRFileLocation = @dir WHERE ProjectCode = 'VOORBEELD'"
-            loCmd.Parameters.AddWithValue("@dir", DirConfig & "Projecten/VOORBEELD\")
-            loCmd.ExecuteNonQuery()
-        End Using
-        LoadDbItems(gsDirDatabase & "AsbestRapportageProjecten.mdb", "", frmHoofdmenu.grdvInventarisaties, "0", "")
         ' Each job starts from the project as shipped.
         Dim lsProject = DirConfig & "Projecten/VOORBEELD/", lsOrigineel = DirConfig & "VOORBEELD.orig/"
         If Not Directory.Exists(lsOrigineel) Then Directory.Move(lsProject, lsOrigineel)
@@ -30,47 +20,8 @@ Public Class RapportageJobsTests
         For Each lsBestand In Directory.GetFiles(lsOrigineel)
             File.Copy(lsBestand, lsProject & Path.GetFileName(lsBestand))
         Next
-        frmHoofdmenu.Show()
-        Application.DoEvents()
-        For Each loRij As DataGridViewRow In frmHoofdmenu.grdvInventarisaties.Rows
-            If loRij.Cells("ProjectCode").Value.ToString = "VOORBEELD" Then frmHoofdmenu.grdvInventarisaties.CurrentCell = loRij.Cells(1)
-        Next
-        Dim laTeksten As New List(Of String)
-        Dim laJob As New List(Of String)
-        Dim loFout As Exception = Nothing
-        Dim loVakjes As New Timer With {.Interval = 100}
-        AddHandler loVakjes.Tick, Sub()
-                                      For Each loBox As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                          If loBox.GetType().Name = "MessageBoxForm" AndAlso loBox.Visible Then
-                                              laTeksten.Add(CStr(loBox.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(loBox)))
-                                              loBox.DialogResult = DialogResult.Yes
-                                          End If
-                                      Next
-                                  End Sub
-        Dim loStart As New Timer With {.Interval = 200}
-        AddHandler loStart.Tick, Sub()
-                                     If frmInspectie Is Nothing OrElse Not frmInspectie.Visible Then Exit Sub
-                                     loStart.Stop()
-                                     loVakjes.Start()
-                                     Try
-                                         loJob(frmInspectie)
-                                     Catch ex As Exception
-                                         loFout = ex
-                                     End Try
-                                     laJob.AddRange(laTeksten)
-                                     laTeksten.Clear()
-                                     ' Closing without saving, as the setting "2" does.
-                                     GetType(Rapportage).GetField("gsVragenOpslaan", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frmInspectie, "2")
-                                     If frmInspectie.treeProject.SelectedNode Is Nothing Then frmInspectie.treeProject.SelectedNode = frmInspectie.treeProject.Nodes(0)
-                                     frmInspectie.DialogResult = DialogResult.Cancel
-                                 End Sub
-        loStart.Start()
-        frmHoofdmenu.btnOpenen.PerformClick()
-        loVakjes.Dispose()
-        loStart.Dispose()
-        frmHoofdmenu.Hide()
-        If loFout IsNot Nothing Then Throw New Exception(loFout.ToString)
-        Return laJob
+        MetOpenProject(loJob, DialogResult.Yes)
+        Return New List(Of String)(Meldingen)
     End Function
 
     <Fact>

@@ -1,58 +1,11 @@
 Imports System.Linq
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
 ''' The project form as the main menu opens it: the shipped example project is selected and
 ''' opened with the Open button; the checks run while the form is shown.
 ''' </summary>
 Public Class FormTests
-    Private Shared Sub MetOpenProject(loActie As Action(Of Rapportage))
-        Start()
-        If Not gbFlagEigenFormulierenIngelezen Then ReadOwnForms()
-        frmHoofdmenu.Show()
-        Application.DoEvents()
-        For Each loRij As DataGridViewRow In frmHoofdmenu.grdvInventarisaties.Rows
-            If loRij.Cells("ProjectCode").Value.ToString = "VOORBEELD" Then
-                frmHoofdmenu.grdvInventarisaties.CurrentCell = loRij.Cells(1)
-                ' The index points at the shipped project folder: open the copy.
-                loRij.Cells("APRFileLocation").Value = DirConfig & "Projecten/VOORBEELD\"
-                loRij.Selected = True
-            End If
-        Next
-        Dim loFout As Exception = Nothing
-        Dim lbGedaan As Boolean = False
-        Dim loTimer As New Timer With {.Interval = 200}
-        Dim liAntwoord As Integer = 0
-        Dim loAntwoord As New Timer With {.Interval = 200}
-        AddHandler loAntwoord.Tick, Sub()
-                                        ' Closing asks to save (No), then whether to go on without saving (Yes).
-                                        For Each loBox As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                            If loBox.GetType().Name = "MessageBoxForm" AndAlso loBox.Visible Then
-                                                loBox.DialogResult = If(liAntwoord = 0, DialogResult.No, DialogResult.Yes)
-                                                liAntwoord += 1
-                                            End If
-                                        Next
-                                    End Sub
-        AddHandler loTimer.Tick, Sub()
-                                     If lbGedaan Then Exit Sub
-                                     If frmInspectie Is Nothing OrElse Not frmInspectie.Visible Then Exit Sub
-                                     Try
-                                         loActie(frmInspectie)
-                                     Catch ex As Exception
-                                         loFout = ex
-                                     End Try
-                                     lbGedaan = True
-                                     loAntwoord.Start()
-                                     frmInspectie.DialogResult = DialogResult.Cancel
-                                 End Sub
-        loTimer.Start()
-        frmHoofdmenu.btnOpenen.PerformClick()
-        loTimer.Dispose()
-        loAntwoord.Dispose()
-        frmHoofdmenu.Hide()
-        If loFout IsNot Nothing Then Throw New Exception(loFout.ToString)
-        Assert.True(lbGedaan)
-    End Sub
-
     <Fact>
     Public Sub OpenedProjectShowsItsDataAndEachTabGroup()
         MetOpenProject(Sub(frm)
@@ -82,8 +35,6 @@ Public Class FormTests
     <Fact>
     Public Sub EditedRoomSourceAndSampleOrderAreSavedToTheApr()
         MetOpenProject(Sub(frm)
-                           Dim loMeldingen As New List(Of String)
-                           Dim loBox As Timer = Beantwoord(loMeldingen)
                            Kies(frm, "N1")
                            frm.cmbTypeRapportage.SelectedIndex = 0
                            Kies(frm, "N3T2")
@@ -97,9 +48,8 @@ Public Class FormTests
                            Kies(frm, "N2T1")
                            frm.mnOpdrachtenEnResultatenVoegHandmatigIDToe.PerformClick()
                            frm.tstrpMnSave.PerformClick()
-                           loBox.Dispose()
-                           Assert.Empty(loMeldingen)
-                       End Sub)
+                           Assert.Empty(Meldingen)
+                       End Sub, DialogResult.OK, AddressOf VulOrder)
         ' The open project is locked; it is read once the form has closed.
         Dim lsApr As String = File.ReadAllText(gsAPRFilenaam, System.Text.Encoding.Default)
         Assert.Contains("Opdrachtgever uit de test", lsApr)
@@ -108,43 +58,25 @@ Public Class FormTests
         Assert.Contains("|ORDER-UIT-TEST|", lsApr)
     End Sub
 
-    ''' <summary>
-    ''' Answers each message box that opens with OK and keeps its text; another modal dialog gets
-    ''' the order ID in its text box and OK.
-    ''' </summary>
-    Private Shared Function Beantwoord(loMeldingen As List(Of String), Optional lAntwoord As DialogResult = DialogResult.OK) As Timer
-        Dim loBox As New Timer With {.Interval = 100}
-        AddHandler loBox.Tick, Sub()
-                                   For Each loForm As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                       If loForm.GetType().Name = "MessageBoxForm" AndAlso loForm.Visible Then
-                                           loMeldingen.Add(loForm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(loForm).ToString)
-                                           loForm.DialogResult = lAntwoord
-                                       ElseIf loForm.Modal AndAlso loForm.Visible AndAlso TypeOf loForm IsNot Rapportage Then
-                                           For Each loVeld As TextBox In loForm.Controls.OfType(Of TextBox)()
-                                               loVeld.Text = "ORDER-UIT-TEST"
-                                           Next
-                                           loForm.DialogResult = DialogResult.OK
-                                       End If
-                                   Next
-                               End Sub
-        loBox.Start()
-        Return loBox
-    End Function
+    ''' <summary>A modal dialog other than a message box gets the order ID in its text box and OK.</summary>
+    Private Shared Sub VulOrder(loForm As Form)
+        For Each loVeld As TextBox In loForm.Controls.OfType(Of TextBox)()
+            loVeld.Text = "ORDER-UIT-TEST"
+        Next
+        loForm.DialogResult = DialogResult.OK
+    End Sub
 
     ''' <summary>Report validation without a chosen layout points the open form at its tab group N1.</summary>
     <Fact>
     Public Sub ValidationWithoutLayoutSelectsItsNode()
         MetOpenProject(Sub(frm)
-                           Dim loMeldingen As New List(Of String)
-                           Dim loBox As Timer = Beantwoord(loMeldingen)
                            TYPEONDERZOEK = ""
                            Dim liFout As Integer
                            STARTVALIDATIE(liFout, "")
-                           loBox.Dispose()
                            Assert.Equal(1, liFout)
-                           Assert.Single(loMeldingen)
+                           Assert.Single(Meldingen)
                            Assert.Equal("N1", frm.treeProject.SelectedNode.Name)
-                       End Sub)
+                       End Sub, DialogResult.OK)
     End Sub
 
     ''' <summary>
@@ -162,15 +94,12 @@ Public Class FormTests
                            frm.mnOpdrachtenEnResultatenResetNietMeerLezen.PerformClick()
                            Assert.Equal("Verzonden", gsRALVORIAGeneral.GetField(gs17Records(1), 3))
                            Assert.Equal("", gsRALVORIAGeneral.GetField(gs17Records(1), 13))
-                           Dim loMeldingen As New List(Of String)
-                           Dim loBox As Timer = Beantwoord(loMeldingen, DialogResult.Yes)
                            frm.lstAnalyseopdrachten.Items(0).Selected = True
                            frm.mnOpdrachtenEnResultatenVerwijderOpdracht.PerformClick()
-                           loBox.Dispose()
-                           Assert.Single(loMeldingen)
+                           Assert.Single(Meldingen)
                            Assert.Equal(1, giNr17Records)
                            Assert.Equal("A2", gsRALVORIAGeneral.GetField(gs17Records(1), 4))
-                       End Sub)
+                       End Sub, DialogResult.Yes)
     End Sub
 
     ''' <summary>The edit button opens the exclusions screen on the item selected in the list.</summary>

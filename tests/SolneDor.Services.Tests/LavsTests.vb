@@ -16,7 +16,7 @@ Public Class LavsTests
             MetOpenProject(Sub(frm)
                                frm.txtLAVSZaaknummerProject.Text = "ZAAK-1"
                                frm.ExporttoLAVS()
-                           End Sub)
+                           End Sub, DialogResult.Yes, Sub(loDialoog) loDialoog.DialogResult = DialogResult.Cancel)
             Assert.Empty(loServer.Ontvangen)
         Finally
             loServer.Stop()

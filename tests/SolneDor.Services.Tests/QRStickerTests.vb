@@ -19,8 +19,8 @@ Public Class QRStickerTests
                            frm.txtLocatiePlaats.Text = "Utrecht"
                            lsSticker = (gsDirProjectAktueel & gsProjnaam & "_QR.jpg").Replace("\", "/")
                            If File.Exists(lsSticker) Then File.Delete(lsSticker)
-                           Klik(frm, "btnGUIDPrintQRSticker_Click", frm.btnGUIDPrintQRSticker)
-                       End Sub)
+                           Roep(frm, "btnGUIDPrintQRSticker_Click", frm.btnGUIDPrintQRSticker)
+                       End Sub, DialogResult.Yes, Sub(loDialoog) loDialoog.DialogResult = DialogResult.Cancel)
         Return lsSticker
     End Function
 

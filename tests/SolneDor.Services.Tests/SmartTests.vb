@@ -1,3 +1,4 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 ''' <summary>
 ''' The SMART risk class of a source, asked from the project form of the running program of the
 ''' SMART service's stand-in (stubs/SmartServer), which [SMART] Url in ConfigAlgemeen.ini names.
@@ -31,7 +32,7 @@ Public Class SmartTests
                                frm.cmbBronVerwijdermethode.Text = "Demonteren"
                                frm.optBronHechtgebondenHechtgebonden.Checked = True
                                loActie(frm, loServer)
-                           End Sub)
+                           End Sub, DialogResult.Yes, Sub(loDialoog) loDialoog.DialogResult = DialogResult.Cancel)
         Finally
             loServer.Stop()
         End Try
@@ -40,7 +41,7 @@ Public Class SmartTests
     <Fact>
     Public Sub RiskClassComesFromTheServiceIntoTheSource()
         MetSmart(Sub(frm, loServer)
-                     Klik(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartBepalen)
+                     Roep(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartBepalen)
                      Dim lsVerzonden As String = loServer.Ontvangen.Single
                      Assert.Contains("""ProductBusinessKey"":""PRD-AC-PLAAT""", lsVerzonden)
                      Assert.Contains("""HandelingBusinessKey"":""HND-DEMONTEREN""", lsVerzonden)
@@ -53,8 +54,8 @@ Public Class SmartTests
     <Fact>
     Public Sub ReportOfTheSourcesClassIsFetchedIntoTheSmartDocuments()
         MetSmart(Sub(frm, loServer)
-                     Klik(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartBepalen)
-                     Klik(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartGetPDF)
+                     Roep(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartBepalen)
+                     Roep(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartGetPDF)
                      Dim lsPdf As String = frm.lstSMARTBijlagePDFs.Items.Cast(Of String).Single(Function(p) p.EndsWith("SMART_VOORBEELD.pdf"))
                      Dim lsInhoud As String = File.ReadAllText(lsPdf)
                      Assert.StartsWith("%PDF", lsInhoud)
@@ -67,7 +68,7 @@ Public Class SmartTests
         MetSmart(Sub(frm, loServer)
                      frm.cmbBronVerwijdermethode.Text = "Schrapen"
                      frm.cmbBronRisicoklasse.Text = ""
-                     Klik(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartBepalen)
+                     Roep(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartBepalen)
                      Assert.Empty(loServer.Ontvangen)
                      Assert.Contains(Meldingen, Function(m) m.Contains("Schrapen"))
                      Assert.Equal("", frm.cmbBronRisicoklasse.Text)

@@ -1,0 +1,52 @@
+Imports System.Linq
+
+''' <summary>
+''' The complex-addresses button of the project form opens the library's editor on the project's
+''' records; an address added there comes back into the records and the form's list.
+''' </summary>
+Public Class ComplexAddressesTests
+    <Fact>
+    Public Sub AddressAddedInTheEditorIsInTheListAndTheRecords()
+        Dim lbGeklikt As Boolean = False
+        ' The editor: a new address is added to the complex and filled in, then closed with OK.
+        Dim loEditor As Action(Of Form) = Sub(loForm)
+                                              If loForm.GetType().Name <> "ComplexAddresses" Then Exit Sub
+                                              If lbGeklikt Then
+                                                  ' OK refused to close: its message is in Meldingen.
+                                                  loForm.Close()
+                                                  Exit Sub
+                                              End If
+                                              lbGeklikt = True
+                                              CType(loForm.Controls.Find("btnAddItem", True)(0), Button).PerformClick()
+                                              loForm.Controls.Find("txtStreet", True)(0).Text = "Nieuwe weg"
+                                              loForm.Controls.Find("txtPostcode", True)(0).Text = "4321BA"
+                                              loForm.Controls.Find("txtExplanation", True)(0).Text = "toelichting"
+                                              loForm.BeginInvoke(Sub() CType(loForm.MainMenuStrip.Items("tstrpClose"), ToolStripMenuItem).PerformClick())
+                                          End Sub
+        MetOpenProject(Sub(frm)
+                           gbComplex = True
+                           giNr3Records = 1
+                           gs3Records = {"", "3|1|Kerkstraat|12|||1234AB|Utrecht||uitleg|A1|1|U1|"}
+                           giNr6Records = 1
+                           gs6Records = {"", "6|1|Hoofdcomplex|"}
+                           frm.FillTreeview()
+                           frm.ComplexAddressesLoadFrom3RecordSub("", -1)
+                           frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N1T22", True)(0)
+                           Application.DoEvents()
+                           ' The library's activation code from the program does not match (reported): the test begins behind that check.
+                           Dim loActief = gsRALVORIAAsbestos.GetType().Assembly.GetType("RALVORIA.Asbestos.Module1").GetField("gbActivated")
+                           loActief.SetValue(Nothing, True)
+                           Try
+                               frm.btnComplexAddressesEdit.PerformClick()
+                           Finally
+                               loActief.SetValue(Nothing, False)
+                           End Try
+                           Assert.True(lbGeklikt)
+                           Assert.True(CBool(GetType(Rapportage).GetField("lbDataGewijzigd", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm)))
+                           Assert.Empty(Meldingen)
+                           Assert.Equal(2, giNr3Records)
+                           Assert.StartsWith("3|1|Nieuwe weg||||4321BA|||toelichting|", gs3Records(2))
+                           Assert.Equal({"Kerkstraat", "Nieuwe weg"}, frm.lstComplexAddresses.Items.Cast(Of String).ToArray())
+                       End Sub, DialogResult.OK, loEditor)
+    End Sub
+End Class

@@ -1,0 +1,75 @@
+Imports System.Linq
+Imports System.Reflection
+
+''' <summary>
+''' The project form as the main menu opens it: the shipped example project is selected in the
+''' list, pointed at the test's copy of its folder and opened with the Open button; the action runs
+''' while the form is shown, then the form closes without saving.
+''' While it is open, each message box is answered lAntwoord and its text kept in Meldingen (with
+''' None the test answers its own), and each other modal dialog is handed to lDialoog.
+''' </summary>
+Public Module ProjectForm
+    Public Meldingen As New List(Of String)
+
+    Public Sub MetOpenProject(loActie As Action(Of Rapportage), Optional lAntwoord As DialogResult = DialogResult.None, Optional lDialoog As Action(Of Form) = Nothing)
+        Start()
+        If Not gbFlagEigenFormulierenIngelezen Then ReadOwnForms()
+        frmHoofdmenu.Show()
+        Application.DoEvents()
+        For Each loRij As DataGridViewRow In frmHoofdmenu.grdvInventarisaties.Rows
+            If loRij.Cells("ProjectCode").Value.ToString = "VOORBEELD" Then
+                frmHoofdmenu.grdvInventarisaties.CurrentCell = loRij.Cells(1)
+                ' The index points at the shipped project folder: open the copy.
+                If Not gbrapportagesFromCloud Then loRij.Cells("APRFileLocation").Value = DirConfig & "Projecten/VOORBEELD\"
+                loRij.Selected = True
+            End If
+        Next
+        Meldingen.Clear()
+        Dim loFout As Exception = Nothing
+        Dim lbGestart, lbGedaan As Boolean
+        ' Two timers: Mono does not tick a timer again while its own Tick handler runs.
+        Dim loAntwoord As New Timer With {.Interval = 100}
+        AddHandler loAntwoord.Tick, Sub()
+                                        For Each loBox As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                            If Not loBox.Visible OrElse Not loBox.Modal OrElse loBox Is frmInspectie Then Continue For
+                                            If loBox.GetType().Name <> "MessageBoxForm" Then
+                                                If lDialoog IsNot Nothing Then lDialoog(loBox)
+                                            ElseIf lAntwoord <> DialogResult.None Then
+                                                If Not lbGedaan Then Meldingen.Add(CStr(loBox.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(loBox)))
+                                                loBox.DialogResult = lAntwoord
+                                            End If
+                                        Next
+                                    End Sub
+        Dim loTimer As New Timer With {.Interval = 100}
+        AddHandler loTimer.Tick, Sub()
+                                     If lbGestart OrElse frmInspectie Is Nothing OrElse Not frmInspectie.Visible Then Exit Sub
+                                     lbGestart = True
+                                     Try
+                                         loActie(frmInspectie)
+                                     Catch ex As Exception
+                                         loFout = ex
+                                     End Try
+                                     ' An edit left open (Save enabled) is undone first, as the form refuses to close with it.
+                                     If frmInspectie.Visible AndAlso frmInspectie.btnOpslaan.Enabled Then frmInspectie.btnCancel.PerformClick()
+                                     lbGedaan = True
+                                     If frmInspectie.Visible Then
+                                         ' Closing without saving, as the setting "2" does.
+                                         GetType(Rapportage).GetField("gsVragenOpslaan", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frmInspectie, "2")
+                                         frmInspectie.DialogResult = DialogResult.Cancel
+                                     End If
+                                 End Sub
+        loAntwoord.Start()
+        loTimer.Start()
+        frmHoofdmenu.btnOpenen.PerformClick()
+        loTimer.Dispose()
+        loAntwoord.Dispose()
+        frmHoofdmenu.Hide()
+        If loFout IsNot Nothing Then Throw New Exception(String.Join(" / ", Meldingen) & vbLf & loFout.ToString)
+        Assert.True(lbGedaan)
+    End Sub
+
+    ''' <summary>Raises a private event handler of the form with the control the program passes as its sender.</summary>
+    Public Sub Roep(loForm As Form, lsHandler As String, loSender As Object, Optional loArgs As EventArgs = Nothing)
+        loForm.GetType().GetMethod(lsHandler, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(loForm, {loSender, If(loArgs, EventArgs.Empty)})
+    End Sub
+End Module
