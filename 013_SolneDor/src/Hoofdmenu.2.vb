@@ -298,7 +298,8 @@ Partial Public Class Hoofdmenu
                 ' Sizes derived from frmInspectie.Height depend on the size set just above, so
                 ' they must stay after it.
                 .Height = frmInspectie.Height - 135
-                .Width = frmInspectie.SplitContainer1.Panel1.Width - 10
+                ' ClientSize: Mono's SplitterPanel answers Width 0 while the form is not shown yet.
+                .Width = frmInspectie.SplitContainer1.Panel1.ClientSize.Width - 10
                 .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
             End With
 
@@ -318,7 +319,7 @@ Partial Public Class Hoofdmenu
                 .Left = 5
                 .Top = 42
                 .Height = iHeight
-                .Width = frmInspectie.SplitContainer1.Panel2.Width - 20
+                .Width = frmInspectie.SplitContainer1.Panel2.ClientSize.Width - 20
                 .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
             End With
             .SplitContainer1.Panel2.Controls.Add(.tabMonsters)
@@ -326,7 +327,7 @@ Partial Public Class Hoofdmenu
                 .Left = 5
                 .Top = 42
                 .Height = iHeight
-                .Width = frmInspectie.SplitContainer1.Panel2.Width - 20
+                .Width = frmInspectie.SplitContainer1.Panel2.ClientSize.Width - 20
                 .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
             End With
 
@@ -335,7 +336,7 @@ Partial Public Class Hoofdmenu
                 .Left = 5
                 .Top = 42
                 .Height = iHeight
-                .Width = frmInspectie.SplitContainer1.Panel2.Width - 20
+                .Width = frmInspectie.SplitContainer1.Panel2.ClientSize.Width - 20
                 .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
             End With
 
@@ -344,7 +345,7 @@ Partial Public Class Hoofdmenu
                 .Left = 5
                 .Top = 42
                 .Height = iHeight
-                .Width = frmInspectie.SplitContainer1.Panel2.Width - 20
+                .Width = frmInspectie.SplitContainer1.Panel2.ClientSize.Width - 20
                 .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
             End With
 
@@ -353,7 +354,7 @@ Partial Public Class Hoofdmenu
                 .Left = 5
                 .Top = 42
                 .Height = iHeight
-                .Width = frmInspectie.SplitContainer1.Panel2.Width - 20
+                .Width = frmInspectie.SplitContainer1.Panel2.ClientSize.Width - 20
                 .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
                 ' TabComplex, tabEigenFormulieren and tabVeldwerk start hidden. Something else
                 ' has to make them visible.
@@ -386,7 +387,7 @@ Partial Public Class Hoofdmenu
                 .Left = 5
                 .Top = 42
                 .Height = iFotoboxTop
-                .Width = frmInspectie.SplitContainer1.Panel2.Width - 20
+                .Width = frmInspectie.SplitContainer1.Panel2.ClientSize.Width - 20
 
                 .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
             End With
@@ -396,7 +397,7 @@ Partial Public Class Hoofdmenu
                 .Left = 5
                 .Top = 42
                 .Height = iHeight
-                .Width = frmInspectie.SplitContainer1.Panel2.Width - 20
+                .Width = frmInspectie.SplitContainer1.Panel2.ClientSize.Width - 20
                 .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
             End With
             .SplitContainer1.Panel2.Controls.Add(.tabEigenFormulieren)

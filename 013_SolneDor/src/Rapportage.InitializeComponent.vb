@@ -3505,6 +3505,7 @@ Partial Class Rapportage
         Me.SplitContainer1.Panel1.Controls.Add(Me.treeProject)
         Me.MainMenuStrip = Me.MenuStrip1
         Me.ClientSize = New System.Drawing.Size(1200, 700)
+        Me.SplitContainer1.SplitterDistance = 300
         Me.Name = "Rapportage"
     End Sub
 End Class

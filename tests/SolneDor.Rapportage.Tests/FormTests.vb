@@ -10,6 +10,7 @@ Public Class FormTests
     Public Sub OpenedProjectShowsItsDataAndEachTabGroup()
         MetOpenProject(Sub(frm)
                            Assert.Equal("Project: VOORBEELD", frm.lblProjectName.Text.Trim)
+                           Assert.True(frm.treeProject.Width > 100)
                            Dim laGroepen As New Dictionary(Of String, Control) From {{"N1", frm.tabInlezenInventarisatieGegevens}, {"N2T1", frm.tabMonsters}, {"N3T2", frm.tabProjectgegevens}, {"N5T1", frm.TabConclusie}, {"N6T1", frm.tabBijlagen}, {"N7", frm.tabEigenVariabelen}, {"N5R1", frm.TabConclusie}}
                            For Each loGroep In laGroepen
                                Dim loNode = frm.treeProject.Nodes.Find(loGroep.Key, True)
@@ -17,6 +18,7 @@ Public Class FormTests
                                frm.treeProject.SelectedNode = loNode(0)
                                Application.DoEvents()
                                Assert.True(loGroep.Value.Visible, loGroep.Key)
+                               Assert.True(loGroep.Value.Width > 100, loGroep.Key)
                            Next
                            Assert.Equal(gsRuimteNaam(1), frm.txtRuimteNaam.Text)
                        End Sub)
