@@ -3503,6 +3503,30 @@ Partial Class Rapportage
         Me.SplitContainer1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitContainer1, Me.btnOpslaan, Me.btnCancel, Me.txtFocusBox, Me.txtFocusboxAfronding, Me.ToolStrip1, Me.MenuStrip1, Me.StatusStrip1})
         Me.SplitContainer1.Panel1.Controls.Add(Me.treeProject)
+        ' The tab pages' captions, which the project tree takes over as its node texts.
+        Me.tabpageInlezenASB.Text = "Inlezen ASB"
+        Me.tabpageLAVSKoppeling.Text = "LAVS koppeling"
+        Me.tabpageExportMilestones.Text = "Export milestones"
+        Me.tabpageComplex.Text = "Complex"
+        Me.tabpageMonsters.Text = "Monsters"
+        Me.tabpageAnalyseresultaten.Text = "Analyseresultaten"
+        Me.tabpageComplexInventory.Text = "Complex inventory"
+        Me.tabpageProjectidentificatie.Text = "Projectidentificatie"
+        Me.tabpageFactuur.Text = "Factuur"
+        Me.TabPageOverige.Text = "Overige"
+        Me.tabpageLocatie.Text = "Locatie"
+        Me.tabpageGebruik.Text = "Gebruik"
+        Me.tabpageDeskresearchBronnen.Text = "Deskresearch bronnen"
+        Me.TabpageAlgemeenConclusie.Text = "Algemeen conclusie"
+        Me.tabpageUitsluitingenEnBeperkingen.Text = "Uitsluitingen en beperkingen"
+        Me.tabpageSituatieschets.Text = "Situatieschets"
+        Me.tabpageKadastraleKaarten.Text = "Kadastrale kaarten"
+        Me.tabpageAnalyseresultatenBijlage.Text = "Analyseresultaten bijlage"
+        Me.tabpageSmartdocumenten.Text = "SMART documenten"
+        Me.tabpageDigInformatiedragers.Text = "Digitale informatiedragers"
+        Me.tabpageValidatiemetingen.Text = "Validatiemetingen"
+        Me.tabpageGegenereerdeRapporten.Text = "Gegenereerde rapporten"
+        Me.tabpageEigenVariabelen.Text = "Eigen variabelen"
         Me.MainMenuStrip = Me.MenuStrip1
         Me.ClientSize = New System.Drawing.Size(1200, 700)
         Me.SplitContainer1.SplitterDistance = 300
