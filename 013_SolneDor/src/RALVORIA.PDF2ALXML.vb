@@ -1,3 +1,6 @@
+' Stand-in for the certificate reader RALVORIA.PDF2ALXML, which is not in the first commit: the layout of the labs'
+' certificates it would read is shown nowhere, so it keeps the certificate's plain text in a small XML that the
+' results reader does not take as analysis results.
 Imports System.IO
 
 Namespace Global.RALVORIA.PDF2ALXML
