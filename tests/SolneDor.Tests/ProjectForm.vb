@@ -11,16 +11,16 @@ Imports System.Reflection
 Public Module ProjectForm
     Public Meldingen As New List(Of String)
 
-    Public Sub MetOpenProject(loActie As Action(Of Rapportage), Optional lAntwoord As DialogResult = DialogResult.None, Optional lDialoog As Action(Of Form) = Nothing)
+    Public Sub MetOpenProject(loActie As Action(Of Rapportage), Optional lAntwoord As DialogResult = DialogResult.None, Optional lDialoog As Action(Of Form) = Nothing, Optional lsProject As String = "VOORBEELD")
         Start()
         If Not gbFlagEigenFormulierenIngelezen Then ReadOwnForms()
         frmHoofdmenu.Show()
         Application.DoEvents()
         For Each loRij As DataGridViewRow In frmHoofdmenu.grdvInventarisaties.Rows
-            If loRij.Cells("ProjectCode").Value.ToString = "VOORBEELD" Then
+            If loRij.Cells("ProjectCode").Value.ToString = lsProject Then
                 frmHoofdmenu.grdvInventarisaties.CurrentCell = loRij.Cells(1)
                 ' The index points at the shipped project folder: open the copy.
-                If Not gbrapportagesFromCloud Then loRij.Cells("APRFileLocation").Value = DirConfig & "Projecten/VOORBEELD\"
+                If Not gbrapportagesFromCloud Then loRij.Cells("APRFileLocation").Value = DirConfig & "Projecten/" & lsProject & "\"
                 loRij.Selected = True
             End If
         Next
