@@ -1,6 +1,7 @@
 ' Stand-in for a laboratory's FTP server: a small FTP server on 127.0.0.1 (passive mode) over a
 ' local folder, with one user. It serves the commands that FtpWebRequest sends: login, CWD/PWD,
-' NLST/LIST, STOR, RETR, SIZE, MDTM, DELE and MKD.
+' NLST/LIST, STOR, RETR, SIZE, MDTM, DELE and MKD. Run alone it serves a folder on a fixed port
+' (FtpServer.exe <folder> <user> <password> <port>), the lab of the shipped configuration.
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
@@ -10,9 +11,10 @@ Public Class LocalFtpServer
     Private ReadOnly msRoot As String
     Private ReadOnly msUser As String
     Private ReadOnly msPassword As String
-    Private ReadOnly mListener As New TcpListener(IPAddress.Loopback, 0)
+    Private ReadOnly mListener As TcpListener
 
-    Public Sub New(ByVal Root As String, ByVal User As String, ByVal Password As String)
+    Public Sub New(ByVal Root As String, ByVal User As String, ByVal Password As String, Optional ByVal Port As Integer = 0)
+        mListener = New TcpListener(IPAddress.Loopback, Port)
         msRoot = Root
         msUser = User
         msPassword = Password
@@ -139,3 +141,11 @@ Public Class LocalFtpServer
         End Using
     End Sub
 End Class
+
+Module Program
+    Sub Main(ByVal Args() As String)
+        Dim loServer As New LocalFtpServer(Path.GetFullPath(Args(0)) & Path.DirectorySeparatorChar, Args(1), Args(2), CInt(Args(3)))
+        Console.WriteLine("FTP on 127.0.0.1:" & loServer.Port & " over " & Args(0))
+        Thread.Sleep(Timeout.Infinite)
+    End Sub
+End Module

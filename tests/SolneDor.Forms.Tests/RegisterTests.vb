@@ -8,12 +8,7 @@ Public Class RegisterTests
     Public Sub ObjectsOfAProjectAreWrittenToTheRegisterBehindTheActivationChecks()
         Start()
         gsBlootstellingsregistratieFlag = "1"
-        For Each lsBinding In {"Hechtgebonden", "NietHechtgebonden", "Onbekend"}
-            For Each lsSoort In {"Materiaal", "Lucht", "Kleef", "Veeg"}
-                CallByName(gsRALVORIAAlgemeen, "lsBlootstelling" & lsBinding & lsSoort, CallType.Let, "15")
-            Next
-        Next
-        gsRALVORIAAlgemeen.WriteIniAlgemeen("BLOOTSTELLING")
+        ' The exposure periods are the shipped ones (ConfigAlgemeen.ini, 15 minutes each).
         MaakGlobalVariabelenLeeg()
         READAPRV22(DirConfig & "Projecten/VOORBEELD/VOORBEELD.apr", "")
         gsProjnaam = "VOORBEELD"
@@ -29,7 +24,6 @@ Public Class RegisterTests
         gsRALVORIAAlgemeen.Activation = "YOUR_ACTIVATION_KEY"
         Answer(DialogResult.OK)
         Assert.Equal("error", ModBlootstellingHerberekenen.BerekenBlootstelling())
-        Answer(DialogResult.None)
 
         ' behind the checks of 009 and of the general functions (whose state is shared)
         gsRALVORIAAlgemeen.Activation = "ACTIVATION_CODE_PLACEHOLDER"
@@ -37,6 +31,7 @@ Public Class RegisterTests
         Try
             Assert.Equal("OK", ModBlootstellingHerberekenen.BerekenBlootstelling())
         Finally
+            Answer(DialogResult.None)
             gsRALVORIAAlgemeen.Activation = "YOUR_ACTIVATION_KEY"
             loActief.SetValue(Nothing, lbActief)
         End Try

@@ -29,8 +29,6 @@ Public Class RapportageJobsTests
         Dim lbZichtbaar As Boolean
         Dim loSlot As Exception = Nothing
         Dim laBoxes = MetProject(Sub(frm)
-                                     frm.txtOpdrachtgeverNaam.Text = "Klant BV"
-                                     frm.cmbTypeRapportage.SelectedIndex = 0
                                      ' The program's folder, where asbestrpnet.exe stands (xunit runs a shadow copy).
                                      gsDirProgram = ProperPath(AppDomain.CurrentDomain.BaseDirectory)
                                      frm.mnRapportGenereer.PerformClick()
@@ -42,7 +40,7 @@ Public Class RapportageJobsTests
         Assert.True(lbZichtbaar)
         Assert.IsType(Of IOException)(loSlot)
         Dim lsApr = File.ReadAllText(gsAPRFilenaam)
-        Assert.Contains("Klant BV", lsApr)
+        Assert.Contains("Voorbeeld Opdrachtgever", lsApr)
         Assert.Contains("Asbestinventarisatie", lsApr)
     End Sub
 
@@ -112,18 +110,17 @@ Public Class RapportageJobsTests
     Public Sub LabResultsAreFetchedFromTheLabsFtpServerReadAndSaved()
         Dim lsFtp = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"), "resultaten") & Path.DirectorySeparatorChar
         Directory.CreateDirectory(lsFtp)
-        Dim loServer As New FtpServer.LocalFtpServer(Path.GetDirectoryName(lsFtp.TrimEnd(Path.DirectorySeparatorChar)) & Path.DirectorySeparatorChar, "lab", "geheim")
+        Dim loServer As New FtpServer.LocalFtpServer(Path.GetDirectoryName(lsFtp.TrimEnd(Path.DirectorySeparatorChar)) & Path.DirectorySeparatorChar, "lab", "lab")
         Dim lsStand As String = ""
         Dim laBoxes = MetProject(Sub(frm)
                                      SchrijfUitslag(lsFtp & "R_VOORBEELD_1.xml")
                                      File.WriteAllText(lsFtp & "R_VOORBEELD_1.pdf", "%PDF")
-                                     File.WriteAllText(gsDirConfig & "LaboratoriumLogin.ini", "[Laboratorium1]" & vbCrLf & "Naam=TestLab" & vbCrLf & "FTPPath=ftp://127.0.0.1:" & loServer.Port & "/" & vbCrLf &
-                                                       "FTPUser=lab" & vbCrLf & "FTPPassword=geheim" & vbCrLf & "CommunicatieMethode=2" & vbCrLf)
+                                     ' The shipped laboratory, pointed at this server's port.
+                                     Dim lsLab = gsDirConfigCentraal & "LaboratoriumLogin.ini"
+                                     File.WriteAllText(lsLab, File.ReadAllText(lsLab).Replace(":2121/", ":" & loServer.Port & "/"))
                                      ' The project has taken a sample (the fetch asks for one).
                                      giNr14Records = 1
                                      gs14Records = {"", "14|1|1|M1"}
-                                     frm.txtOpdrachtgeverNaam.Text = "Klant BV"
-                                     frm.cmbTypeRapportage.SelectedIndex = 0
                                      frm.cmdAnalyseresultatenCheckLabo.PerformClick()
                                      lsStand = String.Join(",", giNrAnalyseResultaten, gsAnalyseResultaten(1).Meetwaarde, frm.lstvAnalyseresultatenBestanden.Items.Count, File.Exists(gsDirProjectAktueel & "R_VOORBEELD_1.xml"), File.Exists(lsFtp & "R_VOORBEELD_1.xml"))
                                  End Sub)
@@ -162,18 +159,9 @@ Public Class RapportageJobsTests
     End Sub
     <Fact>
     Public Sub InternalDatabaseExportWritesTheProjectOnceAndItsRooms()
-        Dim lsDb = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".mdb")
-        File.WriteAllText(lsDb, "CREATE TABLE Project (ID INTEGER PRIMARY KEY AUTOINCREMENT, ProjectNummer VARCHAR(50), Naam VARCHAR(50), Omschrijving VARCHAR(255), Gebruiker VARCHAR(50), Telefoon VARCHAR(50), Projectcode VARCHAR(50), Adres VARCHAR(50), AdresPostcode VARCHAR(50), Plaats VARCHAR(50), LocatieX VARCHAR(50), LocatieY VARCHAR(50), Gemeente VARCHAR(50));" &
-                          "CREATE TABLE Klant (ID_Klant INTEGER PRIMARY KEY AUTOINCREMENT, Klantnummer VARCHAR(50), Bedrijf VARCHAR(50), TelefoonBedrijf VARCHAR(50), Correspondentie_adres VARCHAR(50), Postcode VARCHAR(50), Plaats VARCHAR(50), Contactpersoon VARCHAR(50), Telefoon_Cont VARCHAR(50), Email_Cont VARCHAR(50));" &
-                          "CREATE TABLE Koppel_Klant_Project (ID INTEGER PRIMARY KEY AUTOINCREMENT, ID_Proj INTEGER, ID_Klant INTEGER);" &
-                          "CREATE TABLE Algemeen (ID INTEGER PRIMARY KEY AUTOINCREMENT, ID_Project INTEGER);" &
-                          "CREATE TABLE Ruimte (ID_Ruimte INTEGER PRIMARY KEY AUTOINCREMENT, ID_Project INTEGER, Naam VARCHAR(50));" &
-                          "CREATE TABLE Objecten (ID_Object INTEGER PRIMARY KEY AUTOINCREMENT, ID_Ruimte INTEGER, ID_Project INTEGER, Naam VARCHAR(50));" &
-                          "CREATE TABLE Monsters (ID_Monster INTEGER PRIMARY KEY AUTOINCREMENT, ID_Object INTEGER, ID_Project INTEGER, Monstercode VARCHAR(50), TypeMonster VARCHAR(50));" &
-                          "CREATE TABLE Analyseresultaten (ID INTEGER PRIMARY KEY AUTOINCREMENT, ID_Monster INTEGER, ID_Project INTEGER, Naam VARCHAR(50), Resultaat VARCHAR(50), Eenheid VARCHAR(10));")
-        ' The setting that names the export database (the menu item is enabled when it exists).
+        ' The shipped export database, named by the shipped setting (the menu item is enabled when it exists).
         Start()
-        gsAsbestExporteerDatabaseResults = lsDb
+        Dim lsDb = gsAsbestExporteerDatabaseResults
         Dim laBoxes = MetProject(Sub(frm)
                                      ' Exported twice: the second run finds the project again through its link file.
                                      frm.mnExportDatabaseIntern.PerformClick()
@@ -216,5 +204,31 @@ Public Class RapportageJobsTests
                    End Sub)
         loKeuze.Dispose()
         Assert.Equal("K1,1,M1", lsStand)
+    End Sub
+
+    ''' <summary>The shipped wizard steps are the example client's set, each with the parameters its step handler reads.</summary>
+    <Fact>
+    Public Sub ShippedCompletionWizardStepsAreTheExampleClientsSet()
+        Dim laStappen As List(Of CompletionWizardSteps) = Nothing
+        MetProject(Sub(frm) laStappen = ReadStepsConfig())
+        Assert.Equal({"AskforFile|1", "CreateRepport|6", "SendEmail|8", "SaveSetStatusAndClose|1"}, laStappen.ConvertAll(Function(s) s.procedure & "|" & s.Parameters.Count).ToArray)
+        Assert.True(File.Exists(gsDirConfigCentraal & laStappen(2).Parameters(0)))
+    End Sub
+
+    ''' <summary>The shipped milestones give the export menu its items (the menu itself comes with a licence flag: the test begins behind it).</summary>
+    <Fact>
+    Public Sub ShippedMilestonesFillTheExportMenu()
+        Start()
+        Dim loMenu As New ToolStripMenuItem
+        MileStonesSetMenus(loMenu, "1", "RAP", "1")
+        Assert.Equal({"Inventarisatie uitgevoerd", "Rapport verzonden"}, loMenu.DropDownItems.Cast(Of ToolStripItem).Select(Function(i) i.Text).ToArray)
+    End Sub
+
+    ''' <summary>The APEX export finds its shipped folder, makes it and goes on to the APEX part, which stops at its activation check.</summary>
+    <Fact>
+    Public Sub ApexExportUsesTheShippedFolderUpToTheActivationCheck()
+        Dim laBoxes = MetProject(Sub(frm) frm.mnExportAPEXExport.PerformClick())
+        Assert.Equal({TEKST(3257)}, laBoxes.ToArray)
+        Assert.True(Directory.Exists(gsDirExportAPEX))
     End Sub
 End Class
