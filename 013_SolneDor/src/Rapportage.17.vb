@@ -40,11 +40,11 @@ Partial Public Class Rapportage
                 ' Errors during the writes are ignored. The file is still closed and marked
                 ' read-only even if some lines were not written.
                 On Error Resume Next
-                ' Each variable takes four lines: name, text plus DLIM plus row count, value, and
-                ' a DLIM separator line.
+                ' Each variable takes four lines: name, text plus "#|$#|" plus row count (as the
+                ' project form reads it), value, and a DLIM separator line.
                 For i = 1 To NVARSTORED
                     PrintLine(Filenr, VBLENAME(i))
-                    PrintLine(Filenr, VBLETEXT(i) & DLIM & VBLENrRows(i))
+                    PrintLine(Filenr, VBLETEXT(i) & "#|$#|" & VBLENrRows(i))
                     PrintLine(Filenr, VBLEVAL(i))
                     PrintLine(Filenr, DLIM)
                 Next

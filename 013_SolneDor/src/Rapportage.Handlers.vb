@@ -35,7 +35,7 @@ Partial Public Class Rapportage
 
     ''' <summary>
     ''' Shows the own variable selected in OWNVLST: its text, and its value in the one-line or the
-    ''' multi-line editor as its row count asks.
+    ''' multi-line editor as its row count asks, with the button that stores it.
     ''' </summary>
     Private Sub OWNVLST_SelectedIndexChanged(sender As Object, e As EventArgs) Handles OWNVLST.SelectedIndexChanged
         Dim liVar As Integer = OWNVLST.SelectedIndex + 1
@@ -46,6 +46,8 @@ Partial Public Class Rapportage
         txtEigenvariabelen1Line.Visible = Not lbMulti
         txtEigenvariabelenMulti.Visible = lbMulti
         If lbMulti Then txtEigenvariabelenMulti.Text = VBLEVAL(liVar) Else txtEigenvariabelen1Line.Text = VBLEVAL(liVar)
+        btnEigenvariabelenEdit.Visible = True
+        btnEigenvariabelenEdit.Enabled = True
     End Sub
 
     Private Sub txtRisicoklasseSmartDocument_DragDrop(sender As Object, e As DragEventArgs) Handles txtRisicoklasseSmartDocument.DragDrop

@@ -9,14 +9,30 @@ Public Class SampleTests
     Public Sub ExampleShowsItsOwnVariablesOwnFormAndInvoicePage()
         MetOpenProject(Sub(frm)
                            Assert.Equal({"Contactpersoon ter plaatse", "Toegang tot het object"}, frm.OWNVLST.Items.Cast(Of String).ToArray)
-                           frm.OWNVLST.SelectedIndex = 1
-                           Assert.Equal("Sleutel bij de buren", frm.txtEigenvariabelenMulti.Text)
                            Dim loFormulier = frm.treeProject.Nodes.Find("N9L1", True)
                            Assert.Equal("Voorbeeldformulier", loFormulier(0).Text)
                            frm.treeProject.SelectedNode = loFormulier(0)
                            Application.DoEvents()
                            Assert.Equal(2, frm.lstFormulier.Items.Count)
                            Assert.True(frm.tabProjectgegevens.TabPages.Contains(frm.tabpageFactuur))
+                       End Sub)
+    End Sub
+
+    ''' <summary>An own variable edited and stored is read back with its text and row count when the project opens again.</summary>
+    <Fact>
+    Public Sub EditedOwnVariableIsReadBackAsItWasShown()
+        MetOpenProject(Sub(frm)
+                           frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N7", True)(0)
+                           frm.OWNVLST.SelectedIndex = 1
+                           frm.txtEigenvariabelenMulti.Text = "Sleutel bij de beheerder"
+                           frm.btnEigenvariabelenEdit.PerformClick()
+                       End Sub)
+        MetOpenProject(Sub(frm)
+                           Assert.Equal({"Contactpersoon ter plaatse", "Toegang tot het object"}, frm.OWNVLST.Items.Cast(Of String).ToArray)
+                           frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N7", True)(0)
+                           frm.OWNVLST.SelectedIndex = 1
+                           Assert.True(frm.txtEigenvariabelenMulti.Visible)
+                           Assert.Equal("Sleutel bij de beheerder", frm.txtEigenvariabelenMulti.Text)
                        End Sub)
     End Sub
 
