@@ -40,11 +40,11 @@ Partial Public Class Rapportage
                 ' Errors during the writes are ignored. The file is still closed and marked
                 ' read-only even if some lines were not written.
                 On Error Resume Next
-                ' Each variable takes four lines: name, text plus DLIM plus row count, value, and
-                ' a DLIM separator line.
+                ' Each variable takes four lines: name, text plus "#|$#|" plus row count, value,
+                ' and a DLIM separator line, as the project's opening reads them.
                 For i = 1 To NVARSTORED
                     PrintLine(Filenr, VBLENAME(i))
-                    PrintLine(Filenr, VBLETEXT(i) & DLIM & VBLENrRows(i))
+                    PrintLine(Filenr, VBLETEXT(i) & "#|$#|" & VBLENrRows(i))
                     PrintLine(Filenr, VBLEVAL(i))
                     PrintLine(Filenr, DLIM)
                 Next
@@ -483,13 +483,13 @@ restart_dragdrop:
 
     End Sub
 
-    Sub btnDeskresearchbron_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDeskresearchbronEdit.Click
+    Sub btnDeskresearchbron_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDeskresearchbronEdit.Click, btnDeskresearchbronAdd.Click, btnDeskresearchbronDelete.Click
         Dim btn As Button = CType(sender, Button)
         Dim NewChan As String
         ' iCurItem stays -1 unless editing with a row selected. It then holds the record number
         ' taken from the shadow list, not the row position.
         Dim iCurItem As Integer = -1
-        ' Names are compared in lower case. A delete name falls through to the same form setup.
+        ' Names are compared in lower case. Delete removes the selected record without the form.
         If LCase(btn.Name) = "btndeskresearchbronadd" Then NewChan = "NEW" : GoTo deskresearchbrongeest
         If LCase(btn.Name) = "btndeskresearchbronedit" Then
             NewChan = "CHANGE"
@@ -497,6 +497,15 @@ restart_dragdrop:
             GoTo deskresearchbrongeest
         End If
         If LCase(btn.Name) = "btndeskresearchbrondelete" Then
+            If lstDeskresearchbron.SelectedIndex < 0 Then Exit Sub
+            For i As Integer = CInt(lstDeskresearchbronSchaduw.Items(lstDeskresearchbron.SelectedIndex)) To giNrDeskresearchRecords - 1
+                gsDeskresearchRecords(i) = gsDeskresearchRecords(i + 1)
+            Next
+            giNrDeskresearchRecords -= 1
+            ReDim Preserve gsDeskresearchRecords(giNrDeskresearchRecords)
+            FillBronnenDeskresearch()
+            SetControlsProjectChange(True, 0)
+            Exit Sub
         End If
 deskresearchbrongeest:
 

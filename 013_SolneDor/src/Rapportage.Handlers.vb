@@ -42,10 +42,20 @@ Partial Public Class Rapportage
         If liVar < 1 Or liVar > NVARSTORED Then Exit Sub
         lblEigenvariabelen1.Text = VBLENAME(liVar)
         lblEigenvariabelen2.Text = VBLETEXT(liVar)
-        Dim lbMulti As Boolean = Val(VBLENrRows(liVar)) > 1
+        Dim lbMulti As Boolean = Val(VBLENrRows(liVar)) > 1 OrElse VBLEVAL(liVar).Contains(vbLf)
         txtEigenvariabelen1Line.Visible = Not lbMulti
         txtEigenvariabelenMulti.Visible = lbMulti
         If lbMulti Then txtEigenvariabelenMulti.Text = VBLEVAL(liVar) Else txtEigenvariabelen1Line.Text = VBLEVAL(liVar)
+    End Sub
+
+    ''' <summary>
+    ''' An edited own variable shows its store button (btnEigenvariabelenEdit_Click writes the value).
+    ''' </summary>
+    Private Sub txtEigenvariabelen_TextChanged(sender As Object, e As EventArgs) Handles txtEigenvariabelen1Line.TextChanged, txtEigenvariabelenMulti.TextChanged
+        Dim liVar As Integer = OWNVLST.SelectedIndex + 1
+        Dim lbGewijzigd As Boolean = liVar >= 1 AndAlso liVar <= NVARSTORED AndAlso CType(sender, TextBox).Text <> VBLEVAL(liVar)
+        btnEigenvariabelenEdit.Visible = lbGewijzigd
+        btnEigenvariabelenEdit.Enabled = lbGewijzigd
     End Sub
 
     Private Sub txtRisicoklasseSmartDocument_DragDrop(sender As Object, e As DragEventArgs) Handles txtRisicoklasseSmartDocument.DragDrop
@@ -164,6 +174,77 @@ Partial Public Class Rapportage
         Using loDialog As New OpenFileDialog With {.Filter = "PDF|*.pdf", .InitialDirectory = gsDirProjectAktueel}
             If loDialog.ShowDialog() = DialogResult.OK Then txtEindrapport.Text = loDialog.FileName
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' Places the final report on the QR-download site: the PDF goes by HTTP PUT to the URL of
+    ''' the project's QR set with the GUID, the address that the QR sticker points at.
+    ''' </summary>
+    Private Sub btnEindrapportUpload_Click(sender As Object, e As EventArgs) Handles btnEindrapportUpload.Click
+        Dim lsIni As String = gsDirConfigCentraal & "ConfigAlgemeen.ini"
+        Dim lsUrl As String = New iniFile(lsIni).GetString("QRCode" & gsGCSQRDownload.GetQRConfigSet(lsIni, txtOpdrachtgeverNaam.Text), "URL", "")
+        Dim liFout As Integer = If(txtEindrapport.Text.Trim = "", 4160, If(Not File.Exists(txtEindrapport.Text), 4161, If(lblGUID.Text.Trim = "", 4162, If(lsUrl = "", 4164, 0))))
+        If liFout > 0 Then
+            MsgBox(TEKST(liFout), MsgBoxStyle.Information, gsSoftwareNaam)
+            Exit Sub
+        End If
+        Try
+            Using loClient As New Net.WebClient
+                loClient.UploadData(lsUrl & lblGUID.Text.Trim & ".pdf", "PUT", File.ReadAllBytes(txtEindrapport.Text))
+            End Using
+            MsgBox(TEKST(4167), MsgBoxStyle.Information, gsSoftwareNaam)
+        Catch ex As Exception
+            MsgBox(TEKST(4168) & " " & ex.Message, MsgBoxStyle.Information, gsSoftwareNaam)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Copies the project's photos into a folder the user picks: the photo files of the project
+    ''' and the room and source photos (field 3 of the 10-records; a bare name lies in the project
+    ''' folder). A missing file is skipped and counted.
+    ''' </summary>
+    Private Sub ExporteerFotosToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExporteerFotosToolStripMenuItem.Click
+        Dim lsMap As String
+        Using loDialog As New FolderBrowserDialog
+            If loDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
+            lsMap = ProperPath(loDialog.SelectedPath)
+        End Using
+        Dim loFotos As New List(Of String)
+        For liFoto As Integer = 1 To giNrFotos
+            loFotos.Add(gsFotoBestand(liFoto))
+        Next
+        For liRecord As Integer = 1 To giNr10Records
+            loFotos.Add(GetField(gs10Records(liRecord), 3))
+        Next
+        Dim liGekopieerd, liOntbreekt As Integer
+        For Each lsFoto As String In loFotos.Distinct()
+            If lsFoto = "" Then Continue For
+            If lsFoto.IndexOf("\") = -1 Then lsFoto = gsDirProjectAktueel & lsFoto
+            If File.Exists(lsFoto) Then
+                File.Copy(lsFoto, lsMap & lsFoto.Substring(lsFoto.LastIndexOfAny({"\"c, "/"c}) + 1), True)
+                liGekopieerd += 1
+            Else
+                liOntbreekt += 1
+            End If
+        Next
+        MsgBox(liGekopieerd & " foto's zijn gekopieerd naar " & lsMap & ", " & liOntbreekt & " niet gevonden.", MsgBoxStyle.Information, gsSoftwareNaam)
+    End Sub
+
+    ''' <summary>
+    ''' Moves a Pre2017 project to the 2017 plan of the chosen kind (UniqueID AddDef or CmplxDef),
+    ''' then sets the form up again for that plan, as after reading an inventory.
+    ''' </summary>
+    Private Sub mnProjectConverteer_Click(sender As Object, e As EventArgs) Handles mnProjectConverteerAdres.Click, mnProjectConverteerComplex.Click
+        Dim lbComplex As Boolean = sender Is mnProjectConverteerComplex
+        If MsgBox(TEKST(If(lbComplex, 3876, 3875)), MsgBoxStyle.Question + MsgBoxStyle.YesNo, gsSoftwareNaam) <> MsgBoxResult.Yes Then Exit Sub
+        giInvestigationPlanSelected = gsRALVORIAAsbestos.GetInvestigationPlanSelected(If(lbComplex, "CmplxDef", "AddDef"), If(lbComplex, "1", "0"), gbComplex, giNrInvestigationPlans, gsInvestigationPlan, gsTypenInventarisatieUitgevoerd)
+        Dim lsIni As String = gsInvestigationPlan(giInvestigationPlanSelected).ShowHideRapportage
+        IniFileShowHideRapportage = New iniFile(gsDirConfigCentraal & If(lsIni <> "" AndAlso File.Exists(gsDirConfigCentraal & lsIni), lsIni, "ShowHideRapportage.ini"))
+        gsRALVORIAAlgemeen.ShowHideRapportageIni = IniFileShowHideRapportage
+        ShowHide.SetControls("")
+        Inspectie_Load(Me, e)
+        FillTreeview()
+        SetControlsProjectChange(True, 0)
     End Sub
 
     Private Sub lblInspectieTypeInventarisaties_Click(sender As Object, e As EventArgs) Handles lblInspectieTypeInventarisaties.Click
