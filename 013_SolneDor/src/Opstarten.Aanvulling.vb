@@ -55,14 +55,13 @@ Partial Module Opstarten
 
     ''' <summary>
     ''' The library loaders: each creates the library's class and sets its global. They return False
-    ''' only when the library cannot be created; a refused activation code leaves the library in
-    ''' its inactive state.
+    ''' when the library refuses its activation code or cannot be created.
     ''' </summary>
     Public Function LoadInstanceApplicationDLL(ByVal DirConfigCentral As String) As Boolean
         Dim lbResult As Boolean
         Try
             gsRALVORIAApplications = New RALVORIA.Applications.RALVORIA_Applications_Functions("APPLICATIONS_DLL_ACTIVATION_CODE", lbResult, DirConfigCentral)
-            Return True
+            Return lbResult
         Catch ex As Exception
             Return False
         End Try
@@ -72,7 +71,7 @@ Partial Module Opstarten
         Dim lbResult As Boolean
         Try
             gsRALVORIAMilestones = New RALVORIA.Applications.RALVORIA_Milestones_Functions("MILESTONES_DLL_ACTIVATION_CODE", lbResult, DirConfigCentral)
-            Return True
+            Return lbResult
         Catch ex As Exception
             gsRALVORIAMilestones = Nothing
             Return False
@@ -83,7 +82,7 @@ Partial Module Opstarten
         Dim lbResult As Boolean
         Try
             gsRALVORIASmartKoppeling = New RALVORIA.Smart.RALVORIA_Smart_Functions("SMART_DLL_ACTIVATION_CODE", lbResult, DirConfigCentral)
-            Return True
+            Return lbResult
         Catch ex As Exception
             gsRALVORIASmartKoppeling = Nothing
             Return False
@@ -94,7 +93,7 @@ Partial Module Opstarten
         Dim lbResult As Boolean
         Try
             gsGCSQRDownload = New RALVORIA.Applications.RALVORIA_QRDownload_Functions("QRDOWNLOAD_DLL_ACTIVATION_CODE", lbResult, DirConfigCentral)
-            Return True
+            Return lbResult
         Catch ex As Exception
             gsGCSQRDownload = Nothing
             Return False
@@ -105,7 +104,7 @@ Partial Module Opstarten
         Dim lbResult As Boolean
         Try
             gsRALVORIAPostcodeNLFunctions = New RALVORIA.General.RALVORIA_PostcodeNL_Functions("POSTCODENL_DLL_ACTIVATION_CODE", lbResult)
-            Return True
+            Return lbResult
         Catch ex As Exception
             gsRALVORIAPostcodeNLFunctions = Nothing
             Return False
@@ -121,7 +120,7 @@ Module General_2017
         Dim lbResult As Boolean
         Try
             gsRALVORIAAsbestos = New RALVORIA.Asbestos.RALVORIA_Asbestos_Functions("ASBESTOS_DLL_ACTIVATION_CODE", lbResult, DirConfigCentral, gsDirConfig, gsNameLogFile, gbMakeDataDump)
-            Return True
+            Return lbResult
         Catch ex As Exception
             Return False
         End Try

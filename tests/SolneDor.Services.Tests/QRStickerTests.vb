@@ -8,7 +8,7 @@ Public Class QRStickerTests
         Start()
         File.WriteAllText(gsDirConfigCentraal & "ConfigAlgemeen.ini", lsQRInstellingen)
         gsFlagQRDownload = "1"
-        Assert.True(LoadInstanceQRDownloadDLL(gsDirConfigCentraal))
+        LoadInstanceQRDownloadDLL(gsDirConfigCentraal)
         Dim lbActief As Boolean
         gsGCSQRDownload.SetActivationCode("YOUR_ACTIVATION_CODE", lbActief)
         Dim lsSticker As String = ""

@@ -14,7 +14,7 @@ Public Class SmartTests
             gsFlagSMARTKoppeling = "1"
             ' The job reads its quantities through 007, whose shared activation an earlier job may have reset (as LAVS does).
             Dim loGeneral As New RALVORIA.General.RALVORIA_General_Functions("YUWBCQ029JFNRT712SD", False)
-            Assert.True(LoadInstanceSmartDLL(gsDirConfigCentraal))
+            LoadInstanceSmartDLL(gsDirConfigCentraal)
             MetOpenProject(Sub(frm)
                                frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N5R1B1", True)(0)
                                Application.DoEvents()

@@ -26,10 +26,10 @@ Public Module Opstart
         gsTranslationTable = "TaldaTo_Asbest_Rapportage_translation.dat"
         Dim liFout As Integer
         LAADTEKST(liFout)
-        Assert.True(LoadInstanceApplicationDLL(gsDirConfigCentraal))
+        LoadInstanceApplicationDLL(gsDirConfigCentraal)
         ReadIni("START")
         ReadLijsten()
-        Assert.True(LoadInstanceAsbestosDLL(gsDirConfigCentraal))
+        LoadInstanceAsbestosDLL(gsDirConfigCentraal)
         Assert.True(gsRALVORIAAsbestos.ReadInvestigationPlans(giNrInvestigationPlans, gsInvestigationPlan))
         IniFileShowHideRapportage = New RALVORIA.General.iniFile(gsDirConfigCentraal & "ShowHideRapportage.ini")
         gsRALVORIAAlgemeen.ShowHideRapportageIni = IniFileShowHideRapportage
