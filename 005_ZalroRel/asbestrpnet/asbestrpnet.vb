@@ -21,7 +21,7 @@ Module asbestrpnet
             If Array.IndexOf(args, "-NR") > 0 Then lsNR = "-NR"
         End If
 
-        Dim loModule As New ZalroRel.ZalroRel_Functions("REPORTMODULE_ACTIVATION_CODE", lbActivated)
+        Dim loModule As New ZalroRel.ZalroRel_Functions("ASBESTRPNET_ACTIVATION_CODE", lbActivated)
         If Not lbActivated Then
             Console.WriteLine("Not activated")
             Return 1

@@ -1,5 +1,6 @@
-' Stand-in for RALVORIA.Camera, the library that drives the camera device. No camera exists here:
-' the library starts, and ShowCamera takes no photo and says so ("NOCAMERA").
+' Stand-in for RALVORIA.Camera, the library that drives the camera device. A stand-in passes no
+' licence: every key gets NOK_NoActiveLicense. No camera exists here: ShowCamera takes no photo
+' and says so ("NOCAMERA").
 Namespace RALVORIA.Camera
     Public Class RALVORIA_Camera_Functions
         Public Enum initresult_Enum
@@ -22,7 +23,7 @@ Namespace RALVORIA.Camera
         Public SingleShot As Boolean
 
         Public Sub New(ByVal LicenseKey As String, ByRef InitResult As initresult_Enum)
-            InitResult = initresult_Enum.OK
+            InitResult = initresult_Enum.NOK_NoActiveLicense
         End Sub
 
         ''' <summary>Returns "OK" when a photo was saved as PhotoFilePath + PhotoFileName.</summary>
