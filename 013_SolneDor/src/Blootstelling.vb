@@ -204,7 +204,7 @@ Public Class Blootstelling
         strAruments = strAruments & ProperPath(gsDirConfigCentraal) & "Blootstellingregistratie Rapporttype.lst|" ' - Outputfile
         strAruments = strAruments & "Asbestrp.ini|" ' - Asbestrp.Ini
         ' Name, Arguments
-        Dim psi As New ProcessStartInfo(ProperPath(gsDirProgram) & "asbestrpnet.exe", strAruments)
+        Dim psi As ProcessStartInfo = StartInfoHulpprogramma(ProperPath(gsDirProgram) & "asbestrpnet.exe", strAruments)
 
         ' Redirecting output requires UseShellExecute = False, which is set below.
         psi.RedirectStandardOutput = True

@@ -141,4 +141,14 @@ Partial Module Opstarten
     Public Sub SaveSplitterInvoerGroot(ByVal frm As InvoerGroot)
         IniFileAsbestIni.WriteString("InvoerGroot", "Splitter", frm.SplitContainer1.SplitterDistance.ToString)
     End Sub
+
+    ''' <summary>
+    ''' The start of a helper program (asbestrpnet.exe) with its argument. Under Mono the program's
+    ''' "\" paths reach it intact: the program's path takes "/", and the argument is quoted and
+    ''' escaped, since Mono splits a command line as a shell does. On Windows both stay as given.
+    ''' </summary>
+    Public Function StartInfoHulpprogramma(ByVal lsProgramma As String, ByVal lsArgumenten As String) As ProcessStartInfo
+        If Path.DirectorySeparatorChar = "\"c Then Return New ProcessStartInfo(lsProgramma, lsArgumenten)
+        Return New ProcessStartInfo(lsProgramma.Replace("\", "/"), """" & System.Text.RegularExpressions.Regex.Replace(lsArgumenten, "[\\""$`]", "\$0") & """")
+    End Function
 End Module

@@ -288,7 +288,7 @@ Partial Class Rapportage
                 If gbMakeDataDump = True Then ToDump("mnRapportGenereer_Click ProperPath(gsDirProgram) & asbestrpnet.exe = " & ProperPath(gsDirProgram) & "asbestrpnet.exe")
                 If gbMakeDataDump = True Then ToDump("mnRapportGenereer_Click lsCommandline = " & lsCommandline)
 
-                Dim psiStart As New ProcessStartInfo(ProperPath(gsDirProgram) & "asbestrpnet.exe", lsCommandline)
+                Dim psiStart As ProcessStartInfo = StartInfoHulpprogramma(ProperPath(gsDirProgram) & "asbestrpnet.exe", lsCommandline)
                 psiStart.RedirectStandardOutput = True
                 psiStart.WindowStyle = ProcessWindowStyle.Normal
                 psiStart.UseShellExecute = False

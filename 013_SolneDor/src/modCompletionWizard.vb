@@ -256,7 +256,7 @@ Module modCompletionWizard
                 llCommando &= "asPDF|"
         End Select
 
-        Dim lInfo As ProcessStartInfo = New ProcessStartInfo(ProperPath(gsDirProgram) & "asbestrpnet.exe", llCommando)
+        Dim lInfo As ProcessStartInfo = StartInfoHulpprogramma(ProperPath(gsDirProgram) & "asbestrpnet.exe", llCommando)
         lInfo.RedirectStandardOutput = True
         lInfo.WindowStyle = ProcessWindowStyle.Normal
         lInfo.UseShellExecute = False

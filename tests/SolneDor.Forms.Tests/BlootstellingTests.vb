@@ -23,6 +23,14 @@ Public Class BlootstellingTests
         Assert.Single(lsLines)
         Assert.StartsWith("2|Inspecteur A|VOORBEELD|20261201|", lsLines(0))
         Assert.Empty(getDataLines(gsDirDatabase, New Date(2025, 1, 1), New Date(2025, 12, 31), New List(Of String) From {"Inspecteur A"}))
+        ' OK hands the overview to the report generator, which gets the program's paths and stops at its activation check.
+        Dim lsHost = VolgAsbestrpnet()
+        frm.chbDias.SetItemChecked(0, True)
+        frm.btnOk.PerformClick()
+        Dim lsArg = File.ReadAllText(lsHost & ".arg")
+        Assert.StartsWith("-BLO|" & gsDirConfig & "|" & ProperPath(Path.GetTempPath()) & "BlootstellingsData", lsArg)
+        Assert.EndsWith(".BLR|" & ProperPath(gsDirConfigCentraal) & "Blootstellingregistratie Rapporttype.lst|Asbestrp.ini|", lsArg)
+        Assert.Equal({"Not activated", "1"}, {File.ReadAllText(lsHost & ".out").Trim(), File.ReadAllText(lsHost & ".rc").Trim()})
         frm.Close()
     End Sub
 End Class

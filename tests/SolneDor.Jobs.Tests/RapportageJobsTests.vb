@@ -28,22 +28,44 @@ Public Class RapportageJobsTests
     Public Sub GenerateReportSavesTheProjectRunsTheReportModuleAndLocksTheProjectAgain()
         Dim lbZichtbaar As Boolean
         Dim loSlot As Exception = Nothing
+        Dim lsHost As String = ""
         Dim laBoxes = MetProject(Sub(frm)
+                                     lsHost = VolgAsbestrpnet()
                                      frm.txtOpdrachtgeverNaam.Text = "Klant BV"
                                      frm.cmbTypeRapportage.SelectedIndex = 0
-                                     ' The program's folder, where asbestrpnet.exe stands (xunit runs a shadow copy).
-                                     gsDirProgram = ProperPath(AppDomain.CurrentDomain.BaseDirectory)
                                      frm.mnRapportGenereer.PerformClick()
                                      lbZichtbaar = frm.Visible
                                      loSlot = Record.Exception(Sub() File.ReadAllText(gsAPRFilenaam))
                                  End Sub)
-        ' The script validated, the module ran (it stops at its activation check) and the form is back.
+        ' The script validated, the module got the program's own paths and stopped at its activation check, and the form is back.
+        Assert.Equal("-RAP|" & gsDirConfig & "|" & gsAPRFilenaam & "||||", File.ReadAllText(lsHost & ".arg"))
+        Assert.Equal({"Not activated", "1"}, {File.ReadAllText(lsHost & ".out").Trim(), File.ReadAllText(lsHost & ".rc").Trim()})
         Assert.Empty(laBoxes)
         Assert.True(lbZichtbaar)
         Assert.IsType(Of IOException)(loSlot)
         Dim lsApr = File.ReadAllText(gsAPRFilenaam)
         Assert.Contains("Klant BV", lsApr)
         Assert.Contains("Asbestinventarisatie", lsApr)
+    End Sub
+
+    <Fact>
+    Public Sub WizardReportStepHandsTheProjectsPathsToTheReportGenerator()
+        Dim lsHost As String = "", lsRapport As String = ""
+        Dim lbKlaar As Boolean = True
+        Dim laBoxes = MetProject(Sub(frm)
+                                     lsHost = VolgAsbestrpnet()
+                                     ' The report goes two folders above the step 1 document, into the subfolder VOORBEELD.
+                                     Dim loDocument As New CompletionWizardSteps With {.Order = 1, .GeneratedDoc = DirConfig & "Projecten\VOORBEELD\Veldwerk.docx"}
+                                     Dim loStap As New CompletionWizardSteps With {.Order = 2, .DisplayText = "Rapport", .Parameters = New List(Of String) From {"ASBINV", "Rapport_", "", "", "1", "VOORBEELD"}}
+                                     lbKlaar = CreateRepport(Nothing, loStap, New List(Of CompletionWizardSteps) From {loDocument, loStap})
+                                     lsRapport = loStap.GeneratedDoc
+                                 End Sub)
+        Assert.Equal(DirConfig & "Projecten\VOORBEELD\Rapport_VOORBEELD.docx", lsRapport)
+        Assert.Equal("-RAP|" & gsDirConfig & "|" & gsAPRFilenaam & "|||ASBINV|" & lsRapport & "|ASBINV|", File.ReadAllText(lsHost & ".arg"))
+        ' The generator stops at its activation check: the step is not done.
+        Assert.Equal({"Not activated", "1"}, {File.ReadAllText(lsHost & ".out").Trim(), File.ReadAllText(lsHost & ".rc").Trim()})
+        Assert.False(lbKlaar)
+        Assert.Equal({"taak Rapport is niet correct uitgevoerd"}, laBoxes)
     End Sub
 
     <Fact>

@@ -68,6 +68,22 @@ Public Module ProjectForm
         Assert.True(lbGedaan)
     End Sub
 
+    ''' <summary>
+    ''' Points the program's folder (given without its last separator, as the program's own path is) at
+    ''' a new folder whose asbestrpnet.exe records the argument it gets in asbestrpnet.exe.arg and hands
+    ''' it on to the built report generator, recording its output (.out) and exit code (.rc), which it returns.
+    ''' </summary>
+    Public Function VolgAsbestrpnet() As String
+        Dim lsMap = Path.Combine(Path.GetTempPath(), "programma-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(lsMap)
+        Dim lsHost = Path.Combine(lsMap, "asbestrpnet.exe")
+        File.WriteAllText(lsHost, "#!/bin/sh" & vbLf & "printf '%s' ""$*"" > ""$0.arg""" & vbLf & "mono '" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "asbestrpnet.exe") & "' ""$@"" > ""$0.out"" 2>&1" & vbLf & "r=$?; echo $r > ""$0.rc""; exit $r" & vbLf)
+        File.WriteAllText(Path.Combine(lsMap, "RALVORIA.Asbestos.Reportmodule.dll"), "")
+        Process.Start("chmod", "+x " & lsHost).WaitForExit()
+        gsDirProgram = ProperPath(lsMap)
+        Return lsHost
+    End Function
+
     ''' <summary>Raises a private event handler of the form with the control the program passes as its sender.</summary>
     Public Sub Roep(loForm As Form, lsHandler As String, loSender As Object, Optional loArgs As EventArgs = Nothing)
         loForm.GetType().GetMethod(lsHandler, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(loForm, {loSender, If(loArgs, EventArgs.Empty)})
