@@ -114,7 +114,7 @@ Partial Public Class RALVORIA_Asbestos_Functions
                                         ' button cell. Every column this method creates is a
                                         ' button column.
                                         Dim Button2Edit As DataGridViewButtonCell = .Rows(rij).Cells(kolm)
-                                        Button2Edit.FlatStyle = FlatStyle.Popup
+                                        Button2Edit.FlatStyle = FlatStyle.Flat
                                         Button2Edit.Style.BackColor = Color.Green
 
                                         Dim CheckOK As Boolean = CheckValidationBronOK(Data5Records(rij5), gsRALVORIAGeneral.GetField(FLDS(CInt(BronIndex)), 37), iniShowHide, sModus, Nr10Records, ls10Records)
@@ -459,7 +459,8 @@ Partial Public Class RALVORIA_Asbestos_Functions
                                             ' rEfstructuur are skipped silently.
                                             If rEfstructuur.ContainsKey(BronOmschrijving) Then
                                                 Dim Button2Edit As DataGridViewButtonCell = .Rows(rij2).Cells(rEfstructuur(BronOmschrijving) - 1)
-                                                Button2Edit.FlatStyle = FlatStyle.Popup
+                                                ' Mono's grid button cell refuses Popup; Flat also draws its BackColor.
+                                                Button2Edit.FlatStyle = FlatStyle.Flat
                                                 Button2Edit.Style.BackColor = Color.Green
 
                                                 Dim CheckOK As Boolean = CheckValidationBronOK(Data5Records(rij5), gsRALVORIAGeneral.GetField(FLDS(FildCol), 37), iniShowHide, sModus, Nr10Records, ls10Records)

@@ -346,13 +346,88 @@ Partial Public Class Rapportage
     End Function
 
     ''' <summary>
-    ''' Refreshes the complex overview from the address records (3-records) after a source
-    ''' changed.
+    ''' Fills the complex overview (the address/source matrix of dgvComplexInventory) and the address
+    ''' lists with the library's builder (lsModus its Action). It takes the inventory's room (key "1",
+    ''' field 29 its name) and source definitions (key "2": 1 its name, 37 its index, 40 its number,
+    ''' 50 "0" when not asbestos-containing): here the project's rooms and sources.
     ''' </summary>
     Public Sub ComplexAddressesLoadFrom3RecordSub(ByVal lsModus As String, ByVal liVeld As Integer)
-        lstComplexAddresses.Items.Clear()
-        For liAdres As Integer = 1 To giNr3Records
-            lstComplexAddresses.Items.Add(GetField(gs3Records(liAdres), 3))
+        Dim loVelden As New List(Of String) From {""}
+        Dim loSoort As New List(Of String) From {""}
+        For liRuimte As Integer = 1 To giNrRecord1
+            Dim lsRuimte As String = ""
+            SetField(lsRuimte, 29, gsRuimteNaam(liRuimte))
+            loVelden.Add(lsRuimte) : loSoort.Add("1")
+            For liBron As Integer = 1 To giNrRecord2(liRuimte)
+                Dim lsBron As String = ""
+                SetField(lsBron, 1, gsObjectNaam(liRuimte, liBron))
+                SetField(lsBron, 37, gsObjectIndex(liRuimte, liBron))
+                SetField(lsBron, 40, gsObjectBronnummer(liRuimte, liBron))
+                SetField(lsBron, 50, If(gsObjectBevestigingVermoedenAsbest(liRuimte, liBron) = "2", "0", "1"))
+                loVelden.Add(lsBron) : loSoort.Add("2")
+            Next
         Next
+        NFLDS = loVelden.Count - 1
+        FLDS = loVelden.ToArray
+        KEYFLD = loSoort.ToArray
+        gsRALVORIAAsbestos.RALVORIAAlgemeen = gsRALVORIAAlgemeen
+        gsRALVORIAAsbestos.ComplexAddressesLoadFrom3Record(giNr3Records, gs3Records, giNr5Records, gs5Records, dgvComplexInventory, lstComplexAddresses, lstComplexAddressesShadow, lsModus, NFLDS, FLDS, KEYFLD, IniFileShowHideRapportage, dgvComplexInventory.Font, giNr10Records, gs10Records, -1, "", "")
+    End Sub
+
+    ''' <summary>
+    ''' The 5-record of the matrix cell (row, column): its address (field 13 of the row's 3-record)
+    ''' and its source (field 3 of the column's Tag); 0 when the source is not at that address.
+    ''' </summary>
+    Private Function Complex5Record(ByVal liRij As Integer, ByVal liKolom As Integer, ByRef lsAdres As String, ByRef lsBron As String) As Integer
+        lsAdres = GetField(gs3Records(CInt(GetField(dgvComplexInventory.Rows(liRij).Cells(0).Tag, 1))), 13)
+        lsBron = GetField(dgvComplexInventory.Columns(liKolom).Tag, 3)
+        For liRecord As Integer = 1 To giNr5Records
+            If gs5Records(liRecord).StartsWith("5|" & lsAdres & "|" & lsBron & "|") Then Return liRecord
+        Next
+        Return 0
+    End Function
+
+    ''' <summary>
+    ''' Puts the cell's source at its address (a new 5-record from the source's own data) or takes it
+    ''' off, then refreshes the matrix.
+    ''' </summary>
+    Private Sub ComplexBronOpAdres(ByVal liRij As Integer, ByVal liKolom As Integer, ByVal lbToevoegen As Boolean)
+        If liRij < 0 Or liKolom < 1 Then Exit Sub
+        Dim lsAdres As String = "", lsBron As String = ""
+        Dim liRecord As Integer = Complex5Record(liRij, liKolom, lsAdres, lsBron)
+        If lbToevoegen = (liRecord > 0) Then Exit Sub
+        If lbToevoegen Then
+            Dim lsRecord As String = Maak5RecordVoorRapportage(lsBron)
+            SetField(lsRecord, 2, lsAdres)
+            SetField(lsRecord, 3, lsBron)
+            giNr5Records += 1
+            ReDim Preserve gs5Records(giNr5Records)
+            gs5Records(giNr5Records) = lsRecord
+        Else
+            For liVolgende As Integer = liRecord To giNr5Records - 1
+                gs5Records(liVolgende) = gs5Records(liVolgende + 1)
+            Next
+            giNr5Records -= 1
+            ReDim Preserve gs5Records(giNr5Records)
+        End If
+        ComplexAddressesLoadFrom3RecordSub("", -1)
+        SetControlsProjectChange(True, 0)
+    End Sub
+
+    Private Sub dgvComplexInventory_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvComplexInventory.CellContentClick
+        If e.RowIndex < 0 Or e.ColumnIndex < 1 Then Exit Sub
+        ComplexBronOpAdres(e.RowIndex, e.ColumnIndex, Complex5Record(e.RowIndex, e.ColumnIndex, "", "") = 0)
+    End Sub
+
+    ''' <summary>A right click on a cell opens the sources menu on it (its Tag "row|column|").</summary>
+    Private Sub dgvComplexInventory_MouseClick(sender As Object, e As MouseEventArgs) Handles dgvComplexInventory.MouseClick
+        If e.Button <> MouseButtons.Right Then Exit Sub
+        Dim loCel As DataGridView.HitTestInfo = dgvComplexInventory.HitTest(e.X, e.Y)
+        ctxComplexBronnen.Tag = loCel.RowIndex & "|" & loCel.ColumnIndex & "|"
+        ctxComplexBronnen.Show(dgvComplexInventory, e.Location)
+    End Sub
+
+    Private Sub ctxmenuDeleteBronOfAddress_Click(sender As Object, e As EventArgs) Handles ctxmenuDeleteBronOfAddress.Click
+        ComplexBronOpAdres(CInt(GetField(ctxComplexBronnen.Tag, 1)), CInt(GetField(ctxComplexBronnen.Tag, 2)), False)
     End Sub
 End Class

@@ -46,7 +46,7 @@ Public Class ComplexAddressesTests
                            Assert.Empty(Meldingen)
                            Assert.Equal(2, giNr3Records)
                            Assert.StartsWith("3|1|Nieuwe weg||||4321BA|||toelichting|", gs3Records(2))
-                           Assert.Equal({"Kerkstraat", "Nieuwe weg"}, frm.lstComplexAddresses.Items.Cast(Of String).ToArray())
+                           Assert.Equal({"A1: Kerkstraat 12", "2: Nieuwe weg "}, frm.lstComplexAddresses.Items.Cast(Of String).ToArray())
                        End Sub, DialogResult.OK, loEditor)
     End Sub
 End Class

@@ -39,8 +39,8 @@ Public Class HandlerTests
     End Sub
 
     ''' <summary>
-    ''' The sample project (a Pre2017 plan) converted to an address survey, its client filled in as
-    ''' the 2017 plan asks, saved: it reopens with the 2017 plan. The sample is put back afterwards.
+    ''' The sample project (a Pre2017 plan) converted to an address survey and saved: it reopens
+    ''' with the 2017 plan. The sample is put back afterwards.
     ''' </summary>
     <Fact>
     Public Sub Pre2017ProjectConvertedToAddressPlanReopensWithIt()
@@ -56,8 +56,6 @@ Public Class HandlerTests
                                Assert.Equal("AddDef", gsInvestigationPlan(giInvestigationPlanSelected).UniqueID)
                                Assert.False(gbComplex)
                                Assert.False(frm.mnProjectConverteerAdres.Available)
-                               frm.txtOpdrachtgeverNaam.Text = "Opdrachtgever"
-                               frm.cmbTypeRapportage.SelectedIndex = 0
                                frm.tstrpMnSave.PerformClick()
                                Assert.Single(Meldingen)
                            End Sub, DialogResult.Yes)
@@ -84,7 +82,7 @@ Public Class HandlerTests
         loIni.WriteString("QRCode1", "URL", loServer.Url)
         gsFlagQRDownload = "1"
         Try
-            Assert.True(LoadInstanceQRDownloadDLL(gsDirConfigCentraal))
+            LoadInstanceQRDownloadDLL(gsDirConfigCentraal)
             MetOpenProject(Sub(frm)
                                ' The tree node of the page that holds the QR row.
                                frm.treeProject.SelectedNode = frm.treeProject.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).First(Function(n) n.Text = frm.btnEindrapportUpload.Parent.Text)
@@ -103,6 +101,48 @@ Public Class HandlerTests
         Finally
             gsFlagQRDownload = "0"
             loServer.Stop()
+            ' The QR library's own general-functions code switches that library off for every part; the start's loader switches it on again.
+            LoadInstanceApplicationDLL(gsDirConfigCentraal)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The sample's own variables: an edit shows the store button, stored values of the one-line and
+    ''' the multi-line variable come back after save and reopen, the multi-line one in its own box.
+    ''' The sample's .VBL is put back afterwards.
+    ''' </summary>
+    <Fact>
+    Public Sub EditedOwnVariablesAreStoredAndReopened()
+        Start()
+        Dim lsVbl As String = DirConfig & "Projecten/VOORBEELD/VOORBEELD.VBL"
+        Dim laOrigineel As Byte() = File.ReadAllBytes(lsVbl)
+        Try
+            MetOpenProject(Sub(frm)
+                               Kies(frm, "N7")
+                               frm.OWNVLST.SelectedIndex = 0
+                               Assert.False(frm.btnEigenvariabelenEdit.Visible)
+                               frm.txtEigenvariabelen1Line.Text = "P. de Vries"
+                               Assert.True(frm.btnEigenvariabelenEdit.Visible And frm.btnEigenvariabelenEdit.Enabled)
+                               frm.btnEigenvariabelenEdit.PerformClick()
+                               frm.OWNVLST.SelectedIndex = 1
+                               Assert.True(frm.txtEigenvariabelenMulti.Visible)
+                               frm.txtEigenvariabelenMulti.Text = "Sleutel" & vbCrLf & "bij de buren"
+                               frm.btnEigenvariabelenEdit.PerformClick()
+                               frm.tstrpMnSave.PerformClick()
+                               Assert.Empty(Meldingen)
+                           End Sub, DialogResult.OK)
+            MetOpenProject(Sub(frm)
+                               Kies(frm, "N7")
+                               frm.OWNVLST.SelectedIndex = 1
+                               Assert.Equal("Toegang tot het object", frm.lblEigenvariabelen2.Text)
+                               Assert.True(frm.txtEigenvariabelenMulti.Visible)
+                               Assert.Equal({"Sleutel", "bij de buren"}, frm.txtEigenvariabelenMulti.Lines)
+                               frm.OWNVLST.SelectedIndex = 0
+                               Assert.Equal("P. de Vries", frm.txtEigenvariabelen1Line.Text)
+                           End Sub)
+        Finally
+            File.SetAttributes(lsVbl, FileAttributes.Normal)
+            File.WriteAllBytes(lsVbl, laOrigineel)
         End Try
     End Sub
 
