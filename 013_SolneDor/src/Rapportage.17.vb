@@ -498,11 +498,7 @@ restart_dragdrop:
         End If
         If LCase(btn.Name) = "btndeskresearchbrondelete" Then
             If lstDeskresearchbron.SelectedIndex < 0 Then Exit Sub
-            For i As Integer = CInt(lstDeskresearchbronSchaduw.Items(lstDeskresearchbron.SelectedIndex)) To giNrDeskresearchRecords - 1
-                gsDeskresearchRecords(i) = gsDeskresearchRecords(i + 1)
-            Next
-            giNrDeskresearchRecords -= 1
-            ReDim Preserve gsDeskresearchRecords(giNrDeskresearchRecords)
+            VerwijderRecord(gsDeskresearchRecords, giNrDeskresearchRecords, CInt(lstDeskresearchbronSchaduw.Items(lstDeskresearchbron.SelectedIndex)))
             FillBronnenDeskresearch()
             SetControlsProjectChange(True, 0)
             Exit Sub

@@ -404,11 +404,7 @@ Partial Public Class Rapportage
             ReDim Preserve gs5Records(giNr5Records)
             gs5Records(giNr5Records) = lsRecord
         Else
-            For liVolgende As Integer = liRecord To giNr5Records - 1
-                gs5Records(liVolgende) = gs5Records(liVolgende + 1)
-            Next
-            giNr5Records -= 1
-            ReDim Preserve gs5Records(giNr5Records)
+            VerwijderRecord(gs5Records, giNr5Records, liRecord)
         End If
         ComplexAddressesLoadFrom3RecordSub("", -1)
         SetControlsProjectChange(True, 0)
