@@ -410,8 +410,15 @@ Partial Public Class Rapportage
         SetControlsProjectChange(True, 0)
     End Sub
 
+    ''' <summary>Mono's grid also reports a right click (the grid's menu) as a content click: the press tells which.</summary>
+    Private mbRechtsKlik As Boolean
+
+    Private Sub dgvComplexInventory_MouseDown(sender As Object, e As MouseEventArgs) Handles dgvComplexInventory.MouseDown
+        mbRechtsKlik = e.Button = MouseButtons.Right
+    End Sub
+
     Private Sub dgvComplexInventory_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvComplexInventory.CellContentClick
-        If e.RowIndex < 0 Or e.ColumnIndex < 1 Then Exit Sub
+        If e.RowIndex < 0 Or e.ColumnIndex < 1 Or mbRechtsKlik Then Exit Sub
         ComplexBronOpAdres(e.RowIndex, e.ColumnIndex, Complex5Record(e.RowIndex, e.ColumnIndex, "", "") = 0)
     End Sub
 

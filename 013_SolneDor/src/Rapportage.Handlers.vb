@@ -227,7 +227,7 @@ Partial Public Class Rapportage
                 liOntbreekt += 1
             End If
         Next
-        MsgBox(liGekopieerd & " foto's zijn gekopieerd naar " & lsMap & ", " & liOntbreekt & " niet gevonden.", MsgBoxStyle.Information, gsSoftwareNaam)
+        MsgBox(liGekopieerd & " foto's zijn gekopieerd naar " & lsMap.TrimEnd("\"c) & ", " & liOntbreekt & " niet gevonden.", MsgBoxStyle.Information, gsSoftwareNaam)
     End Sub
 
     ''' <summary>
@@ -243,6 +243,9 @@ Partial Public Class Rapportage
         gsRALVORIAAlgemeen.ShowHideRapportageIni = IniFileShowHideRapportage
         ShowHide.SetControls("")
         Inspectie_Load(Me, e)
+        gsRALVORIAAsbestos.SetTypeInventarisaties(lblInspectieTypeInventarisaties, lblOnderzoekOpzet1, giInvestigationPlanSelected, giNrInvestigationPlans, gsInvestigationPlan, gsTypenInventarisatieUitgevoerd)
+        gsRALVORIAAsbestos.DoelRapportLoadListbox(lstDoelRapport, giInvestigationPlanSelected, giNrInvestigationPlans, gsInvestigationPlan, False)
+        gsRALVORIAAsbestos.OmvangLoadListbox(lstOmvang, giInvestigationPlanSelected, giNrInvestigationPlans, gsInvestigationPlan, False)
         FillTreeview()
         SetControlsProjectChange(True, 0)
     End Sub

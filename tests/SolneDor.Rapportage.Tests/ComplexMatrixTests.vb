@@ -36,8 +36,11 @@ Public Class ComplexMatrixTests
                                Assert.Equal("ffff0000", dgv.Rows(0).Cells(2).Style.BackColor.Name)
                                ' The grid's menu on the first cell takes the first source off it.
                                Dim loCel As Rectangle = dgv.GetCellDisplayRectangle(1, 0, False)
-                               Roep(dgv, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, loCel.X + 5, loCel.Y + 5, 0))
+                               Dim loRechts As New MouseEventArgs(MouseButtons.Right, 1, loCel.X + 5, loCel.Y + 5, 0)
+                               Roep(dgv, "OnMouseDown", loRechts)
+                               Roep(dgv, "OnMouseClick", loRechts)
                                Assert.True(frm.ctxComplexBronnen.Visible)
+                               Assert.Contains(Vijf(), Function(r) r.StartsWith("5|ADR1|1|"))
                                frm.ctxmenuDeleteBronOfAddress.PerformClick()
                                frm.ctxComplexBronnen.Close()
                                Assert.DoesNotContain(Vijf(), Function(r) r.StartsWith("5|ADR1|1|"))
