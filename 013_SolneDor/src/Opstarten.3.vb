@@ -266,7 +266,7 @@ Module Opstarten
         ' gsTypeOfSplash decides every later splash update and hide.
         If gsDirConfigCentraal <> "" Then
             If Not LoadInstanceApplicationDLL(gsDirConfigCentraal) Then
-                MsgBox(gsRALVORIAGeneral.SetText(4, TEKST(4), gsShowTranslationNumbers), MsgBoxStyle.Exclamation, gsSoftwareNaam)
+                MsgBox(gsRALVORIAGeneral.SetText(2, TEKST(2), gsShowTranslationNumbers), MsgBoxStyle.Exclamation, gsSoftwareNaam)
                 Exit Sub
             End If
             If Not IsNothing(gsRALVORIAApplications) Then

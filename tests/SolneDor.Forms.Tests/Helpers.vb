@@ -2,8 +2,9 @@ Imports System.Reflection
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Starts the program's state behind its licence check, as Sub Main does after it: a copy of the
-''' shipped configuration folder, the texts, the settings and the libraries.
+''' Starts the program's state behind its checks, as Sub Main would past them (the libraries refuse
+''' the program's activation codes): a copy of the shipped configuration folder, the texts, the
+''' settings and the libraries.
 ''' </summary>
 Public Module Helpers
     Private mbStarted As Boolean

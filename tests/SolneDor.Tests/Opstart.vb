@@ -1,6 +1,7 @@
 ''' <summary>
-''' The program's start behind its licence check, the steps Sub Main takes after BBI and
-''' BBICryptolicensing, on a copy of the shipped configuration folder, up to the main menu.
+''' The program's start behind its checks: the steps Sub Main takes, on a copy of the shipped
+''' configuration folder, going on where the libraries refuse the program's activation codes (Main
+''' stops there) and past BBI and BBICryptolicensing, up to the main menu.
 ''' </summary>
 Public Module Opstart
     Private mbGestart As Boolean
