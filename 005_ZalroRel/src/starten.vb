@@ -255,6 +255,15 @@ Module starten
             If gbMakeDataDump = True Then Call ToDump("Programma: " + PROGPATH)
 
             Call LoadConfig()
+            ' Relative paths (the caller's own and the [Directories] of its ini) are taken from the
+            ' folder the caller started in, before the folder changes below; empty ones stay empty.
+            On Error Resume Next
+            CFDIR = Path.GetFullPath(CFDIR)
+            If TaldatoMode = "3" Then ObjAprName = Path.GetFullPath(ObjAprName)
+            gsDocNameFromCommandline = Path.GetFullPath(gsDocNameFromCommandline)
+            gsDirProject = ProperPath(Path.GetFullPath(gsDirProject))
+            gsDirConfigCentraal = ProperPath(Path.GetFullPath(gsDirConfigCentraal))
+            On Error GoTo 0
 
             If gbMakeDataDump = True Then Call ToDump("Start Laadtekst")
 

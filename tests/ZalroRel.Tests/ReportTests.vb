@@ -29,6 +29,10 @@ Public Class ReportTests
         End Using
     End Function
 
+    ''' <summary>
+    ''' The host passes the module a code of its own, so the module refuses it and the host ends with
+    ''' exit code 1; behind the check, the module's run reports a missing config folder.
+    ''' </summary>
     <Fact>
     Public Sub Start_WithMissingConfigFolder_ReportsTheShortcutMessage()
         Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "asbestrpnet.exe") & """ ""-RAP|/no/such/config|/no/P1.apr|||ASBINV|/tmp/P1.docx|x||""")
@@ -38,8 +42,52 @@ Public Class ReportTests
             Dim lsOut = p.StandardOutput.ReadToEnd()
             p.WaitForExit()
             Assert.Equal(1, p.ExitCode)
-            Assert.Contains("Snelkoppeling niet correct", lsOut)
+            Assert.Equal("Not activated", lsOut.Trim())
         End Using
+        Assert.Contains("Snelkoppeling niet correct", starten.VerwerkRapportSub("/no/such/config|/no/P1.apr|||ASBINV|/tmp/P1.docx|x||", 0, "", "", "-RAP").Message)
+    End Sub
+
+    ''' <summary>
+    ''' The run as the program starts it from its working folder, with the program's relative paths
+    ''' (config folder, project, document and the [Directories] of Asbestrp.ini): behind the module's
+    ''' check it finds the config files from that folder and goes on to the Asbestos library, which
+    ''' refuses its code (its message answered).
+    ''' </summary>
+    <Fact>
+    Public Sub Run_WithRelativePaths_FindsTheFoldersFromTheCallersFolder()
+        Dim lsStart = NewDir(), lsWas = Environment.CurrentDirectory
+        Dim lbActief As Boolean
+        ' Sets up the shared functions as the start does; the module itself stays not activated.
+        Dim loStart As New ZalroRel_Functions("", lbActief)
+        Dim cfg = Path.Combine(lsStart, "cfg")
+        Directory.CreateDirectory(Path.Combine(cfg, "Projecten", "P100"))
+        Directory.CreateDirectory(Path.Combine(cfg, "Centraal"))
+        For Each f In {"ASBINV.WW", "Asbestto.lst"}
+            IO.File.Copy(Path.Combine(RepoDir(), "013_SolneDor", "config", f), Path.Combine(cfg, "Centraal", Path.GetFileName(f)))
+        Next
+        IO.File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "P100.apr"), Path.Combine(cfg, "Projecten", "P100", "P100.apr"))
+        IO.File.WriteAllText(Path.Combine(cfg, "Asbestrp.ini"), "[Directories]" & vbCrLf & "Project=./cfg/Projecten/" & vbCrLf & "ConfigCentraal=./cfg/Centraal/" & vbCrLf)
+        Dim laMeldingen As New List(Of String)
+        Dim loTimer As New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler loTimer.Tick, Sub()
+                                     For Each loBox As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms
+                                         If loBox.Modal AndAlso loBox.Visible Then laMeldingen.Add(loBox.Text) : loBox.DialogResult = System.Windows.Forms.DialogResult.OK : Exit For
+                                     Next
+                                 End Sub
+        Dim loResult As ZalroRel_Functions.result
+        Try
+            Environment.CurrentDirectory = lsStart
+            loTimer.Start()
+            loResult = starten.VerwerkRapportSub("./cfg/\|./cfg/Projecten/P100\P100.apr|||ASBINV|./P100.docx|x||", 0, "", "", "-RAP")
+        Finally
+            loTimer.Dispose()
+            Environment.CurrentDirectory = lsWas
+        End Try
+        Assert.Equal("", loResult.Message)
+        Assert.Single(laMeldingen)
+        ' The folders and files it found stay found from any other folder.
+        Assert.True(Directory.Exists(starten.gsDirConfigCentraal) AndAlso IO.File.Exists(Global5.ObjAprName))
+        Assert.Equal(Path.Combine(lsStart, "P100.docx"), starten.gsDocNameFromCommandline)
     End Sub
 
     ''' <summary>Sets up a config folder from the shipped files and loads it as VerwerkRapportSub does.</summary>
