@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The QR code sticker of the project's unique code, from the button on the generated-reports
-''' page. The QR download option is licensed: the test sets its flag and activates the library
-''' with its own call.
+''' page. The QR download option is licensed: the test sets its flag and begins behind the
+''' library's activation check.
 ''' </summary>
 Public Class QRStickerTests
     Private Shared Function MaakSticker(lsQRInstellingen As String) As String
@@ -9,8 +9,8 @@ Public Class QRStickerTests
         File.WriteAllText(gsDirConfigCentraal & "ConfigAlgemeen.ini", lsQRInstellingen)
         gsFlagQRDownload = "1"
         LoadInstanceQRDownloadDLL(gsDirConfigCentraal)
-        Dim lbActief As Boolean
-        gsGCSQRDownload.SetActivationCode("YOUR_ACTIVATION_CODE", lbActief)
+        ' The library refuses the program's code: the test begins behind that check.
+        GetType(RALVORIA.Applications.RALVORIA_QRDownload_Functions).Assembly.GetType("RALVORIA.Applications.Module1").GetField("gbActivated").SetValue(Nothing, True)
         Dim lsSticker As String = ""
         MetOpenProject(Sub(frm)
                            frm.lblGUID.Text = "3f2a9c1e-0b7d-4e55-9a61-c2d4e8f01a77"

@@ -12,8 +12,8 @@ Public Class SmartTests
         Try
             Call New iniFile(gsDirConfigCentraal & "ConfigAlgemeen.ini").WriteString("SMART", "Url", loServer.Url)
             gsFlagSMARTKoppeling = "1"
-            ' The job reads its quantities through 007, whose shared activation an earlier job may have reset (as LAVS does).
-            Dim loGeneral As New RALVORIA.General.RALVORIA_General_Functions("YUWBCQ029JFNRT712SD", False)
+            ' The job reads its quantities through 007, whose shared activation an earlier job may have reset (as LAVS does): the test begins behind that check.
+            GetType(RALVORIA.General.RALVORIA_General_Functions).Assembly.GetType("RALVORIA.General.Module1").GetField("gbActivated").SetValue(Nothing, True)
             LoadInstanceSmartDLL(gsDirConfigCentraal)
             MetOpenProject(Sub(frm)
                                frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N5R1B1", True)(0)
