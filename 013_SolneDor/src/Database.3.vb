@@ -186,7 +186,7 @@ Partial Module Database
         Dim lsFolder As String
         ' lsFolder is the folder of the file. Case "54" puts it directly before drawing names to
         ' form full paths.
-        lsFolder = ProperPath(lsFilenaam.Substring(0, lsFilenaam.LastIndexOf("\")))
+        lsFolder = ProperPath(lsFilenaam.Substring(0, Math.Max(lsFilenaam.LastIndexOf("\"), lsFilenaam.LastIndexOf("/"))))
         MaakProjOmschOp()
         gsTypenInventarisatieUitgevoerd = Trim(VELDEN0(3))
         gsLocationStreet = Trim(VELDEN0(4))

@@ -8,7 +8,7 @@ Public Class RapportageJobsTests
     ''' Opens VOORBEELD, as shipped, from the main menu and runs the job while the form is shown
     ''' (message boxes are answered with Yes and their texts returned), then closes the form.
     ''' </summary>
-    Private Shared Function MetProject(loJob As Action(Of Rapportage)) As List(Of String)
+    Private Shared Function MetProject(loJob As Action(Of Rapportage), Optional lDialoog As Action(Of Form) = Nothing) As List(Of String)
         Start()
         ' The script keys, as Sub Main sets them at its start.
         TRANSSCRPT()
@@ -20,7 +20,7 @@ Public Class RapportageJobsTests
         For Each lsBestand In Directory.GetFiles(lsOrigineel)
             File.Copy(lsBestand, lsProject & Path.GetFileName(lsBestand))
         Next
-        MetOpenProject(loJob, DialogResult.Yes)
+        MetOpenProject(loJob, DialogResult.Yes, lDialoog)
         Return New List(Of String)(Meldingen)
     End Function
 
@@ -145,6 +145,37 @@ Public Class RapportageJobsTests
         ' The project had a room already: the import asked before replacing it.
         Assert.Single(laBoxes)
         Assert.Equal("1,Kelder,Stookruimte,Kerkweg,Utrecht,Klant BV,True", lsStand)
+    End Sub
+
+    ''' <summary>Answers a file dialog as a user does: the name typed in its file name box, then Open.</summary>
+    Private Shared Function KiesBestand(lsBestand As Func(Of String)) As Action(Of Form)
+        Return Sub(loDialoog)
+                   loDialoog.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = lsBestand()
+                   loDialoog.Controls.OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
+               End Sub
+    End Function
+
+    <Fact>
+    Public Sub AsbFileChosenInTheFileDialogIsReadAndAnIncompleteOneRefused()
+        Dim lsMap = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(lsMap)
+        Dim lsBestand As String = Nothing
+        Dim lsStand As String = ""
+        Dim laBoxes = MetProject(Sub(frm)
+                                     File.WriteAllLines(lsMap & "/onvolledig.ASB", {"1|Kelder|", "2|Plaat|"})
+                                     File.WriteAllLines(lsMap & "/veld.ASB", {"0|Kantoor|2|Kerkweg|1234AB|Utrecht|Piet|01-12-2026|Klant BV||||||||3|", "1|Kelder|Stookruimte|", "2|Plaat|"})
+                                     frm.txtASBbestand.Text = ""
+                                     lsBestand = lsMap & "/onvolledig.ASB"
+                                     frm.btnSelecteerASBBestand.PerformClick()
+                                     lsStand = giNrRecord1 & "," & gsRuimteNaam(1) & ";"
+                                     lsBestand = lsMap & "/veld.ASB"
+                                     frm.btnSelecteerASBBestand.PerformClick()
+                                     lsStand &= String.Join(",", giNrRecord1, gsRuimteNaam(1), giNrRecord2(1), gsObjectNaam(1, 1), frm.txtLocatiePlaats.Text, frm.Visible)
+                                 End Sub, KiesBestand(Function() lsBestand))
+        ' The incomplete file is refused with its message and the sample's room stays; each import asks first.
+        Assert.Equal(3, laBoxes.Count)
+        Assert.StartsWith("Het gekozen databestand van de asbest inventarisatie is niet compleet", laBoxes(1))
+        Assert.Equal("1,Keuken;1,Kelder,1,Plaat,Utrecht,True", lsStand)
     End Sub
 
     <Fact>
