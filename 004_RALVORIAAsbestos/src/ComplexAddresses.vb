@@ -434,7 +434,7 @@ Public Class ComplexAddresses
         If i = 0 OrElse e.Clicks < 2 Then Exit Sub
         Dim lsFile As String = gsRALVORIAGeneral.GetField(gs10Records(i), 3)
         If lsFile.IndexOf("\") = -1 Then lsFile = gsDirProject & lsFile
-        If IO.File.Exists(lsFile) Then Process.Start(lsFile)
+        If IO.File.Exists(lsFile) Then gsRALVORIAGeneral.OpenWithShell(lsFile)
     End Sub
 #End Region
 End Class

@@ -220,7 +220,7 @@ Public Class ProjectDrawings
             MsgBox(gsRALVORIAGeneral.SetText(323, gsTranslationRALVORIAAsbestos(323), gsShowTranslationNumbers) & " " & gsRALVORIAGeneral.SetText(324, gsTranslationRALVORIAAsbestos(324), gsShowTranslationNumbers), MsgBoxStyle.Information, gsSoftwarename)
             Exit Sub
         End If
-        Process.Start(lsFile)
+        gsRALVORIAGeneral.OpenWithShell(lsFile)
     End Sub
 
     ''' <summary>Opens the drawing in the Graphics Marker editor.</summary>

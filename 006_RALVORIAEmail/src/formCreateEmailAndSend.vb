@@ -130,7 +130,7 @@ Friend Class formCreateEmailAndSend
     Private Sub ctxAttachemenstShow_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ctxAttachemenstShow.Click
         If lstAttachments.SelectedIndex < 0 Then Exit Sub
         Try
-            Process.Start(lstAttachmentsShadow.Items(lstAttachments.SelectedIndex).ToString)
+            gsRALVORIAGeneral.OpenWithShell(lstAttachmentsShadow.Items(lstAttachments.SelectedIndex).ToString)
         Catch ex As Exception
             gsRALVORIAGeneral.ToLog("formCreateEmailAndSend: attachment could not be shown ex=" & ex.Message)
         End Try

@@ -451,6 +451,21 @@ Public Class RALVORIA_General_Functions
     End Function
 
     ''' <summary>
+    ''' Hands a document or folder to the shell: Process.Start(Document), or Process.Start(Program,
+    ''' Document) when a program is named. Mono starts no opener for an existing file, so there it
+    ''' goes to xdg-open (xdg-utils), with "/" for "\".
+    ''' </summary>
+    Public Sub OpenWithShell(ByVal Document As String, Optional ByVal Program As String = "")
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            Process.Start("xdg-open", """" & Document.Replace("\", "/") & """")
+        ElseIf Program <> "" Then
+            Process.Start(Program, Document)
+        Else
+            Process.Start(Document)
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Trims the path and ensures a trailing backslash, so callers can build paths by
     ''' concatenation. Nothing or blank input gives "". When not activated the input is returned as
     ''' is, not even trimmed.

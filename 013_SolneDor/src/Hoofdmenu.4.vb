@@ -505,7 +505,7 @@ NIETDERACTIVEREN:
                 MsgBox(TEKST(2400) & " " & lProjdir, MsgBoxStyle.Information, gsSoftwareNaam)
             Else
                 Try
-                    System.Diagnostics.Process.Start("explorer.exe", lProjdir)
+                    gsRALVORIAGeneral.OpenWithShell(lProjdir, "explorer.exe")
                 Catch ex As Exception
                     MsgBox(TEKST(2401) & " " & ex.Message, MsgBoxStyle.Information, gsSoftwareNaam)
                 End Try
@@ -515,7 +515,7 @@ NIETDERACTIVEREN:
                 MsgBox(TEKST(2400) & " " & lProjdir, MsgBoxStyle.Information, gsSoftwareNaam)
             Else
                 Try
-                    System.Diagnostics.Process.Start("explorer.exe", lProjectDirectory)
+                    gsRALVORIAGeneral.OpenWithShell(lProjectDirectory, "explorer.exe")
                 Catch ex As Exception
                     MsgBox(TEKST(2401) & " " & ex.Message, MsgBoxStyle.Information, gsSoftwareNaam)
                 End Try

@@ -337,7 +337,7 @@ Partial Public Class Rapportage
             If File.Exists(sFilenaam) = False Then
                 If File.Exists(gsDirProjectAktueel & sFilenaam) Then sFilenaam = gsDirProjectAktueel & sFilenaam
             End If
-            Process.Start(sFilenaam)
+            gsRALVORIAGeneral.OpenWithShell(sFilenaam)
         Catch ex As Exception
             MsgBox(TEKST(3091) & " " & ex.Message, MsgBoxStyle.Information, gsSoftwareNaam)
         End Try

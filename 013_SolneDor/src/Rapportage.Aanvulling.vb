@@ -46,7 +46,7 @@ Partial Public Class Rapportage
             Next
             lst.SelectedIndex = liNaar
         ElseIf lsActie.EndsWith("Show") Then
-            Process.Start(loLijsten(loLijsten.Length - 1).Items(liIndex).ToString)
+            gsRALVORIAGeneral.OpenWithShell(loLijsten(loLijsten.Length - 1).Items(liIndex).ToString)
             Exit Sub
         End If
         SetControlsProjectChange(True, 0)

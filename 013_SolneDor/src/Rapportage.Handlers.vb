@@ -92,7 +92,7 @@ Partial Public Class Rapportage
         If lstGegenereerdeRapporten.SelectedIndex < 0 Then Exit Sub
         Dim lsBestand As String = lstGegenereerdeRapportenSchaduw.Items(lstGegenereerdeRapporten.SelectedIndex).ToString
         If Not File.Exists(lsBestand) Then lsBestand = gsDirProjectAktueel & lsBestand
-        If File.Exists(lsBestand) Then Process.Start(lsBestand) Else MsgBox(lsBestand, MsgBoxStyle.Information, gsSoftwareNaam)
+        If File.Exists(lsBestand) Then gsRALVORIAGeneral.OpenWithShell(lsBestand) Else MsgBox(lsBestand, MsgBoxStyle.Information, gsSoftwareNaam)
     End Sub
 
     Private Sub btnGegenereerdeRapportenBijlageDelete_Click(sender As Object, e As EventArgs) Handles btnGegenereerdeRapportenBijlageDelete.Click
@@ -116,7 +116,7 @@ Partial Public Class Rapportage
     End Sub
 
     Private Sub OpenProjectfolderToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles OpenProjectfolderToolStripMenuItem1.Click
-        Process.Start(gsDirProjectAktueel)
+        gsRALVORIAGeneral.OpenWithShell(gsDirProjectAktueel)
     End Sub
 
     Private Sub ExporteerMatrixToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExporteerMatrixToolStripMenuItem.Click
@@ -258,6 +258,6 @@ Partial Public Class Rapportage
         If liRecord = 0 Then Exit Sub
         Dim lsBestand As String = GetField(gs17Records(liRecord), 9) & GetField(gs17Records(liRecord), 8)
         If Not File.Exists(lsBestand) Then lsBestand = gsDirProjectAktueel & GetField(gs17Records(liRecord), 8)
-        If File.Exists(lsBestand) Then Process.Start(lsBestand) Else MsgBox(gs17Records(liRecord).Replace("|", vbCrLf), MsgBoxStyle.Information, gsSoftwareNaam)
+        If File.Exists(lsBestand) Then gsRALVORIAGeneral.OpenWithShell(lsBestand) Else MsgBox(gs17Records(liRecord).Replace("|", vbCrLf), MsgBoxStyle.Information, gsSoftwareNaam)
     End Sub
 End Class

@@ -586,7 +586,7 @@ Public Class ValidatieMetingen
             End If
             ' The document opens with the program associated with its extension. Any failure,
             ' including an empty value, ends in the message below.
-            System.Diagnostics.Process.Start(lsFilenaam)
+            gsRALVORIAGeneral.OpenWithShell(lsFilenaam)
         Catch ex As Exception
             MsgBox("Document kan niet getoond worden: " & ex.Message, MsgBoxStyle.Information, gsSoftwareNaam)
         End Try

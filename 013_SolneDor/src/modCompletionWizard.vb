@@ -332,7 +332,7 @@ Module modCompletionWizard
             End If
         Next
         If System.IO.File.Exists(ReportDocument) Then
-            System.Diagnostics.Process.Start(ReportDocument)
+            gsRALVORIAGeneral.OpenWithShell(ReportDocument)
         End If
 
         Dim dialg As DialogResult
