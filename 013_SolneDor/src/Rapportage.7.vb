@@ -697,15 +697,15 @@ Partial Public Class Rapportage
                 DD = gsSituatieschetsPDF(i)
                 If Not IsNothing(DD) AndAlso DD <> "" Then
                     Dim DIRSITU As String = gsDirProjectAktueel
-                    ' The stored path is split at its last backslash. The stored folder is
+                    ' The stored path is split at its last backslash or slash. The stored folder is
                     ' kept only if the file exists there, otherwise the file name is looked up
                     ' in the current project folder. For example, a missing
                     ' "C:\Oud\schets.pdf" is listed as "schets.pdf (" plus the project folder
-                    ' plus ")". A name without a backslash past position 0 is always taken
+                    ' plus ")". A name without a separator past position 0 is always taken
                     ' from the project folder.
-                    If DD.LastIndexOf("\") > 0 Then
-                        DIRSITU = DD.Substring(0, DD.LastIndexOf("\") + 1)
-                        DD = DD.Substring(DD.LastIndexOf("\") + 1)
+                    If DD.LastIndexOfAny({"\"c, "/"c}) > 0 Then
+                        DIRSITU = DD.Substring(0, DD.LastIndexOfAny({"\"c, "/"c}) + 1)
+                        DD = DD.Substring(DD.LastIndexOfAny({"\"c, "/"c}) + 1)
                         If Not File.Exists(DIRSITU & DD) Then
                             DIRSITU = gsDirProjectAktueel
                         End If
@@ -742,9 +742,9 @@ Partial Public Class Rapportage
                     Dim DIRSITU As String = gsDirProjectAktueel
                     ' Same path rule as for the situation sketches: fall back to the project
                     ' folder when the file is not found.
-                    If DD.LastIndexOf("\") > 0 Then
-                        DIRSITU = DD.Substring(0, DD.LastIndexOf("\") + 1)
-                        DD = DD.Substring(DD.LastIndexOf("\") + 1)
+                    If DD.LastIndexOfAny({"\"c, "/"c}) > 0 Then
+                        DIRSITU = DD.Substring(0, DD.LastIndexOfAny({"\"c, "/"c}) + 1)
+                        DD = DD.Substring(DD.LastIndexOfAny({"\"c, "/"c}) + 1)
                         If Not File.Exists(DIRSITU & DD) Then
                             DIRSITU = gsDirProjectAktueel
                         End If
