@@ -211,8 +211,9 @@ Partial Public Class Hoofdmenu
     ''' <summary>
     ''' Returns True only for a non-empty name that is not in the project grid, has no .APR file in
     ''' lsDir, and can be created as a file. Illegal characters are stripped from lsTemp (ByRef). In
-    ''' NEW mode a name already in the grid selects that row; if its .APR file exists, lsRetour
-    ''' becomes "START" so the caller opens it instead. Without the file, the checks continue.
+    ''' NEW mode a name already in the grid selects that row; if the row's project file (APRFile in
+    ''' APRFileLocation) exists, lsRetour becomes "START" so the caller opens it instead. Without the file,
+    ''' the checks continue.
     ''' </summary>
     Public Function CheckNewProjectName(ByRef lsTemp As String, lsDir As String, lsModus As String, ByRef lsRetour As String) As Boolean
         Dim liPos As Short
@@ -231,7 +232,7 @@ restart:
                         grdvInventarisaties.ClearSelection()
                         grdvInventarisaties.CurrentCell = grdvInventarisaties.Rows(i).Cells(1)
                         grdvInventarisaties.Rows(i).Selected = True
-                        If File.Exists(lsDir & lsTemp & ".APR") Then
+                        If File.Exists(ProperPath(grdvInventarisaties.Item("APRFileLocation", i).Value) & grdvInventarisaties.Item("APRFile", i).Value) Then
                             MsgBox("Uw wilt een nieuw project aanmaken, maar deze bestaat al als Rapportageproject! Bestaande project wordt nu gewoon geopend.", MsgBoxStyle.Information, gsSoftwareNaam)
                             lsRetour = "START"
                             Return False

@@ -274,6 +274,34 @@ Public Class ProjectFileTests
     End Sub
 
     <Fact>
+    Public Sub NewProjectWithAnExistingCodeSaysSoAndOpensTheExistingProject()
+        NieuwProject("DUBBEL")
+        If Not gbFlagEigenFormulierenIngelezen Then ReadOwnForms()
+        Dim lsGeopend As String = Nothing
+        Dim laMeldingen As New List(Of String)
+        Dim loProject As New Timer With {.Interval = 200}
+        AddHandler loProject.Tick, Sub()
+                                       If frmInspectie Is Nothing OrElse Not frmInspectie.Visible Then Exit Sub
+                                       lsGeopend = gbNieuwProject & "|" & Path.GetFullPath(gsAPRFilenaam.Replace("\", "/"))
+                                       ' Closed without saving, as the setting "2" does.
+                                       GetType(Rapportage).GetField("gsVragenOpslaan", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frmInspectie, "2")
+                                       frmInspectie.DialogResult = DialogResult.Cancel
+                                   End Sub
+        Try
+            loProject.Start()
+            Using loNaam = Antwoord(DialogResult.OK, "InputbNewProject", Sub(f) CType(f, InputbNewProject).txtNaamproject.Text = "dubbel"),
+                  loMelding = Antwoord(DialogResult.OK, "MessageBoxForm", Sub(f) laMeldingen.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))))
+                Klik("btnNieuw_Click")
+            End Using
+        Finally
+            loProject.Dispose()
+        End Try
+        Assert.StartsWith("Uw wilt een nieuw project aanmaken, maar deze bestaat al", Assert.Single(laMeldingen))
+        Assert.Equal("False|" & Path.GetFullPath((ProperPath(gsDirProject) & "DUBBEL\DUBBEL.apr").Replace("\", "/")), lsGeopend)
+        Assert.Single(Codes(frmHoofdmenu.grdvInventarisaties).Where(Function(c) c.ToUpper = "DUBBEL"))
+    End Sub
+
+    <Fact>
     Public Sub ExportWithoutAResultsDatabaseStopsWithItsMessage()
         NieuwProject("EXPORT")
         Kies(frmHoofdmenu.grdvInventarisaties, "EXPORT")
