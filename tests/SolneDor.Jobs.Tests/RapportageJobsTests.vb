@@ -178,6 +178,48 @@ Public Class RapportageJobsTests
         Assert.Equal("1,Keuken;1,Kelder,1,Plaat,Utrecht,True", lsStand)
     End Sub
 
+    ''' <summary>A PDF outside the project folder, as a user picks it in the file dialog.</summary>
+    Private Shared Function PdfElders() As String
+        Dim lsPdf = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"), "bijlage.pdf")
+        Directory.CreateDirectory(Path.GetDirectoryName(lsPdf))
+        File.WriteAllText(lsPdf, "%PDF-1.4")
+        Return lsPdf
+    End Function
+
+    <Fact>
+    Public Sub ShowHandsThePdfToTheDesktopOpenerAndTheFormStays()
+        Dim lsPdf = PdfElders()
+        Dim lsGetoond As String = ""
+        MetProject(Sub(frm)
+                       frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N6T1", True)(0)
+                       frm.optSituatieschetsPDF.Checked = True
+                       Application.DoEvents()
+                       frm.btnSituatieschetsPDFAdd.PerformClick()
+                       frm.lstSituatieschetsPDFs.SelectedIndex = frm.lstSituatieschetsPDFs.Items.Count - 1
+                       frm.btnSituatieschetsPDFShow.PerformClick()
+                       lsGetoond = frm.lstSituatieschetsPDFsShadow.Items(frm.lstSituatieschetsPDFs.SelectedIndex) & "," & frm.Visible
+                   End Sub, KiesBestand(Function() lsPdf))
+        Assert.Equal(lsPdf & ",True", lsGetoond)
+    End Sub
+
+    <Fact>
+    Public Sub PdfAddedFromAnotherFolderIsFoundAgainAfterSaveAndReopenInEachList()
+        Dim lsPdf = PdfElders()
+        Dim laLijsten = {"SituatieschetsPDF", "KadasterkaartPDF", "AnalyseresultatenBijlagePDF", "SMARTBijlagePDF"}
+        Dim Lijst = Function(frm As Rapportage, lsLijst As String) CType(frm.Controls.Find("lst" & lsLijst & "sShadow", True).Concat(frm.Controls.Find("lst" & lsLijst & "s", True)).First(), ListBox)
+        MetProject(Sub(frm)
+                       frm.txtOpdrachtgeverNaam.Text = "Klant BV"
+                       frm.cmbTypeRapportage.SelectedIndex = 0
+                       For Each lsLijst In laLijsten
+                           Roep(frm, "btn" & lsLijst & "_Click", frm.Controls.Find("btn" & lsLijst & "Add", True)(0))
+                       Next
+                       frm.tstrpMnSave.PerformClick()
+                   End Sub, KiesBestand(Function() lsPdf))
+        Dim laTerug As New List(Of String)
+        MetOpenProject(Sub(frm) laTerug.AddRange(laLijsten.Select(Function(l) CStr(Lijst(frm, l).Items(Lijst(frm, l).Items.Count - 1)))))
+        Assert.Equal({lsPdf, lsPdf, lsPdf, lsPdf}, laTerug.ToArray)
+    End Sub
+
     <Fact>
     Public Sub ExcelExportStopsAtTheApexActivationCheck()
         Dim laXlsx() As String = Nothing
