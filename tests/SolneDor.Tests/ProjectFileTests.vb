@@ -281,11 +281,14 @@ Public Class ProjectFileTests
         Dim laMeldingen As New List(Of String)
         Dim loProject As New Timer With {.Interval = 200}
         AddHandler loProject.Tick, Sub()
-                                       If frmInspectie Is Nothing OrElse Not frmInspectie.Visible Then Exit Sub
+                                       Dim loForm = Application.OpenForms.OfType(Of Rapportage).FirstOrDefault(Function(f) f.Visible)
+                                       If loForm Is Nothing Then Exit Sub
                                        lsGeopend = gbNieuwProject & "|" & Path.GetFullPath(gsAPRFilenaam.Replace("\", "/"))
                                        ' Closed without saving, as the setting "2" does.
-                                       GetType(Rapportage).GetField("gsVragenOpslaan", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frmInspectie, "2")
-                                       frmInspectie.DialogResult = DialogResult.Cancel
+                                       GetType(Rapportage).GetField("gsVragenOpslaan", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(loForm, "2")
+                                       loForm.DialogResult = DialogResult.Cancel
+                                       ' A new project's form does not close unfilled: hidden, so that the test fails instead of waiting.
+                                       If gbNieuwProject Then loForm.Hide()
                                    End Sub
         Try
             loProject.Start()
