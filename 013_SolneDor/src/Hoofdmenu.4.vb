@@ -80,9 +80,10 @@ COMMFOUT:
         If chkDoNotReactWhenSearch.Checked Then Exit Sub
 
         ' The open actions need exactly one row that is also the current row. Several selected
-        ' rows, or one selected row that differs from CurrentRow, disables them. The delete items
-        ' are only ever enabled here, so with several rows selected they keep their earlier state.
-        If grdvInventarisaties.SelectedRows.Count > 1 Or (grdvInventarisaties.SelectedRows.Count = 1 AndAlso grdvInventarisaties.SelectedRows.Item(0).Index <> grdvInventarisaties.CurrentRow.Index) Then
+        ' rows, or one selected row that differs from CurrentRow or has none (as while the grid is
+        ' rebound), disables them. The delete items are only ever enabled here, so with several
+        ' rows selected they keep their earlier state.
+        If grdvInventarisaties.SelectedRows.Count > 1 Or (grdvInventarisaties.SelectedRows.Count = 1 AndAlso (grdvInventarisaties.CurrentRow Is Nothing OrElse grdvInventarisaties.SelectedRows.Item(0).Index <> grdvInventarisaties.CurrentRow.Index)) Then
             btnOpenen.Enabled = False
             mnProjectOpenen.Enabled = False
             mnProjectOpenProjectfolder.Enabled = False

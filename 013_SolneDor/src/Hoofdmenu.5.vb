@@ -353,7 +353,7 @@ Go_End:
         ' current row.
         If grdvInventarisatiesArchief.SelectedRows.Count > 1 Or
             (grdvInventarisatiesArchief.SelectedRows.Count = 1 AndAlso
-              grdvInventarisatiesArchief.SelectedRows(0).Index <> grdvInventarisatiesArchief.CurrentRow.Index) Then
+              (grdvInventarisatiesArchief.CurrentRow Is Nothing OrElse grdvInventarisatiesArchief.SelectedRows(0).Index <> grdvInventarisatiesArchief.CurrentRow.Index)) Then
             mnProjectOpenProjectfolder.Enabled = False
         Else
             mnProjectOpenProjectfolder.Enabled = True

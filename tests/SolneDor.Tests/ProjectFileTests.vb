@@ -182,6 +182,19 @@ Public Class ProjectFileTests
     End Sub
 
     <Fact>
+    Public Sub ArchivingTwoSelectedProjectsMovesBoth()
+        NieuwProject("TWEEA")
+        NieuwProject("TWEEB")
+        Kies(frmHoofdmenu.grdvInventarisaties, "TWEEA")
+        frmHoofdmenu.grdvInventarisaties.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("ProjectCode").Value) = "TWEEB").Selected = True
+        Using Antwoord(DialogResult.Yes)
+            Klik("mnProjectVerwijderen_Click")
+        End Using
+        Assert.Contains("TWEEA", Codes(frmHoofdmenu.grdvInventarisatiesArchief))
+        Assert.Contains("TWEEB", Codes(frmHoofdmenu.grdvInventarisatiesArchief))
+    End Sub
+
+    <Fact>
     Public Sub DeArchiveBringsTheProjectBack()
         NieuwProject("TERUG")
         Kies(frmHoofdmenu.grdvInventarisaties, "TERUG")
