@@ -156,9 +156,14 @@ Namespace Global.RALVORIA.AsbestProjectenDB
 
         ''' <summary>
         ''' The last saved version of the project, put together from its parts in the order of saving.
+        ''' A project with no stored version answers in the form that a save stores, empty: its code,
+        ''' texts and lists empty but for its one inventory, and the building type's seven places.
         ''' </summary>
         Public Function GetLastVersionProject(ByVal ProjectCode As String) As APRDataStructure_TOTAL
-            Dim loAPR As New APRDataStructure_TOTAL
+            Dim loAPR As APRDataStructure_TOTAL = CType(Leeg(GetType(APRDataStructure_TOTAL)), APRDataStructure_TOTAL)
+            loAPR.lsProject.ProjectCode = ProjectCode
+            loAPR.lstAPRDataInventory.Add(CType(Leeg(GetType(APRDataStructure_Inventory)), APRDataStructure_Inventory))
+            loAPR.lsAPRDataLocationUsage.BuildingType = Space(7)
             For Each loDeel As DataRow In Tabel("SELECT Deel, Data FROM ProjectDelen WHERE VersieID=(SELECT MAX(ID) FROM ProjectVersies WHERE ProjectCode=@p0) ORDER BY ID", ProjectCode).Rows
                 Dim lsData As String = loDeel("Data").ToString
                 Select Case loDeel("Deel").ToString
@@ -170,6 +175,19 @@ Namespace Global.RALVORIA.AsbestProjectenDB
                 End Select
             Next
             Return loAPR
+        End Function
+
+        Private Shared Function Leeg(ByVal loType As Type) As Object
+            If loType Is GetType(String) Then Return ""
+            If loType.IsArray Then Return Array.CreateInstance(loType.GetElementType, 0)
+            If loType.IsGenericType AndAlso loType.GetGenericTypeDefinition Is GetType(List(Of)) Then Return Activator.CreateInstance(loType)
+            If Not loType.IsValueType Then Return Nothing
+            ' As ValueType, not Object: VB would hand SetValue a copy of the boxed structure.
+            Dim loWaarde As ValueType = CType(Activator.CreateInstance(loType), ValueType)
+            For Each loVeld As FieldInfo In loType.GetFields(BindingFlags.Public Or BindingFlags.Instance)
+                loVeld.SetValue(loWaarde, Leeg(loVeld.FieldType))
+            Next
+            Return loWaarde
         End Function
 
         ''' <summary>

@@ -651,6 +651,8 @@ MyErrH:
         Dim my = Projectstructure.lsAPRDataSubLocation
         Dim lsAPRDataSubLocationItem As APRDataStructure_SubLocation
         Dim liTeller As Integer = 1
+        ' The count starts again, as READAPR's does: a project with no rooms keeps none of the last one's.
+        giNrRecord1 = 0
         For Each lsAPRDataSubLocationItem In my
             If Not String.IsNullOrEmpty(lsAPRDataSubLocationItem.Name) Then
                 ' Each room is stored at slot IDOrg, not at its position in the list, so a skipped

@@ -20,6 +20,14 @@ Public Class CloudTests
         End Using
     End Sub
 
+    ''' <summary>Removes the project, its versions and its files from the database.</summary>
+    Private Shared Sub Vergeet(lsCode As String)
+        For Each lsSql In {"DELETE FROM ProjectDelen WHERE VersieID IN (SELECT ID FROM ProjectVersies WHERE ProjectCode=@p0)", "DELETE FROM ProjectVersies WHERE ProjectCode=@p0",
+                           "DELETE FROM ProjectBestanden WHERE ProjectCode=@p0", "DELETE FROM Projecten WHERE ProjectCode=@p0"}
+            Uitvoeren(lsSql, lsCode)
+        Next
+    End Sub
+
     ''' <summary>The program's global values, by name, as text.</summary>
     Private Shared Function Globalen() As Dictionary(Of String, String)
         Dim loWaarden As New Dictionary(Of String, String)
@@ -50,10 +58,7 @@ Public Class CloudTests
     Public Sub ProjectSavedFromRapportageIsListedAndLoadsBackTheSame()
         Start()
         gbFlagEigenFormulierenIngelezen = True
-        For Each lsSql In {"DELETE FROM ProjectDelen WHERE VersieID IN (SELECT ID FROM ProjectVersies WHERE ProjectCode=@p0)", "DELETE FROM ProjectVersies WHERE ProjectCode=@p0",
-                           "DELETE FROM ProjectBestanden WHERE ProjectCode=@p0", "DELETE FROM Projecten WHERE ProjectCode=@p0"}
-            Uitvoeren(lsSql, "VOORBEELD")
-        Next
+        Vergeet("VOORBEELD")
         gsSelectmode = True
         frmHoofdmenu.Show()
         Application.DoEvents()
@@ -94,6 +99,23 @@ Public Class CloudTests
         Next
     End Sub
 
+    ''' <summary>A listed project with no stored version opens (empty) from the list with -DB.</summary>
+    <Fact>
+    Public Sub ProjectWithNoStoredVersionOpens()
+        Start()
+        gbFlagEigenFormulierenIngelezen = True
+        Vergeet("VOORBEELD")
+        Uitvoeren("INSERT INTO Projecten (ProjectCode, Archief) VALUES (@p0, '0')", "VOORBEELD")
+        gbrapportagesFromCloud = True
+        LoadDbItems("", "", frmHoofdmenu.grdvInventarisaties, "0", "")
+        Dim lsGeopend As String = ""
+        MetOpenProject(Sub(frm) lsGeopend = gsProjnaam, DialogResult.OK)
+        gbrapportagesFromCloud = False
+        LoadDbItems(gsDirDatabase & "AsbestRapportageProjecten.mdb", "", frmHoofdmenu.grdvInventarisaties, "0", "")
+        Assert.Equal("VOORBEELD", lsGeopend)
+        Assert.Empty(Meldingen)
+    End Sub
+
     <Fact>
     Public Sub KisCustomersLoadFromTheDatabase()
         Start()
@@ -107,9 +129,12 @@ Public Class CloudTests
         For Each loRij As DataGridViewRow In frmKis.grdKlanten.Rows
             laBedrijven.Add(loRij.Cells("Bedrijf").Value.ToString)
         Next
+        ' The headers come by position from KISCFG.INI.
+        Dim laKoppen = {"Klantnummer", "Bedrijf", "Plaats"}.Select(Function(k) frmKis.grdKlanten.Columns(k).HeaderText).ToList
         frmKis.Close()
         gbKISFromCloud = False
         Assert.Contains("Cloudtest BV", laBedrijven)
+        Assert.Equal({"Klantnummer", "Bedrijf", "Plaats"}, laKoppen)
     End Sub
 
     <Fact>

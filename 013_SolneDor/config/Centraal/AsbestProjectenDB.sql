@@ -49,27 +49,32 @@ CREATE TABLE IF NOT EXISTS ProjectBestanden (
   Inhoud LONGBLOB
 );
 
+-- The KIS list reads its headers, widths and shown columns by position from KISCFG.INI's [KIS]: same order.
 CREATE TABLE IF NOT EXISTS Klanten (
   ID_Relatie INT AUTO_INCREMENT PRIMARY KEY,
+  Klantnummer VARCHAR(50),
+  Crediteurnummer VARCHAR(50),
   Bedrijf VARCHAR(255),
-  Geslacht VARCHAR(10),
-  Initialen VARCHAR(50),
-  Voorvoegsel VARCHAR(50),
-  Achternaam VARCHAR(255),
   Correspondentie_adres VARCHAR(255),
   Postcode VARCHAR(50),
   Plaats VARCHAR(255),
-  Land VARCHAR(255),
   Telefoon_Bedrijf VARCHAR(50),
   Fax_Bedrijf VARCHAR(50),
-  Email_bedrijf VARCHAR(255),
-  Telefoon_Cont VARCHAR(50),
-  Email_Cont VARCHAR(255),
-  Klantnummer VARCHAR(50),
-  Crediteurnummer VARCHAR(50),
+  Land VARCHAR(255),
   Rechtspersoon VARCHAR(255),
+  Initialen VARCHAR(50),
+  Voorvoegsel VARCHAR(50),
+  Achternaam VARCHAR(255),
+  Geslacht VARCHAR(10),
   Afdeling VARCHAR(255),
-  ProjectCode VARCHAR(50),
+  Email_bedrijf VARCHAR(255),
+  Bezoek_Adres VARCHAR(255),
+  Bezoek_Postcode VARCHAR(50),
+  Bezoek_Plaats VARCHAR(255),
+  Type_Bedrijf VARCHAR(255),
+  Email_Cont VARCHAR(255),
+  Telefoon_Cont VARCHAR(50),
+  Logo LONGBLOB,
   LogoName VARCHAR(255),
-  Logo LONGBLOB
+  ProjectCode VARCHAR(50)
 );
