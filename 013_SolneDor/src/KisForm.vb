@@ -1360,6 +1360,10 @@ DatawelOud:
         '
         Dim lsWaarde As String = ""
         On Error Resume Next
+        ' Mono finds a grid column by the exact case of its name; callers name some in other case.
+        For Each loKolom As DataGridViewColumn In grdKlanten.Columns
+            If String.Equals(loKolom.Name, CStr(lsField), StringComparison.OrdinalIgnoreCase) Then lsField = loKolom.Name
+        Next
         lsWaarde = grdKlanten.Item(lsField, liRow).Value
         On Error GoTo 0
         Return lsWaarde

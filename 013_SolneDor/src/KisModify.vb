@@ -1,6 +1,6 @@
 ''' <summary>
-''' Adds or edits one customer of the KIS database. Cancel answers ANNULEREN in gsWizardAnswerSub;
-''' the caller reads the fields and the chosen logo after the dialog closes.
+''' Adds or edits one customer of the KIS database. Cancel, or closing by the frame, answers ANNULEREN in
+''' gsWizardAnswerSub; the caller reads the fields and the chosen logo after the dialog closes.
 ''' </summary>
 Public Class KisModify
     Inherits System.Windows.Forms.Form
@@ -87,66 +87,68 @@ Public Class KisModify
         Me.lblLogo = New System.Windows.Forms.Label With {.Name = "lblLogo"}
         Me.lblLogoGeselecteerdItem = New System.Windows.Forms.Label With {.Name = "lblLogoGeselecteerdItem"}
         Me.picLogo = New System.Windows.Forms.PictureBox With {.Name = "picLogo", .SizeMode = PictureBoxSizeMode.Zoom}
-        Me.AchternaamLabel.SetBounds(12, 12, 536, 24)
-        Me.AchternaamLabel.Text = "AchternaamLabel"
-        Me.AchternaamTextBox.SetBounds(12, 40, 536, 24)
-        Me.AfdelingLabel.SetBounds(12, 68, 536, 24)
-        Me.AfdelingLabel.Text = "AfdelingLabel"
-        Me.AfdelingTextBox.SetBounds(12, 96, 536, 24)
-        Me.BedrijfTextBox.SetBounds(12, 124, 536, 24)
-        Me.Bezoek_AdresTextBox.SetBounds(12, 152, 536, 24)
-        Me.Bezoek_PlaatsTextBox.SetBounds(12, 180, 536, 24)
-        Me.Bezoek_PostcodeTextBox.SetBounds(12, 208, 536, 24)
-        Me.Correspondentie_adresTextBox.SetBounds(12, 236, 536, 24)
-        Me.CrediteurnummerTextBox.SetBounds(12, 264, 536, 24)
-        Me.Email_ContLabel.SetBounds(12, 292, 536, 24)
-        Me.Email_ContLabel.Text = "Email_ContLabel"
-        Me.Email_ContTextBox.SetBounds(12, 320, 536, 24)
-        Me.Email_bedrijfTextBox.SetBounds(12, 348, 536, 24)
-        Me.Fax_BedrijfTextBox.SetBounds(12, 376, 536, 24)
-        Me.GeslachtComboBox.SetBounds(12, 404, 536, 24)
-        Me.GeslachtLabel.SetBounds(12, 432, 536, 24)
-        Me.GeslachtLabel.Text = "GeslachtLabel"
-        Me.InitialenLabel.SetBounds(12, 460, 536, 24)
-        Me.InitialenLabel.Text = "InitialenLabel"
-        Me.InitialenTextBox.SetBounds(12, 488, 536, 24)
-        Me.KlantnummerTextBox.SetBounds(12, 516, 536, 24)
-        Me.Label15.SetBounds(12, 544, 536, 24)
-        Me.Label15.Text = "Label15"
-        Me.Label7.SetBounds(12, 572, 536, 24)
-        Me.Label7.Text = "Label7"
-        Me.LandTextBox.SetBounds(12, 600, 536, 24)
-        Me.PlaatsTextBox.SetBounds(12, 628, 536, 24)
-        Me.PostcodeTextBox.SetBounds(12, 656, 536, 24)
-        Me.RechtspersoonTextBox.SetBounds(12, 684, 536, 24)
-        Me.Telefoon_BedrijfTextBox.SetBounds(12, 712, 536, 24)
-        Me.Telefoon_ContLabel.SetBounds(12, 740, 536, 24)
-        Me.Telefoon_ContLabel.Text = "Telefoon_ContLabel"
-        Me.Telefoon_ContTextBox.SetBounds(12, 768, 536, 24)
-        Me.Type_BedrijfTextBox.SetBounds(12, 796, 536, 24)
-        Me.VoorvoegselTextBox.SetBounds(12, 824, 536, 24)
-        Me.btnCancel.SetBounds(12, 852, 536, 24)
-        Me.btnCancel.Text = "btnCancel"
-        Me.btnLogoDelete.SetBounds(12, 880, 536, 24)
-        Me.btnLogoDelete.Text = "btnLogoDelete"
-        Me.btnLogoSelect.SetBounds(12, 908, 536, 24)
-        Me.btnLogoSelect.Text = "btnLogoSelect"
-        Me.btnOK.SetBounds(12, 936, 536, 24)
-        Me.btnOK.Text = "btnOK"
-        Me.lblLogo.SetBounds(12, 964, 536, 24)
-        Me.lblLogo.Text = "lblLogo"
-        Me.lblLogoGeselecteerdItem.SetBounds(12, 992, 536, 24)
-        Me.lblLogoGeselecteerdItem.Text = "lblLogoGeselecteerdItem"
-        Me.picLogo.SetBounds(12, 1020, 100, 100)
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.AchternaamLabel, Me.AchternaamTextBox, Me.AfdelingLabel, Me.AfdelingTextBox, Me.BedrijfTextBox, Me.Bezoek_AdresTextBox, Me.Bezoek_PlaatsTextBox, Me.Bezoek_PostcodeTextBox, Me.Correspondentie_adresTextBox, Me.CrediteurnummerTextBox, Me.Email_ContLabel, Me.Email_ContTextBox, Me.Email_bedrijfTextBox, Me.Fax_BedrijfTextBox, Me.GeslachtComboBox, Me.GeslachtLabel, Me.InitialenLabel, Me.InitialenTextBox, Me.KlantnummerTextBox, Me.Label15, Me.Label7, Me.LandTextBox, Me.PlaatsTextBox, Me.PostcodeTextBox, Me.RechtspersoonTextBox, Me.Telefoon_BedrijfTextBox, Me.Telefoon_ContLabel, Me.Telefoon_ContTextBox, Me.Type_BedrijfTextBox, Me.VoorvoegselTextBox, Me.btnCancel, Me.btnLogoDelete, Me.btnLogoSelect, Me.btnOK, Me.lblLogo, Me.lblLogoGeselecteerdItem, Me.picLogo})
-        Me.ClientSize = New System.Drawing.Size(560, 900)
-        Me.AutoScroll = True
+        ' The company's fields in two columns above y = 320; from there down the caller
+        ' (KisForm.ShowLogoSelection) sets the tops: logo, contact person, buttons.
+        Dim laVelden() As Object = {"Bedrijf", BedrijfTextBox, "Klantnummer", KlantnummerTextBox, "Rechtspersoon", RechtspersoonTextBox, "Crediteurnummer", CrediteurnummerTextBox,
+            "Adres", Correspondentie_adresTextBox, "Bedrijfstype", Type_BedrijfTextBox, "Postcode", PostcodeTextBox, "Plaats", PlaatsTextBox, "Land", LandTextBox,
+            "Telefoon", Telefoon_BedrijfTextBox, "E-mail bedrijf", Email_bedrijfTextBox, "Fax", Fax_BedrijfTextBox, "Bezoekadres", Bezoek_AdresTextBox, "", Nothing,
+            "Bezoekpostcode", Bezoek_PostcodeTextBox, "Bezoekplaats", Bezoek_PlaatsTextBox}
+        For i As Integer = 0 To laVelden.Length - 1 Step 2
+            If laVelden(i + 1) Is Nothing Then Continue For
+            Dim liX As Integer = If(i Mod 4 = 0, 12, 390), liY As Integer = 12 + (i \ 4) * 30
+            Me.Controls.Add(New System.Windows.Forms.Label With {.Text = CStr(laVelden(i)), .Bounds = New System.Drawing.Rectangle(liX, liY + 3, 110, 20)})
+            CType(laVelden(i + 1), System.Windows.Forms.Control).SetBounds(liX + 113, liY, 250, 24)
+            Me.Controls.Add(CType(laVelden(i + 1), System.Windows.Forms.Control))
+        Next
+        Me.lblLogo.SetBounds(12, 320, 110, 20)
+        Me.picLogo.SetBounds(125, 318, 332, 109)
+        Me.btnLogoSelect.SetBounds(470, 322, 150, 28)
+        Me.btnLogoDelete.SetBounds(470, 360, 150, 28)
+        Me.lblLogoGeselecteerdItem.SetBounds(470, 400, 150, 20)
+        Me.Label7.SetBounds(12, 320, 110, 20)
+        Me.Label7.Text = "Contactpersoon"
+        Me.Label15.SetBounds(125, 331, 628, 2)
+        Me.Label15.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.GeslachtLabel.SetBounds(12, 353, 110, 20)
+        Me.GeslachtLabel.Text = "Geslacht"
+        Me.GeslachtComboBox.SetBounds(125, 350, 100, 24)
+        Me.InitialenLabel.SetBounds(390, 353, 110, 20)
+        Me.InitialenLabel.Text = "Initialen"
+        Me.InitialenTextBox.SetBounds(503, 350, 100, 24)
+        Me.AchternaamLabel.SetBounds(12, 383, 110, 20)
+        Me.AchternaamLabel.Text = "Achternaam"
+        Me.VoorvoegselTextBox.SetBounds(125, 380, 80, 24)
+        Me.AchternaamTextBox.SetBounds(210, 380, 543, 24)
+        Me.Email_ContLabel.SetBounds(12, 413, 110, 20)
+        Me.Email_ContLabel.Text = "E-mail"
+        Me.Email_ContTextBox.SetBounds(125, 410, 628, 24)
+        Me.Telefoon_ContLabel.SetBounds(12, 443, 110, 20)
+        Me.Telefoon_ContLabel.Text = "Telefoon"
+        Me.Telefoon_ContTextBox.SetBounds(125, 440, 250, 24)
+        Me.AfdelingLabel.SetBounds(390, 443, 110, 20)
+        Me.AfdelingLabel.Text = "Afdeling"
+        Me.AfdelingTextBox.SetBounds(503, 440, 250, 24)
+        Me.btnOK.SetBounds(560, 473, 93, 28)
+        Me.btnOK.Text = "OK"
+        Me.btnCancel.SetBounds(660, 473, 93, 28)
+        Me.btnCancel.Text = "Annuleren"
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.AchternaamLabel, Me.AchternaamTextBox, Me.AfdelingLabel, Me.AfdelingTextBox, Me.Email_ContLabel, Me.Email_ContTextBox, Me.GeslachtComboBox, Me.GeslachtLabel, Me.InitialenLabel, Me.InitialenTextBox, Me.Label15, Me.Label7, Me.Telefoon_ContLabel, Me.Telefoon_ContTextBox, Me.VoorvoegselTextBox, Me.btnCancel, Me.btnLogoDelete, Me.btnLogoSelect, Me.btnOK, Me.lblLogo, Me.lblLogoGeselecteerdItem, Me.picLogo})
+        Me.ClientSize = New System.Drawing.Size(765, 513)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Text = "Klant"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Name = "KisModify"
     End Sub
 
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
-        Me.Close()
+        Me.DialogResult = DialogResult.OK
+    End Sub
+
+    ''' <summary>Closing by the window frame counts as Cancel: the caller saves on all but ANNULEREN.</summary>
+    Private Sub KisModify_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        If Me.DialogResult <> DialogResult.OK Then gsWizardAnswerSub = "ANNULEREN"
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click

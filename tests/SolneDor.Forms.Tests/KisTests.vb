@@ -18,6 +18,8 @@ Public Class KisTests
                                                  Dim m As KisModify = f
                                                  m.BedrijfTextBox.Text = "Nieuw BV"
                                                  m.PlaatsTextBox.Text = "Delft"
+                                                 m.Correspondentie_adresTextBox.Text = "Markt 1"
+                                                 m.btnOK.PerformClick()
                                              End Sub)
         Klik(frmKis, "btnAdd_Click")
         Assert.Equal(2, frmKis.grdKlanten.Rows.Count)
@@ -31,15 +33,21 @@ Public Class KisTests
                                                  Dim m As KisModify = f
                                                  lsShown = m.BedrijfTextBox.Text
                                                  m.BedrijfTextBox.Text = "Gewijzigd BV"
+                                                 m.btnOK.PerformClick()
                                              End Sub)
         Klik(frmKis, "btnChange_Click")
         Assert.Equal("Nieuw BV", lsShown)
         Assert.Equal("Gewijzigd BV", Waarde(gsKISDatabase, "SELECT Bedrijf FROM Relaties WHERE ID_Relatie = 2"))
+        Assert.Equal("Markt 1", Waarde(gsKISDatabase, "SELECT Correspondentie_adres FROM Relaties WHERE ID_Relatie = 2"))
 
-        ' cancel changes nothing
-        Answer(DialogResult.Cancel, "KisModify", Sub(f) CType(f, KisModify).btnCancel.PerformClick())
+        ' an edit closed by the window frame is cancelled: it changes nothing
+        Answer(DialogResult.Cancel, "KisModify", Sub(f)
+                                                     CType(f, KisModify).BedrijfTextBox.Text = "Niet bewaard BV"
+                                                     f.Close()
+                                                 End Sub)
         Klik(frmKis, "btnChange_Click")
         Assert.Equal("Gewijzigd BV", Waarde(gsKISDatabase, "SELECT Bedrijf FROM Relaties WHERE ID_Relatie = 2"))
+        Assert.Equal("Delft", Waarde(gsKISDatabase, "SELECT Plaats FROM Relaties WHERE ID_Relatie = 2"))
 
         ' delete asks first
         Answer(DialogResult.No)
