@@ -5,10 +5,12 @@ Partial Public Class Hoofdmenu
 
     ''' <summary>
     ''' Lists the active and archived projects from the index database (or the cloud list with
-    ''' -DB) and hides the splash once the menu is about to show.
+    ''' -DB) and hides the splash once the menu is about to show. The exposure register's menu
+    ''' shows when the copy protection grants it, as its parts of the project form do.
     ''' </summary>
     Private Sub Hoofdmenu_Load(sender As Object, e As EventArgs) Handles Me.Load
         Me.Text = gsSoftwareNaam & " " & gsVersie
+        mnBlootstelling.Visible = (gsBlootstellingsregistratieFlag = "1")
         Call SetCaptionsVerwijderen("STARTUP")
         LoadDbItems(gsDirDatabase & "AsbestRapportageProjecten.mdb", "", grdvInventarisaties, "0", "")
         LoadDbItems(gsDirDatabase & "AsbestRapportageProjecten.mdb", "", grdvInventarisatiesArchief, "1", "")

@@ -20,4 +20,20 @@ Public Class MainMenuDialogTests
         Answer(DialogResult.None)
         Assert.Equal(0, liGeopend)
     End Sub
+
+    <Fact>
+    Public Sub ExposureRegisterMenuShowsOnItsFlagAndOpensTheOverview()
+        Start()
+        gsBlootstellingsregistratieFlag = "1"
+        File.Copy(Repo & "009_MelleRia/config/Blootstellingsregistratie sjabloon.mdb", gsDirDatabase & "Blootstellingsregistratie.mdb", True)
+        Dim loMenu As New Hoofdmenu
+        loMenu.Show()
+        Assert.True(loMenu.mnBlootstelling.Visible)
+        Dim lbGeopend As Boolean = False
+        Answer(DialogResult.Cancel, "Blootstelling", Sub(f) lbGeopend = True)
+        loMenu.mnBlootstellingOverzichtAanmaken.PerformClick()
+        Answer(DialogResult.None)
+        loMenu.Close()
+        Assert.True(lbGeopend)
+    End Sub
 End Class
