@@ -8,7 +8,7 @@ Public Class RapportageJobsTests
     ''' Opens VOORBEELD, as shipped, from the main menu and runs the job while the form is shown
     ''' (message boxes are answered with Yes and their texts returned), then closes the form.
     ''' </summary>
-    Private Shared Function MetProject(loJob As Action(Of Rapportage)) As List(Of String)
+    Private Shared Function MetProject(loJob As Action(Of Rapportage), Optional lDialoog As Action(Of Form) = Nothing) As List(Of String)
         Start()
         ' The script keys, as Sub Main sets them at its start.
         TRANSSCRPT()
@@ -20,7 +20,7 @@ Public Class RapportageJobsTests
         For Each lsBestand In Directory.GetFiles(lsOrigineel)
             File.Copy(lsBestand, lsProject & Path.GetFileName(lsBestand))
         Next
-        MetOpenProject(loJob, DialogResult.Yes)
+        MetOpenProject(loJob, DialogResult.Yes, lDialoog)
         Return New List(Of String)(Meldingen)
     End Function
 
@@ -28,20 +28,42 @@ Public Class RapportageJobsTests
     Public Sub GenerateReportSavesTheProjectRunsTheReportModuleAndLocksTheProjectAgain()
         Dim lbZichtbaar As Boolean
         Dim loSlot As Exception = Nothing
+        Dim lsHost As String = ""
         Dim laBoxes = MetProject(Sub(frm)
-                                     ' The program's folder, where asbestrpnet.exe stands (xunit runs a shadow copy).
-                                     gsDirProgram = ProperPath(AppDomain.CurrentDomain.BaseDirectory)
+                                     lsHost = VolgAsbestrpnet()
                                      frm.mnRapportGenereer.PerformClick()
                                      lbZichtbaar = frm.Visible
                                      loSlot = Record.Exception(Sub() File.ReadAllText(gsAPRFilenaam))
                                  End Sub)
-        ' The script validated, the module ran (it stops at its activation check) and the form is back.
+        ' The script validated, the module got the program's own paths and stopped at its activation check, and the form is back.
+        Assert.Equal("-RAP|" & gsDirConfig & "|" & gsAPRFilenaam & "||||", File.ReadAllText(lsHost & ".arg"))
+        Assert.Equal({"Not activated", "1"}, {File.ReadAllText(lsHost & ".out").Trim(), File.ReadAllText(lsHost & ".rc").Trim()})
         Assert.Empty(laBoxes)
         Assert.True(lbZichtbaar)
         Assert.IsType(Of IOException)(loSlot)
         Dim lsApr = File.ReadAllText(gsAPRFilenaam)
         Assert.Contains("Voorbeeld Opdrachtgever", lsApr)
         Assert.Contains("Asbestinventarisatie", lsApr)
+    End Sub
+
+    <Fact>
+    Public Sub WizardReportStepHandsTheProjectsPathsToTheReportGenerator()
+        Dim lsHost As String = "", lsRapport As String = ""
+        Dim lbKlaar As Boolean = True
+        Dim laBoxes = MetProject(Sub(frm)
+                                     lsHost = VolgAsbestrpnet()
+                                     ' The report goes two folders above the step 1 document, into the subfolder VOORBEELD.
+                                     Dim loDocument As New CompletionWizardSteps With {.Order = 1, .GeneratedDoc = DirConfig & "Projecten\VOORBEELD\Veldwerk.docx"}
+                                     Dim loStap As New CompletionWizardSteps With {.Order = 2, .DisplayText = "Rapport", .Parameters = New List(Of String) From {"ASBINV", "Rapport_", "", "", "1", "VOORBEELD"}}
+                                     lbKlaar = CreateRepport(Nothing, loStap, New List(Of CompletionWizardSteps) From {loDocument, loStap})
+                                     lsRapport = loStap.GeneratedDoc
+                                 End Sub)
+        Assert.Equal(DirConfig & "Projecten\VOORBEELD\Rapport_VOORBEELD.docx", lsRapport)
+        Assert.Equal("-RAP|" & gsDirConfig & "|" & gsAPRFilenaam & "|||ASBINV|" & lsRapport & "|ASBINV|", File.ReadAllText(lsHost & ".arg"))
+        ' The generator stops at its activation check: the step is not done.
+        Assert.Equal({"Not activated", "1"}, {File.ReadAllText(lsHost & ".out").Trim(), File.ReadAllText(lsHost & ".rc").Trim()})
+        Assert.False(lbKlaar)
+        Assert.Equal({"taak Rapport is niet correct uitgevoerd"}, laBoxes)
     End Sub
 
     <Fact>
@@ -142,6 +164,79 @@ Public Class RapportageJobsTests
         ' The project had a room already: the import asked before replacing it.
         Assert.Single(laBoxes)
         Assert.Equal("1,Kelder,Stookruimte,Kerkweg,Utrecht,Klant BV,True", lsStand)
+    End Sub
+
+    ''' <summary>Answers a file dialog as a user does: the name typed in its file name box, then Open.</summary>
+    Private Shared Function KiesBestand(lsBestand As Func(Of String)) As Action(Of Form)
+        Return Sub(loDialoog)
+                   loDialoog.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = lsBestand()
+                   loDialoog.Controls.OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
+               End Sub
+    End Function
+
+    <Fact>
+    Public Sub AsbFileChosenInTheFileDialogIsReadAndAnIncompleteOneRefused()
+        Dim lsMap = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(lsMap)
+        Dim lsBestand As String = Nothing
+        Dim lsStand As String = ""
+        Dim laBoxes = MetProject(Sub(frm)
+                                     File.WriteAllLines(lsMap & "/onvolledig.ASB", {"1|Kelder|", "2|Plaat|"})
+                                     File.WriteAllLines(lsMap & "/veld.ASB", {"0|Kantoor|2|Kerkweg|1234AB|Utrecht|Piet|01-12-2026|Klant BV||||||||3|", "1|Kelder|Stookruimte|", "2|Plaat|"})
+                                     frm.txtASBbestand.Text = ""
+                                     lsBestand = lsMap & "/onvolledig.ASB"
+                                     frm.btnSelecteerASBBestand.PerformClick()
+                                     lsStand = giNrRecord1 & "," & gsRuimteNaam(1) & ";"
+                                     lsBestand = lsMap & "/veld.ASB"
+                                     frm.btnSelecteerASBBestand.PerformClick()
+                                     lsStand &= String.Join(",", giNrRecord1, gsRuimteNaam(1), giNrRecord2(1), gsObjectNaam(1, 1), frm.txtLocatiePlaats.Text, frm.Visible)
+                                 End Sub, KiesBestand(Function() lsBestand))
+        ' The incomplete file is refused with its message and the sample's room stays; each import asks first.
+        Assert.Equal(3, laBoxes.Count)
+        Assert.StartsWith("Het gekozen databestand van de asbest inventarisatie is niet compleet", laBoxes(1))
+        Assert.Equal("1,Keuken;1,Kelder,1,Plaat,Utrecht,True", lsStand)
+    End Sub
+
+    ''' <summary>A PDF outside the project folder, as a user picks it in the file dialog.</summary>
+    Private Shared Function PdfElders() As String
+        Dim lsPdf = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"), "bijlage.pdf")
+        Directory.CreateDirectory(Path.GetDirectoryName(lsPdf))
+        File.WriteAllText(lsPdf, "%PDF-1.4")
+        Return lsPdf
+    End Function
+
+    <Fact>
+    Public Sub ShowHandsThePdfToTheDesktopOpenerAndTheFormStays()
+        Dim lsPdf = PdfElders()
+        Dim lsGetoond As String = ""
+        MetProject(Sub(frm)
+                       frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N6T1", True)(0)
+                       frm.optSituatieschetsPDF.Checked = True
+                       Application.DoEvents()
+                       frm.btnSituatieschetsPDFAdd.PerformClick()
+                       frm.lstSituatieschetsPDFs.SelectedIndex = frm.lstSituatieschetsPDFs.Items.Count - 1
+                       frm.btnSituatieschetsPDFShow.PerformClick()
+                       lsGetoond = frm.lstSituatieschetsPDFsShadow.Items(frm.lstSituatieschetsPDFs.SelectedIndex) & "," & frm.Visible
+                   End Sub, KiesBestand(Function() lsPdf))
+        Assert.Equal(lsPdf & ",True", lsGetoond)
+    End Sub
+
+    <Fact>
+    Public Sub PdfAddedFromAnotherFolderIsFoundAgainAfterSaveAndReopenInEachList()
+        Dim lsPdf = PdfElders()
+        Dim laLijsten = {"SituatieschetsPDF", "KadasterkaartPDF", "AnalyseresultatenBijlagePDF", "SMARTBijlagePDF"}
+        Dim Lijst = Function(frm As Rapportage, lsLijst As String) CType(frm.Controls.Find("lst" & lsLijst & "sShadow", True).Concat(frm.Controls.Find("lst" & lsLijst & "s", True)).First(), ListBox)
+        MetProject(Sub(frm)
+                       frm.txtOpdrachtgeverNaam.Text = "Klant BV"
+                       frm.cmbTypeRapportage.SelectedIndex = 0
+                       For Each lsLijst In laLijsten
+                           Roep(frm, "btn" & lsLijst & "_Click", frm.Controls.Find("btn" & lsLijst & "Add", True)(0))
+                       Next
+                       frm.tstrpMnSave.PerformClick()
+                   End Sub, KiesBestand(Function() lsPdf))
+        Dim laTerug As New List(Of String)
+        MetOpenProject(Sub(frm) laTerug.AddRange(laLijsten.Select(Function(l) CStr(Lijst(frm, l).Items(Lijst(frm, l).Items.Count - 1)))))
+        Assert.Equal({lsPdf, lsPdf, lsPdf, lsPdf}, laTerug.ToArray)
     End Sub
 
     <Fact>

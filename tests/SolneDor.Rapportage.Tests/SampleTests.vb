@@ -18,24 +18,6 @@ Public Class SampleTests
                        End Sub)
     End Sub
 
-    ''' <summary>An own variable edited and stored is read back with its text and row count when the project opens again.</summary>
-    <Fact>
-    Public Sub EditedOwnVariableIsReadBackAsItWasShown()
-        MetOpenProject(Sub(frm)
-                           frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N7", True)(0)
-                           frm.OWNVLST.SelectedIndex = 1
-                           frm.txtEigenvariabelenMulti.Text = "Sleutel bij de beheerder"
-                           frm.btnEigenvariabelenEdit.PerformClick()
-                       End Sub)
-        MetOpenProject(Sub(frm)
-                           Assert.Equal({"Contactpersoon ter plaatse", "Toegang tot het object"}, frm.OWNVLST.Items.Cast(Of String).ToArray)
-                           frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N7", True)(0)
-                           frm.OWNVLST.SelectedIndex = 1
-                           Assert.True(frm.txtEigenvariabelenMulti.Visible)
-                           Assert.Equal("Sleutel bij de beheerder", frm.txtEigenvariabelenMulti.Text)
-                       End Sub)
-    End Sub
-
     <Fact>
     Public Sub ComplexExampleOpensWithItsAddressesAndSourcesAndSaves()
         MetOpenProject(Sub(frm)

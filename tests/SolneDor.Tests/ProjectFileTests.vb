@@ -182,6 +182,19 @@ Public Class ProjectFileTests
     End Sub
 
     <Fact>
+    Public Sub ArchivingTwoSelectedProjectsMovesBoth()
+        NieuwProject("TWEEA")
+        NieuwProject("TWEEB")
+        Kies(frmHoofdmenu.grdvInventarisaties, "TWEEA")
+        frmHoofdmenu.grdvInventarisaties.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("ProjectCode").Value) = "TWEEB").Selected = True
+        Using Antwoord(DialogResult.Yes)
+            Klik("mnProjectVerwijderen_Click")
+        End Using
+        Assert.Contains("TWEEA", Codes(frmHoofdmenu.grdvInventarisatiesArchief))
+        Assert.Contains("TWEEB", Codes(frmHoofdmenu.grdvInventarisatiesArchief))
+    End Sub
+
+    <Fact>
     Public Sub DeArchiveBringsTheProjectBack()
         NieuwProject("TERUG")
         Kies(frmHoofdmenu.grdvInventarisaties, "TERUG")
@@ -271,6 +284,37 @@ Public Class ProjectFileTests
             loProject.Dispose()
         End Try
         Assert.Equal("ORD-17|Kerkstraat|Gemeente", lsGelezen)
+    End Sub
+
+    <Fact>
+    Public Sub NewProjectWithAnExistingCodeSaysSoAndOpensTheExistingProject()
+        NieuwProject("DUBBEL")
+        If Not gbFlagEigenFormulierenIngelezen Then ReadOwnForms()
+        Dim lsGeopend As String = Nothing
+        Dim laMeldingen As New List(Of String)
+        Dim loProject As New Timer With {.Interval = 200}
+        AddHandler loProject.Tick, Sub()
+                                       Dim loForm = Application.OpenForms.OfType(Of Rapportage).FirstOrDefault(Function(f) f.Visible)
+                                       If loForm Is Nothing Then Exit Sub
+                                       lsGeopend = gbNieuwProject & "|" & Path.GetFullPath(gsAPRFilenaam.Replace("\", "/"))
+                                       ' Closed without saving, as the setting "2" does.
+                                       GetType(Rapportage).GetField("gsVragenOpslaan", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(loForm, "2")
+                                       loForm.DialogResult = DialogResult.Cancel
+                                       ' A new project's form does not close unfilled: hidden, so that the test fails instead of waiting.
+                                       If gbNieuwProject Then loForm.Hide()
+                                   End Sub
+        Try
+            loProject.Start()
+            Using loNaam = Antwoord(DialogResult.OK, "InputbNewProject", Sub(f) CType(f, InputbNewProject).txtNaamproject.Text = "dubbel"),
+                  loMelding = Antwoord(DialogResult.OK, "MessageBoxForm", Sub(f) laMeldingen.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))))
+                Klik("btnNieuw_Click")
+            End Using
+        Finally
+            loProject.Dispose()
+        End Try
+        Assert.StartsWith("Uw wilt een nieuw project aanmaken, maar deze bestaat al", Assert.Single(laMeldingen))
+        Assert.Equal("False|" & Path.GetFullPath((ProperPath(gsDirProject) & "DUBBEL\DUBBEL.apr").Replace("\", "/")), lsGeopend)
+        Assert.Single(Codes(frmHoofdmenu.grdvInventarisaties).Where(Function(c) c.ToUpper = "DUBBEL"))
     End Sub
 
     <Fact>
