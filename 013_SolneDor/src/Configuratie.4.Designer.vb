@@ -2665,6 +2665,8 @@ Partial Class Configuratie
         'Configuratie
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        ' No scaling by the font's measured size: Mono measures its stand-in font wider and moved the buttons out of the form.
+        Me.AutoScale = False
         Me.BackColor = System.Drawing.SystemColors.ButtonFace
         Me.ClientSize = New System.Drawing.Size(1103, 482)
         Me.Controls.Add(Me.pnlHist)

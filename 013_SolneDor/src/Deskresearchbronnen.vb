@@ -100,75 +100,76 @@ Public Class Deskresearchbronnen
         Me.pnlGevalideerd = New System.Windows.Forms.Panel With {.Name = "pnlGevalideerd"}
         Me.lstTypeShadow = New System.Windows.Forms.ListBox With {.Name = "lstTypeShadow", .Visible = False}
         Me.btnOpslaan = New System.Windows.Forms.Button With {.Name = "btnOpslaan", .Text = "Opslaan"}
-        Me.treeOverzicht.SetBounds(12, 12, 536, 150)
-        Me.cmbType.SetBounds(12, 170, 536, 24)
-        Me.txtTitel.SetBounds(12, 198, 536, 24)
-        Me.lblDocument.SetBounds(12, 226, 536, 24)
-        Me.lblDocument.Text = "lblDocument"
-        Me.txtDocument.SetBounds(12, 254, 536, 24)
-        Me.btnSelectDocument.SetBounds(12, 282, 536, 24)
-        Me.btnSelectDocument.Text = "btnSelectDocument"
-        Me.btnOpenDocument.SetBounds(12, 310, 536, 24)
-        Me.btnOpenDocument.Text = "btnOpenDocument"
-        Me.btnTakePicture.SetBounds(12, 338, 536, 24)
-        Me.btnTakePicture.Text = "btnTakePicture"
-        Me.btnEditRALVORIAMarker.SetBounds(12, 366, 536, 24)
-        Me.btnEditRALVORIAMarker.Text = "btnEditRALVORIAMarker"
-        Me.lblHerkomstDocument.SetBounds(12, 394, 536, 24)
-        Me.lblHerkomstDocument.Text = "lblHerkomstDocument"
-        Me.txtHerkomstDocument.SetBounds(12, 422, 536, 24)
-        Me.lblNaamGeinterviewde.SetBounds(12, 450, 536, 24)
-        Me.lblNaamGeinterviewde.Text = "lblNaamGeinterviewde"
-        Me.txtNaamGeinterviewde.SetBounds(12, 478, 536, 24)
-        Me.lblFunctie.SetBounds(12, 506, 536, 24)
-        Me.lblFunctie.Text = "lblFunctie"
-        Me.txtFunctie.SetBounds(12, 534, 536, 24)
-        Me.lblTelefoonnummer.SetBounds(12, 562, 536, 24)
-        Me.lblTelefoonnummer.Text = "lblTelefoonnummer"
-        Me.txtTelefoonnummer.SetBounds(12, 590, 536, 24)
-        Me.lblLocatieOpname.SetBounds(12, 618, 536, 24)
-        Me.lblLocatieOpname.Text = "lblLocatieOpname"
-        Me.txtLocatieOpname.SetBounds(12, 646, 536, 24)
-        Me.lblJaar.SetBounds(12, 674, 536, 24)
-        Me.lblJaar.Text = "lblJaar"
-        Me.txtJaar.SetBounds(12, 702, 536, 24)
-        Me.lblConclusie.SetBounds(12, 730, 536, 24)
-        Me.lblConclusie.Text = "lblConclusie"
-        Me.txtConclusie.SetBounds(12, 758, 536, 24)
-        Me.lblbgverbouwingsjaar.SetBounds(12, 786, 536, 24)
-        Me.lblbgverbouwingsjaar.Text = "lblbgverbouwingsjaar"
-        Me.txtbgVerbouwingsJaar.SetBounds(12, 814, 536, 24)
-        Me.lblbgMogelijkeAsbest.SetBounds(12, 842, 536, 24)
-        Me.lblbgMogelijkeAsbest.Text = "lblbgMogelijkeAsbest"
-        Me.txtbgMogelijkeAsbest.SetBounds(12, 870, 536, 24)
-        Me.lblbgPlannen.SetBounds(12, 898, 536, 24)
-        Me.lblbgPlannen.Text = "lblbgPlannen"
-        Me.txtbgPlannen.SetBounds(12, 926, 536, 24)
-        Me.lblbgEerdereInventarisatie.SetBounds(12, 954, 536, 24)
-        Me.lblbgEerdereInventarisatie.Text = "lblbgEerdereInventarisatie"
-        Me.txtbgEerdereInventarisatie.SetBounds(12, 982, 536, 24)
-        Me.btnStandaardTekstenEerdereInventarisatie.SetBounds(12, 1010, 536, 24)
-        Me.btnStandaardTekstenEerdereInventarisatie.Text = "btnStandaardTekstenEerdereInventarisatie"
-        Me.lblbgEerdereSanering.SetBounds(12, 1038, 536, 24)
-        Me.lblbgEerdereSanering.Text = "lblbgEerdereSanering"
-        Me.txtbgEerdereSanering.SetBounds(12, 1066, 536, 24)
-        Me.btnStandaardTekstenEerdereSanering.SetBounds(12, 1094, 536, 24)
-        Me.btnStandaardTekstenEerdereSanering.Text = "btnStandaardTekstenEerdereSanering"
-        Me.lblbgGeenInfo.SetBounds(12, 1122, 536, 24)
-        Me.lblbgGeenInfo.Text = "lblbgGeenInfo"
-        Me.chkbbgGeenInfo.SetBounds(12, 1150, 536, 24)
-        Me.chkbbgGeenInfo.Text = "chkbbgGeenInfo"
-        Me.lblInRapportage.SetBounds(12, 1178, 536, 24)
-        Me.lblInRapportage.Text = "lblInRapportage"
-        Me.chkOpnemenRapport.SetBounds(12, 1206, 536, 24)
-        Me.chkOpnemenRapport.Text = "chkOpnemenRapport"
-        Me.lblGevalideerd.SetBounds(12, 1234, 536, 24)
-        Me.lblGevalideerd.Text = "lblGevalideerd"
-        Me.pnlGevalideerd.SetBounds(12, 1262, 536, 24)
-        Me.lstTypeShadow.SetBounds(12, 1290, 536, 80)
-        Me.btnOpslaan.SetBounds(12, 1290, 120, 30)
+        ' The tree on the left; title and type above the rows that ShowHide stacks from 115 down
+        ' (Top only): labels at 330, fields at 530; "in the report" shares the first row.
+        Me.treeOverzicht.SetBounds(12, 12, 300, 576)
+        Me.treeOverzicht.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left
+        Me.txtTitel.SetBounds(330, 20, 620, 24)
+        Me.cmbType.SetBounds(330, 60, 620, 24)
+        Me.lblLocatieOpname.SetBounds(330, 115, 190, 24)
+        Me.lblLocatieOpname.Text = "Locatie opname:"
+        Me.txtLocatieOpname.SetBounds(530, 113, 220, 24)
+        Me.lblInRapportage.SetBounds(770, 115, 140, 24)
+        Me.lblInRapportage.Text = "Opnemen in rapport:"
+        Me.chkOpnemenRapport.SetBounds(920, 107, 30, 24)
+        Me.lblDocument.SetBounds(330, 150, 190, 24)
+        Me.lblDocument.Text = "Document:"
+        Me.txtDocument.SetBounds(530, 148, 420, 24)
+        Me.btnSelectDocument.SetBounds(955, 138, 30, 24)
+        Me.btnSelectDocument.Text = "..."
+        Me.btnOpenDocument.SetBounds(955, 138, 30, 24)
+        Me.btnTakePicture.SetBounds(955, 138, 30, 24)
+        Me.btnEditRALVORIAMarker.SetBounds(955, 128, 30, 24)
+        Me.lblJaar.SetBounds(330, 185, 190, 24)
+        Me.lblJaar.Text = "Jaar:"
+        Me.txtJaar.SetBounds(530, 183, 420, 24)
+        Me.lblHerkomstDocument.SetBounds(330, 220, 190, 24)
+        Me.lblHerkomstDocument.Text = "Herkomst document:"
+        Me.txtHerkomstDocument.SetBounds(530, 218, 420, 24)
+        Me.lblGevalideerd.SetBounds(330, 255, 190, 24)
+        Me.lblGevalideerd.Text = "Gevalideerd:"
+        Me.pnlGevalideerd.SetBounds(530, 253, 420, 24)
+        Me.lblNaamGeinterviewde.SetBounds(330, 290, 190, 24)
+        Me.lblNaamGeinterviewde.Text = "Naam geïnterviewde:"
+        Me.txtNaamGeinterviewde.SetBounds(530, 288, 420, 24)
+        Me.lblTelefoonnummer.SetBounds(330, 325, 190, 24)
+        Me.lblTelefoonnummer.Text = "Telefoonnummer:"
+        Me.txtTelefoonnummer.SetBounds(530, 323, 420, 24)
+        Me.lblFunctie.SetBounds(330, 360, 190, 24)
+        Me.lblFunctie.Text = "Functie:"
+        Me.txtFunctie.SetBounds(530, 358, 420, 24)
+        Me.lblConclusie.SetBounds(330, 395, 190, 24)
+        Me.lblConclusie.Text = "Beschrijving:"
+        Me.txtConclusie.SetBounds(530, 393, 420, 80)
+        Me.txtConclusie.Multiline = True
+        Me.lblbgverbouwingsjaar.SetBounds(330, 480, 190, 24)
+        Me.lblbgverbouwingsjaar.Text = "Verbouwingsjaar:"
+        Me.txtbgVerbouwingsJaar.SetBounds(530, 478, 420, 24)
+        Me.lblbgMogelijkeAsbest.SetBounds(330, 515, 190, 24)
+        Me.lblbgMogelijkeAsbest.Text = "Mogelijk asbest:"
+        Me.txtbgMogelijkeAsbest.SetBounds(530, 513, 420, 24)
+        Me.lblbgPlannen.SetBounds(330, 550, 190, 24)
+        Me.lblbgPlannen.Text = "Plannen:"
+        Me.txtbgPlannen.SetBounds(530, 548, 420, 24)
+        Me.lblbgEerdereInventarisatie.SetBounds(330, 585, 190, 24)
+        Me.lblbgEerdereInventarisatie.Text = "Eerdere inventarisatie:"
+        Me.txtbgEerdereInventarisatie.SetBounds(530, 583, 420, 24)
+        Me.btnStandaardTekstenEerdereInventarisatie.SetBounds(955, 583, 30, 24)
+        Me.btnStandaardTekstenEerdereInventarisatie.Text = "..."
+        Me.lblbgEerdereSanering.SetBounds(330, 620, 190, 24)
+        Me.lblbgEerdereSanering.Text = "Eerdere sanering:"
+        Me.txtbgEerdereSanering.SetBounds(530, 618, 420, 24)
+        Me.btnStandaardTekstenEerdereSanering.SetBounds(955, 618, 30, 24)
+        Me.btnStandaardTekstenEerdereSanering.Text = "..."
+        Me.lblbgGeenInfo.SetBounds(330, 655, 190, 24)
+        Me.lblbgGeenInfo.Text = "Geen informatie:"
+        Me.chkbbgGeenInfo.SetBounds(530, 653, 30, 24)
+        Me.lstTypeShadow.SetBounds(12, 600, 300, 80)
+        ' Save at the bottom right, inside the form.
+        Me.btnOpslaan.SetBounds(868, 558, 120, 30)
+        Me.btnOpslaan.Anchor = AnchorStyles.Bottom Or AnchorStyles.Right
+        Me.ClientSize = New System.Drawing.Size(1000, 600)
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.treeOverzicht, Me.cmbType, Me.txtTitel, Me.lblDocument, Me.txtDocument, Me.btnSelectDocument, Me.btnOpenDocument, Me.btnTakePicture, Me.btnEditRALVORIAMarker, Me.lblHerkomstDocument, Me.txtHerkomstDocument, Me.lblNaamGeinterviewde, Me.txtNaamGeinterviewde, Me.lblFunctie, Me.txtFunctie, Me.lblTelefoonnummer, Me.txtTelefoonnummer, Me.lblLocatieOpname, Me.txtLocatieOpname, Me.lblJaar, Me.txtJaar, Me.lblConclusie, Me.txtConclusie, Me.lblbgverbouwingsjaar, Me.txtbgVerbouwingsJaar, Me.lblbgMogelijkeAsbest, Me.txtbgMogelijkeAsbest, Me.lblbgPlannen, Me.txtbgPlannen, Me.lblbgEerdereInventarisatie, Me.txtbgEerdereInventarisatie, Me.btnStandaardTekstenEerdereInventarisatie, Me.lblbgEerdereSanering, Me.txtbgEerdereSanering, Me.btnStandaardTekstenEerdereSanering, Me.lblbgGeenInfo, Me.chkbbgGeenInfo, Me.lblInRapportage, Me.chkOpnemenRapport, Me.lblGevalideerd, Me.pnlGevalideerd, Me.lstTypeShadow, Me.btnOpslaan})
-        Me.ClientSize = New System.Drawing.Size(560, 900)
         Me.AutoScroll = True
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Name = "Deskresearchbronnen"

@@ -99,6 +99,8 @@ Partial Class InputbNewProject
         '
         Me.AcceptButton = Me.btnOK
         Me.AutoScaleBaseSize = New System.Drawing.Size(7, 17)
+        ' No scaling by the font's measured size: Mono measures its stand-in font wider and moved the buttons out of the form.
+        Me.AutoScale = False
         Me.BackColor = System.Drawing.SystemColors.ControlLightLight
         Me.ClientSize = New System.Drawing.Size(1017, 470)
         Me.ControlBox = False

@@ -2251,16 +2251,16 @@ Partial Class Rapportage
         Me.lblKeramischWol.Size = New System.Drawing.Size(200, 22)
         Me.txtKeramischWol.Location = New System.Drawing.Point(216, 484)
         Me.txtKeramischWol.Size = New System.Drawing.Size(420, 22)
-        Me.txtNumberAddition.Location = New System.Drawing.Point(8, 512)
+        Me.txtNumberAddition.Location = New System.Drawing.Point(600, 512)
         Me.txtNumberAddition.Size = New System.Drawing.Size(420, 22)
-        Me.lblNumberAddition.Location = New System.Drawing.Point(8, 540)
-        Me.lblNumberAddition.Size = New System.Drawing.Size(200, 22)
-        Me.txtNumberLetter.Location = New System.Drawing.Point(216, 540)
-        Me.txtNumberLetter.Size = New System.Drawing.Size(420, 22)
-        Me.lblNumberLetter.Location = New System.Drawing.Point(8, 568)
-        Me.lblNumberLetter.Size = New System.Drawing.Size(200, 22)
+        Me.lblNumberAddition.Location = New System.Drawing.Point(460, 540)
+        Me.lblNumberAddition.Size = New System.Drawing.Size(130, 22)
+        Me.txtNumberLetter.Location = New System.Drawing.Point(400, 540)
+        Me.txtNumberLetter.Size = New System.Drawing.Size(50, 22)
+        Me.lblNumberLetter.Location = New System.Drawing.Point(306, 568)
+        Me.lblNumberLetter.Size = New System.Drawing.Size(90, 22)
         Me.txtNumber.Location = New System.Drawing.Point(216, 568)
-        Me.txtNumber.Size = New System.Drawing.Size(420, 22)
+        Me.txtNumber.Size = New System.Drawing.Size(80, 22)
         Me.lblNumber.Location = New System.Drawing.Point(8, 596)
         Me.lblNumber.Size = New System.Drawing.Size(200, 22)
         Me.lblLocatieTelefoon.Location = New System.Drawing.Point(8, 624)
@@ -2313,11 +2313,11 @@ Partial Class Rapportage
         Me.lblStraatnaam.Size = New System.Drawing.Size(200, 22)
         Me.lblPostcodePlaats.Location = New System.Drawing.Point(8, 1044)
         Me.lblPostcodePlaats.Size = New System.Drawing.Size(200, 22)
-        Me.txtLocatiePlaats.Location = New System.Drawing.Point(216, 1044)
+        Me.txtLocatiePlaats.Location = New System.Drawing.Point(354, 1044)
         Me.txtLocatiePlaats.Size = New System.Drawing.Size(420, 22)
-        Me.txtLocatiePostcode.Location = New System.Drawing.Point(8, 1072)
-        Me.txtLocatiePostcode.Size = New System.Drawing.Size(420, 22)
-        Me.txtLocatieStreet.Location = New System.Drawing.Point(8, 1100)
+        Me.txtLocatiePostcode.Location = New System.Drawing.Point(216, 1072)
+        Me.txtLocatiePostcode.Size = New System.Drawing.Size(130, 22)
+        Me.txtLocatieStreet.Location = New System.Drawing.Point(216, 1100)
         Me.txtLocatieStreet.Size = New System.Drawing.Size(420, 22)
         Me.tabpageLocatie.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblBouwwerk, Me.chkBouwwerkAgrarischeGeb, Me.chkBouwwerkSchool, Me.chkBouwwerkUtiliteit, Me.chkBouwwerkWoningen, Me.chkBouwwerkOverige, Me.txtBouwwerkOverige, Me.chkBouwwerkFlats, Me.chkBouwwerkKantoor, Me.cmbProjectZolder, Me.lblZolder, Me.lblBouwlagen, Me.txtBouwlagen, Me.lblProjectFunctie, Me.txtProjectFunctie, Me.cmbProjectKelder, Me.lblProjectKelder, Me.lblBouwjaar, Me.txtBouwjaar, Me.lblKadastraleGegevens, Me.txtKadastraleGegevens, Me.lblKenmBouwjaar, Me.lblKeramischWol, Me.txtKeramischWol, Me.txtNumberAddition, Me.lblNumberAddition, Me.txtNumberLetter, Me.lblNumberLetter, Me.txtNumber, Me.lblNumber, Me.lblLocatieTelefoon, Me.txtLocatieEmail, Me.txtLocatieTelefoon, Me.txtLocatieCalamiteiten, Me.Label70, Me.txtLocatieToegangsvoorwaarden, Me.Label71, Me.txtLocatieOverig, Me.Label69, Me.txtLocatieObject, Me.lblOppervlakteBebouwd2, Me.lblOppervlakteBebouwd, Me.txtOppervlakteBebouwd, Me.lblOppervlakteLocatie2, Me.lblOppervlakteLocatie, Me.txtOppervlakteLocatie, Me.lblCoord3, Me.txtCoordY, Me.lblCoord2, Me.lblCoord1, Me.txtCoordX, Me.lblGemeentenaam, Me.txtGemeente, Me.lblStraatnaam, Me.lblPostcodePlaats, Me.txtLocatiePlaats, Me.txtLocatiePostcode, Me.txtLocatieStreet})
         Me.optVolledigheidOnvolledigNietToegankelijkeRuimtes.Location = New System.Drawing.Point(8, 2)
@@ -2612,7 +2612,7 @@ Partial Class Rapportage
         Me.lblOpdrachtgeverContactpersoon.Size = New System.Drawing.Size(200, 22)
         Me.txtOpdrachtgeverContactpersoonTitel.Location = New System.Drawing.Point(216, 516)
         Me.txtOpdrachtgeverContactpersoonTitel.Size = New System.Drawing.Size(420, 22)
-        Me.btnKISOpdrachgever.Location = New System.Drawing.Point(8, 544)
+        Me.btnKISOpdrachgever.Location = New System.Drawing.Point(670, 35)
         Me.btnKISOpdrachgever.Size = New System.Drawing.Size(120, 22)
         Me.btnKISEigenaar.Location = New System.Drawing.Point(8, 572)
         Me.btnKISEigenaar.Size = New System.Drawing.Size(120, 22)
@@ -2622,9 +2622,9 @@ Partial Class Rapportage
         Me.txtEigenaarPostcode.Size = New System.Drawing.Size(420, 22)
         Me.lblEigenaarPostcodePlaats.Location = New System.Drawing.Point(8, 656)
         Me.lblEigenaarPostcodePlaats.Size = New System.Drawing.Size(200, 22)
-        Me.lblOpdrachtgeverNaam.Location = New System.Drawing.Point(8, 684)
+        Me.lblOpdrachtgeverNaam.Location = New System.Drawing.Point(8, 45)
         Me.lblOpdrachtgeverNaam.Size = New System.Drawing.Size(200, 22)
-        Me.txtOpdrachtgeverNaam.Location = New System.Drawing.Point(216, 684)
+        Me.txtOpdrachtgeverNaam.Location = New System.Drawing.Point(216, 43)
         Me.txtOpdrachtgeverNaam.Size = New System.Drawing.Size(420, 22)
         Me.lblEigenaarNaam.Location = New System.Drawing.Point(8, 712)
         Me.lblEigenaarNaam.Size = New System.Drawing.Size(200, 22)
@@ -3320,6 +3320,7 @@ Partial Class Rapportage
         Me.tabpageGebruik.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblBouwgeschiedenis, Me.txtBouwgeschiedenis, Me.lblLocatieOmschrijving, Me.txtLocatieOmschrijving, Me.lblInGebruik, Me.pnlInGebruik, Me.optLocatieNietInGebruik, Me.optLocatieInGebruik, Me.Label68, Me.Label67, Me.btnStandaardTekstenToekomstiggebruik, Me.btnStandaardTekstenBouwgeschiedenis, Me.btnStandaardTekstenLocatieomschrijving, Me.pnlRecentesanering, Me.optRecenteSaneringJa, Me.optRecenteSaneringNee, Me.txtRecenteSanering, Me.lblRecentesanering, Me.txtToekomstigGebruik, Me.lblToekomstigGebruik, Me.lblDirectievoerder, Me.txtDirectievoerder, Me.lblAsbestinventarisatieDerdepartijAscertcode, Me.txtAsbestinventarisatieDerdepartijAscertcode, Me.lblAsbestinventarisatieDerdepartij, Me.txtAsbestinventarisatieDerdepartij, Me.lblVrijgavelabo, Me.txtVrijgavelabo, Me.lblAsbestverwijderingsbedrijf, Me.txtAsbestverwijderingsbedrijf, Me.lblProjectbegeleiding, Me.txtProjectbegeleiding, Me.Label19, Me.lblLijnGegevensDerdePartij, Me.TextBox9, Me.ListBox4, Me.Label123})
         Me.tabBronnenSub.Location = New System.Drawing.Point(8, 8)
         Me.tabBronnenSub.Size = New System.Drawing.Size(900, 400)
+        Me.tabBronnenSub.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TabPageBronnen.Controls.AddRange(New System.Windows.Forms.Control() {Me.tabBronnenSub})
         Me.chkInterviewOverige.Location = New System.Drawing.Point(8, 8)
         Me.chkInterviewOverige.Size = New System.Drawing.Size(200, 22)
@@ -3501,7 +3502,11 @@ Partial Class Rapportage
         Me.tabpageComplexInventory.AutoScroll = True
         Me.tabpageBronPerAddress.AutoScroll = True
         Me.SplitContainer1.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitContainer1, Me.btnOpslaan, Me.btnCancel, Me.txtFocusBox, Me.txtFocusboxAfronding, Me.ToolStrip1, Me.MenuStrip1, Me.StatusStrip1})
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitContainer1, Me.txtFocusBox, Me.txtFocusboxAfronding, Me.ToolStrip1, Me.MenuStrip1, Me.StatusStrip1})
+        ' The focus boxes only take the focus: they lie outside the form, out of sight.
+        Me.txtFocusBox.Location = New System.Drawing.Point(-500, -500)
+        Me.txtFocusboxAfronding.Location = New System.Drawing.Point(-500, -500)
+        Me.SplitContainer1.Panel2.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnOpslaan, Me.btnCancel})
         Me.SplitContainer1.Panel1.Controls.Add(Me.treeProject)
         ' The tab pages' captions, which the project tree takes over as its node texts.
         Me.tabpageInlezenASB.Text = "Inlezen ASB"
@@ -3527,9 +3532,52 @@ Partial Class Rapportage
         Me.tabpageValidatiemetingen.Text = "Validatiemetingen"
         Me.tabpageGegenereerdeRapporten.Text = "Gegenereerde rapporten"
         Me.tabpageEigenVariabelen.Text = "Eigen variabelen"
+        Me.tabpageBronFoto.Text = "Foto"
+        Me.tabpageBronKenmerken.Text = "Kenmerken"
+        ' The menus' captions where the code sets none.
+        Me.BestandToolStripMenuItem.Text = "Bestand"
+        Me.OpslaanEnDoorgaanToolStripMenuItem.Text = "Opslaan en doorgaan"
+        Me.mnBestandSluitenMETOplsaan.Text = "Sluiten met opslaan"
+        Me.mnBestandSluitenZonderOpslaan.Text = "Sluiten zonder opslaan"
+        Me.OpenProjectfolderToolStripMenuItem1.Text = "Open projectfolder"
+        Me.mnRapport.Text = "Rapport"
+        Me.mnRapportGenereer.Text = "Genereer rapport"
+        Me.mnExport.Text = "Export"
+        Me.mnExportDatabaseIntern.Text = "Database intern"
+        Me.ExporteerFotosToolStripMenuItem.Text = "Exporteer foto's"
+        Me.ExporteerMatrixToolStripMenuItem.Text = "Exporteer matrix"
+        Me.ExporteerNaarExcelToolStripMenuItem.Text = "Exporteer naar Excel"
+        Me.mnExportAPEXExport.Text = "Export"
+        Me.mnExportAPEXExportSent.Text = "Export en verzend"
+        ' The shadow lists hold the raw records behind the lists shown.
+        Me.lstAnalyseopdrachtenShadow.Visible = False
+        Me.lstAnalyseresultatenBestandenShadow.Visible = False
+        Me.lstBeperkingenSepShadow.Visible = False
+        Me.lstComplexAddressesShadow.Visible = False
+        Me.lstDeskresearchbronSchaduw.Visible = False
+        Me.lstDigInformatiedragersSchaduw.Visible = False
+        Me.lstEerderUitgevoerdOnderzoekSchaduw.Visible = False
+        Me.lstFactuurPrijzenShadow.Visible = False
+        Me.lstFormulierSchaduw.Visible = False
+        Me.lstGegenereerdeRapportenSchaduw.Visible = False
+        Me.lstKadasterkaartPDFsShadow.Visible = False
+        Me.lstLAVSCommunicatieSchaduw.Visible = False
+        Me.lstMileStonesShadow.Visible = False
+        Me.lstSituatieschetsPDFsShadow.Visible = False
+        Me.lstValidatieMetingenSchaduw.Visible = False
+        Me.lstvMonstersEnAnalysesShadow.Visible = False
         Me.MainMenuStrip = Me.MenuStrip1
         Me.ClientSize = New System.Drawing.Size(1200, 700)
         Me.SplitContainer1.SplitterDistance = 300
+        ' Save and Cancel along the bottom right, below the tab groups (which end 3 px above them).
+        Me.btnOpslaan.Text = "Opslaan"
+        Me.btnCancel.Text = "Annuleren"
+        Me.btnOpslaan.Size = New System.Drawing.Size(115, 43)
+        Me.btnCancel.Size = New System.Drawing.Size(115, 43)
+        Me.btnCancel.Location = New System.Drawing.Point(Me.SplitContainer1.Panel2.ClientSize.Width - 130, Me.SplitContainer1.Panel2.ClientSize.Height - 46)
+        Me.btnOpslaan.Location = New System.Drawing.Point(Me.btnCancel.Left - 121, Me.btnCancel.Top)
+        Me.btnOpslaan.Anchor = System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right
+        Me.btnCancel.Anchor = System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right
         Me.Name = "Rapportage"
     End Sub
 End Class

@@ -20,6 +20,8 @@ Public Class FormTests
                                Assert.True(loGroep.Value.Visible, loGroep.Key)
                                Assert.True(loGroep.Value.Width > 100, loGroep.Key)
                            Next
+                           ' The conclusion, room and source screens reach down to Save and Cancel.
+                           Assert.True(frm.TabConclusie.Height * 2 >= frm.Height, frm.TabConclusie.Height & " of " & frm.Height)
                            Assert.Equal(gsRuimteNaam(1), frm.txtRuimteNaam.Text)
                        End Sub)
     End Sub
