@@ -1934,7 +1934,7 @@ Partial Class Rapportage
         Me.txtRuimteDatumUitvoering.Size = New System.Drawing.Size(200, 22)
         Me.txtRuimteOmschrijving.Location = New System.Drawing.Point(8, 874)
         Me.txtRuimteOmschrijving.Size = New System.Drawing.Size(200, 22)
-        Me.txtRuimteNaam.Location = New System.Drawing.Point(8, 902)
+        Me.txtRuimteNaam.Location = New System.Drawing.Point(216, 10)
         Me.txtRuimteNaam.Size = New System.Drawing.Size(200, 22)
         Me.lblRuimteConclusieStandaard.Location = New System.Drawing.Point(8, 930)
         Me.lblRuimteConclusieStandaard.Size = New System.Drawing.Size(200, 22)
