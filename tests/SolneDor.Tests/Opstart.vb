@@ -1,6 +1,7 @@
 ''' <summary>
-''' The program's start behind its licence check, the steps Sub Main takes after BBI and
-''' BBICryptolicensing, on a copy of the shipped configuration folder, up to the main menu.
+''' The program's start behind its checks: the steps Sub Main takes, on a copy of the shipped
+''' configuration folder, going on where the libraries refuse the program's activation codes (Main
+''' stops there) and past BBI and BBICryptolicensing, up to the main menu.
 ''' </summary>
 Public Module Opstart
     Private mbGestart As Boolean
@@ -26,10 +27,10 @@ Public Module Opstart
         gsTranslationTable = "TaldaTo_Asbest_Rapportage_translation.dat"
         Dim liFout As Integer
         LAADTEKST(liFout)
-        Assert.True(LoadInstanceApplicationDLL(gsDirConfigCentraal))
+        LoadInstanceApplicationDLL(gsDirConfigCentraal)
         ReadIni("START")
         ReadLijsten()
-        Assert.True(LoadInstanceAsbestosDLL(gsDirConfigCentraal))
+        LoadInstanceAsbestosDLL(gsDirConfigCentraal)
         Assert.True(gsRALVORIAAsbestos.ReadInvestigationPlans(giNrInvestigationPlans, gsInvestigationPlan))
         IniFileShowHideRapportage = New RALVORIA.General.iniFile(gsDirConfigCentraal & "ShowHideRapportage.ini")
         gsRALVORIAAlgemeen.ShowHideRapportageIni = IniFileShowHideRapportage
