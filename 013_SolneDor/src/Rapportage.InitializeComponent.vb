@@ -3504,9 +3504,11 @@ Partial Class Rapportage
         Me.tabpageAlgemeen1.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblOmvang, Me.lstOmvang, Me.lblOmvangNamelijk, Me.txtOmvangNamelijk, Me.lblOmvangToelichting, Me.txtOmvangToelichting, Me.btnStandaardTekstenOmvangToelichting, Me.lblOmvangKort, Me.txtOmvangKort, Me.lblRisicoBeoordeling, Me.cmbRisicobeoordeling, Me.lblGeschiktVoorDoel, Me.lstDoelRapport, Me.lblDoelRapportToelichting, Me.txtDoelRapportToelichting, Me.btnStandaardTekstenDoelRapportToelichting})
         Me.pnlAdviesTypeBOnderzoek.Controls.AddRange(New System.Windows.Forms.Control() {Me.optBOnderzoekAdviesJa, Me.optBOnderzoekAdviesNee})
         Me.pnlAdviesType0Onderzoek.Controls.AddRange(New System.Windows.Forms.Control() {Me.opt0OnderzoekAdviesJa, Me.opt0OnderzoekAdviesNee})
-        ' The conclusion group's design size; the form's start sizes its sub-tabs from it before it fits the group to the form.
+        ' Design sizes of the conclusion and own-form groups; the form's start sizes their contents from them before it fits the groups to the form.
         Me.TabConclusie.Size = New System.Drawing.Size(876, 529)
         Me.TabpageAlgemeenConclusie.Size = New System.Drawing.Size(869, 504)
+        Me.tabEigenFormulieren.Size = New System.Drawing.Size(876, 529)
+        Me.tabpageEigenformulier.Size = New System.Drawing.Size(869, 504)
         Me.SplitContainer1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitContainer1, Me.txtFocusBox, Me.txtFocusboxAfronding, Me.ToolStrip1, Me.MenuStrip1, Me.StatusStrip1})
         ' The focus boxes only take the focus: they lie outside the form, out of sight.
@@ -3538,6 +3540,7 @@ Partial Class Rapportage
         Me.tabpageValidatiemetingen.Text = "Validatiemetingen"
         Me.tabpageGegenereerdeRapporten.Text = "Gegenereerde rapporten"
         Me.tabpageEigenVariabelen.Text = "Eigen variabelen"
+        Me.tabpageEigenformulier.Text = "Eigen formulier"
         Me.tabpageBronFoto.Text = "Foto"
         Me.tabpageBronKenmerken.Text = "Kenmerken"
         ' The menus' captions where the code sets none.
