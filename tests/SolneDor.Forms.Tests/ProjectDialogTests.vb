@@ -107,17 +107,17 @@ Public Class ProjectDialogTests
                        frm.lblMonsterToonAanvullendeInformatieMonster.Text = "M01"
                        frm.lstMonsterToonAanvullendeInformatie.Items.Clear()
                        frm.lstMonsterToonAanvullendeInformatie.Items.Add("monster.jpg|Plaat in de kelder")
-                       Dim lsTitel As String = "", liFotos As Integer = -1
+                       Dim lsTitel As String = "", d As MonstersExtraInfoClass = Nothing
                        Answer(DialogResult.OK, "MonstersExtraInfoClass", Sub(f)
-                                                                             Dim d As MonstersExtraInfoClass = f
+                                                                             d = f
                                                                              lsTitel = d.Text
-                                                                             liFotos = d.giNrobjThumbMonster
                                                                              d.btnNext.PerformClick()
                                                                          End Sub)
                        Roep(frm, "btnToonAanvullendeInformatie_Click", frm.btnMonsterToonAanvullendeInformatie)
                        Answer(DialogResult.None)
                        Assert.Equal("Foto's van monster M01", lsTitel)
-                       Assert.Equal(1, liFotos)
+                       ' Read once the dialog has closed: the answer may come while its Load still waits on DoEvents.
+                       Assert.Equal(1, d.giNrobjThumbMonster)
                    End Sub)
     End Sub
 
