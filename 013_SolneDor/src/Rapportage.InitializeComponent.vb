@@ -1934,7 +1934,7 @@ Partial Class Rapportage
         Me.txtRuimteDatumUitvoering.Size = New System.Drawing.Size(200, 22)
         Me.txtRuimteOmschrijving.Location = New System.Drawing.Point(8, 874)
         Me.txtRuimteOmschrijving.Size = New System.Drawing.Size(200, 22)
-        Me.txtRuimteNaam.Location = New System.Drawing.Point(8, 902)
+        Me.txtRuimteNaam.Location = New System.Drawing.Point(216, 10)
         Me.txtRuimteNaam.Size = New System.Drawing.Size(200, 22)
         Me.lblRuimteConclusieStandaard.Location = New System.Drawing.Point(8, 930)
         Me.lblRuimteConclusieStandaard.Size = New System.Drawing.Size(200, 22)
@@ -2251,16 +2251,16 @@ Partial Class Rapportage
         Me.lblKeramischWol.Size = New System.Drawing.Size(200, 22)
         Me.txtKeramischWol.Location = New System.Drawing.Point(216, 484)
         Me.txtKeramischWol.Size = New System.Drawing.Size(420, 22)
-        Me.txtNumberAddition.Location = New System.Drawing.Point(8, 512)
+        Me.txtNumberAddition.Location = New System.Drawing.Point(600, 512)
         Me.txtNumberAddition.Size = New System.Drawing.Size(420, 22)
-        Me.lblNumberAddition.Location = New System.Drawing.Point(8, 540)
-        Me.lblNumberAddition.Size = New System.Drawing.Size(200, 22)
-        Me.txtNumberLetter.Location = New System.Drawing.Point(216, 540)
-        Me.txtNumberLetter.Size = New System.Drawing.Size(420, 22)
-        Me.lblNumberLetter.Location = New System.Drawing.Point(8, 568)
-        Me.lblNumberLetter.Size = New System.Drawing.Size(200, 22)
+        Me.lblNumberAddition.Location = New System.Drawing.Point(460, 540)
+        Me.lblNumberAddition.Size = New System.Drawing.Size(130, 22)
+        Me.txtNumberLetter.Location = New System.Drawing.Point(400, 540)
+        Me.txtNumberLetter.Size = New System.Drawing.Size(50, 22)
+        Me.lblNumberLetter.Location = New System.Drawing.Point(306, 568)
+        Me.lblNumberLetter.Size = New System.Drawing.Size(90, 22)
         Me.txtNumber.Location = New System.Drawing.Point(216, 568)
-        Me.txtNumber.Size = New System.Drawing.Size(420, 22)
+        Me.txtNumber.Size = New System.Drawing.Size(80, 22)
         Me.lblNumber.Location = New System.Drawing.Point(8, 596)
         Me.lblNumber.Size = New System.Drawing.Size(200, 22)
         Me.lblLocatieTelefoon.Location = New System.Drawing.Point(8, 624)
@@ -2313,11 +2313,11 @@ Partial Class Rapportage
         Me.lblStraatnaam.Size = New System.Drawing.Size(200, 22)
         Me.lblPostcodePlaats.Location = New System.Drawing.Point(8, 1044)
         Me.lblPostcodePlaats.Size = New System.Drawing.Size(200, 22)
-        Me.txtLocatiePlaats.Location = New System.Drawing.Point(216, 1044)
+        Me.txtLocatiePlaats.Location = New System.Drawing.Point(354, 1044)
         Me.txtLocatiePlaats.Size = New System.Drawing.Size(420, 22)
-        Me.txtLocatiePostcode.Location = New System.Drawing.Point(8, 1072)
-        Me.txtLocatiePostcode.Size = New System.Drawing.Size(420, 22)
-        Me.txtLocatieStreet.Location = New System.Drawing.Point(8, 1100)
+        Me.txtLocatiePostcode.Location = New System.Drawing.Point(216, 1072)
+        Me.txtLocatiePostcode.Size = New System.Drawing.Size(130, 22)
+        Me.txtLocatieStreet.Location = New System.Drawing.Point(216, 1100)
         Me.txtLocatieStreet.Size = New System.Drawing.Size(420, 22)
         Me.tabpageLocatie.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblBouwwerk, Me.chkBouwwerkAgrarischeGeb, Me.chkBouwwerkSchool, Me.chkBouwwerkUtiliteit, Me.chkBouwwerkWoningen, Me.chkBouwwerkOverige, Me.txtBouwwerkOverige, Me.chkBouwwerkFlats, Me.chkBouwwerkKantoor, Me.cmbProjectZolder, Me.lblZolder, Me.lblBouwlagen, Me.txtBouwlagen, Me.lblProjectFunctie, Me.txtProjectFunctie, Me.cmbProjectKelder, Me.lblProjectKelder, Me.lblBouwjaar, Me.txtBouwjaar, Me.lblKadastraleGegevens, Me.txtKadastraleGegevens, Me.lblKenmBouwjaar, Me.lblKeramischWol, Me.txtKeramischWol, Me.txtNumberAddition, Me.lblNumberAddition, Me.txtNumberLetter, Me.lblNumberLetter, Me.txtNumber, Me.lblNumber, Me.lblLocatieTelefoon, Me.txtLocatieEmail, Me.txtLocatieTelefoon, Me.txtLocatieCalamiteiten, Me.Label70, Me.txtLocatieToegangsvoorwaarden, Me.Label71, Me.txtLocatieOverig, Me.Label69, Me.txtLocatieObject, Me.lblOppervlakteBebouwd2, Me.lblOppervlakteBebouwd, Me.txtOppervlakteBebouwd, Me.lblOppervlakteLocatie2, Me.lblOppervlakteLocatie, Me.txtOppervlakteLocatie, Me.lblCoord3, Me.txtCoordY, Me.lblCoord2, Me.lblCoord1, Me.txtCoordX, Me.lblGemeentenaam, Me.txtGemeente, Me.lblStraatnaam, Me.lblPostcodePlaats, Me.txtLocatiePlaats, Me.txtLocatiePostcode, Me.txtLocatieStreet})
         Me.optVolledigheidOnvolledigNietToegankelijkeRuimtes.Location = New System.Drawing.Point(8, 2)
@@ -2333,7 +2333,7 @@ Partial Class Rapportage
         Me.tabConclusiesSub.Size = New System.Drawing.Size(900, 400)
         Me.btnStandaardtekstenConclusionSummary.Location = New System.Drawing.Point(8, 414)
         Me.btnStandaardtekstenConclusionSummary.Size = New System.Drawing.Size(120, 22)
-        Me.txtConclusionSummary.Location = New System.Drawing.Point(8, 442)
+        Me.txtConclusionSummary.Location = New System.Drawing.Point(216, 442)
         Me.txtConclusionSummary.Size = New System.Drawing.Size(420, 22)
         Me.lblConclusionSummary.Location = New System.Drawing.Point(8, 470)
         Me.lblConclusionSummary.Size = New System.Drawing.Size(200, 22)
@@ -2349,11 +2349,11 @@ Partial Class Rapportage
         Me.lblAfwOnregelm.Size = New System.Drawing.Size(200, 22)
         Me.txtAfwOnregelm.Location = New System.Drawing.Point(216, 554)
         Me.txtAfwOnregelm.Size = New System.Drawing.Size(420, 22)
-        Me.lblTypeRapportage.Location = New System.Drawing.Point(8, 582)
+        Me.lblTypeRapportage.Location = New System.Drawing.Point(8, 92)
         Me.lblTypeRapportage.Size = New System.Drawing.Size(200, 22)
-        Me.cmbTypeRapportage.Location = New System.Drawing.Point(216, 582)
+        Me.cmbTypeRapportage.Location = New System.Drawing.Point(216, 90)
         Me.cmbTypeRapportage.Size = New System.Drawing.Size(300, 22)
-        Me.lstDoelRapport.Location = New System.Drawing.Point(8, 610)
+        Me.lstDoelRapport.Location = New System.Drawing.Point(216, 610)
         Me.lstDoelRapport.Size = New System.Drawing.Size(420, 80)
         Me.lblGeschiktVoorDoel.Location = New System.Drawing.Point(8, 696)
         Me.lblGeschiktVoorDoel.Size = New System.Drawing.Size(200, 22)
@@ -2361,7 +2361,7 @@ Partial Class Rapportage
         Me.lblRisicoBeoordeling.Size = New System.Drawing.Size(200, 22)
         Me.txtOmvangKort.Location = New System.Drawing.Point(216, 724)
         Me.txtOmvangKort.Size = New System.Drawing.Size(420, 22)
-        Me.lstOmvang.Location = New System.Drawing.Point(8, 752)
+        Me.lstOmvang.Location = New System.Drawing.Point(216, 752)
         Me.lstOmvang.Size = New System.Drawing.Size(420, 80)
         Me.lblAdviesTypeBOnderzoek2.Location = New System.Drawing.Point(8, 838)
         Me.lblAdviesTypeBOnderzoek2.Size = New System.Drawing.Size(200, 22)
@@ -2381,21 +2381,21 @@ Partial Class Rapportage
         Me.txtConclLoc.Size = New System.Drawing.Size(420, 22)
         Me.btnStandaardtekstenBReden.Location = New System.Drawing.Point(8, 1064)
         Me.btnStandaardtekstenBReden.Size = New System.Drawing.Size(120, 22)
-        Me.pnlAdviesTypeBOnderzoek.Location = New System.Drawing.Point(8, 1092)
+        Me.pnlAdviesTypeBOnderzoek.Location = New System.Drawing.Point(216, 1092)
         Me.pnlAdviesTypeBOnderzoek.Size = New System.Drawing.Size(180, 26)
-        Me.optBOnderzoekAdviesJa.Location = New System.Drawing.Point(8, 1124)
+        Me.optBOnderzoekAdviesJa.Location = New System.Drawing.Point(8, 2)
         Me.optBOnderzoekAdviesJa.Size = New System.Drawing.Size(80, 22)
-        Me.optBOnderzoekAdviesNee.Location = New System.Drawing.Point(8, 1152)
+        Me.optBOnderzoekAdviesNee.Location = New System.Drawing.Point(92, 2)
         Me.optBOnderzoekAdviesNee.Size = New System.Drawing.Size(80, 22)
         Me.lblAdviesTypeBOnderzoek.Location = New System.Drawing.Point(8, 1180)
         Me.lblAdviesTypeBOnderzoek.Size = New System.Drawing.Size(200, 22)
         Me.txtToelBonderzoek.Location = New System.Drawing.Point(216, 1180)
         Me.txtToelBonderzoek.Size = New System.Drawing.Size(420, 22)
-        Me.pnlAdviesType0Onderzoek.Location = New System.Drawing.Point(8, 1208)
+        Me.pnlAdviesType0Onderzoek.Location = New System.Drawing.Point(216, 1208)
         Me.pnlAdviesType0Onderzoek.Size = New System.Drawing.Size(180, 26)
-        Me.opt0OnderzoekAdviesJa.Location = New System.Drawing.Point(8, 1240)
+        Me.opt0OnderzoekAdviesJa.Location = New System.Drawing.Point(8, 2)
         Me.opt0OnderzoekAdviesJa.Size = New System.Drawing.Size(80, 22)
-        Me.opt0OnderzoekAdviesNee.Location = New System.Drawing.Point(8, 1268)
+        Me.opt0OnderzoekAdviesNee.Location = New System.Drawing.Point(92, 2)
         Me.opt0OnderzoekAdviesNee.Size = New System.Drawing.Size(80, 22)
         Me.btnStandaardteksten0Reden.Location = New System.Drawing.Point(8, 1296)
         Me.btnStandaardteksten0Reden.Size = New System.Drawing.Size(120, 22)
@@ -2413,17 +2413,17 @@ Partial Class Rapportage
         Me.lblOmvangNamelijk.Size = New System.Drawing.Size(200, 22)
         Me.btnStandaardTekstenDoelRapportToelichting.Location = New System.Drawing.Point(216, 1436)
         Me.btnStandaardTekstenDoelRapportToelichting.Size = New System.Drawing.Size(120, 22)
-        Me.txtDoelRapportToelichting.Location = New System.Drawing.Point(8, 1464)
+        Me.txtDoelRapportToelichting.Location = New System.Drawing.Point(216, 1464)
         Me.txtDoelRapportToelichting.Size = New System.Drawing.Size(420, 22)
         Me.lblDoelRapportToelichting.Location = New System.Drawing.Point(8, 1492)
         Me.lblDoelRapportToelichting.Size = New System.Drawing.Size(200, 22)
         Me.btnStandaardTekstenOmvangToelichting.Location = New System.Drawing.Point(216, 1492)
         Me.btnStandaardTekstenOmvangToelichting.Size = New System.Drawing.Size(120, 22)
-        Me.txtOmvangToelichting.Location = New System.Drawing.Point(8, 1520)
+        Me.txtOmvangToelichting.Location = New System.Drawing.Point(216, 1520)
         Me.txtOmvangToelichting.Size = New System.Drawing.Size(420, 22)
         Me.lblOmvangToelichting.Location = New System.Drawing.Point(8, 1548)
         Me.lblOmvangToelichting.Size = New System.Drawing.Size(200, 22)
-        Me.TabpageAlgemeenConclusie.Controls.AddRange(New System.Windows.Forms.Control() {Me.tabConclusiesSub, Me.btnStandaardtekstenConclusionSummary, Me.txtConclusionSummary, Me.lblConclusionSummary, Me.lblAdviesType0Onderzoek, Me.txtRed0Onderzoek, Me.lblMotOnvol, Me.txtMotOnvol, Me.lblAfwOnregelm, Me.txtAfwOnregelm, Me.lblTypeRapportage, Me.cmbTypeRapportage, Me.lstDoelRapport, Me.lblGeschiktVoorDoel, Me.lblRisicoBeoordeling, Me.txtOmvangKort, Me.lstOmvang, Me.lblAdviesTypeBOnderzoek2, Me.lblAdviesType0Onderzoek2, Me.lblStandaardConclusies, Me.lstConclLoc, Me.btnHelpConclusieStandaard, Me.btnStandaardtekstenConclusieAanvullend, Me.lblAanvullendeConlcusiesEnAanbevelingen, Me.txtConclLoc, Me.btnStandaardtekstenBReden, Me.pnlAdviesTypeBOnderzoek, Me.optBOnderzoekAdviesJa, Me.optBOnderzoekAdviesNee, Me.lblAdviesTypeBOnderzoek, Me.txtToelBonderzoek, Me.pnlAdviesType0Onderzoek, Me.opt0OnderzoekAdviesJa, Me.opt0OnderzoekAdviesNee, Me.btnStandaardteksten0Reden, Me.btnStandaardtekstenMotiveringOnvolledig, Me.btnStandaardtekstenAfwijkingenenBijzonderheden, Me.lblOmvang, Me.lblOmvangKort, Me.txtOmvangNamelijk, Me.lblOmvangNamelijk, Me.btnStandaardTekstenDoelRapportToelichting, Me.txtDoelRapportToelichting, Me.lblDoelRapportToelichting, Me.btnStandaardTekstenOmvangToelichting, Me.txtOmvangToelichting, Me.lblOmvangToelichting})
+        Me.TabpageAlgemeenConclusie.Controls.AddRange(New System.Windows.Forms.Control() {Me.tabConclusiesSub})
         Me.TextBox6.Location = New System.Drawing.Point(8, 8)
         Me.TextBox6.Size = New System.Drawing.Size(420, 22)
         Me.btnStandaardtekstenAanvullendOnderzoek.Location = New System.Drawing.Point(8, 36)
@@ -2436,7 +2436,7 @@ Partial Class Rapportage
         Me.pnlAanvullendOnderzoek.Size = New System.Drawing.Size(180, 26)
         Me.lblAanvullendOnderzoek2.Location = New System.Drawing.Point(8, 124)
         Me.lblAanvullendOnderzoek2.Size = New System.Drawing.Size(200, 22)
-        Me.tabpageConclusies1.Controls.AddRange(New System.Windows.Forms.Control() {Me.TextBox6, Me.btnStandaardtekstenAanvullendOnderzoek, Me.lblAanvullendOnderzoek, Me.txtAanvullendOnderzoek, Me.pnlAanvullendOnderzoek, Me.lblAanvullendOnderzoek2})
+        Me.tabpageConclusies1.Controls.AddRange(New System.Windows.Forms.Control() {Me.TextBox6, Me.btnStandaardtekstenAanvullendOnderzoek, Me.lblAanvullendOnderzoek, Me.txtAanvullendOnderzoek, Me.pnlAanvullendOnderzoek, Me.lblAanvullendOnderzoek2, Me.lblStandaardConclusies, Me.lstConclLoc, Me.btnHelpConclusieStandaard, Me.lblAanvullendeConlcusiesEnAanbevelingen, Me.txtConclLoc, Me.btnStandaardtekstenConclusieAanvullend, Me.lblConclusionSummary, Me.txtConclusionSummary, Me.btnStandaardtekstenConclusionSummary, Me.lblAdviesTypeBOnderzoek, Me.pnlAdviesTypeBOnderzoek, Me.lblAdviesTypeBOnderzoek2, Me.txtToelBonderzoek, Me.btnStandaardtekstenBReden, Me.lblAdviesType0Onderzoek, Me.pnlAdviesType0Onderzoek, Me.lblAdviesType0Onderzoek2, Me.txtRed0Onderzoek, Me.btnStandaardteksten0Reden, Me.lblAfwOnregelm, Me.txtAfwOnregelm, Me.btnStandaardtekstenAfwijkingenenBijzonderheden, Me.lblMotOnvol, Me.txtMotOnvol, Me.btnStandaardtekstenMotiveringOnvolledig})
         Me.lblAanvullendLuchtonderzoek2.Location = New System.Drawing.Point(8, 8)
         Me.lblAanvullendLuchtonderzoek2.Size = New System.Drawing.Size(200, 22)
         Me.pnlAanvullendLuchtonderzoek.Location = New System.Drawing.Point(216, 8)
@@ -2612,7 +2612,7 @@ Partial Class Rapportage
         Me.lblOpdrachtgeverContactpersoon.Size = New System.Drawing.Size(200, 22)
         Me.txtOpdrachtgeverContactpersoonTitel.Location = New System.Drawing.Point(216, 516)
         Me.txtOpdrachtgeverContactpersoonTitel.Size = New System.Drawing.Size(420, 22)
-        Me.btnKISOpdrachgever.Location = New System.Drawing.Point(8, 544)
+        Me.btnKISOpdrachgever.Location = New System.Drawing.Point(670, 35)
         Me.btnKISOpdrachgever.Size = New System.Drawing.Size(120, 22)
         Me.btnKISEigenaar.Location = New System.Drawing.Point(8, 572)
         Me.btnKISEigenaar.Size = New System.Drawing.Size(120, 22)
@@ -2622,9 +2622,9 @@ Partial Class Rapportage
         Me.txtEigenaarPostcode.Size = New System.Drawing.Size(420, 22)
         Me.lblEigenaarPostcodePlaats.Location = New System.Drawing.Point(8, 656)
         Me.lblEigenaarPostcodePlaats.Size = New System.Drawing.Size(200, 22)
-        Me.lblOpdrachtgeverNaam.Location = New System.Drawing.Point(8, 684)
+        Me.lblOpdrachtgeverNaam.Location = New System.Drawing.Point(8, 45)
         Me.lblOpdrachtgeverNaam.Size = New System.Drawing.Size(200, 22)
-        Me.txtOpdrachtgeverNaam.Location = New System.Drawing.Point(216, 684)
+        Me.txtOpdrachtgeverNaam.Location = New System.Drawing.Point(216, 43)
         Me.txtOpdrachtgeverNaam.Size = New System.Drawing.Size(420, 22)
         Me.lblEigenaarNaam.Location = New System.Drawing.Point(8, 712)
         Me.lblEigenaarNaam.Size = New System.Drawing.Size(200, 22)
@@ -2958,7 +2958,7 @@ Partial Class Rapportage
         Me.cmbBronVerwijdermethode2.Size = New System.Drawing.Size(300, 22)
         Me.cmbBronRisicoklasse.Location = New System.Drawing.Point(8, 352)
         Me.cmbBronRisicoklasse.Size = New System.Drawing.Size(300, 22)
-        Me.cmbRisicobeoordeling.Location = New System.Drawing.Point(8, 380)
+        Me.cmbRisicobeoordeling.Location = New System.Drawing.Point(216, 380)
         Me.cmbRisicobeoordeling.Size = New System.Drawing.Size(300, 22)
         Me.lblSaneringsUrgentie.Location = New System.Drawing.Point(8, 408)
         Me.lblSaneringsUrgentie.Size = New System.Drawing.Size(200, 22)
@@ -3000,7 +3000,7 @@ Partial Class Rapportage
         Me.txtBronAfTeBakenenGebied.Size = New System.Drawing.Size(420, 22)
         Me.lblBronAfTeBakenenGebied.Location = New System.Drawing.Point(8, 772)
         Me.lblBronAfTeBakenenGebied.Size = New System.Drawing.Size(200, 22)
-        Me.tabpageBronConclusie2.Controls.AddRange(New System.Windows.Forms.Control() {Me.pnlRisicoklasseBinnenBuitensanering, Me.optRisicoBuitensanering, Me.optRisicoBinnensanering, Me.lblRisicobeoordelingBRLLabel, Me.lblRisicobeoordelingBRL, Me.pnlRisicobeoordeling, Me.btnInformatieTonenToelichting, Me.lbRisicobeoordelingPunten, Me.circRisicobeoordeling, Me.btnBronRisicoKlasseSmartGetPDF, Me.btnBronRisicoKlasseSmartBepalen, Me.lblRisicoBinnenBuiten, Me.cmbBronRisicoklasse2, Me.lblBronRisicoklasse2, Me.lblBronVerwijdermethode2, Me.cmbBronVerwijdermethode2, Me.cmbBronRisicoklasse, Me.cmbRisicobeoordeling, Me.lblSaneringsUrgentie, Me.lblSaneringsUrgentieTekst, Me.txtSaneringsurgentieTekst, Me.cmbSaneringsurgentie, Me.lblBronRisicoklasse, Me.btnStandaardtekstenBronRisicoklasseToelichting, Me.lblRisicoklasse1, Me.txtRisicoklasseToelichting, Me.btnStandaardtekstenBronOpmerking, Me.lblOpmerkingen, Me.txtOpmerkingen, Me.btnStandaardtekstenBronBeschrijvingObject, Me.lblBeschrijving, Me.txtBeschrijving, Me.lblBronVerwijdermethode, Me.cmbBronVerwijdermethode, Me.btnStandaardtekstenBronSaneringsurgentieToelichting, Me.btnStandaardtekstenBronAfTeBakenenGebied, Me.txtBronAfTeBakenenGebied, Me.lblBronAfTeBakenenGebied})
+        Me.tabpageBronConclusie2.Controls.AddRange(New System.Windows.Forms.Control() {Me.pnlRisicoklasseBinnenBuitensanering, Me.optRisicoBuitensanering, Me.optRisicoBinnensanering, Me.lblRisicobeoordelingBRLLabel, Me.lblRisicobeoordelingBRL, Me.pnlRisicobeoordeling, Me.btnInformatieTonenToelichting, Me.lbRisicobeoordelingPunten, Me.circRisicobeoordeling, Me.btnBronRisicoKlasseSmartGetPDF, Me.btnBronRisicoKlasseSmartBepalen, Me.lblRisicoBinnenBuiten, Me.cmbBronRisicoklasse2, Me.lblBronRisicoklasse2, Me.lblBronVerwijdermethode2, Me.cmbBronVerwijdermethode2, Me.cmbBronRisicoklasse, Me.lblSaneringsUrgentie, Me.lblSaneringsUrgentieTekst, Me.txtSaneringsurgentieTekst, Me.cmbSaneringsurgentie, Me.lblBronRisicoklasse, Me.btnStandaardtekstenBronRisicoklasseToelichting, Me.lblRisicoklasse1, Me.txtRisicoklasseToelichting, Me.btnStandaardtekstenBronOpmerking, Me.lblOpmerkingen, Me.txtOpmerkingen, Me.btnStandaardtekstenBronBeschrijvingObject, Me.lblBeschrijving, Me.txtBeschrijving, Me.lblBronVerwijdermethode, Me.cmbBronVerwijdermethode, Me.btnStandaardtekstenBronSaneringsurgentieToelichting, Me.btnStandaardtekstenBronAfTeBakenenGebied, Me.txtBronAfTeBakenenGebied, Me.lblBronAfTeBakenenGebied})
         Me.lstLAVSCommunicatieSchaduw.Location = New System.Drawing.Point(8, 8)
         Me.lstLAVSCommunicatieSchaduw.Size = New System.Drawing.Size(420, 80)
         Me.lstLAVSCommunicatie.Location = New System.Drawing.Point(8, 94)
@@ -3320,6 +3320,7 @@ Partial Class Rapportage
         Me.tabpageGebruik.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblBouwgeschiedenis, Me.txtBouwgeschiedenis, Me.lblLocatieOmschrijving, Me.txtLocatieOmschrijving, Me.lblInGebruik, Me.pnlInGebruik, Me.optLocatieNietInGebruik, Me.optLocatieInGebruik, Me.Label68, Me.Label67, Me.btnStandaardTekstenToekomstiggebruik, Me.btnStandaardTekstenBouwgeschiedenis, Me.btnStandaardTekstenLocatieomschrijving, Me.pnlRecentesanering, Me.optRecenteSaneringJa, Me.optRecenteSaneringNee, Me.txtRecenteSanering, Me.lblRecentesanering, Me.txtToekomstigGebruik, Me.lblToekomstigGebruik, Me.lblDirectievoerder, Me.txtDirectievoerder, Me.lblAsbestinventarisatieDerdepartijAscertcode, Me.txtAsbestinventarisatieDerdepartijAscertcode, Me.lblAsbestinventarisatieDerdepartij, Me.txtAsbestinventarisatieDerdepartij, Me.lblVrijgavelabo, Me.txtVrijgavelabo, Me.lblAsbestverwijderingsbedrijf, Me.txtAsbestverwijderingsbedrijf, Me.lblProjectbegeleiding, Me.txtProjectbegeleiding, Me.Label19, Me.lblLijnGegevensDerdePartij, Me.TextBox9, Me.ListBox4, Me.Label123})
         Me.tabBronnenSub.Location = New System.Drawing.Point(8, 8)
         Me.tabBronnenSub.Size = New System.Drawing.Size(900, 400)
+        Me.tabBronnenSub.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TabPageBronnen.Controls.AddRange(New System.Windows.Forms.Control() {Me.tabBronnenSub})
         Me.chkInterviewOverige.Location = New System.Drawing.Point(8, 8)
         Me.chkInterviewOverige.Size = New System.Drawing.Size(200, 22)
@@ -3370,7 +3371,7 @@ Partial Class Rapportage
         Me.lblUitgevoerdeInventarisaties.Size = New System.Drawing.Size(200, 22)
         Me.Panel7.Location = New System.Drawing.Point(216, 120)
         Me.Panel7.Size = New System.Drawing.Size(180, 26)
-        Me.tabpageInlezenASB.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblBestandInventarisatiegegevens, Me.txtASBbestand, Me.btnSelecteerASBBestand, Me.lblInspectieTypeInventarisaties, Me.lblVolledigheid, Me.lblUitgevoerdeInventarisaties, Me.Panel7})
+        Me.tabpageInlezenASB.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblBestandInventarisatiegegevens, Me.txtASBbestand, Me.btnSelecteerASBBestand, Me.lblTypeRapportage, Me.cmbTypeRapportage, Me.lblInspectieTypeInventarisaties, Me.lblVolledigheid, Me.lblUitgevoerdeInventarisaties, Me.Panel7})
         Me.Label122.Location = New System.Drawing.Point(8, 8)
         Me.Label122.Size = New System.Drawing.Size(200, 22)
         Me.lstOverzichtItemsNiet.Location = New System.Drawing.Point(216, 8)
@@ -3500,8 +3501,20 @@ Partial Class Rapportage
         Me.tabpageComplex.AutoScroll = True
         Me.tabpageComplexInventory.AutoScroll = True
         Me.tabpageBronPerAddress.AutoScroll = True
+        Me.tabpageAlgemeen1.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblOmvang, Me.lstOmvang, Me.lblOmvangNamelijk, Me.txtOmvangNamelijk, Me.lblOmvangToelichting, Me.txtOmvangToelichting, Me.btnStandaardTekstenOmvangToelichting, Me.lblOmvangKort, Me.txtOmvangKort, Me.lblRisicoBeoordeling, Me.cmbRisicobeoordeling, Me.lblGeschiktVoorDoel, Me.lstDoelRapport, Me.lblDoelRapportToelichting, Me.txtDoelRapportToelichting, Me.btnStandaardTekstenDoelRapportToelichting})
+        Me.pnlAdviesTypeBOnderzoek.Controls.AddRange(New System.Windows.Forms.Control() {Me.optBOnderzoekAdviesJa, Me.optBOnderzoekAdviesNee})
+        Me.pnlAdviesType0Onderzoek.Controls.AddRange(New System.Windows.Forms.Control() {Me.opt0OnderzoekAdviesJa, Me.opt0OnderzoekAdviesNee})
+        ' Design sizes of the conclusion and own-form groups; the form's start sizes their contents from them before it fits the groups to the form.
+        Me.TabConclusie.Size = New System.Drawing.Size(876, 529)
+        Me.TabpageAlgemeenConclusie.Size = New System.Drawing.Size(869, 504)
+        Me.tabEigenFormulieren.Size = New System.Drawing.Size(876, 529)
+        Me.tabpageEigenformulier.Size = New System.Drawing.Size(869, 504)
         Me.SplitContainer1.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitContainer1, Me.btnOpslaan, Me.btnCancel, Me.txtFocusBox, Me.txtFocusboxAfronding, Me.ToolStrip1, Me.MenuStrip1, Me.StatusStrip1})
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitContainer1, Me.txtFocusBox, Me.txtFocusboxAfronding, Me.ToolStrip1, Me.MenuStrip1, Me.StatusStrip1})
+        ' The focus boxes only take the focus: they lie outside the form, out of sight.
+        Me.txtFocusBox.Location = New System.Drawing.Point(-500, -500)
+        Me.txtFocusboxAfronding.Location = New System.Drawing.Point(-500, -500)
+        Me.SplitContainer1.Panel2.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnOpslaan, Me.btnCancel})
         Me.SplitContainer1.Panel1.Controls.Add(Me.treeProject)
         ' The tab pages' captions, which the project tree takes over as its node texts.
         Me.tabpageInlezenASB.Text = "Inlezen ASB"
@@ -3527,9 +3540,55 @@ Partial Class Rapportage
         Me.tabpageValidatiemetingen.Text = "Validatiemetingen"
         Me.tabpageGegenereerdeRapporten.Text = "Gegenereerde rapporten"
         Me.tabpageEigenVariabelen.Text = "Eigen variabelen"
+        Me.tabpageEigenformulier.Text = "Eigen formulier"
+        Me.tabpageBronFoto.Text = "Foto"
+        Me.tabpageBronKenmerken.Text = "Kenmerken"
+        ' The menus' captions where the code sets none.
+        Me.BestandToolStripMenuItem.Text = "Bestand"
+        Me.OpslaanEnDoorgaanToolStripMenuItem.Text = "Opslaan en doorgaan"
+        Me.mnBestandSluitenMETOplsaan.Text = "Sluiten met opslaan"
+        Me.mnBestandSluitenZonderOpslaan.Text = "Sluiten zonder opslaan"
+        Me.OpenProjectfolderToolStripMenuItem1.Text = "Open projectfolder"
+        Me.mnRapport.Text = "Rapport"
+        Me.mnRapportGenereer.Text = "Genereer rapport"
+        Me.mnExport.Text = "Export"
+        Me.mnExportDatabaseIntern.Text = "Database intern"
+        Me.ExporteerFotosToolStripMenuItem.Text = "Exporteer foto's"
+        Me.ExporteerMatrixToolStripMenuItem.Text = "Exporteer matrix"
+        Me.ExporteerNaarExcelToolStripMenuItem.Text = "Exporteer naar Excel"
+        Me.mnExportAPEXExport.Text = "Export"
+        Me.mnExportAPEXExportSent.Text = "Export en verzend"
+        ' TextBox6 is not used by the code; it would cover the first conclusion row.
+        Me.TextBox6.Visible = False
+        ' The shadow lists hold the raw records behind the lists shown.
+        Me.lstAnalyseopdrachtenShadow.Visible = False
+        Me.lstAnalyseresultatenBestandenShadow.Visible = False
+        Me.lstBeperkingenSepShadow.Visible = False
+        Me.lstComplexAddressesShadow.Visible = False
+        Me.lstDeskresearchbronSchaduw.Visible = False
+        Me.lstDigInformatiedragersSchaduw.Visible = False
+        Me.lstEerderUitgevoerdOnderzoekSchaduw.Visible = False
+        Me.lstFactuurPrijzenShadow.Visible = False
+        Me.lstFormulierSchaduw.Visible = False
+        Me.lstGegenereerdeRapportenSchaduw.Visible = False
+        Me.lstKadasterkaartPDFsShadow.Visible = False
+        Me.lstLAVSCommunicatieSchaduw.Visible = False
+        Me.lstMileStonesShadow.Visible = False
+        Me.lstSituatieschetsPDFsShadow.Visible = False
+        Me.lstValidatieMetingenSchaduw.Visible = False
+        Me.lstvMonstersEnAnalysesShadow.Visible = False
         Me.MainMenuStrip = Me.MenuStrip1
         Me.ClientSize = New System.Drawing.Size(1200, 700)
         Me.SplitContainer1.SplitterDistance = 300
+        ' Save and Cancel along the bottom right, below the tab groups (which end 3 px above them).
+        Me.btnOpslaan.Text = "Opslaan"
+        Me.btnCancel.Text = "Annuleren"
+        Me.btnOpslaan.Size = New System.Drawing.Size(115, 43)
+        Me.btnCancel.Size = New System.Drawing.Size(115, 43)
+        Me.btnCancel.Location = New System.Drawing.Point(Me.SplitContainer1.Panel2.ClientSize.Width - 130, Me.SplitContainer1.Panel2.ClientSize.Height - 46)
+        Me.btnOpslaan.Location = New System.Drawing.Point(Me.btnCancel.Left - 121, Me.btnCancel.Top)
+        Me.btnOpslaan.Anchor = System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right
+        Me.btnCancel.Anchor = System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right
         Me.Name = "Rapportage"
     End Sub
 End Class
