@@ -2692,15 +2692,15 @@ Partial Class Rapportage
         Me.lstvAnalyseresultatenBestanden.Size = New System.Drawing.Size(600, 120)
         Me.lstvAnalyseresultatenOverzicht.Location = New System.Drawing.Point(8, 248)
         Me.lstvAnalyseresultatenOverzicht.Size = New System.Drawing.Size(600, 120)
-        Me.btnAnalyseresultatenAllesopnieuwinlezen.Location = New System.Drawing.Point(8, 374)
+        Me.btnAnalyseresultatenAllesopnieuwinlezen.Location = New System.Drawing.Point(8, 206)
         Me.btnAnalyseresultatenAllesopnieuwinlezen.Size = New System.Drawing.Size(120, 22)
-        Me.btnReadCertificatePDF.Location = New System.Drawing.Point(8, 402)
+        Me.btnReadCertificatePDF.Location = New System.Drawing.Point(8, 178)
         Me.btnReadCertificatePDF.Size = New System.Drawing.Size(120, 22)
-        Me.ANLVERWIJDERCMD.Location = New System.Drawing.Point(8, 430)
+        Me.ANLVERWIJDERCMD.Location = New System.Drawing.Point(8, 150)
         Me.ANLVERWIJDERCMD.Size = New System.Drawing.Size(120, 22)
-        Me.ANLCMD.Location = New System.Drawing.Point(8, 458)
+        Me.ANLCMD.Location = New System.Drawing.Point(8, 122)
         Me.ANLCMD.Size = New System.Drawing.Size(120, 22)
-        Me.tabpageAnalyseresultaten.Controls.AddRange(New System.Windows.Forms.Control() {Me.cmdAnalyseresultatenCheckLabo, Me.lstAnalyseresultatenBestandenShadow, Me.lstvAnalyseresultatenBestanden, Me.lstvAnalyseresultatenOverzicht, Me.btnAnalyseresultatenAllesopnieuwinlezen, Me.btnReadCertificatePDF, Me.ANLVERWIJDERCMD, Me.ANLCMD})
+        Me.tabpageAnalyseresultaten.Controls.AddRange(New System.Windows.Forms.Control() {Me.cmdAnalyseresultatenCheckLabo, Me.lstAnalyseresultatenBestandenShadow, Me.lstvAnalyseresultatenBestanden, Me.lstvAnalyseresultatenOverzicht, Me.btnAnalyseresultatenAllesopnieuwinlezen, Me.btnReadCertificatePDF, Me.ANLVERWIJDERCMD, Me.ANLCMD, Me.btnAnalyseresultatenToonAanvullendeInformatie, Me.lblAnalyseresultatenToonAanvullendeInformatie})
         Me.lstvMonstersEnAnalyses.Location = New System.Drawing.Point(8, 8)
         Me.lstvMonstersEnAnalyses.Size = New System.Drawing.Size(600, 120)
         Me.Label8.Location = New System.Drawing.Point(8, 134)
@@ -2727,7 +2727,7 @@ Partial Class Rapportage
         Me.lblMonsterRedenNietBemonsterd.Size = New System.Drawing.Size(200, 22)
         Me.lblHoogteGridBasis.Location = New System.Drawing.Point(8, 504)
         Me.lblHoogteGridBasis.Size = New System.Drawing.Size(200, 22)
-        Me.tabpageBronMonstersEnAnalyses.Controls.AddRange(New System.Windows.Forms.Control() {Me.lstvMonstersEnAnalyses, Me.Label8, Me.lstvMonstersEnAnalysesShadow, Me.btnMonsterToonAanvullendeInformatie, Me.lblMonsterToonAanvullendeInformatie, Me.lstMonsterToonAanvullendeInformatie, Me.lblMonsterToonAanvullendeInformatieMonster, Me.lblAnalyseresultatenToonAanvullendeInformatieMonster, Me.lstAnalyseresultatenToonAanvullendeInformatie, Me.lblAnalyseresultatenToonAanvullendeInformatie, Me.btnAnalyseresultatenToonAanvullendeInformatie, Me.lblMonsterRedenNietBemonsterd, Me.lblHoogteGridBasis})
+        Me.tabpageBronMonstersEnAnalyses.Controls.AddRange(New System.Windows.Forms.Control() {Me.lstvMonstersEnAnalyses, Me.Label8, Me.lstvMonstersEnAnalysesShadow, Me.btnMonsterToonAanvullendeInformatie, Me.lblMonsterToonAanvullendeInformatie, Me.lstMonsterToonAanvullendeInformatie, Me.lblMonsterToonAanvullendeInformatieMonster, Me.lblAnalyseresultatenToonAanvullendeInformatieMonster, Me.lstAnalyseresultatenToonAanvullendeInformatie, Me.lblMonsterRedenNietBemonsterd, Me.lblHoogteGridBasis})
         Me.lstAnalyseopdrachten.Location = New System.Drawing.Point(8, 8)
         Me.lstAnalyseopdrachten.Size = New System.Drawing.Size(600, 120)
         Me.lblAnalyseopdrachten.Location = New System.Drawing.Point(8, 134)
@@ -3507,13 +3507,15 @@ Partial Class Rapportage
         Me.pnlRisicoklasseBinnenBuitensanering.Controls.AddRange(New System.Windows.Forms.Control() {Me.optRisicoBinnensanering, Me.optRisicoBuitensanering})
         Me.pnlRisicobeoordeling.Controls.AddRange(New System.Windows.Forms.Control() {Me.lbRisicobeoordelingPunten, Me.circRisicobeoordeling, Me.btnInformatieTonenToelichting})
         Me.pnlBronHechtgebondenheid.Controls.AddRange(New System.Windows.Forms.Control() {Me.optBronHechtgebondenHechtgebonden, Me.optBronHechtgebondenNietHechtgebonden, Me.optBronHechtgebondenOnbekend})
-        ' Design sizes of the conclusion (with its source page) and own-form groups; the form's start sizes their contents from them before it fits the groups to the form.
+        ' Design sizes of the conclusion (with its source page), own-form and samples groups; the form's start sizes their contents from them before it fits the groups to the form.
         Me.TabConclusie.Size = New System.Drawing.Size(876, 529)
         Me.TabpageAlgemeenConclusie.Size = New System.Drawing.Size(869, 504)
         Me.tabEigenFormulieren.Size = New System.Drawing.Size(876, 529)
         Me.tabpageEigenformulier.Size = New System.Drawing.Size(869, 504)
         Me.TabPageBronnen.Size = New System.Drawing.Size(869, 504)
         Me.tabpageBronConclusie2.Size = New System.Drawing.Size(862, 479)
+        Me.tabpageBronMonstersEnAnalyses.Size = New System.Drawing.Size(862, 479)
+        Me.tabpageMonsters.Size = New System.Drawing.Size(869, 504)
         Me.SplitContainer1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitContainer1, Me.txtFocusBox, Me.txtFocusboxAfronding, Me.ToolStrip1, Me.MenuStrip1, Me.StatusStrip1})
         ' The focus boxes only take the focus: they lie outside the form, out of sight.
@@ -3592,6 +3594,11 @@ Partial Class Rapportage
         Me.lblRuimteIndexAlgemeen.Visible = False
         Me.lblBronTreeviewIndex.Visible = False
         Me.lblBronIndexAlgemeen.Visible = False
+        ' The photo records and sample number that the samples' extra-information button hands to the photo dialog.
+        Me.lstMonsterToonAanvullendeInformatie.Visible = False
+        Me.lstAnalyseresultatenToonAanvullendeInformatie.Visible = False
+        Me.lblMonsterToonAanvullendeInformatieMonster.Visible = False
+        Me.lblAnalyseresultatenToonAanvullendeInformatieMonster.Visible = False
         Me.MainMenuStrip = Me.MenuStrip1
         Me.ClientSize = New System.Drawing.Size(1200, 700)
         Me.SplitContainer1.SplitterDistance = 300
