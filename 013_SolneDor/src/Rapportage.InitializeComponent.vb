@@ -3565,11 +3565,13 @@ Partial Class Rapportage
         Me.ExporteerNaarExcelToolStripMenuItem.Text = "Exporteer naar Excel"
         Me.mnExportAPEXExport.Text = "Export"
         Me.mnExportAPEXExportSent.Text = "Export en verzend"
-        ' The room page's captions where the code sets none.
+        ' The room and source pages' captions where the code sets none.
         Me.lblRuimteOmschrijving.Text = "Omschrijving:"
         Me.lblRuimteAfmetingen.Text = "Afmetingen:"
         Me.lblRuimteDatumUitvoering.Text = "Datum(s) uitvoering:"
         Me.lblRuimteUitvoerendInspecteur.Text = "Uitvoerende inspecteur:"
+        Me.lblMeerIndirectAsbestVermoed0.Text = "Meer indirect asbest vermoed:"
+        Me.lblBronInspecteerbaar0.Text = "Inspecteerbaar:"
         ' TextBox6 is not used by the code; it would cover the first conclusion row.
         Me.TextBox6.Visible = False
         ' The shadow lists hold the raw records behind the lists shown.
