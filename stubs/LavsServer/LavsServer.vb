@@ -11,8 +11,8 @@ Imports System.Xml.Serialization
 Imports BRABEVIO.LAVSReference
 
 Public Class LavsServer
+    Inherits HttpStandIn
     Const NS As String = "http://www.interaccess.nl/ienm/lavs/portal/1_1"
-    Private ReadOnly listener As New HttpListener
     Private ReadOnly lockObj As New Object
     Private volgnummer As Integer = 0
     Private antwoordNS As String = NS
@@ -21,11 +21,9 @@ Public Class LavsServer
     ''' <summary>Everything received, per operation name, in order.</summary>
     Public ReadOnly Ontvangen As New List(Of KeyValuePair(Of String, LAVSRequest))
     Private ReadOnly projecten As New Dictionary(Of String, Byte())
-    Public ReadOnly Property Url As String
 
     Public Sub New(ByVal port As Integer)
-        Url = "http://127.0.0.1:" & port & "/lavs/"
-        listener.Prefixes.Add(Url)
+        MyBase.New("http://127.0.0.1:" & port & "/lavs/")
     End Sub
 
     Public Shared Sub Main(ByVal args() As String)
@@ -35,31 +33,7 @@ Public Class LavsServer
         Threading.Thread.Sleep(Threading.Timeout.Infinite)
     End Sub
 
-    Private t As Threading.Thread
-    Private gestopt As Boolean
-
-    Public Sub Start()
-        listener.Start()
-        ' Mono's listener still says IsListening after Close, so the loop ends on its own flag.
-        t = New Threading.Thread(Sub()
-                                          While Not gestopt
-                                              Try
-                                                  Handle(listener.GetContext())
-                                              Catch ex As Exception
-                                              End Try
-                                          End While
-                                      End Sub)
-        t.IsBackground = True
-        t.Start()
-    End Sub
-
-    Public Sub [Stop]()
-        gestopt = True
-        listener.Close()
-        t.Join()
-    End Sub
-
-    Private Sub Handle(ByVal ctx As HttpListenerContext)
+    Protected Overrides Sub Handle(ByVal ctx As HttpListenerContext)
         Dim ms As New MemoryStream
         ctx.Request.InputStream.CopyTo(ms)
         Dim antwoord As String

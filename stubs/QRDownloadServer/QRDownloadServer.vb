@@ -6,16 +6,12 @@
 Imports System.Net
 
 Public Class QRDownloadServer
-    Private ReadOnly listener As New HttpListener
+    Inherits HttpStandIn
     Private ReadOnly msMap As String
-    Private t As Threading.Thread
-    Private gestopt As Boolean
-    Public ReadOnly Property Url As String
 
     Public Sub New(ByVal port As Integer, ByVal map As String)
-        Url = "http://127.0.0.1:" & port & "/qr/"
+        MyBase.New("http://127.0.0.1:" & port & "/qr/")
         msMap = map
-        listener.Prefixes.Add(Url)
     End Sub
 
     Public Shared Sub Main(ByVal args() As String)
@@ -25,28 +21,8 @@ Public Class QRDownloadServer
         Threading.Thread.Sleep(Threading.Timeout.Infinite)
     End Sub
 
-    Public Sub Start()
-        listener.Start()
-        t = New Threading.Thread(Sub()
-                                     While Not gestopt
-                                         Try
-                                             Handle(listener.GetContext())
-                                         Catch ex As Exception
-                                         End Try
-                                     End While
-                                 End Sub)
-        t.IsBackground = True
-        t.Start()
-    End Sub
-
-    Public Sub [Stop]()
-        gestopt = True
-        listener.Close()
-        t.Join()
-    End Sub
-
     ''' <summary>The file a request names: its last segment, a PDF.</summary>
-    Private Sub Handle(ByVal ctx As HttpListenerContext)
+    Protected Overrides Sub Handle(ByVal ctx As HttpListenerContext)
         Dim naam As String = ctx.Request.Url.Segments.Last
         Dim bestand As String = Path.Combine(msMap, naam)
         ctx.Response.StatusCode = 404

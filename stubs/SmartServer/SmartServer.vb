@@ -12,21 +12,17 @@ Imports System.Text
 Imports Newtonsoft.Json.Linq
 
 Public Class SmartServer
-    Private ReadOnly listener As New HttpListener
+    Inherits HttpStandIn
     Private ReadOnly msMap As String
-    Private t As Threading.Thread
-    Private gestopt As Boolean
     Private volgnummer As Integer = 0
     ''' <summary>Per SMART code handed out: its class and the reason.</summary>
     Private ReadOnly klassen As New Dictionary(Of String, String)
     ''' <summary>Every project sent for classification, as JSON, in order.</summary>
     Public ReadOnly Ontvangen As New List(Of String)
-    Public ReadOnly Property Url As String
 
     Public Sub New(ByVal port As Integer, ByVal map As String)
-        Url = "http://127.0.0.1:" & port & "/smart/"
+        MyBase.New("http://127.0.0.1:" & port & "/smart/")
         msMap = map
-        listener.Prefixes.Add(Url)
     End Sub
 
     Public Shared Sub Main(ByVal args() As String)
@@ -36,27 +32,7 @@ Public Class SmartServer
         Threading.Thread.Sleep(Threading.Timeout.Infinite)
     End Sub
 
-    Public Sub Start()
-        listener.Start()
-        t = New Threading.Thread(Sub()
-                                     While Not gestopt
-                                         Try
-                                             Handle(listener.GetContext())
-                                         Catch ex As Exception
-                                         End Try
-                                     End While
-                                 End Sub)
-        t.IsBackground = True
-        t.Start()
-    End Sub
-
-    Public Sub [Stop]()
-        gestopt = True
-        listener.Close()
-        t.Join()
-    End Sub
-
-    Private Sub Handle(ByVal ctx As HttpListenerContext)
+    Protected Overrides Sub Handle(ByVal ctx As HttpListenerContext)
         Dim naam As String = ctx.Request.Url.Segments.Last
         Dim bytes As Byte() = Nothing
         If ctx.Request.HttpMethod = "POST" AndAlso naam = "risicoklasse" Then
