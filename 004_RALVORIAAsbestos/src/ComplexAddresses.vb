@@ -322,7 +322,7 @@ Public Class ComplexAddresses
         ChangeOverview = True
     End Sub
 
-    Private Shared Sub RemoveRecord(ByRef Records() As String, ByRef Nr As Integer, ByVal Index As Integer)
+    Public Shared Sub RemoveRecord(ByRef Records() As String, ByRef Nr As Integer, ByVal Index As Integer)
         For i As Integer = Index To Nr - 1
             Records(i) = Records(i + 1)
         Next

@@ -498,7 +498,7 @@ restart_dragdrop:
         End If
         If LCase(btn.Name) = "btndeskresearchbrondelete" Then
             If lstDeskresearchbron.SelectedIndex < 0 Then Exit Sub
-            VerwijderRecord(gsDeskresearchRecords, giNrDeskresearchRecords, CInt(lstDeskresearchbronSchaduw.Items(lstDeskresearchbron.SelectedIndex)))
+            RALVORIA.Asbestos.ComplexAddresses.RemoveRecord(gsDeskresearchRecords, giNrDeskresearchRecords, CInt(lstDeskresearchbronSchaduw.Items(lstDeskresearchbron.SelectedIndex)))
             FillBronnenDeskresearch()
             SetControlsProjectChange(True, 0)
             Exit Sub

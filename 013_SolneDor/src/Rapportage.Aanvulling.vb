@@ -404,7 +404,7 @@ Partial Public Class Rapportage
             ReDim Preserve gs5Records(giNr5Records)
             gs5Records(giNr5Records) = lsRecord
         Else
-            VerwijderRecord(gs5Records, giNr5Records, liRecord)
+            RALVORIA.Asbestos.ComplexAddresses.RemoveRecord(gs5Records, giNr5Records, liRecord)
         End If
         ComplexAddressesLoadFrom3RecordSub("", -1)
         SetControlsProjectChange(True, 0)

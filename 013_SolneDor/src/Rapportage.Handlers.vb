@@ -328,18 +328,9 @@ Partial Public Class Rapportage
         Dim liRecord As Integer = GeselecteerdeOpdracht()
         If liRecord = 0 Then Exit Sub
         If MsgBox(mnOpdrachtenEnResultatenVerwijderOpdracht.Text & ": " & GetField(gs17Records(liRecord), 4) & "?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, gsSoftwareNaam) <> MsgBoxResult.Yes Then Exit Sub
-        VerwijderRecord(gs17Records, giNr17Records, liRecord)
+        RALVORIA.Asbestos.ComplexAddresses.RemoveRecord(gs17Records, giNr17Records, liRecord)
         FillAnalyseOpdrachten()
         SetControlsProjectChange(True, 0)
-    End Sub
-
-    ''' <summary>Takes record liRecord (from 1) out of a record array and its count.</summary>
-    Friend Sub VerwijderRecord(ByRef laRecords() As String, ByRef liAantal As Integer, ByVal liRecord As Integer)
-        For liVolgende As Integer = liRecord To liAantal - 1
-            laRecords(liVolgende) = laRecords(liVolgende + 1)
-        Next
-        liAantal -= 1
-        ReDim Preserve laRecords(liAantal)
     End Sub
 
     Private Sub lstAnalyseopdrachten_DoubleClick(sender As Object, e As EventArgs) Handles lstAnalyseopdrachten.DoubleClick
