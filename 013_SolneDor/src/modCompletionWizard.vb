@@ -196,8 +196,8 @@ Module modCompletionWizard
                 ' The project root is the folder two levels above the referenced step's document.
                 ' Example: "P:\Proj\1234\Rapport\r.docx" gives "P:\Proj\1234\", and DocumentName
                 ' "Veldwerk" then makes "P:\Proj\1234\Veldwerk\".
-                Dim lastIndex As Short = StepItem.GeneratedDoc.LastIndexOf("\")
-                Dim lastIndex2 As Short = StepItem.GeneratedDoc.LastIndexOf("\", lastIndex - 1)
+                Dim lastIndex As Short = StepItem.GeneratedDoc.LastIndexOfAny({"\"c, "/"c})
+                Dim lastIndex2 As Short = StepItem.GeneratedDoc.LastIndexOfAny({"\"c, "/"c}, lastIndex - 1)
                 ProjectRootFolder2 = StepItem.GeneratedDoc.Substring(0, lastIndex2 + 1)
                 ProjectRootFolder2 = ProjectRootFolder2 & DocumentName & "\"
                 Exit For
@@ -740,8 +740,8 @@ Module modCompletionWizard
         For Each StepItem As CompletionWizardSteps In llStepslist
             If StepItem.Order = EmailProjectRootFolder Then
                 DocumentnaamRapportProject = StepItem.GeneratedDoc
-                Dim lastIndex As Short = StepItem.GeneratedDoc.LastIndexOf("\")
-                Dim lastIndex2 As Short = StepItem.GeneratedDoc.LastIndexOf("\", lastIndex - 1)
+                Dim lastIndex As Short = StepItem.GeneratedDoc.LastIndexOfAny({"\"c, "/"c})
+                Dim lastIndex2 As Short = StepItem.GeneratedDoc.LastIndexOfAny({"\"c, "/"c}, lastIndex - 1)
                 ProjectFolderEmail = StepItem.GeneratedDoc.Substring(0, lastIndex2 + 1)
                 ProjectFolderEmail &= "E-mail\"
                 Exit For

@@ -66,6 +66,50 @@ Public Class RapportageJobsTests
         Assert.Equal({"taak Rapport is niet correct uitgevoerd"}, laBoxes)
     End Sub
 
+    ''' <summary>
+    ''' The shipped wizard from the project form's toolbar: Uitvoeren asks for the field form in a file dialog,
+    ''' which returns its path with "/", and the report step takes the project folder from it.
+    ''' </summary>
+    <Fact>
+    Public Sub WizardReportStepFindsTheProjectFolderOfTheFieldFormChosenInTheFileDialog()
+        Dim lsHost As String = "", lsVeldwerk As String = "", lsStand As String = ""
+        Dim lbGeklikt As Boolean
+        Dim loFout As Exception = Nothing
+        ' Sub Main shows the wizard's button when the central folder holds its steps.
+        gsFlagCompletionWizard = "1"
+        Dim laBoxes = MetProject(Sub(frm)
+                                     lsHost = VolgAsbestrpnet()
+                                     ' The field form in the project's Veldwerk folder; the report goes into the Rapport folder beside it.
+                                     Directory.CreateDirectory(DirConfig & "Projecten/VOORBEELD/Veldwerk")
+                                     Directory.CreateDirectory(DirConfig & "Projecten/VOORBEELD/Rapport")
+                                     lsVeldwerk = DirConfig & "Projecten/VOORBEELD/Veldwerk/schets.pdf"
+                                     File.WriteAllText(lsVeldwerk, "%PDF-1.4")
+                                     frm.tstrpMnCompletionWizard.PerformClick()
+                                     Dim laStappen = ReadStepsConfig()
+                                     lsStand = String.Join(",", laStappen(0).Completed, laStappen(0).GeneratedDoc, laStappen(1).Completed, laStappen(1).GeneratedDoc, frm.Visible)
+                                 End Sub, Sub(loDialoog)
+                                              Dim loWizard = TryCast(loDialoog, frmCompletionWizard)
+                                              If loWizard Is Nothing Then
+                                                  KiesBestand(Function() lsVeldwerk)(loDialoog)
+                                              ElseIf Not lbGeklikt Then
+                                                  lbGeklikt = True
+                                                  ' Clicked from the message loop, so that the timer answers the steps' dialogs meanwhile; an exception
+                                                  ' there would end every window of the program under Mono.
+                                                  loWizard.BeginInvoke(Sub()
+                                                                           loFout = Record.Exception(Sub() loWizard.btnUitvoeren.PerformClick())
+                                                                           loWizard.Close()
+                                                                       End Sub)
+                                              End If
+                                          End Sub)
+        gsFlagCompletionWizard = "0"
+        Assert.Null(loFout)
+        Dim lsRapport = DirConfig & "Projecten/VOORBEELD/Rapport\Rapport_VOORBEELD.docx"
+        Assert.Equal("-RAP|" & gsDirConfig & "|" & gsAPRFilenaam & "|||Asbestinventarisatie|" & lsRapport & "|Asbestinventarisatie|", File.ReadAllText(lsHost & ".arg"))
+        ' The generator refuses its code: step 1 is done, the report step stays open and the project form stays.
+        Assert.Equal({"taak Rapport maken is niet correct uitgevoerd"}, laBoxes)
+        Assert.Equal(String.Join(",", True, lsVeldwerk, False, lsRapport, True), lsStand)
+    End Sub
+
     <Fact>
     Public Sub SendMailDeliversToTheValidRecipientsAndKeepsTheHistoryInJet()
         Dim lsDb = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".mdb")
