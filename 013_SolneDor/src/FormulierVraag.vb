@@ -78,69 +78,69 @@ Public Class FormulierVraag
         Me.btnNext = New System.Windows.Forms.Button With {.Name = "btnNext"}
         Me.btnOK = New System.Windows.Forms.Button With {.Name = "btnOK"}
         Me.btnQuit = New System.Windows.Forms.Button With {.Name = "btnQuit"}
-        Me.lblVraag.SetBounds(12, 12, 536, 24)
+        Me.lblVraag.SetBounds(12, 7, 150, 24)
         Me.lblVraag.Text = "lblVraag"
-        Me.lblVraagTekst.SetBounds(12, 40, 536, 24)
+        Me.lblVraagTekst.SetBounds(170, 7, 477, 46)
         Me.lblVraagTekst.Text = "lblVraagTekst"
-        Me.lblAanwezigJaNee.SetBounds(12, 68, 180, 24)
+        Me.lblAanwezigJaNee.SetBounds(12, 60, 150, 24)
         Me.lblAanwezigJaNee.Text = "lblAanwezigJaNee"
-        Me.pnlAanwezigJaNee.SetBounds(200, 96, 336, 24)
-        Me.optAanwezigJa.SetBounds(0, 0, 100, 24)
-        Me.optAanwezigJa.Text = "optAanwezigJa"
-        Me.optAanwezigNee.SetBounds(110, 0, 100, 24)
-        Me.optAanwezigNee.Text = "optAanwezigNee"
-        Me.optAanwezigNVT.SetBounds(220, 0, 100, 24)
-        Me.optAanwezigNVT.Text = "optAanwezigNVT"
-        Me.pnlBronInspecteerbaar.SetBounds(200, 208, 336, 24)
-        Me.lblAntwoord.SetBounds(12, 236, 536, 24)
+        Me.pnlAanwezigJaNee.SetBounds(170, 58, 477, 26)
+        Me.optAanwezigJa.SetBounds(0, 2, 100, 22)
+        Me.optAanwezigJa.Text = "Ja"
+        Me.optAanwezigNee.SetBounds(110, 2, 100, 22)
+        Me.optAanwezigNee.Text = "Nee"
+        Me.optAanwezigNVT.SetBounds(220, 2, 100, 22)
+        Me.optAanwezigNVT.Text = "N.v.t."
+        Me.pnlBronInspecteerbaar.SetBounds(170, 208, 477, 26)
+        Me.lblAntwoord.SetBounds(12, 236, 150, 24)
         Me.lblAntwoord.Text = "lblAntwoord"
-        Me.lstAntwoorden.SetBounds(12, 264, 536, 80)
-        Me.txtAntwoord.SetBounds(12, 352, 536, 24)
-        Me.lblKomtVoorIn.SetBounds(12, 380, 536, 24)
+        Me.lstAntwoorden.SetBounds(170, 284, 477, 82)
+        Me.txtAntwoord.SetBounds(170, 234, 477, 44)
+        Me.lblKomtVoorIn.SetBounds(12, 95, 150, 24)
         Me.lblKomtVoorIn.Text = "lblKomtVoorIn"
-        Me.lstKomtVoorIn.SetBounds(12, 408, 536, 80)
-        Me.txtKomtVoorIn.SetBounds(12, 496, 536, 24)
-        Me.lblAanvullendOnderzoek.SetBounds(12, 524, 180, 24)
+        Me.lstKomtVoorIn.SetBounds(170, 145, 477, 82)
+        Me.txtKomtVoorIn.SetBounds(170, 93, 477, 44)
+        Me.lblAanvullendOnderzoek.SetBounds(12, 208, 150, 24)
         Me.lblAanvullendOnderzoek.Text = "lblAanvullendOnderzoek"
-        Me.optAanvullendOnderzoekJa.SetBounds(0, 0, 100, 24)
-        Me.optAanvullendOnderzoekJa.Text = "optAanvullendOnderzoekJa"
-        Me.optAanvullendOnderzoekNee.SetBounds(110, 0, 100, 24)
-        Me.optAanvullendOnderzoekNee.Text = "optAanvullendOnderzoekNee"
-        Me.lblToelichting.SetBounds(12, 608, 536, 24)
+        Me.optAanvullendOnderzoekJa.SetBounds(0, 2, 100, 22)
+        Me.optAanvullendOnderzoekJa.Text = "Ja"
+        Me.optAanvullendOnderzoekNee.SetBounds(110, 2, 100, 22)
+        Me.optAanvullendOnderzoekNee.Text = "Nee"
+        Me.lblToelichting.SetBounds(12, 380, 150, 59)
         Me.lblToelichting.Text = "lblToelichting"
-        Me.txtToelichting.SetBounds(12, 636, 536, 24)
-        Me.lblToelichtingInformatie.SetBounds(12, 664, 536, 24)
+        Me.txtToelichting.SetBounds(170, 378, 477, 70)
+        Me.lblToelichtingInformatie.Visible = False
         Me.lblToelichtingInformatie.Text = "lblToelichtingInformatie"
-        Me.lblToelichtingExtensieStandaardteksten.SetBounds(12, 692, 536, 24)
+        Me.lblToelichtingExtensieStandaardteksten.Visible = False
         Me.lblToelichtingExtensieStandaardteksten.Text = "lblToelichtingExtensieStandaardteksten"
-        Me.btnInformatieTonenToelichting.SetBounds(12, 720, 536, 24)
+        Me.btnInformatieTonenToelichting.SetBounds(592, 380, 25, 25)
         Me.btnInformatieTonenToelichting.Text = "btnInformatieTonenToelichting"
-        Me.btnStandaardTekstenToelichting.SetBounds(12, 748, 536, 24)
+        Me.btnStandaardTekstenToelichting.SetBounds(622, 380, 25, 25)
         Me.btnStandaardTekstenToelichting.Text = "btnStandaardTekstenToelichting"
-        Me.lblOpmerking.SetBounds(12, 776, 536, 24)
+        Me.lblOpmerking.SetBounds(12, 457, 150, 59)
         Me.lblOpmerking.Text = "lblOpmerking"
-        Me.txtOpmerking.SetBounds(12, 804, 536, 24)
-        Me.lblOpmerkingInformatie.SetBounds(12, 832, 536, 24)
+        Me.txtOpmerking.SetBounds(170, 455, 477, 70)
+        Me.lblOpmerkingInformatie.Visible = False
         Me.lblOpmerkingInformatie.Text = "lblOpmerkingInformatie"
-        Me.lblOpmerkingExtensieStandaardteksten.SetBounds(12, 860, 536, 24)
+        Me.lblOpmerkingExtensieStandaardteksten.Visible = False
         Me.lblOpmerkingExtensieStandaardteksten.Text = "lblOpmerkingExtensieStandaardteksten"
-        Me.btnInformatieTonenOpmerking.SetBounds(12, 888, 536, 24)
+        Me.btnInformatieTonenOpmerking.SetBounds(592, 457, 25, 25)
         Me.btnInformatieTonenOpmerking.Text = "btnInformatieTonenOpmerking"
-        Me.btnStandaardTekstenOpmerking.SetBounds(12, 916, 536, 24)
+        Me.btnStandaardTekstenOpmerking.SetBounds(622, 457, 25, 25)
         Me.btnStandaardTekstenOpmerking.Text = "btnStandaardTekstenOpmerking"
-        Me.btnPrev.SetBounds(12, 944, 536, 24)
+        Me.btnPrev.SetBounds(170, 554, 90, 26)
         Me.btnPrev.Text = "btnPrev"
-        Me.btnNext.SetBounds(12, 972, 536, 24)
+        Me.btnNext.SetBounds(266, 554, 90, 26)
         Me.btnNext.Text = "btnNext"
-        Me.btnOK.SetBounds(12, 1000, 536, 24)
+        Me.btnOK.SetBounds(461, 554, 90, 26)
         Me.btnOK.Text = "btnOK"
-        Me.btnQuit.SetBounds(12, 1028, 536, 24)
+        Me.btnQuit.SetBounds(557, 554, 90, 26)
         Me.btnQuit.Text = "btnQuit"
         ' each pair of options is a group of its own, in the panel the caller shows or hides
         Me.pnlAanwezigJaNee.Controls.AddRange(New System.Windows.Forms.Control() {Me.optAanwezigJa, Me.optAanwezigNee, Me.optAanwezigNVT})
         Me.pnlBronInspecteerbaar.Controls.AddRange(New System.Windows.Forms.Control() {Me.optAanvullendOnderzoekJa, Me.optAanvullendOnderzoekNee})
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblVraag, Me.lblVraagTekst, Me.lblAanwezigJaNee, Me.pnlAanwezigJaNee, Me.pnlBronInspecteerbaar, Me.lblAntwoord, Me.lstAntwoorden, Me.txtAntwoord, Me.lblKomtVoorIn, Me.lstKomtVoorIn, Me.txtKomtVoorIn, Me.lblAanvullendOnderzoek, Me.lblToelichting, Me.txtToelichting, Me.lblToelichtingInformatie, Me.lblToelichtingExtensieStandaardteksten, Me.btnInformatieTonenToelichting, Me.btnStandaardTekstenToelichting, Me.lblOpmerking, Me.txtOpmerking, Me.lblOpmerkingInformatie, Me.lblOpmerkingExtensieStandaardteksten, Me.btnInformatieTonenOpmerking, Me.btnStandaardTekstenOpmerking, Me.btnPrev, Me.btnNext, Me.btnOK, Me.btnQuit})
-        Me.ClientSize = New System.Drawing.Size(560, 900)
+        Me.ClientSize = New System.Drawing.Size(665, 590)
         Me.AutoScroll = True
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Name = "FormulierVraag"

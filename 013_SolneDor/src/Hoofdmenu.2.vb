@@ -1044,7 +1044,8 @@ Partial Public Class Hoofdmenu
 
             'foto
             .flowpanelBron.Left = 20
-            .flowpanelBron.Width = .tabpageBronFoto.Width - 40
+            ' The sub tabs' display area: Mono sizes a page only once it is shown, and does not stretch the AutoSize panel after.
+            .flowpanelBron.Width = .tabBronnenSub.DisplayRectangle.Width - 40
             .flowpanelBron.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
             .btnBronSelectFoto.Top = .flowpanelBron.Top + .flowpanelBron.Height + 10
             .btnBronSelectFoto.Left = .flowpanelBron.Width - .btnBronSelectFoto.Width - 40

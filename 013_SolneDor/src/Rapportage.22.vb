@@ -65,6 +65,8 @@ Partial Public Class Rapportage
     ''' change is then recorded through SetControlsBronChange.
     ''' </summary>
     Private Sub optRisicoBinnensanering_Click(sender As Object, e As EventArgs) Handles optRisicoBinnensanering.Click
+        ' Mono's radio button has already toggled itself before Click, also with AutoCheck off: undo that, as this handler toggles.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then optRisicoBinnensanering.Checked = Not optRisicoBinnensanering.Checked
         If optRisicoBinnensanering.Checked = True Then
             optRisicoBinnensanering.Checked = False
         Else
@@ -77,6 +79,8 @@ Partial Public Class Rapportage
     ''' Same toggle as the inside option, with the roles swapped.
     ''' </summary>
     Private Sub optRisicoBuitensanering_Click(sender As Object, e As EventArgs) Handles optRisicoBuitensanering.Click
+        ' Mono's radio button has already toggled itself before Click, also with AutoCheck off: undo that, as this handler toggles.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then optRisicoBuitensanering.Checked = Not optRisicoBuitensanering.Checked
         If optRisicoBuitensanering.Checked = True Then
             optRisicoBuitensanering.Checked = False
         Else

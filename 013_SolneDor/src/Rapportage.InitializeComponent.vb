@@ -1967,6 +1967,8 @@ Partial Class Rapportage
         Me.lblBronIndexAlgemeen.Size = New System.Drawing.Size(200, 22)
         Me.flowpanelBron.Location = New System.Drawing.Point(216, 8)
         Me.flowpanelBron.Size = New System.Drawing.Size(800, 300)
+        ' grows with its thumbnails from the 10 pixels that FillFotosBron gives it
+        Me.flowpanelBron.AutoSize = True
         Me.btnBronMaakFoto.Location = New System.Drawing.Point(8, 314)
         Me.btnBronMaakFoto.Size = New System.Drawing.Size(120, 22)
         Me.btnBronSelectFoto.Location = New System.Drawing.Point(8, 342)
@@ -2930,6 +2932,9 @@ Partial Class Rapportage
         Me.optRisicoBuitensanering.Size = New System.Drawing.Size(120, 22)
         Me.optRisicoBinnensanering.Location = New System.Drawing.Point(8, 2)
         Me.optRisicoBinnensanering.Size = New System.Drawing.Size(120, 22)
+        ' the click handlers check and clear the pair themselves
+        Me.optRisicoBinnensanering.AutoCheck = False
+        Me.optRisicoBuitensanering.AutoCheck = False
         Me.lblRisicobeoordelingBRLLabel.Location = New System.Drawing.Point(8, 96)
         Me.lblRisicobeoordelingBRLLabel.Size = New System.Drawing.Size(200, 22)
         Me.lblRisicobeoordelingBRL.Location = New System.Drawing.Point(8, 124)

@@ -154,6 +154,38 @@ Public Class ProjectDialogTests
                    End Sub)
     End Sub
 
+    ''' <summary>A question with every section that the handler lays out: no two shown controls of the dialog share a place.</summary>
+    <Fact>
+    Public Sub FormulierVraagLaysOutItsControlsApart()
+        MetOpenProject(Sub(frm)
+                       Dim liData As Integer = gsFormulierData.Length
+                       ReDim Preserve gsFormulierData(liData)
+                       frm.lstFormulier.Items.Clear()
+                       frm.lstFormulierSchaduw.Items.Clear()
+                       frm.lstFormulier.Tag = liData
+                       frm.lstFormulier.Items.Add(New ListViewItem({"Waar zit het?"}))
+                       frm.lstFormulier.Items.Add(New ListViewItem({"Nog iets?"}))
+                       ' type 2 with options, further research, occurs in with options, present, remark and explanation
+                       frm.lstFormulierSchaduw.Items.Add(String.Join("|", {"Waar zit het?", "V1", "2", "Plaat#Kit", "1", "1", "Kelder#Zolder", "1", "", "", "", "", "", "", "1", "", "", "1"}) & "|")
+                       frm.lstFormulierSchaduw.Items.Add("Nog iets?|V2|1||1|0||0|")
+                       Dim loHandle As IntPtr = frm.lstFormulier.Handle
+                       frm.lstFormulier.Items(0).Selected = True
+                       Dim laGetoond As New List(Of Control), d As FormulierVraag = Nothing
+                       Answer(DialogResult.Cancel, "FormulierVraag", Sub(f)
+                                                                         d = f
+                                                                         laGetoond.AddRange(f.Controls.Cast(Of Control).Where(Function(c) c.Visible))
+                                                                     End Sub)
+                       Roep(frm, "lstFormulier_MouseClick", frm.lstFormulier, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+                       Answer(DialogResult.None)
+                       Assert.Subset(laGetoond.ToHashSet(), {d.btnPrev, d.btnNext, d.btnOK, d.btnQuit, d.txtAntwoord, d.lstAntwoorden, d.txtKomtVoorIn, d.pnlAanwezigJaNee, d.pnlBronInspecteerbaar, d.txtToelichting, d.txtOpmerking}.Cast(Of Control).ToHashSet())
+                       For Each loA In laGetoond
+                           For Each loB In laGetoond
+                               If loA IsNot loB Then Assert.False(loA.Bounds.IntersectsWith(loB.Bounds), loA.Name & " " & loA.Bounds.ToString & " covers " & loB.Name & " " & loB.Bounds.ToString)
+                           Next
+                       Next
+                   End Sub)
+    End Sub
+
     <Fact>
     Public Sub InvoerGrootEditsTheLongTextWithTheStandardTexts()
         MetOpenProject(Sub(frm)

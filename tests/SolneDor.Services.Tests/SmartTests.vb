@@ -51,6 +51,24 @@ Public Class SmartTests
                  End Sub)
     End Sub
 
+    ''' <summary>The situation clicked on the source's page, through its own click handlers, is what the request carries.</summary>
+    <Fact>
+    Public Sub SituationClickedOnTheFormReachesTheRequest()
+        MetSmart(Sub(frm, loServer)
+                     frm.tabBronnenSub.SelectedTab = frm.tabpageBronConclusie2
+                     Application.DoEvents()
+                     frm.optRisicoBuitensanering.PerformClick()
+                     Assert.False(frm.optRisicoBinnensanering.Checked)
+                     Roep(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartBepalen)
+                     Assert.Contains("""Binnen"":""false""", loServer.Ontvangen.Single)
+                     ' a second click clears the choice, and the form asks for it before the service
+                     frm.optRisicoBuitensanering.PerformClick()
+                     Roep(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartBepalen)
+                     Assert.Single(loServer.Ontvangen)
+                     Assert.Contains(Meldingen, Function(m) m.Contains("Binnen- of buitensanering"))
+                 End Sub)
+    End Sub
+
     <Fact>
     Public Sub ReportOfTheSourcesClassIsFetchedIntoTheSmartDocuments()
         MetSmart(Sub(frm, loServer)
