@@ -54,6 +54,12 @@ Module modExportSnelstart
             MsgBox(TEKST(3617), MsgBoxStyle.Information, gsSoftwareNaam)
             Exit Sub
         End If
+        ' A missing folder is made as the APEX export folder is; the check below reports one that
+        ' cannot be made.
+        Try
+            Directory.CreateDirectory(ExportPath)
+        Catch ex As Exception
+        End Try
         If Not Directory.Exists(ExportPath) Then
             MsgBox(TEKST(3621) & " " & ExportPath, MsgBoxStyle.Information, gsSoftwareNaam)
             Exit Sub

@@ -106,32 +106,6 @@ Public Class JobsTests
     End Sub
 
     <Fact>
-    Public Sub SnelstartExportReplacesTheLinesOfAnInvoiceAndKeepsItsBookingCode()
-        Dim lsCentraal = NewFolder("centraal")
-        Dim lsExport = NewFolder("snelstart")
-        File.WriteAllLines(lsCentraal & "SnelstartExport.ini", {"[Directories]", "SnelstartExport=" & lsExport,
-            "[ExportSnelstart]", "ExportFilename=boekingen.csv", "DelimiterChar=;", "fldDagboek=VK"})
-        gsDirConfigCentraal = lsCentraal
-        gbTranslationShowNumbers = True
-        gsRALVORIAGeneral = New RALVORIA.General.RALVORIA_General_Functions("GENERAL_FUNCTIONS_KEY_PLACEHOLDER", False)
-        gs32Records = {"", "32|Inventarisatie|1|||450,00||8000", "32|Analyse|1|||75,50||8010"}
-        Dim frm As New Rapportage
-        frm.lstFactuurPrijzen.Items.AddRange({"Inventarisatie", "Analyse"})
-        frm.txtFactuurDebiteurnummer.Text = "D100"
-        For Each lsFactuur In {"F001", "F002", "F001"}
-            frm.txtFactuurNummer.Text = lsFactuur
-            ExportSnelstart(frm)
-        Next
-        Dim lsRegels = File.ReadAllLines(lsExport & "boekingen.csv")
-        Assert.Equal(5, lsRegels.Length)
-        Assert.StartsWith("fldDagboek;fldBoekingcode;Datum;", lsRegels(0))
-        Assert.Equal({"VK", "2", Now.ToString("dd-MM-yyyy"), "8000", "450,00", "0,00", "", "", "", "Inventarisatie", "D100", "F002", ""}, lsRegels(1).Split(";"c))
-        ' F001 was exported again: its lines come last and keep booking code 1.
-        Assert.Equal({"1|8000|F001", "1|8010|F001"}, {lsRegels(3), lsRegels(4)}.Select(Function(r) String.Join("|", r.Split(";"c)(1), r.Split(";"c)(3), r.Split(";"c)(11))).ToArray)
-        frm.Dispose()
-    End Sub
-
-    <Fact>
     Public Sub ComplexMatrixSplitsEachSourceIntoAsbestosAndNonAsbestosColumns()
         gsDirProjectAktueel = NewFolder("matrix")
         gsProjnaam = "P-002"

@@ -326,4 +326,46 @@ Public Class RapportageJobsTests
         Assert.Equal({TEKST(3257)}, laBoxes.ToArray)
         Assert.True(Directory.Exists(gsDirExportAPEX))
     End Sub
+
+    <Fact>
+    Public Sub SnelstartExportWritesTheLinesEnteredInTheDialogAndReplacesThemOnTheNextExport()
+        Dim lbKnop As Boolean
+        Dim laBoxes = MetProject(Sub(frm)
+                                     ' The shipped export folder is relative to the folder the program starts in, as the other shipped folders are.
+                                     File.WriteAllText(gsDirConfigCentraal & "SnelstartExport.ini", File.ReadAllText(gsDirConfigCentraal & "SnelstartExport.ini").Replace("./013_SolneDor/config/", DirConfig))
+                                     frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N3T3", True)(0)
+                                     Application.DoEvents()
+                                     lbKnop = frm.toolstripExportSnelstart.Visible
+                                     frm.txtFactuurDebiteurnummer.Text = "D100"
+                                     frm.btnFactuurPrijzenAdd.PerformClick()
+                                     For Each lsFactuur In {"F001", "F002", "F001"}
+                                         frm.txtFactuurNummer.Text = lsFactuur
+                                         frm.toolstripExportSnelstart.PerformClick()
+                                     Next
+                                 End Sub,
+                                 Sub(loDialoog)
+                                     ' The invoice-line dialog: two lines with their ledger numbers, then closed (any other dialog is cancelled).
+                                     Dim fp = TryCast(loDialoog, FactuurPost)
+                                     If fp Is Nothing Then loDialoog.DialogResult = DialogResult.Cancel
+                                     If fp Is Nothing OrElse fp.Tag IsNot Nothing Then Exit Sub
+                                     fp.Tag = "ingevuld"
+                                     For Each laPost In {({"Inventarisatie", "8000", "450,00"}), ({"Analyse", "8010", "75,50"})}
+                                         fp.btnAdd.PerformClick()
+                                         fp.cmbOmschrijving.Text = laPost(0)
+                                         fp.txtGrootboeknummer.Text = laPost(1)
+                                         fp.cmbAantal.Text = "1"
+                                         fp.txtTotaalPrijs.Text = laPost(2)
+                                         fp.btnOpslaan.PerformClick()
+                                     Next
+                                     fp.tstrpClose.PerformClick()
+                                 End Sub)
+        Assert.True(lbKnop)
+        Assert.Empty(laBoxes)
+        Dim lsRegels = File.ReadAllLines(DirConfig & "SnelstartExport/Snelstart.csv")
+        Assert.Equal(5, lsRegels.Length)
+        Assert.StartsWith("fldDagboek;fldBoekingcode;Datum;", lsRegels(0))
+        Assert.Equal({"VK", "2", Now.ToString("dd-MM-yyyy"), "8000", "450,00", "0,00", "", "", "", "Inventarisatie", "D100", "F002", ""}, lsRegels(1).Split(";"c))
+        ' F001 was exported again: its lines come last and keep booking code 1.
+        Assert.Equal({"1|8000|F001", "1|8010|F001"}, {lsRegels(3), lsRegels(4)}.Select(Function(r) String.Join("|", r.Split(";"c)(1), r.Split(";"c)(3), r.Split(";"c)(11))).ToArray)
+    End Sub
 End Class
