@@ -578,7 +578,7 @@ Partial Public Class Rapportage
 
             FillComboLijst(cmbBronOppervlakteStructuur, lsWaarde1, False, True)
 
-            lsWaarde1 = "OppervlakteConditie.DAT"
+            lsWaarde1 = "OppervlakteConditie.dat"
             If giInvestigationPlanSelected > -1 Then
                 If gsInvestigationPlan(giInvestigationPlanSelected).OppervlakteConditieFile <> "" Then
                     lsAwaarde = gsInvestigationPlan(giInvestigationPlanSelected).OppervlakteConditieFile
