@@ -208,30 +208,47 @@ Public Class ProjectFileTests
     End Sub
 
     <Fact>
-    Public Sub MoveProjectFolderMovesItAndTheIndexFollows()
-        NieuwProject("VERHUIS")
-        ' The move rewrites the project's inventory file (.asb) beside the .apr; it needs one.
-        File.WriteAllText(ProperPath(gsDirProject) & "VERHUIS\VERHUIS.asb", "1|VERHUIS" & vbCrLf)
-        Dim lsDoel = DirConfig & "Elders/"
+    Public Sub MoveProjectFolderMovesTheSampleAndItOpensFromThere()
+        Start()
+        If Not gbFlagEigenFormulierenIngelezen Then ReadOwnForms()
+        Dim lsProjecten = ProperPath(gsDirProject), lsDoel = DirConfig & "Elders/"
         Directory.CreateDirectory(lsDoel)
-        IniFileAsbestIni.WriteString("Last", "SaveMoveProjectFolder", lsDoel)
-        Kies(frmHoofdmenu.grdvInventarisaties, "VERHUIS")
+        Dim lsGeopend As String = Nothing, laAsb As String() = Nothing
+        Dim loProject As New Timer With {.Interval = 200}
+        AddHandler loProject.Tick, Sub()
+                                       Dim loForm = Application.OpenForms.OfType(Of Rapportage).FirstOrDefault(Function(f) f.Visible)
+                                       If loForm Is Nothing Then Exit Sub
+                                       lsGeopend = Path.GetFullPath(gsAPRFilenaam.Replace("\", "/"))
+                                       GetType(Rapportage).GetField("gsVragenOpslaan", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(loForm, "2")
+                                       loForm.DialogResult = DialogResult.Cancel
+                                   End Sub
         ' The library's activation code from the program does not match (reported): the test begins behind that check.
         Dim loActief = gsRALVORIAAsbestos.GetType().Assembly.GetType("RALVORIA.Asbestos.Module1").GetField("gbActivated")
         loActief.SetValue(Nothing, True)
         Try
-            Using loMap = Antwoord(DialogResult.OK, "DialogForm"), loVraag = Antwoord(DialogResult.Yes)
-                Klik("mnProjectmapVerplaatsen_Click")
-            End Using
+            ' Moved away and opened from there, then moved back for the other tests.
+            For Each lsNaar In {lsDoel, lsProjecten}
+                IniFileAsbestIni.WriteString("Last", "SaveMoveProjectFolder", lsNaar)
+                Kies(frmHoofdmenu.grdvInventarisaties, "VOORBEELD")
+                Using loMap = Antwoord(DialogResult.OK, "DialogForm"), loVraag = Antwoord(DialogResult.Yes)
+                    Klik("mnProjectmapVerplaatsen_Click")
+                End Using
+                If lsNaar <> lsDoel Then Exit For
+                Assert.False(Directory.Exists(lsProjecten & "VOORBEELD"))
+                laAsb = File.ReadAllLines(lsDoel & "VOORBEELD/VOORBEELD.asb")
+                Kies(frmHoofdmenu.grdvInventarisaties, "VOORBEELD")
+                loProject.Start()
+                Klik("btnOpenen_Click")
+                loProject.Stop()
+            Next
         Finally
             loActief.SetValue(Nothing, False)
+            loProject.Dispose()
         End Try
-        Assert.True(File.Exists(lsDoel & "VERHUIS/VERHUIS.apr"))
-        Assert.False(File.Exists(ProperPath(gsDirProject) & "VERHUIS\VERHUIS.apr"))
-        Kies(frmHoofdmenu.grdvInventarisaties, "VERHUIS")
-        Dim lsMap As String = "", lsBestand As String = "", lsNaam As String = "", lsArchief As String = ""
-        Assert.True(frmHoofdmenu.CheckAndGetProjectInfoSelectedRow(lsMap, lsBestand, lsNaam, -1, frmHoofdmenu.grdvInventarisaties, "OPEN", lsArchief))
-        Assert.Equal(Path.GetFullPath(lsDoel & "VERHUIS/VERHUIS.apr"), Path.GetFullPath((lsMap & lsBestand).Replace("\", "/")))
+        Assert.Equal(Path.GetFullPath(lsDoel & "VOORBEELD/VOORBEELD.apr"), lsGeopend)
+        ' The inventory file's record 78 names the new folder.
+        Assert.Equal(Path.GetFullPath(lsDoel & "VOORBEELD/"), Path.GetFullPath(GetField(laAsb.Single(Function(r) r.StartsWith("78|")), 2).Replace("\", "/")))
+        Assert.True(File.Exists(lsProjecten & "VOORBEELD\VOORBEELD.asb"))
     End Sub
 
     <Fact>
