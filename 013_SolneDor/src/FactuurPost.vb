@@ -305,7 +305,7 @@ Public Class FactuurPost
         e.Handled = True
     End Sub
 
-    Private Sub textbox_TextChanged(sender As Object, e As EventArgs) Handles txtToelichting.TextChanged, txtTotaalPrijs.TextChanged, cmbOmschrijving.TextChanged, cmbEenheid.TextChanged, cmbAantal.TextChanged, cmbPrijsPerEenheid.TextChanged
+    Private Sub textbox_TextChanged(sender As Object, e As EventArgs) Handles txtToelichting.TextChanged, txtTotaalPrijs.TextChanged, cmbOmschrijving.TextChanged, cmbEenheid.TextChanged, cmbAantal.TextChanged, cmbPrijsPerEenheid.TextChanged, txtGrootboeknummer.TextChanged
         If sender.Name.ToLower = "cmbPrijsPerEenheid".ToLower Or sender.Name.ToLower = "cmbAantal".ToLower Then
             Try
                 ' Total = quantity × unit price, formatted with two decimals in the current

@@ -330,6 +330,7 @@ Public Class RapportageJobsTests
     <Fact>
     Public Sub SnelstartExportWritesTheLinesEnteredInTheDialogAndReplacesThemOnTheNextExport()
         Dim lbKnop As Boolean
+        Dim liGeopend As Integer
         Dim laBoxes = MetProject(Sub(frm)
                                      ' The shipped export folder is relative to the folder the program starts in, as the other shipped folders are.
                                      File.WriteAllText(gsDirConfigCentraal & "SnelstartExport.ini", File.ReadAllText(gsDirConfigCentraal & "SnelstartExport.ini").Replace("./013_SolneDor/config/", DirConfig))
@@ -338,18 +339,24 @@ Public Class RapportageJobsTests
                                      lbKnop = frm.toolstripExportSnelstart.Visible
                                      frm.txtFactuurDebiteurnummer.Text = "D100"
                                      frm.btnFactuurPrijzenAdd.PerformClick()
-                                     For Each lsFactuur In {"F001", "F002", "F001"}
+                                     For Each lsFactuur In {"F001", "F001", "F002", "F001"}
                                          frm.txtFactuurNummer.Text = lsFactuur
                                          frm.toolstripExportSnelstart.PerformClick()
                                      Next
                                  End Sub,
                                  Sub(loDialoog)
-                                     ' The invoice-line dialog: two lines with their ledger numbers, then closed (any other dialog is cancelled).
+                                     ' The invoice-line dialog (any other dialog is cancelled): a line without its ledger number; opened again by the
+                                     ' export on that line, its ledger number alone is saved and a second line added.
                                      Dim fp = TryCast(loDialoog, FactuurPost)
                                      If fp Is Nothing Then loDialoog.DialogResult = DialogResult.Cancel
                                      If fp Is Nothing OrElse fp.Tag IsNot Nothing Then Exit Sub
                                      fp.Tag = "ingevuld"
-                                     For Each laPost In {({"Inventarisatie", "8000", "450,00"}), ({"Analyse", "8010", "75,50"})}
+                                     liGeopend += 1
+                                     If liGeopend > 1 Then
+                                         fp.txtGrootboeknummer.Text = "8000"
+                                         fp.btnOpslaan.PerformClick()
+                                     End If
+                                     For Each laPost In If(liGeopend = 1, {({"Inventarisatie", "", "450,00"})}, {({"Analyse", "8010", "75,50"})})
                                          fp.btnAdd.PerformClick()
                                          fp.cmbOmschrijving.Text = laPost(0)
                                          fp.txtGrootboeknummer.Text = laPost(1)
@@ -360,7 +367,7 @@ Public Class RapportageJobsTests
                                      fp.tstrpClose.PerformClick()
                                  End Sub)
         Assert.True(lbKnop)
-        Assert.Empty(laBoxes)
+        Assert.Equal({TEKST(3612)}, laBoxes.ToArray)
         Dim lsRegels = File.ReadAllLines(DirConfig & "SnelstartExport/Snelstart.csv")
         Assert.Equal(5, lsRegels.Length)
         Assert.StartsWith("fldDagboek;fldBoekingcode;Datum;", lsRegels(0))
