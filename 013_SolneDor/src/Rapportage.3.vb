@@ -139,6 +139,8 @@ Partial Public Class Rapportage
                         TabComplex.TabPages.Remove(tabpageComplexInventory)
                         TabComplex.Visible = True
                         TabComplex.SelectedTab = tabpageComplex
+                        ' Mono's TabControl leaves a page hidden when it takes the selected index of the page removed.
+                        tabpageComplex.Show()
                         gbNietReageren = False
                     End If
                 Catch ex As Exception
@@ -195,6 +197,7 @@ Partial Public Class Rapportage
                         TabComplex.TabPages.Remove(tabpageComplex)
                         TabComplex.Visible = True
                         TabComplex.SelectedTab = tabpageComplexInventory
+                        tabpageComplexInventory.Show()
                         gbNietReageren = False
                     ElseIf sCurNode = "N2T2" Then
                     ElseIf sCurNode = "N2T3" Then
