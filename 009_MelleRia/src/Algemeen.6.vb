@@ -5,9 +5,9 @@ Partial Public Class Algemeen
 
     ''' <summary>
     ''' Acts only when lsModus is "Show". liTop is advanced past the row just placed, so successive
-    ''' calls stack rows vertically.
+    ''' calls stack rows vertically. Without liTop (-99999) the controls keep their place.
     ''' </summary>
-    Public Sub SetControlsAlgemeen(lsModus As String, lsSection As String, lsDefault As String, Optional ByRef liTop As Integer = 0, Optional ByRef lbLabel As Label = Nothing, Optional ByRef txTextbox As Object = Nothing, Optional ByRef btButton As Object = Nothing _
+    Public Sub SetControlsAlgemeen(lsModus As String, lsSection As String, lsDefault As String, Optional ByRef liTop As Integer = -99999, Optional ByRef lbLabel As Label = Nothing, Optional ByRef txTextbox As Object = Nothing, Optional ByRef btButton As Object = Nothing _
                                   , Optional ByRef btButton2 As Object = Nothing, Optional ByRef btButton3 As Object = Nothing, Optional ByRef btButton4 As Object = Nothing, Optional ExtraPArameters As Dictionary(Of String, String) = Nothing)
 
         Dim lsRes As String

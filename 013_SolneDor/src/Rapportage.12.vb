@@ -65,6 +65,12 @@ Partial Public Class Rapportage
 
 
         Me.tabpageVeldwerk.Text = TEKST(3798)
+        Me.lblStraatnaam.Text = Opstarten.gsRALVORIAGeneral.SetText(3820, TEKSTEN(3820), gsShowTranslationNumbers)
+        Me.lblNumber.Text = Opstarten.gsRALVORIAGeneral.SetText(3821, TEKSTEN(3821), gsShowTranslationNumbers)
+        Me.lblNumberLetter.Text = Opstarten.gsRALVORIAGeneral.SetText(3822, TEKSTEN(3822), gsShowTranslationNumbers)
+        Me.lblNumberAddition.Text = Opstarten.gsRALVORIAGeneral.SetText(3823, TEKSTEN(3823), gsShowTranslationNumbers)
+        Me.lblGemeentenaam.Text = Opstarten.gsRALVORIAGeneral.SetText(2916, TEKSTEN(2916), gsShowTranslationNumbers)
+        Me.lblPostcodePlaats.Text = TEKST(2763)
         Me.lblTechVerantwoordelijke1.Text = Opstarten.gsRALVORIAGeneral.SetText(3824, TEKSTEN(3824), gsShowTranslationNumbers)
 
         Me.lblWerkplanVoldoet.Text = TEKST(3832)
