@@ -51,6 +51,7 @@ Partial Module Database
         lkkabel = 0
 
 
+        BepaalLengteDatabaseVelden(lsDbSource)
         'Database openen
         '-----------------
         lsSql = "SELECT * FROM Rapportages"
@@ -357,6 +358,7 @@ Sluitaf:    'Administratie
         lkkabel = 0
 
 
+        BepaalLengteDatabaseVelden(lsDbSource)
         'Database openen
         '-----------------
         lsSql = "SELECT * FROM Rapportages Where ProjectCode=?"

@@ -183,6 +183,7 @@ einde:
         Dim oDataSet As New DataSet
         Dim oOleDbDataAdapter As New OleDbDataAdapter
 
+        BepaalLengteDatabaseVelden(lsDbSource)
         SyncLock lcDbConnection
 
             ' The Jet 4.0 provider is only available to 32-bit processes. In a 64-bit process the

@@ -28,7 +28,8 @@ Partial Public Class Hoofdmenu
 
     ''' <summary>
     ''' Opens the selected project: reads its .apr (with -DB its last version in the project
-    ''' database), shows it in the project form and unlocks the file again when the form closes.
+    ''' database), shows it in the project form, rewrites its row in the index when that form saves it
+    ''' (OK) and unlocks the file again when the form closes.
     ''' </summary>
     Private Sub btnOpenen_Click(sender As Object, e As EventArgs) Handles btnOpenen.Click, mnProjectOpenen.Click, tstrpMnProjectOpenen.Click
         Dim lsProjectdir As String = "", lsProjectFileName As String = "", lsProjectName As String = "", lsArchiefDir As String = ""
@@ -42,7 +43,7 @@ Partial Public Class Hoofdmenu
         gsAPRFilenaam = lsProjectdir & lsProjectFileName
         Call READAPR(gsAPRFilenaam, "EDIT", True, lsResult)
         If lsResult = "ERROR" Then Exit Sub
-        FillInspectieForm()
+        If FillInspectieForm() Then ChangeRecordOfProjectDatabase(gsDirDatabase & "AsbestRapportageProjecten.mdb", "0", "")
         Call LockAprFile("UNLOCK", gsAPRFilenaam)
         LoadDbItems(gsDirDatabase & "AsbestRapportageProjecten.mdb", gsProjnaam, grdvInventarisaties, "0", "")
     End Sub

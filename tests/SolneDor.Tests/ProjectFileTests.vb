@@ -286,6 +286,48 @@ Public Class ProjectFileTests
         Assert.Equal("ORD-17|Kerkstraat|Gemeente", lsGelezen)
     End Sub
 
+    ''' <summary>
+    ''' Later runs, on the index an earlier run made (its field lengths unread, as a new process has
+    ''' them): a new project filled and saved, and the example given another client and saved, show
+    ''' what they hold in the main menu's list.
+    ''' </summary>
+    <Fact>
+    Public Sub NewAndSavedProjectsShowWhatTheyHoldInTheListOfAnExistingIndex()
+        Start()
+        If Not gbFlagEigenFormulierenIngelezen Then ReadOwnForms()
+        Dim laLengtes = GetType(Database).GetFields().Where(Function(f) f.Name.StartsWith("giDatabaseLength")).ToList()
+        laLengtes.ForEach(Sub(f) f.SetValue(Nothing, 0))
+        Dim lsKlant As String = "Gemeente"
+        Dim loProject As New Timer With {.Interval = 200}
+        AddHandler loProject.Tick, Sub()
+                                       If frmInspectie Is Nothing OrElse Not frmInspectie.Visible Then Exit Sub
+                                       If gbNieuwProject Then
+                                           frmInspectie.txtLocatieStreet.Text = "Kerkstraat"
+                                           frmInspectie.txtNumber.Text = "1"
+                                           frmInspectie.txtLocatiePlaats.Text = "Utrecht"
+                                           frmInspectie.cmbTypeRapportage.SelectedIndex = 0
+                                       End If
+                                       frmInspectie.txtOpdrachtgeverNaam.Text = lsKlant
+                                       If frmInspectie.btnOpslaan.Enabled Then frmInspectie.btnOpslaan.PerformClick()
+                                       frmInspectie.mnBestandSluitenMETOplsaan.PerformClick()
+                                   End Sub
+        Dim Rij = Function(lsCode As String) frmHoofdmenu.grdvInventarisaties.Rows.Cast(Of DataGridViewRow).Where(Function(r) CStr(r.Cells("ProjectCode").Value) = lsCode).Select(Function(r) $"{r.Cells("Opdrachtgever").Value}|{r.Cells("Locatie").Value}").Single()
+        Try
+            loProject.Start()
+            Using loNaam = Antwoord(DialogResult.OK, "InputbNewProject", Sub(f) CType(f, InputbNewProject).txtNaamproject.Text = "RIJ")
+                Klik("btnNieuw_Click")
+            End Using
+            Assert.StartsWith("Gemeente|Kerkstraat 1", Rij("RIJ"))
+            lsKlant = "Nieuwe klant"
+            laLengtes.ForEach(Sub(f) f.SetValue(Nothing, 0))
+            Kies(frmHoofdmenu.grdvInventarisaties, "VOORBEELD")
+            Klik("btnOpenen_Click")
+            Assert.StartsWith("Nieuwe klant|", Rij("VOORBEELD"))
+        Finally
+            loProject.Dispose()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub NewProjectWithAnExistingCodeSaysSoAndOpensTheExistingProject()
         NieuwProject("DUBBEL")
