@@ -66,6 +66,7 @@ Partial Public Class Hoofdmenu
         Dim lsDir As String = ProperPath(gsDirProject) & lsNaam & "\"
         Directory.CreateDirectory(lsDir)
         MaakGlobalVariabelenLeeg()
+        EmptyGlobalVariables("NEW")
         ' 0: no investigation plan chosen yet; reading the inventory in the project form sets it.
         giInvestigationPlanSelected = 0
         gsProjnaam = lsNaam

@@ -287,9 +287,9 @@ Public Class ProjectFileTests
     End Sub
 
     ''' <summary>
-    ''' Later runs, on the index an earlier run made (its field lengths unread, as a new process has
-    ''' them): a new project filled and saved, and the example given another client and saved, show
-    ''' what they hold in the main menu's list.
+    ''' Later runs, on the index an earlier run made (its field lengths unread and no project read, as
+    ''' a new process has them): a new project filled and saved, and the example given another client
+    ''' and saved, show what they hold in the main menu's list.
     ''' </summary>
     <Fact>
     Public Sub NewAndSavedProjectsShowWhatTheyHoldInTheListOfAnExistingIndex()
@@ -297,6 +297,7 @@ Public Class ProjectFileTests
         If Not gbFlagEigenFormulierenIngelezen Then ReadOwnForms()
         Dim laLengtes = GetType(Database).GetFields().Where(Function(f) f.Name.StartsWith("giDatabaseLength")).ToList()
         laLengtes.ForEach(Sub(f) f.SetValue(Nothing, 0))
+        gsBouwwerk = Nothing
         Dim lsKlant As String = "Gemeente"
         Dim loProject As New Timer With {.Interval = 200}
         AddHandler loProject.Tick, Sub()
