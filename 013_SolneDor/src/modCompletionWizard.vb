@@ -933,8 +933,8 @@ Module modCompletionWizard
         For Each StepItem As CompletionWizardSteps In llStepslist
             If StepItem.Order = PdfGuideSchets Then
                 DocumentnaamRapportProject = StepItem.GeneratedDoc
-                Dim lastIndex As Short = StepItem.GeneratedDoc.LastIndexOf("\")
-                Dim lastIndex2 As Short = StepItem.GeneratedDoc.LastIndexOf("\", lastIndex - 1)
+                Dim lastIndex As Short = StepItem.GeneratedDoc.LastIndexOfAny({"\"c, "/"c})
+                Dim lastIndex2 As Short = StepItem.GeneratedDoc.LastIndexOfAny({"\"c, "/"c}, lastIndex - 1)
                 ProjectRootFolder = StepItem.GeneratedDoc.Substring(0, lastIndex2 + 1)
                 ProjectFolderEmail = ProjectRootFolder & "E-mail\"
                 Exit For
