@@ -67,6 +67,7 @@ Module mod_AsbestProjectenDB
     Public Function SaveNewProjecttoCloud() As Short
         Dim lrProjectLijst As AsbestProjectenDBProjectList
         lrProjectLijst = New AsbestProjectenDBProjectList()
+        BepaalLengteDatabaseVelden(SolneDor.Opstarten.gsDirDatabase & "AsbestRapportageProjecten.mdb")
         Dim lsTypen = Algemeen.gsTypenInventarisatieUitgevoerd
         ' gsTypenInventarisatieUitgevoerd holds one digit per position. Digit 1 picks A, B or G
         ' for 2, 3 or 4; digit 2 = 1 adds "0"; digit 3 = 1 adds "Globaal". So "301" gives "B,

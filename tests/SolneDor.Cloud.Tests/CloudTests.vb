@@ -52,7 +52,8 @@ Public Class CloudTests
     ''' <summary>
     ''' The example project, opened from the project files (-SEL) and stored with the form's Save
     ''' to database button, is opened with -DB from the list, filled in as a user does and saved
-    ''' from the project form; it is listed and, with its folder gone, loads back the same.
+    ''' from the project form; it is listed with its new client, location, place and plan and, with
+    ''' its folder gone, loads back the same.
     ''' </summary>
     <Fact>
     Public Sub ProjectSavedFromRapportageIsListedAndLoadsBackTheSame()
@@ -69,6 +70,8 @@ Public Class CloudTests
         gbrapportagesFromCloud = True
         Uitvoeren("INSERT INTO Projecten (ProjectCode, Archief) VALUES (@p0, '0')", "VOORBEELD")
         LoadDbItems("", "", frmHoofdmenu.grdvInventarisaties, "0", "")
+        ' As a -DB start leaves them: nothing there reads the index's field lengths before the save.
+        giDatabaseLengthLocatie = 0 : giDatabaseLengthPlaatsnaam = 0 : giDatabaseLengthInvPlan = 0
         Dim loOpgeslagen As Dictionary(Of String, String) = Nothing
         MetOpenProject(Sub(frm)
                            frm.txtOpdrachtgeverNaam.Text = "Cloudtest BV"
@@ -77,11 +80,8 @@ Public Class CloudTests
                            loOpgeslagen = Globalen()
                        End Sub, DialogResult.OK)
         Assert.Empty(Meldingen)
-        Dim laCodes As New List(Of String)
-        For Each loRij As DataGridViewRow In frmHoofdmenu.grdvInventarisaties.Rows
-            laCodes.Add(loRij.Cells("ProjectCode").Value.ToString)
-        Next
-        Assert.Contains("VOORBEELD", laCodes)
+        Dim loRij = frmHoofdmenu.grdvInventarisaties.Rows.Cast(Of DataGridViewRow).Single(Function(r) r.Cells("ProjectCode").Value.ToString = "VOORBEELD")
+        Assert.Equal({"Cloudtest BV", "Voorbeeldstraat 1", "Voorbeeldstad", "Type A", "PRE2017TYPEA"}, {"Opdrachtgever", "Locatie", "Plaatsnaam", "InvPlan", "InvPlanCode"}.Select(Function(k) loRij.Cells(k).Value.ToString))
         Assert.Equal("Cloudtest BV", loOpgeslagen("gsOpdrachtgeverNaam"))
 
         Directory.Delete(gsDirProjectAktueel, True)
