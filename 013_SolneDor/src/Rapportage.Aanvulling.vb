@@ -342,6 +342,20 @@ Partial Public Class Rapportage
         gsObjectHoeveelheidGetal(liRuimte, liBron) = txtBronHoevNumHoeveelheid.Text
         gsObjectHoeveelheidEenheid(liRuimte, liBron) = cmbBronHoevNumEenheid.Text
         gsObjectOnvoorzien(liRuimte, liBron) = If(optOnvoorzienJa.Checked, "1", "0")
+        gsObjectTypeAsbest(liRuimte, liBron) = cmbBronTypeAsbest.Text
+        gsObjectHecht(liRuimte, liBron) = If(optBronHechtgebondenHechtgebonden.Checked, "1", If(optBronHechtgebondenNietHechtgebonden.Checked, "2", If(optBronHechtgebondenOnbekend.Checked, "0", "")))
+        gsRisicoklasse(liRuimte, liBron) = (cmbBronRisicoklasse.Text.Replace("2A", "4") & "#" & cmbBronRisicoklasse2.Text.Replace("2A", "4")).TrimEnd("#"c)
+        gsObjectRisicoKlasseBinnenBuitenSanering(liRuimte, liBron) = If(optRisicoBinnensanering.Checked, "1", If(optRisicoBuitensanering.Checked, "2", ""))
+        gsObjectVerwijderingsmethode(liRuimte, liBron) = (cmbBronVerwijdermethode.Text & "#" & cmbBronVerwijdermethode2.Text).TrimEnd("#"c)
+        gsObjectSaneringsUrgentie(liRuimte, liBron) = cmbSaneringsurgentie.Text
+        gsObjectVervolgAanpak(liRuimte, liBron) = cmbAanpakVervolg.Text
+        gsObjectHoeveelheidMethode(liRuimte, liBron) = CStr(cmbBronHoeveelheidMethode.Items.IndexOf(cmbBronHoeveelheidMethode.Text) + 1)
+        gsObjectPotentieelRisico(liRuimte, liBron) = If(optPotentieelRisicovolJa.Checked, "1", "0")
+        gsObjectPotentieelRisicoAanbevelingen(liRuimte, liBron) = String.Join("##", lstPotentieelRisicovolMaatregelen.SelectedItems.Cast(Of String))
+        gsObjectBevestigingVermoedenAsbest(liRuimte, liBron) = If(optAsbestVermoedBevestigdNee.Checked, "2", "1")
+        If gsLAVSExportFlag = "1" Then gsObjectOpnemenLAVSExport(liRuimte, liBron) = If(optOpnemenLAVSExportNee.Checked, "0", "1")
+        gsObjectVermoedenAsbestTypeBAdvies(liRuimte, liBron) = If(chkTypeBAdviesAanvullendOnderzoek.Checked, "1", "0")
+        If gsObjectInspecteerbaarheidAanvTypeAOnderzoekAdvies(liRuimte, liBron) <> "-1" Then gsObjectInspecteerbaarheidAanvTypeAOnderzoekAdvies(liRuimte, liBron) = If(chkBronInspecteerbaarAdviesTypeA.Checked, "1", "0")
         Return True
     End Function
 
