@@ -100,7 +100,9 @@ Namespace Global.RALVORIA.Smart
         ''' <summary>
         ''' The SMART value for a value of the program: field 1 of the record of File (records
         ''' "code|text|...") whose field Veld is the value, else field 2 of the record of
-        ''' File_Koppel.dat whose field 1 is the value; "FALSE" when File is missing.
+        ''' File_Koppel.dat whose field 1 is the value; "FALSE" when File is missing. Else, with
+        ''' Vragen, the user picks a record of File under Kop: its field 1 is kept for the value in
+        ''' File_Koppel.dat and returned; "" when the user cancels.
         ''' </summary>
         Public Function MatchSmartEnum(ByVal Waarde As String, ByVal Veld As Integer, ByVal Bestand As String, ByRef Voortgang As RALVORIA.General.Voortgang, ByVal Kop As String, ByVal DirConfigCentral As String, ByVal Softwarename As String, ByVal Scherm As Form, ByVal Vragen As Boolean, ByVal Extra As String) As String
             If Waarde = "" Then Return ""
@@ -108,7 +110,8 @@ Namespace Global.RALVORIA.Smart
                 MsgBox("'" & Bestand & "' ontbreekt.", MsgBoxStyle.Information, Softwarename)
                 Return "FALSE"
             End If
-            For Each lsRecord As String In File.ReadAllLines(DirConfigCentral & Bestand, System.Text.Encoding.Default)
+            Dim lsRecords() As String = File.ReadAllLines(DirConfigCentral & Bestand, System.Text.Encoding.Default)
+            For Each lsRecord As String In lsRecords
                 Dim lsVelden() As String = lsRecord.Split("|"c)
                 If lsVelden.Length > Math.Min(Veld, lsVelden.Length) - 1 AndAlso lsVelden(Math.Min(Veld, lsVelden.Length) - 1).Trim.ToLower = Waarde.Trim.ToLower Then Return lsVelden(0)
             Next
@@ -119,7 +122,19 @@ Namespace Global.RALVORIA.Smart
                     If lsVelden.Length > 1 AndAlso lsVelden(0).Trim.ToLower = Waarde.Trim.ToLower Then Return lsVelden(1)
                 Next
             End If
-            Return ""
+            If Not Vragen Then Return ""
+            Using loVraag As New SolneDor.InputbKeuzelijst With {.Text = Softwarename}
+                loVraag.lblQuestion.Text = Kop & ": '" & Waarde & "'"
+                loVraag.cmbAnswer.DropDownStyle = ComboBoxStyle.DropDownList
+                loVraag.cmbAnswer.Items.AddRange(lsRecords.Where(Function(r) r.Trim <> "").ToArray)
+                Voortgang?.Hide()
+                Dim lbGekozen As Boolean = loVraag.ShowDialog(Scherm) = DialogResult.OK AndAlso loVraag.cmbAnswer.SelectedIndex >= 0
+                Voortgang?.Show()
+                If Not lbGekozen Then Return ""
+                Dim lsCode As String = loVraag.cmbAnswer.Text.Split("|"c)(0)
+                File.AppendAllText(lsKoppel, Waarde.Trim & "|" & lsCode & vbCrLf, System.Text.Encoding.Default)
+                Return lsCode
+            End Using
         End Function
 
         ''' <summary>

@@ -5,6 +5,18 @@
 ''' The link is a licensed option: the test sets its flag and loads it as the start does.
 ''' </summary>
 Public Class SmartTests
+    ''' <summary>Each SMART question asked: the program's value is matched by hand to the stand-in's plate product and dismantling.</summary>
+    Private Shared ReadOnly Gevraagd As New List(Of String)
+
+    Private Shared Sub KiesSmart(loDialoog As Form)
+        Dim loLijst As ComboBox = loDialoog.Controls.OfType(Of ComboBox).FirstOrDefault
+        If loLijst IsNot Nothing AndAlso loLijst.SelectedIndex < 0 Then
+            Gevraagd.Add(loDialoog.Controls("lblQuestion").Text)
+            loLijst.SelectedItem = loLijst.Items.Cast(Of String).First(Function(r) r.StartsWith("PRD-AC-PLAAT|") OrElse r.StartsWith("HND-DEMONTEREN|"))
+        End If
+        loDialoog.DialogResult = If(loLijst Is Nothing, DialogResult.Cancel, DialogResult.OK)
+    End Sub
+
     Private Shared Sub MetSmart(loActie As Action(Of Rapportage, SmartServer.SmartServer))
         Start()
         Dim loServer As New SmartServer.SmartServer(18095, gsDirConfigCentraal)
@@ -15,13 +27,17 @@ Public Class SmartTests
             ' The job reads its quantities through 007, whose shared activation an earlier job may have reset (as LAVS does): the test begins behind that check.
             GetType(RALVORIA.General.RALVORIA_General_Functions).Assembly.GetType("RALVORIA.General.Module1").GetField("gbActivated").SetValue(Nothing, True)
             LoadInstanceSmartDLL(gsDirConfigCentraal)
+            For Each lsKoppel In Directory.GetFiles(gsDirConfigCentraal, "SMART_*_Koppel.dat")
+                File.Delete(lsKoppel)
+            Next
+            Gevraagd.Clear()
             MetOpenProject(Sub(frm)
                                frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N5R1B1", True)(0)
                                Application.DoEvents()
                                frm.txtLocatieStreet.Text = "Kerkstraat"
                                frm.txtNumber.Text = "12"
                                frm.txtLocatiePlaats.Text = "Utrecht"
-                               frm.cmbBronTypeAsbest.Text = "Asbestcement"
+                               frm.cmbBronTypeAsbest.Text = "Asbestcement producten"
                                frm.cmbBronBevestiging.Text = "Geschroefd"
                                frm.cmbBronHoevNumEenheid.Text = "m2"
                                frm.txtBronHoevNumAantal.Text = "2"
@@ -29,10 +45,10 @@ Public Class SmartTests
                                frm.optRisicoBinnensanering.Checked = True
                                frm.cmbBronOppervlakteStructuur.Text = "Beschadigd"
                                frm.cmbBronConditieOppervlakte.Text = "Niet verweerd"
-                               frm.cmbBronVerwijdermethode.Text = "Demonteren"
+                               frm.cmbBronVerwijdermethode.Text = "Containment"
                                frm.optBronHechtgebondenHechtgebonden.Checked = True
                                loActie(frm, loServer)
-                           End Sub, DialogResult.Yes, Sub(loDialoog) loDialoog.DialogResult = DialogResult.Cancel)
+                           End Sub, DialogResult.Yes, AddressOf KiesSmart)
         Finally
             loServer.Stop()
         End Try
@@ -42,12 +58,19 @@ Public Class SmartTests
     Public Sub RiskClassComesFromTheServiceIntoTheSource()
         MetSmart(Sub(frm, loServer)
                      Roep(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartBepalen)
+                     Assert.Equal(2, Gevraagd.Count)
+                     Assert.Contains("'Asbestcement producten'", Gevraagd(0))
+                     Assert.Contains("'Containment'", Gevraagd(1))
                      Dim lsVerzonden As String = loServer.Ontvangen.Single
                      Assert.Contains("""ProductBusinessKey"":""PRD-AC-PLAAT""", lsVerzonden)
                      Assert.Contains("""HandelingBusinessKey"":""HND-DEMONTEREN""", lsVerzonden)
                      Assert.Equal("2A", frm.cmbBronRisicoklasse.Text)
                      Assert.Contains("Risicoklasse 4", frm.txtRisicoklasseToelichting.Text)
                      Assert.Contains(gs45Records.Skip(1), Function(r) r.Contains("|4|PRD-AC-PLAAT|"))
+                     ' the pairs picked are kept: a second request asks nothing
+                     Roep(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartBepalen)
+                     Assert.Equal(2, loServer.Ontvangen.Count)
+                     Assert.Equal(2, Gevraagd.Count)
                  End Sub)
     End Sub
 
