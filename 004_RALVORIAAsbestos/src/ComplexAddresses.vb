@@ -69,10 +69,22 @@ Public Class ComplexAddresses
         btnAddSubCom = New Button With {.Name = "btnAddSubCom", .Top = 520, .Left = 120}
         SplitContainer1.Panel1.Controls.Add(treeOverzicht)
         SplitContainer1.Panel2.Controls.AddRange(New Control() {tabData, btnOpslaan, btnCancel, btnDelete, btnAddItem, btnAdd2, btnAddSubCom})
-        ClientSize = New Size(1000, 560)
-        Controls.Add(SplitContainer1)
         Controls.Add(menu)
         MainMenuStrip = menu
+        ClientSize = New Size(1000, 560)
+    End Sub
+
+    ''' <summary>
+    ''' Mono's SplitterPanel reads 0 wide while its form is hidden, and EditComplexAddresses sizes the fields
+    ''' from Panel2's width before it shows the form: until the form loads, the split container stands apart, sized as the form's client area under the menu.
+    ''' </summary>
+    Private Sub ComplexAddresses_Resize(sender As Object, e As EventArgs) Handles Me.Resize
+        If SplitContainer1.Parent Is Nothing Then SplitContainer1.Size = ClientSize - New Size(0, MainMenuStrip.Height)
+    End Sub
+
+    Private Sub ComplexAddresses_Load(sender As Object, e As EventArgs) Handles Me.Load
+        Controls.Add(SplitContainer1)
+        SplitContainer1.BringToFront()
     End Sub
 
     Private Function NewLabel(ByVal Name As String, ByVal Top As Integer) As Label

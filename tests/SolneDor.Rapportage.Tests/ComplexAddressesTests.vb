@@ -1,14 +1,14 @@
 Imports System.Linq
 
 ''' <summary>
-''' The complex-addresses button of the project form opens the library's editor on the project's
-''' records; an address added there comes back into the records and the form's list.
+''' A double click on the project form's address list opens the library's editor on the selected address,
+''' its fields shown at a usable size; the address edited and one added there come back into the records and the form's list.
 ''' </summary>
 Public Class ComplexAddressesTests
     <Fact>
-    Public Sub AddressAddedInTheEditorIsInTheListAndTheRecords()
+    Public Sub AddressEditedAndAddedInTheEditorAreInTheListAndTheRecords()
         Dim lbGeklikt As Boolean = False
-        ' The editor: a new address is added to the complex and filled in, then closed with OK.
+        ' The editor: the selected address's number is changed, a new address is added to the complex and filled in, then closed with OK.
         Dim loEditor As Action(Of Form) = Sub(loForm)
                                               If loForm.GetType().Name <> "ComplexAddresses" Then Exit Sub
                                               If lbGeklikt Then
@@ -17,6 +17,13 @@ Public Class ComplexAddressesTests
                                                   Exit Sub
                                               End If
                                               lbGeklikt = True
+                                              Dim loPagina As Control = loForm.Controls.Find("tabpageAddress", True)(0)
+                                              For Each lsVeld In {"txtStreet", "txtNumber", "txtPostcode", "txtPlace"}
+                                                  Dim loVeld As Control = loForm.Controls.Find(lsVeld, True)(0)
+                                                  Assert.True(loVeld.Visible AndAlso loVeld.Width > 100 AndAlso loVeld.Right < loPagina.Width, lsVeld & " " & loVeld.Bounds.ToString & " " & loPagina.Bounds.ToString)
+                                              Next
+                                              Assert.Equal("1234AB", loForm.Controls.Find("txtPostcode", True)(0).Text)
+                                              loForm.Controls.Find("txtNumber", True)(0).Text = "5"
                                               CType(loForm.Controls.Find("btnAddItem", True)(0), Button).PerformClick()
                                               loForm.Controls.Find("txtStreet", True)(0).Text = "Nieuwe weg"
                                               loForm.Controls.Find("txtPostcode", True)(0).Text = "4321BA"
@@ -33,11 +40,12 @@ Public Class ComplexAddressesTests
                            frm.ComplexAddressesLoadFrom3RecordSub("", -1)
                            frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N1T22", True)(0)
                            Application.DoEvents()
+                           frm.lstComplexAddresses.SelectedIndex = 0
                            ' The library's activation code from the program does not match (reported): the test begins behind that check.
                            Dim loActief = gsRALVORIAAsbestos.GetType().Assembly.GetType("RALVORIA.Asbestos.Module1").GetField("gbActivated")
                            loActief.SetValue(Nothing, True)
                            Try
-                               frm.btnComplexAddressesEdit.PerformClick()
+                               frm.lstComplexAddresses.GetType().GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.lstComplexAddresses, {EventArgs.Empty})
                            Finally
                                loActief.SetValue(Nothing, False)
                            End Try
@@ -45,8 +53,9 @@ Public Class ComplexAddressesTests
                            Assert.True(CBool(GetType(Rapportage).GetField("lbDataGewijzigd", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm)))
                            Assert.Empty(Meldingen)
                            Assert.Equal(2, giNr3Records)
+                           Assert.StartsWith("3|1|Kerkstraat|5|", gs3Records(1))
                            Assert.StartsWith("3|1|Nieuwe weg||||4321BA|||toelichting|", gs3Records(2))
-                           Assert.Equal({"A1: Kerkstraat 12", "2: Nieuwe weg "}, frm.lstComplexAddresses.Items.Cast(Of String).ToArray())
+                           Assert.Equal({"A1: Kerkstraat 5", "2: Nieuwe weg "}, frm.lstComplexAddresses.Items.Cast(Of String).ToArray())
                        End Sub, DialogResult.OK, loEditor)
     End Sub
 End Class
