@@ -134,15 +134,6 @@ Public Class RapportageJobsTests
         End Using
     End Sub
 
-    ''' <summary>The repository's folder (the lab schemas of 010's tests stand there).</summary>
-    Private Shared Function Repo() As String
-        Dim lsRepo As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not Directory.Exists(Path.Combine(lsRepo, "013_SolneDor"))
-            lsRepo = Path.GetDirectoryName(lsRepo.TrimEnd("/"c))
-        End While
-        Return lsRepo & "/"
-    End Function
-
     <Fact>
     Public Sub AnalysisResultFilesAreAddedReadAgainAndDeleted()
         Dim laFasen As New List(Of String)
@@ -162,14 +153,14 @@ Public Class RapportageJobsTests
         Assert.Equal({"1,1,1,0,2-5%", "2,2,2,0", "1,1,1,1"}, laFasen.ToArray)
     End Sub
 
-    ''' <summary>A result file of the project as a lab writes it (with the lab schemas of 010's tests).</summary>
+    ''' <summary>A result file of the project as a lab writes it, with the shipped lab schema (the shipped schema folder is relative to the folder the program starts in).</summary>
     Private Shared Sub SchrijfUitslag(ByVal lsBestand As String)
-        File.WriteAllText(gsDirConfig & "LaboratoriumAlgemeen.ini", "[General]" & vbCrLf & "XSDBestanden=" & Repo() & "tests/IxdeRa.Tests/Data" & vbCrLf)
+        File.WriteAllText(gsDirConfigCentraal & "LaboratoriumAlgemeen.ini", File.ReadAllText(gsDirConfigCentraal & "LaboratoriumAlgemeen.ini").Replace("./013_SolneDor/config/", DirConfig))
         Dim loLab As New IxdeRa.AnalyseResultaten With {.Activation = "ACTIVATION_KEY_PLACEHOLDER"}
         Dim laMonsters() As IxdeRa.AnalyseResultaten.DefAnalysemonsters = {Nothing, New IxdeRa.AnalyseResultaten.DefAnalysemonsters With {.Index = 1, .idAnlMons = "1", .idAnlMonsLaboratorium = "11", .AnlMons = "M1"}}
         Dim laUitslagen() As IxdeRa.AnalyseResultaten.DefAnalyseResultaten = {Nothing, New IxdeRa.AnalyseResultaten.DefAnalyseResultaten With {.IndexKoppelAnalysemonsters = 1, .AnalyseNaam = "Chrysotiel", .Meetwaarde = "2-5%"}}
         Assert.Equal("OK", loLab.SchrijfXMLAnalyseresultaten(New IxdeRa.AnalyseResultaten.DefAnalyseprojecten With {.IDOpdracht = "7", .IdOpdrachtLaboratorium = "8", .ProjectCode = "VOORBEELD", .Certificaatnummer = "C-1"},
-                                                              1, laMonsters, 1, laUitslagen, lsBestand, Repo() & "tests/IxdeRa.Tests/Data/ALXML-R_1_0_0.XSD"))
+                                                              1, laMonsters, 1, laUitslagen, lsBestand, gsDirConfigCentraal & "ALXML-R_1_0_0.XSD"))
     End Sub
 
     <Fact>
@@ -354,13 +345,27 @@ Public Class RapportageJobsTests
         Assert.True(File.Exists(gsDirConfigCentraal & laStappen(2).Parameters(0)))
     End Sub
 
-    ''' <summary>The shipped milestones give the export menu its items (the menu itself comes with a licence flag: the test begins behind it).</summary>
+    ''' <summary>
+    ''' With the milestones licence flag, Export → Mijlpalen lists the shipped milestones; the first finds the shipped APEX schema of
+    ''' version 2.1 and its send folder, saves the project and goes on to the APEX export, which stops at its activation check.
+    ''' </summary>
     <Fact>
-    Public Sub ShippedMilestonesFillTheExportMenu()
+    Public Sub ShippedMilestoneGoesThroughItsChecksToTheApexExport()
+        Dim laMenu As String() = Nothing
+        ' Sub Main loads the milestones part with the licence flag; its code turns the general part's check off again, and the test begins behind it.
+        gsFlagMileStones = "1"
         Start()
-        Dim loMenu As New ToolStripMenuItem
-        MileStonesSetMenus(loMenu, "1", "RAP", "1")
-        Assert.Equal({"Inventarisatie uitgevoerd", "Rapport verzonden"}, loMenu.DropDownItems.Cast(Of ToolStripItem).Select(Function(i) i.Text).ToArray)
+        LoadInstanceMilestonesDLL(gsDirConfigCentraal)
+        GetType(RALVORIA.General.iniFile).Assembly.GetType("RALVORIA.General.Module1").GetField("gbActivated").SetValue(Nothing, True)
+        Dim laBoxes = MetProject(Sub(frm)
+                                     ' The shipped send folder is relative to the folder the program starts in.
+                                     File.WriteAllText(gsDirConfigCentraal & "MileStones.ini", File.ReadAllText(gsDirConfigCentraal & "MileStones.ini").Replace("./013_SolneDor/config/", DirConfig))
+                                     laMenu = frm.mnMijlpalenExport.DropDownItems.Cast(Of ToolStripItem).Select(Function(i) i.Text).ToArray
+                                     frm.mnMijlpalenExport.DropDownItems(0).PerformClick()
+                                 End Sub)
+        gsFlagMileStones = "0"
+        Assert.Equal({"Inventarisatie uitgevoerd", "Rapport verzonden"}, laMenu)
+        Assert.Equal({TEKST(3257)}, laBoxes.ToArray)
     End Sub
 
     ''' <summary>The APEX export finds its shipped folder, makes it and goes on to the APEX part, which stops at its activation check.</summary>
