@@ -862,8 +862,8 @@ oppieppen:
                 System.IO.File.Copy(.FileName, gsDirProject & myFile, True)
                 lsFile = myFile
                 lsLastInitDirectory = .FileName
-                ' Stores the folder including its trailing backslash for the next call.
-                lsLastInitDirectory = lsLastInitDirectory.Substring(0, lsLastInitDirectory.LastIndexOf("\") + 1)
+                ' Stores the folder including its trailing backslash or slash for the next call.
+                lsLastInitDirectory = lsLastInitDirectory.Substring(0, lsLastInitDirectory.LastIndexOfAny({"\"c, "/"c}) + 1)
                 IniFileAsbestIni.WriteString("Last", "SelectFotoAll", lsLastInitDirectory)
                 ' Only the complex-address button returns the new name; for other buttons the file
                 ' is copied but lsRetour stays unchanged.

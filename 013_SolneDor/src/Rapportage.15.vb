@@ -265,7 +265,7 @@ Partial Public Class Rapportage
         End With
 
         'Controleer op bestaan
-        lsFilenaam = lsFile.Substring(lsFile.LastIndexOf("\") + 1)
+        lsFilenaam = lsFile.Substring(lsFile.LastIndexOfAny({"\"c, "/"c}) + 1)
         ' An existing file with the same name is still overwritten and the source deleted, but it
         ' is not read again. If the copy fails, the delete is skipped, so the source file is kept.
         If IO.File.Exists(gsDirProjectAktueel & lsFilenaam) Then

@@ -305,11 +305,11 @@ Partial Public Class Rapportage
             .FileName = sFileName
             .InitialDirectory = sStartdir
             If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                sFileName = .FileName.Substring(.FileName.LastIndexOf("\") + 1)
+                sFileName = .FileName.Substring(.FileName.LastIndexOfAny({"\"c, "/"c}) + 1)
                 ' gsDirProjectAktueel must end with a backslash. This comparison keeps the
-                ' trailing backslash of the chosen folder, and the concatenations below add the
+                ' trailing backslash or slash of the chosen folder, and the concatenations below add the
                 ' file name directly. Folders are compared case-insensitively.
-                If .FileName.Substring(0, .FileName.LastIndexOf("\") + 1).ToLower <> gsDirProjectAktueel.ToLower Then
+                If .FileName.Substring(0, .FileName.LastIndexOfAny({"\"c, "/"c}) + 1).ToLower <> gsDirProjectAktueel.ToLower Then
                     If File.Exists(gsDirProjectAktueel & sFileName) Then
                         sFileExtensieGekend = sFileName.Substring(sFileName.LastIndexOf(".") + 1)
                         sFileGekend = sFileName.Substring(0, sFileName.LastIndexOf("."))

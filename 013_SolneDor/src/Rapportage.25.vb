@@ -201,11 +201,11 @@ Partial Public Class Rapportage
             If OpenFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 'wait for the selection of de load dialog
 
-                Dim lsDir As String = ProperPath(.FileName.Substring(0, .FileName.LastIndexOf("\")))
+                Dim lsDir As String = ProperPath(.FileName.Substring(0, .FileName.LastIndexOfAny({"\"c, "/"c})))
 
                 ' This keeps only the file name. The directory part comes from the text before the
-                ' last backslash.
-                lsPath = .FileName.Substring(.FileName.LastIndexOf("\") + 1)
+                ' last backslash or slash.
+                lsPath = .FileName.Substring(.FileName.LastIndexOfAny({"\"c, "/"c}) + 1)
 
 
                 Dim lsBestemmingsdir As Boolean = True

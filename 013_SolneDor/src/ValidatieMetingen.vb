@@ -537,7 +537,7 @@ Public Class ValidatieMetingen
                 .FileName = lsFilename
                 .InitialDirectory = lsStartDir
                 If OpenFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-                    lsFilename = .FileName.Substring(.FileName.LastIndexOf("\") + 1)
+                    lsFilename = .FileName.Substring(.FileName.LastIndexOfAny({"\"c, "/"c}) + 1)
 
                     ' Copies are prefixed with the project name and "_" unless that prefix is
                     ' already there. For example, "rapport.pdf" in project P becomes
@@ -565,9 +565,9 @@ Public Class ValidatieMetingen
                     ' the record.
                     File.Copy(.FileName, gsDirProjectAktueel & lsFilename)
                     If lsWelkeKnop = "btnSelectDocument" Then
-                        ' The source folder, with its trailing backslash, is remembered as the
+                        ' The source folder, with its trailing backslash or slash, is remembered as the
                         ' start folder for the next pick.
-                        IniFileAsbestIni.WriteString("Last", "SelectFileValidatiemeting", .FileName.Substring(0, .FileName.LastIndexOf("\") + 1))
+                        IniFileAsbestIni.WriteString("Last", "SelectFileValidatiemeting", .FileName.Substring(0, .FileName.LastIndexOfAny({"\"c, "/"c}) + 1))
                     End If
                     tb.Text = lsFilename
                 End If
