@@ -588,6 +588,8 @@ Partial Public Class Rapportage
                     ' did rather than as an automatic save.
                     gsVragenOpslaan = sKeuze
                     e.Cancel = True
+                    ' A form hidden by Sluiten zonder opslaan is shown again, to be corrected as the message asks.
+                    If Not Visible Then Show()
                     Exit Sub
                 End If
                 ' The project file is unlocked on every path that lets the form close. A cancelled

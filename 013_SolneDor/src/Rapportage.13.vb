@@ -36,6 +36,8 @@ Partial Public Class Rapportage
         ' Marks that the user declined to save. Hide leaves the form loaded instead of closing it.
         gsVragenOpslaan = "2" 'Gebruiker wil gegevens niet opslaan
         Me.Hide()
+        ' The close is asked here, while the dialog runs: Mono ends a hidden dialog before asking, so a refused close could not show the form again.
+        DialogResult = DialogResult.Cancel
     End Sub
 #End Region
 
