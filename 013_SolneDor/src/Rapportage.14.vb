@@ -85,7 +85,7 @@ Partial Public Class Rapportage
         'Laad de INI-file
         IniFileShowHideRapportage = New RALVORIA.General.iniFile(gsDirConfigCentraal & "ShowHideRapportage.ini")
         'Kijk wat er bij het geselecteerde inspectieplan voor ShowHideRapportage.ini staat
-        If Not IsNothing(gsInvestigationPlan(giInvestigationPlanSelected)) Then
+        If giInvestigationPlanSelected > -1 AndAlso Not IsNothing(gsInvestigationPlan(giInvestigationPlanSelected)) Then
             ' The plan's own INI replaces the central default only when a name is given and that
             ' file exists. Otherwise the ShowHideRapportage.ini loaded above stays in use.
             If gsInvestigationPlan(giInvestigationPlanSelected).ShowHideRapportage <> "" Then

@@ -163,7 +163,8 @@ Partial Public Class Rapportage
         loGroep = treeProject.Nodes.Add("N5", TabpageAlgemeenConclusie.Text)
         loGroep.Nodes.Add("N5T1", TabpageAlgemeenConclusie.Text)
         loGroep.Nodes.Add("N5T5", tabpageUitsluitingenEnBeperkingen.Text)
-        For liRuimte As Integer = 1 To giNrRecord1
+        ' An inventory file refused for its version has erased the rooms and kept their count.
+        For liRuimte As Integer = 1 To If(giNrRecord2 Is Nothing, 0, giNrRecord1)
             Dim loRuimte As TreeNode = loGroep.Nodes.Add("N5R" & liRuimte, gsRuimteNaam(liRuimte))
             For liBron As Integer = 1 To giNrRecord2(liRuimte)
                 loRuimte.Nodes.Add("N5R" & liRuimte & "B" & liBron, gsObjectNaam(liRuimte, liBron))
