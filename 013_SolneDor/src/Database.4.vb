@@ -10,7 +10,8 @@ Partial Module Database
         ' Errors from the read and from the KEYWORD call never reach the caller. A failed read
         ' does not stop execution, and its result still goes through the prefix checks below.
         On Error Resume Next
-        ReadAsbRow = LineInput(shoFreefile)
+        ' A byte-order mark before the first line, as a UTF-8 writer puts there (the project move under Mono), is passed over.
+        ReadAsbRow = LineInput(shoFreefile).TrimStart(ChrW(&HFEFF))
         lbKeywordEncoded = True
         ' Each check only clears the flag, so order does not matter. Any single match keeps the
         ' line as read. The two-character tests cannot match "10|" to "99|", because Left(…, 2) of

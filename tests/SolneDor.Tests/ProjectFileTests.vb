@@ -213,12 +213,18 @@ Public Class ProjectFileTests
         If Not gbFlagEigenFormulierenIngelezen Then ReadOwnForms()
         Dim lsProjecten = ProperPath(gsDirProject), lsDoel = DirConfig & "Elders/"
         Directory.CreateDirectory(lsDoel)
-        Dim lsGeopend As String = Nothing, laAsb As String() = Nothing
+        Dim lsGeopend As String = Nothing, laAsb As String() = Nothing, lsStraat As String = Nothing
         Dim loProject As New Timer With {.Interval = 200}
         AddHandler loProject.Tick, Sub()
                                        Dim loForm = Application.OpenForms.OfType(Of Rapportage).FirstOrDefault(Function(f) f.Visible)
                                        If loForm Is Nothing Then Exit Sub
                                        lsGeopend = Path.GetFullPath(gsAPRFilenaam.Replace("\", "/"))
+                                       ' Its inventory file, rewritten by the move, is read again from there.
+                                       loForm.txtASBbestand.Text = lsDoel & "VOORBEELD/VOORBEELD.asb"
+                                       Using Antwoord(DialogResult.Yes)
+                                           loForm.btnSelecteerASBBestand.PerformClick()
+                                       End Using
+                                       lsStraat = gsLocationStreet
                                        GetType(Rapportage).GetField("gsVragenOpslaan", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(loForm, "2")
                                        loForm.DialogResult = DialogResult.Cancel
                                    End Sub
@@ -246,6 +252,7 @@ Public Class ProjectFileTests
             loProject.Dispose()
         End Try
         Assert.Equal(Path.GetFullPath(lsDoel & "VOORBEELD/VOORBEELD.apr"), lsGeopend)
+        Assert.Equal("Voorbeeldstraat", lsStraat)
         ' The inventory file's record 78 names the new folder.
         Assert.Equal(Path.GetFullPath(lsDoel & "VOORBEELD/"), Path.GetFullPath(GetField(laAsb.Single(Function(r) r.StartsWith("78|")), 2).Replace("\", "/")))
         Assert.True(File.Exists(lsProjecten & "VOORBEELD\VOORBEELD.asb"))
