@@ -165,6 +165,8 @@ Partial Class Blootstelling
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        ' No scaling by the font's measured size: Mono measures its stand-in font wider and moved the buttons out of the form.
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.ClientSize = New System.Drawing.Size(804, 301)
         Me.Controls.Add(Me.btnAnnuleren)
         Me.Controls.Add(Me.btnOk)
