@@ -97,6 +97,14 @@ Public Class frmConfiguratieLaboratorium
         For Each lsVeld As String In lsVelden
             ltVelden(lsVeld).Text = CallByName(Me, lsVeld, CallType.Get)
         Next
+        ' The password is kept encrypted, as the order form's FTP reader decrypts it; one that does
+        ' not decrypt is shown as it stands, as that reader uses it.
+        Try
+            Algemeen.InitialiseerKeyEnIV("YOUR_ENCRYPTION_KEY")
+            Dim lsWachtwoord As String = Trim(Algemeen.OntsleutelTekst(FTPPassword))
+            If lsWachtwoord <> "ERROR" Then ltVelden("FTPPassword").Text = lsWachtwoord
+        Catch ex As Exception
+        End Try
     End Sub
 
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
@@ -121,6 +129,10 @@ Public Class frmConfiguratieLaboratorium
         For Each lsVeld As String In lsVelden
             CallByName(Me, lsVeld, CallType.Let, ltVelden(lsVeld).Text.Trim)
         Next
+        If FTPPassword <> "" Then
+            Algemeen.InitialiseerKeyEnIV("YOUR_ENCRYPTION_KEY")
+            FTPPassword = Trim(Algemeen.VersleutelTekst(FTPPassword))
+        End If
         lsResultSessie.Result = "OK"
         Close()
     End Sub

@@ -59,6 +59,30 @@ Partial Public Class frmLabOpdracht
         btnVolgende.Enabled = lbCompleet
     End Sub
 
+    Private Sub VerplichteVeldenAlgemeen_TextChanged(sender As Object, e As EventArgs) Handles cmbUrgentie.TextChanged, txtContactpersoonNaam.TextChanged
+        Call SetEnabledVerplichteVeldenAlgemeen()
+    End Sub
+
+    Private Sub btnVolgende_Click(sender As Object, e As EventArgs) Handles btnVolgende.Click
+        If ValideerAlgemeneTabblad("ShowMessage") Then TabOpdracht.SelectedTab = tabpageAnalyses
+    End Sub
+
+    ''' <summary>
+    ''' Closes without an order; FormClosing asks the user to confirm.
+    ''' </summary>
+    Private Sub SluitenZonderAanmaken_Click(sender As Object, e As EventArgs) Handles mnBestandSluitenZonderOpslaan.Click, tstrpAnnuleren.Click
+        Close()
+    End Sub
+
+    ''' <summary>
+    ''' The "X" column removes its row; RowsRemoved then shows the details of the current row.
+    ''' </summary>
+    Private Sub dgvMonstersAanmelden_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvMonstersAanmelden.CellContentClick
+        If e.RowIndex > -1 AndAlso e.ColumnIndex = ButtonDeleteRow.Index AndAlso Not dgvMonstersAanmelden.Rows(e.RowIndex).IsNewRow Then
+            dgvMonstersAanmelden.Rows.RemoveAt(e.RowIndex)
+        End If
+    End Sub
+
     ''' <summary>
     ''' Writes the order of the grid as XML after the laboratory's order schema (XSDOpdracht) into
     ''' lsDirProjectAlgemeen. Returns "OK" or a message; the ByRef values describe the order.

@@ -34,6 +34,40 @@ Partial Public Class frmLabOpdrachtDetect
     End Function
 
     ''' <summary>
+    ''' Offers the analyses tab and the "next" button only while the general tab is complete.
+    ''' </summary>
+    Private Sub SetEnabledVerplichteVeldenAlgemeen() Handles txtAdmContAchternaam.TextChanged, txtAdmContEmail.TextChanged, txtAdmContTelefoon.TextChanged,
+            txtTechContAchternaam.TextChanged, txtTechContEmail.TextChanged, txtTechContTelefoon.TextChanged
+        Dim lbCompleet As Boolean = ValideerAlgemeneTabblad("NOMessage")
+        If lbCompleet And Not TabOpdracht.TabPages.Contains(tabpageAnalyses) Then
+            TabOpdracht.TabPages.Add(tabpageAnalyses)
+        ElseIf Not lbCompleet And TabOpdracht.TabPages.Contains(tabpageAnalyses) Then
+            TabOpdracht.TabPages.Remove(tabpageAnalyses)
+        End If
+        btnVolgende.Enabled = lbCompleet
+    End Sub
+
+    Private Sub btnVolgende_Click(sender As Object, e As EventArgs) Handles btnVolgende.Click
+        If ValideerAlgemeneTabblad("ShowMessage") Then TabOpdracht.SelectedTab = tabpageAnalyses
+    End Sub
+
+    ''' <summary>
+    ''' Closes without an order; FormClosing asks the user to confirm.
+    ''' </summary>
+    Private Sub SluitenZonderAanmaken_Click(sender As Object, e As EventArgs) Handles mnBestandSluitenZonderOpslaan.Click, tstrpAnnuleren.Click
+        Close()
+    End Sub
+
+    ''' <summary>
+    ''' The "X" column removes its row; RowsRemoved then shows the details of the current row.
+    ''' </summary>
+    Private Sub dgvMonstersAanmelden_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvMonstersAanmelden.CellContentClick
+        If e.RowIndex > -1 AndAlso e.ColumnIndex = ButtonDeleteRow.Index AndAlso Not dgvMonstersAanmelden.Rows(e.RowIndex).IsNewRow Then
+            dgvMonstersAanmelden.Rows.RemoveAt(e.RowIndex)
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Keeps the contact persons for the next order, in the keys that Load reads.
     ''' </summary>
     Private Sub SaveContactpersonenIniBestand()

@@ -20,14 +20,14 @@ Public Class DetectTests
         Return lsFolder
     End Function
 
-    <Fact>
-    Sub OrderFormWritesTheOrderFile()
+    ' Opens the order form as the program does, with the contact persons last used (lsTechTelefoon
+    ' for the technical one's telephone) and the given samples.
+    Private Function OpenOpdracht(ByVal lsProject As String, ByVal lsTechTelefoon As String, ByVal ParamArray lsMonsters() As String) As DalneRia.frmLabOpdrachtDetect
         Dim lsConfig As String = NewFolder("config")
         File.WriteAllText(lsConfig & "LaboratoriumLogin.ini", "[Laboratorium1]" & vbCrLf & "Naam=Detect" & vbCrLf & "DetectLaboratorium=1" & vbCrLf &
                           "AnalyseStandaard=NEN5896Materiaal" & vbCrLf & "FTPUser=user" & vbCrLf & "FTPPassword=pw" & vbCrLf)
         File.WriteAllText(lsConfig & "Contact.ini", "[LabopdrachtDetect]" & vbCrLf & "LastAdmContNaam=Jansen" & vbCrLf & "LastAdmContEmail=jan@example.nl" & vbCrLf &
-                          "LastAdmContTelefoon=0101234567" & vbCrLf & "LastTechContNaam=Pietersen" & vbCrLf & "LastTechContEmail=piet@example.nl" & vbCrLf & "LastTechContTelefoon=0107654321" & vbCrLf)
-        Dim lsProject As String = NewFolder("project")
+                          "LastAdmContTelefoon=0101234567" & vbCrLf & "LastTechContNaam=Pietersen" & vbCrLf & "LastTechContEmail=piet@example.nl" & vbCrLf & "LastTechContTelefoon=" & lsTechTelefoon & vbCrLf)
         Dim frm As New DalneRia.frmLabOpdrachtDetect
         With frm
             .Activation = "<ACTIVATION_KEY>"
@@ -41,14 +41,23 @@ Public Class DetectTests
             .ProjectNaam = "Testproject"
             .ProjectAdres = "Straat 1"
             .ProjectPlaats = "Delft"
-            .BeschikbareMonsters = "14|1|1|M1|||Plaatmateriaal"
+            For Each lsMonster As String In lsMonsters
+                .BeschikbareMonsters = lsMonster
+            Next
             .OpslaanNietVerzondenOpdrachten = NewFolder("nietverzonden")
             .StatusCorrectVerzonden = "Verzonden"
             .StatusWelAangemaaktNietVeronden = "Niet verzonden"
             .Show()
             Application.DoEvents()
-            .Controls.OfType(Of ToolStrip)().First().Items("tstrpSaveAndClose").PerformClick()
         End With
+        Return frm
+    End Function
+
+    <Fact>
+    Sub OrderFormWritesTheOrderFile()
+        Dim lsProject As String = NewFolder("project")
+        Dim frm = OpenOpdracht(lsProject, "0107654321", "14|1|1|M1|||Plaatmateriaal")
+        frm.Controls.OfType(Of ToolStrip)().First().Items("tstrpSaveAndClose").PerformClick()
 
         ' The form hands the request to CommunicatieDetect with another activation code than the one
         ' that class accepts, so the order is written and kept as not sent.
@@ -59,6 +68,43 @@ Public Class DetectTests
         Assert.Equal(res(1).IDOpdracht, lsRegels(0))
         Assert.Equal("P1", lsRegels(1))
         Assert.Null(mService.Aanvraag(New Guid(res(1).IDOpdracht)))
+    End Sub
+
+    <Fact>
+    Sub AnalysesTabComesWithTheContactPhoneAndXRemovesASample()
+        Dim frm = OpenOpdracht(NewFolder("project"), "", "14|1|1|M1|||Plaatmateriaal", "14|2|1|M2|||Kit")
+        Dim tab As TabControl = frm.Controls.Find("TabOpdracht", True)(0)
+        Dim btnVolgende As Button = frm.Controls.Find("btnVolgende", True)(0)
+        Assert.Equal(1, tab.TabPages.Count)
+        Assert.False(btnVolgende.Enabled)
+
+        frm.Controls.Find("txtTechContTelefoon", True)(0).Text = "0107654321"
+        btnVolgende.PerformClick()
+        Assert.Equal("tabpageAnalyses", tab.SelectedTab.Name)
+
+        Dim grid As DataGridView = frm.Controls.Find("dgvMonstersAanmelden", True)(0)
+        GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid, {New DataGridViewCellEventArgs(grid.Columns("ButtonDeleteRow").Index, 0)})
+        Assert.Equal({"M2", Nothing}, grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Monstercode").Value)))
+        frm.Dispose()
+    End Sub
+
+    <Fact>
+    Sub ClosingWithoutCreatingWritesNoOrder()
+        Dim lsProject As String = NewFolder("project")
+        Dim frm = OpenOpdracht(lsProject, "0107654321", "14|1|1|M1|||Plaatmateriaal")
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 For Each loForm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                     If loForm.GetType().Name = "MessageBoxForm" AndAlso loForm.Visible AndAlso loForm.Modal Then loForm.DialogResult = DialogResult.Yes
+                                 Next
+                             End Sub
+        tmr.Start()
+        frm.Controls.OfType(Of ToolStrip)().First().Items("tstrpAnnuleren").PerformClick()
+        tmr.Stop()
+
+        Assert.True(frm.IsDisposed)
+        Assert.Equal("QUIT", frm.GetResult(0).Result)
+        Assert.Empty(Directory.GetFiles(lsProject))
     End Sub
 
     <Fact>

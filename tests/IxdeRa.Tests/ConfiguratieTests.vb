@@ -2,23 +2,19 @@ Public Class ConfiguratieTests
 
     <Fact>
     Sub LabConfigurationFormKeepsTheEnteredLab()
-        Dim lbActief As Boolean
-        Dim frm As New IxdeRa.frmConfiguratieLaboratorium("<LAB_COMMUNICATION_ACTIVATION_CODE>", lbActief, NewFolder("config"), "", "0")
-        Assert.True(lbActief)
-        With frm
-            .NamenLabsGebruikt = "Ander lab|"
-            .Naam = "TestLab"
-            .CommunicatieMethode = "2"
-            .FTPPath = "ftp://127.0.0.1/"
-            .FTPUser = "lab"
-            .FTPPassword = "geheim"
-            .Show()
-            Application.DoEvents()
-            .Controls.Find("txtKlantcode", True)(0).Text = " K123 "
-            CType(.Controls.Find("btnOK", True)(0), Button).PerformClick()
-            Assert.Equal("OK", .GetResult.Result)
-            Assert.Equal("K123", .Klantcode)
-            Assert.Equal("geheim", .FTPPassword)
-        End With
+        Dim frm = SlaLabOp("", Sub(f)
+                                   f.Controls.Find("txtKlantcode", True)(0).Text = " K123 "
+                                   f.Controls.Find("txtFTPPassword", True)(0).Text = "geheim"
+                               End Sub)
+        Assert.Equal("OK", frm.GetResult.Result)
+        Assert.Equal("K123", frm.Klantcode)
+        ' Kept encrypted; SendsOrderByFtpIntoOrderFolder reads it back through the order form.
+        Assert.NotEqual("geheim", frm.FTPPassword)
+
+        ' Opened again to edit, the dialog shows the stored password as typed and keeps it as it was.
+        Dim lsGetoond As String = ""
+        Dim frm2 = SlaLabOp(frm.FTPPassword, Sub(f) lsGetoond = f.Controls.Find("txtFTPPassword", True)(0).Text)
+        Assert.Equal("geheim", lsGetoond)
+        Assert.Equal(frm.FTPPassword, frm2.FTPPassword)
     End Sub
 End Class

@@ -10,21 +10,53 @@ Module Helpers
     End Function
 
     ''' <summary>Config folder with the offer file and LaboratoriumLogin.ini for one laboratory.</summary>
-    Function NewConfig(ByVal lsExtra As String) As String
+    Function NewConfig(ByVal lsExtra As String, Optional ByVal lsUrgentie As String = "Normaal") As String
         Dim lsConfig As String = NewFolder("config")
         File.Copy(Path.Combine(DataDir, "Aanbod.xml"), lsConfig & "Aanbod.xml")
         File.WriteAllText(lsConfig & "LaboratoriumLogin.ini", "[Laboratorium1]" & vbCrLf & "Naam=TestLab" & vbCrLf & "Klantcode=K123" & vbCrLf &
             "Aanbodbestand=Aanbod.xml" & vbCrLf & "XSDAanbod=" & Path.Combine(DataDir, "ALXML-A_1_0_0.XSD") & vbCrLf &
-            "XSDOpdracht=" & Path.Combine(DataDir, "ALXML-O_1_0_0.XSD") & vbCrLf & "UrgentieStandaard=Normaal" & vbCrLf &
+            "XSDOpdracht=" & Path.Combine(DataDir, "ALXML-O_1_0_0.XSD") & vbCrLf & "UrgentieStandaard=" & lsUrgentie & vbCrLf &
             "AnalyseStandaard=Asbest materiaal" & vbCrLf & lsExtra)
         Return lsConfig
+    End Function
+
+    ''' <summary>Answers each message box that opens from now on with lResult, until the timer is stopped.</summary>
+    Function Antwoord(ByVal lResult As DialogResult) As Timer
+        Dim loTimer As New Timer With {.Interval = 50}
+        AddHandler loTimer.Tick, Sub()
+                                     For Each loForm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                         If loForm.GetType().Name = "MessageBoxForm" AndAlso loForm.Visible AndAlso loForm.Modal Then loForm.DialogResult = lResult
+                                     Next
+                                 End Sub
+        loTimer.Start()
+        Return loTimer
+    End Function
+
+    ''' <summary>Opens the lab settings dialog as the program does with the stored FTP password, lets lTyp fill it in and presses OK.</summary>
+    Function SlaLabOp(ByVal lsFTPPassword As String, ByVal lTyp As Action(Of Form)) As IxdeRa.frmConfiguratieLaboratorium
+        Dim lbActief As Boolean
+        Dim frm As New IxdeRa.frmConfiguratieLaboratorium("<LAB_COMMUNICATION_ACTIVATION_CODE>", lbActief, NewFolder("config"), "", "0")
+        Assert.True(lbActief)
+        With frm
+            .NamenLabsGebruikt = "Ander lab|"
+            .Naam = "TestLab"
+            .CommunicatieMethode = "2"
+            .FTPPath = "ftp://127.0.0.1/"
+            .FTPUser = "lab"
+            .FTPPassword = lsFTPPassword
+            .Show()
+            Application.DoEvents()
+            lTyp(frm)
+            CType(.Controls.Find("btnOK", True)(0), Button).PerformClick()
+        End With
+        Return frm
     End Function
 End Module
 
 Public Class LabOpdrachtTests
 
-    ' Runs the order form as the program does and presses "Aanmaken en verzenden".
-    Private Function VerstuurOpdracht(ByVal lsConfig As String, ByVal lsComm As String, ByVal lsProject As String) As IxdeRa.frmLabOpdracht.OpdrachtResult
+    ' Opens the order form as the program does, with the samples M1 and M2.
+    Private Function OpenOpdracht(ByVal lsConfig As String, ByVal lsComm As String, ByVal lsProject As String, ByVal lsWerk As String) As IxdeRa.frmLabOpdracht
         Dim lbActief As Boolean
         Dim frm As New IxdeRa.frmLabOpdracht("<LAB_COMMUNICATION_ACTIVATION_CODE>", lbActief, lsConfig, lsComm)
         Assert.True(lbActief)
@@ -32,7 +64,7 @@ Public Class LabOpdrachtTests
             .BestandLaboratoriumInformatie = lsConfig & "LaboratoriumLogin.ini"
             .ConfigCentraal = lsConfig
             .DirProjectAktueel = lsProject
-            .DirProjectWerk = NewFolder("werk")
+            .DirProjectWerk = lsWerk
             .ProjectCode = "P1"
             .ProjectNaam = "Testproject"
             .ContactpersoonNaam = "Jan Jansen"
@@ -43,10 +75,48 @@ Public Class LabOpdrachtTests
             .StatusWelAangemaaktNietVeronden = "Niet verzonden"
             .Show()
             Application.DoEvents()
+        End With
+        Return frm
+    End Function
+
+    ' Runs the order form and presses "Aanmaken en verzenden".
+    Private Function VerstuurOpdracht(ByVal lsConfig As String, ByVal lsComm As String, ByVal lsProject As String) As IxdeRa.frmLabOpdracht.OpdrachtResult
+        With OpenOpdracht(lsConfig, lsComm, lsProject, NewFolder("werk"))
             .Controls.OfType(Of ToolStrip)().First().Items("tstrpSaveAndClose").PerformClick()
             Return .GetResult
         End With
     End Function
+
+    <Fact>
+    Sub AnalysesTabComesWithTheUrgencyAndXRemovesASample()
+        Dim frm = OpenOpdracht(NewConfig("CommunicatieMethode=1", ""), NewFolder("comm"), NewFolder("project"), NewFolder("werk"))
+        Dim tab As TabControl = frm.Controls.Find("TabOpdracht", True)(0)
+        Dim btnVolgende As Button = frm.Controls.Find("btnVolgende", True)(0)
+        Assert.Equal(1, tab.TabPages.Count)
+        Assert.False(btnVolgende.Enabled)
+
+        frm.Controls.Find("cmbUrgentie", True)(0).Text = "Normaal"
+        btnVolgende.PerformClick()
+        Assert.Equal("tabpageAnalyses", tab.SelectedTab.Name)
+
+        Dim grid As DataGridView = frm.Controls.Find("dgvMonstersAanmelden", True)(0)
+        GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid, {New DataGridViewCellEventArgs(grid.Columns("ButtonDeleteRow").Index, 0)})
+        Assert.Equal({"M2", Nothing}, grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Monstercode").Value)))
+        frm.Dispose()
+    End Sub
+
+    <Fact>
+    Sub ClosingWithoutCreatingWritesNoOrder()
+        Dim lsWerk As String = NewFolder("werk")
+        Dim frm = OpenOpdracht(NewConfig("CommunicatieMethode=1"), NewFolder("comm"), NewFolder("project"), lsWerk)
+        Dim tmr = Antwoord(DialogResult.Yes)
+        frm.Controls.OfType(Of ToolStrip)().First().Items("tstrpAnnuleren").PerformClick()
+        tmr.Stop()
+
+        Assert.True(frm.IsDisposed)
+        Assert.Equal("QUIT", frm.GetResult.Result)
+        Assert.Empty(Directory.GetFiles(lsWerk))
+    End Sub
 
     <Fact>
     Sub BuildsOrderAndPutsItInCommunicationFolder()
@@ -72,7 +142,9 @@ Public Class LabOpdrachtTests
         Dim lsRoot As String = NewFolder("ftp")
         Directory.CreateDirectory(lsRoot & "opdracht")
         Dim server As New FtpServer.LocalFtpServer(lsRoot, "lab", "geheim")
-        Dim lsConfig As String = NewConfig("CommunicatieMethode=2" & vbCrLf & "FTPPath=ftp://127.0.0.1:" & server.Port & "/" & vbCrLf & "FTPUser=lab" & vbCrLf & "FTPPassword=geheim")
+        ' The password as the settings dialog stores it, typed there as the server knows it.
+        Dim lsWachtwoord As String = SlaLabOp("", Sub(f) f.Controls.Find("txtFTPPassword", True)(0).Text = "geheim").FTPPassword
+        Dim lsConfig As String = NewConfig("CommunicatieMethode=2" & vbCrLf & "FTPPath=ftp://127.0.0.1:" & server.Port & "/" & vbCrLf & "FTPUser=lab" & vbCrLf & "FTPPassword=" & lsWachtwoord)
         Dim lsProject As String = NewFolder("project")
 
         Dim res = VerstuurOpdracht(lsConfig, NewFolder("comm"), lsProject)
