@@ -2,9 +2,11 @@ Partial Module WORD1
 
     ''' <summary>
     ''' Fills the ByRef outputs for source liLooper2 in room liLooper. When lsBeperkenBronnummer is
-    ''' "1", the name, description, floor and quantity list every source with the same source
-    ''' number, each value once, joined with ", " and lsEn before the last one.
-    ''' lsToonVerdieping "1" takes the floor from the source, anything else from the room.
+    ''' "1", each output lists the values of every source with the same source number, as
+    ''' VerzamelGegevensSamenvoegenBronnummers2 rebuilds its outputs: each value once, joined with
+    ''' ", " and lsEn before the last one. lsToonVerdieping "1" takes the floor from the source,
+    ''' anything else from the room. No source field holds lsSPG, lsAfgebakendDatum or
+    ''' lsAfgebakendDoor, so they stay empty.
     ''' </summary>
     Public Sub VerzamelGegevensSamenvoegenBronnummers(ByVal liLooper As Short, ByVal liLooper2 As Short, ByVal lsBeperkenBronnummer As String,
             ByRef lsObjectTypeAsbest As String, ByRef lsObjectTypeSanering As String, ByRef lsObjectHecht As String, ByRef lsSoortAsbest As String, ByVal lsToonVerdieping As String,
@@ -14,45 +16,54 @@ Partial Module WORD1
             ByRef lsBeoordeeldDoor As String, ByRef lsVastgesteld As String, ByRef lsTypeAsbest As String, ByRef lsAsbestFotoNr As String, ByRef lsBronnummer As String,
             ByRef lsDimensie As String, ByRef lsObjectKenmerk As String, ByVal lsReserve1 As String, ByVal lsReserve2 As String, ByVal lsEn As String)
         Dim liLoop1, liLoop2 As Short
-        Dim lsNamen, lsOmschr, lsVerd, lsHoev As New List(Of String)
+        Dim liVeld As Integer
+        Dim laLijsten(20) As List(Of String)
+        For liVeld = 0 To 20
+            laLijsten(liVeld) = New List(Of String)
+        Next
 
-        lsObjectTypeAsbest = gsObjectTypeAsbest(liLooper, liLooper2)
-        lsObjectTypeSanering = gsObjectTypeSanering(liLooper, liLooper2)
-        lsObjectHecht = gsObjectHecht(liLooper, liLooper2)
-        lsSoortAsbest = gsObjectSoortAsbest(liLooper, liLooper2)
-        lsHoofdgroep = gsObjectHoofdgroep(liLooper, liLooper2)
-        lsAspect = gsObjectAspect(liLooper, liLooper2)
-        lsTechnischeInstallatie = gsObjectTechnischeInstallatie(liLooper, liLooper2)
+        lsBronnummer = gsObjectBronnummer(liLooper, liLooper2)
         lsSPG = ""
-        lsAsbestClassificatieMonsters = gsObjectTypeMonsters(liLooper, liLooper2)
-        lsOppervlakte = gsObjectHoeveelheidGetal(liLooper, liLooper2)
-        lsAfgebakend = gsObjectVoorstelAfTeBakenenGebied(liLooper, liLooper2)
         lsAfgebakendDatum = ""
         lsAfgebakendDoor = ""
-        lsBekend = gsObjectVermoedenAsbest(liLooper, liLooper2)
-        lsBeoordelingsDatum = gsObjectDatumInspectie(liLooper, liLooper2)
-        lsBeoordeeldDoor = gsObjectNaamInspecteur(liLooper, liLooper2)
-        lsVastgesteld = gsObjectBevestiging(liLooper, liLooper2)
-        lsTypeAsbest = gsObjectTypeAsbest(liLooper, liLooper2)
-        lsAsbestFotoNr = gsObjectFoto(liLooper, liLooper2)
-        lsBronnummer = gsObjectBronnummer(liLooper, liLooper2)
-        lsDimensie = gsObjectHoeveelheidEenheid(liLooper, liLooper2)
-        lsObjectKenmerk = gsObjectCodeOverzicht(liLooper, liLooper2)
-
         For liLoop1 = 1 To giNrRecord1
             For liLoop2 = 1 To giNrRecord2(liLoop1)
                 If (liLoop1 = liLooper And liLoop2 = liLooper2) Or (lsBeperkenBronnummer = "1" And gsObjectBronnummer(liLoop1, liLoop2) = lsBronnummer) Then
-                    VoegUniekToe(lsNamen, gsObjectNaam(liLoop1, liLoop2))
-                    VoegUniekToe(lsOmschr, gsObjectOmschrijving(liLoop1, liLoop2))
-                    VoegUniekToe(lsVerd, If(lsToonVerdieping = "1", gsObjectVerdieping(liLoop1, liLoop2), gsRuimteVerdieping(liLoop1)))
-                    VoegUniekToe(lsHoev, gsObjectOppAsbest(liLoop1, liLoop2))
+                    Dim laBron() As String = {gsObjectTypeAsbest(liLoop1, liLoop2), gsObjectTypeSanering(liLoop1, liLoop2), gsObjectHecht(liLoop1, liLoop2), gsObjectSoortAsbest(liLoop1, liLoop2),
+                        gsObjectHoofdgroep(liLoop1, liLoop2), gsObjectAspect(liLoop1, liLoop2), gsObjectNaam(liLoop1, liLoop2),
+                        If(lsToonVerdieping = "1", gsObjectVerdieping(liLoop1, liLoop2), gsRuimteVerdieping(liLoop1)), gsObjectTechnischeInstallatie(liLoop1, liLoop2),
+                        gsObjectOppAsbest(liLoop1, liLoop2), gsObjectOmschrijving(liLoop1, liLoop2), gsObjectTypeMonsters(liLoop1, liLoop2), gsObjectHoeveelheidGetal(liLoop1, liLoop2),
+                        gsObjectVoorstelAfTeBakenenGebied(liLoop1, liLoop2), gsObjectVermoedenAsbest(liLoop1, liLoop2), gsObjectDatumInspectie(liLoop1, liLoop2),
+                        gsObjectNaamInspecteur(liLoop1, liLoop2), gsObjectBevestiging(liLoop1, liLoop2), gsObjectFoto(liLoop1, liLoop2), gsObjectHoeveelheidEenheid(liLoop1, liLoop2),
+                        gsObjectCodeOverzicht(liLoop1, liLoop2)}
+                    For liVeld = 0 To 20
+                        VoegUniekToe(laLijsten(liVeld), laBron(liVeld))
+                    Next
                 End If
             Next
         Next
-        lsObjectNaam = SomOp(lsNamen, lsEn)
-        lsOmschrijving = SomOp(lsOmschr, lsEn)
-        lsVerdieping = SomOp(lsVerd, lsEn)
-        lsHoeveelheid = SomOp(lsHoev, lsEn)
+        lsObjectTypeAsbest = SomOp(laLijsten(0), lsEn)
+        lsObjectTypeSanering = SomOp(laLijsten(1), lsEn)
+        lsObjectHecht = SomOp(laLijsten(2), lsEn)
+        lsSoortAsbest = SomOp(laLijsten(3), lsEn)
+        lsHoofdgroep = SomOp(laLijsten(4), lsEn)
+        lsAspect = SomOp(laLijsten(5), lsEn)
+        lsObjectNaam = SomOp(laLijsten(6), lsEn)
+        lsVerdieping = SomOp(laLijsten(7), lsEn)
+        lsTechnischeInstallatie = SomOp(laLijsten(8), lsEn)
+        lsHoeveelheid = SomOp(laLijsten(9), lsEn)
+        lsOmschrijving = SomOp(laLijsten(10), lsEn)
+        lsAsbestClassificatieMonsters = SomOp(laLijsten(11), lsEn)
+        lsOppervlakte = SomOp(laLijsten(12), lsEn)
+        lsAfgebakend = SomOp(laLijsten(13), lsEn)
+        lsBekend = SomOp(laLijsten(14), lsEn)
+        lsBeoordelingsDatum = SomOp(laLijsten(15), lsEn)
+        lsBeoordeeldDoor = SomOp(laLijsten(16), lsEn)
+        lsVastgesteld = SomOp(laLijsten(17), lsEn)
+        lsTypeAsbest = lsObjectTypeAsbest
+        lsAsbestFotoNr = SomOp(laLijsten(18), lsEn)
+        lsDimensie = SomOp(laLijsten(19), lsEn)
+        lsObjectKenmerk = SomOp(laLijsten(20), lsEn)
     End Sub
 
     Private Sub VoegUniekToe(ByVal lsLijst As List(Of String), ByVal lsWaarde As String)

@@ -2,11 +2,12 @@ Partial Module WORD2
 
     ''' <summary>
     ''' Writes the fields of one source into the table that the caller has just made, one row a
-    ''' field whose flag shows it, in the order of lsVolgorde and then by flag number: the value in
-    ''' the field column, past the photo column of layouts 2, 4 and 5. Flags and values come by
-    ''' name and in lsParameters (flag 27 in slot 1, flag 55 in slot 77, the photo settings in
-    ''' slots 4 to 20). It sets the source's photo numbers, their count and lbFotoAanwezig, and
-    ''' with flag 28 "1" or "2" places the photos in the rows that follow.
+    ''' field whose flag shows it, in the order of lsVolgorde and then by flag number: its label
+    ''' (texts 600-649) and its value beside it, past the photo column of layouts 2, 4 and 5. Flags
+    ''' and values come by name and in lsParameters (flag 27 in slot 1, flag 55 in slot 77, the
+    ''' photo settings in slots 4 to 20). With lsMonsternamenUitschrijven "1" the samples follow
+    ''' the value of flag 14, each with its lab results. With flag 28 "1" or "2" it places the
+    ''' photos that the caller counted in the rows that follow.
     ''' </summary>
     Public Sub AangetroffenAsbestFotoVlgsFindPlaatsen(ByRef lsVolgorde As String, ByRef liRecord1 As Short, ByRef liRecord2 As Short, ByRef lsMacroData As String, ByRef lsFotoNummers As String,
             ByRef lsFototekst As String, ByRef lsToon18 As String, ByRef lsToon19 As String, ByRef lsToon01 As String, ByRef lsToon02 As String, ByRef lsToon04 As String, ByRef lsToon05 As String,
@@ -53,6 +54,12 @@ Partial Module WORD2
         For liVeld = 1 To 55
             If Not loVolgorde.Contains(liVeld) Then loVolgorde.Add(liVeld)
         Next
+        ' Flag 15 shows the conclusions and recommendations, as the photo placement reads it.
+        lsWaarde(15) = gsObjectOpmerkingConclusie(liRecord1, liRecord2)
+        ' The label of each flag 1 to 55: the text of the field it shows, 0 where none of the
+        ' texts 600-649 names that field.
+        Dim liLabels() As Integer = {0, 627, 616, 0, 617, 609, 608, 637, 614, 607, 0, 600, 606, 0, 611, 620, 0, 0, 0, 0, 0, 0, 0, 615, 0, 0, 0, 621, 0, 0, 601,
+            0, 0, 0, 0, 0, 0, 606, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 627, 608, 0, 0, 0, 0, 0}
         Dim lbEerste As Boolean = True
         For Each liVeld In loVolgorde
             Dim lsF As String = If(lsFlag(liVeld), ""), lsMax As String = Mid(lsTonen, liVeld, 1)
@@ -61,17 +68,15 @@ Partial Module WORD2
                 If Not lbEerste Then LKE("[NextCell]")
                 lbEerste = False
                 If lsLayout = "2" Or lsLayout = "5" Then LKE("[NextCell]")
+                If liRij = 1 And liLabels(liVeld) > 0 Then OUTSTR(TEKST(liLabels(liVeld)), WAIT)
                 LKE("[NextCell]")
                 OUTSTR(Trim(If(liRij = 1, If(lsWaarde(liVeld), ""), lsOpmerking)), WAIT)
+                If liVeld = 14 And lsMonsternamenUitschrijven = "1" Then MonstersMetUitslagen(liRecord1, liRecord2, lsParameters(4))
                 If lsLayout = "4" Then LKE("[NextCell]")
             Next
         Next
 
-        ' The source's photo numbers, as "3, 5 en 8"; flag 28 "1" or "2" puts them beside the fields.
-        lsFotoNummers = GetFotoNummersObject(gsObjectIndex(liRecord1, liRecord2))
-        liAantalFotos = CShort(If(lsFotoNummers = "", 0, Split(lsFotoNummers, ", ").Length))
-        lbFotoAanwezig = liAantalFotos > 0
-        If InStrRev(lsFotoNummers, ", ") > 0 Then lsFotoNummers = Left(lsFotoNummers, InStrRev(lsFotoNummers, ", ") - 1) & " en " & Mid(lsFotoNummers, InStrRev(lsFotoNummers, ", ") + 2)
+        ' The photos that the caller counted for the table: flag 28 "1" or "2" puts them beside the fields.
         If lbFotoAanwezig And (lsParameters(13) = "1" Or lsParameters(13) = "2") Then
             LKE("[NextCell]")
             AangetroffenAsbestFotoVlgsFindPlaatsFoto(lbFotoAanwezig, lsLayout, lsVolgorde, lsToon15, lsMacroData, liRecord1, liRecord2, lsParameters(4), lsParameters(5), lsParameters(6),
@@ -79,6 +84,30 @@ Partial Module WORD2
                 lsParameters(18), liFontSizeGroot, lsParameters(19), lsParameters(20), liAantalFotos, liFontSizeGrootVol, lsParameters(13), lsParameters(23), lsParameters(28),
                 If(lsSamenNummeren = "1", lsBronAdresID(liRecord1, liRecord2), -1), lsSamenNummeren, "", lsParameters(74), lsParameters(75))
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Writes the samples of a source, and with lsBeperkenBronnummer "1" those of every source
+    ''' with its number, each on a line of its own with its lab results, as
+    ''' AangetroffenAsbestTabelLayout5WWSetCertificaat takes the names and their results.
+    ''' </summary>
+    Private Sub MonstersMetUitslagen(ByVal liRecord1 As Short, ByVal liRecord2 As Short, ByVal lsBeperkenBronnummer As String)
+        Dim liLoop1, liLoop2 As Short
+        Dim lsTypen As String = "", lsGedaan As String = "|"
+        Dim lbGeplaatst As Boolean
+        Dim liAnalyses As Integer
+        For liLoop1 = 1 To giNrRecord1
+            For liLoop2 = 1 To giNrRecord2(liLoop1)
+                If (liLoop1 = liRecord1 And liLoop2 = liRecord2) Or (lsBeperkenBronnummer = "1" And gsObjectBronnummer(liLoop1, liLoop2) = gsObjectBronnummer(liRecord1, liRecord2)) Then
+                    For Each lsMonster As String In Split(GetMonsterNamen14Record(liLoop1, liLoop2, lsTypen, True, ""), ";")
+                        If lsMonster = "" Or InStr(lsGedaan, "|" & lsMonster & "|") > 0 Then Continue For
+                        lsGedaan = lsGedaan & lsMonster & "|"
+                        OUTSTR("~" & lsMonster & ": ", WAIT)
+                        ShowAnalyseresultaten1(liLoop1, liLoop2, "1", "1", lsMonster, lbGeplaatst, liAnalyses)
+                    Next
+                End If
+            Next
+        Next
     End Sub
 
 End Module

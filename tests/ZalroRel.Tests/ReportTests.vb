@@ -109,13 +109,13 @@ Public Class ReportTests
         Return cfg
     End Function
 
-    ''' <summary>Loads the test project P100 into the module as the start does, and returns the config folder.</summary>
-    Private Shared Function LoadProject() As String
+    ''' <summary>Loads a project file (the test project P100) into the module as the start does, and returns the config folder.</summary>
+    Private Shared Function LoadProject(Optional ByVal lsApr As String = "P100.apr") As String
         Dim cfg = LoadConfigFolder()
-        Dim apr = Path.Combine(cfg, "P100.apr")
-        IO.File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "P100.apr"), apr)
+        Dim apr = Path.Combine(cfg, Path.GetFileName(lsApr))
+        IO.File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, lsApr), apr)
         Global5.PROJECT = apr
-        Global5.PROJSTEM = "P100"
+        Global5.PROJSTEM = Path.GetFileNameWithoutExtension(apr)
         Global1.gsDirProject = cfg & "\"
         ALGEMEE1.READAPR()
         Return cfg
@@ -154,7 +154,40 @@ Public Class ReportTests
         Global1.gsObjectOmschrijving(1, 1) = "Dakbeschot"
         Dim lsTonen = New String("0"c, 8) & "101" & New String("0"c, 44)
         Dim lsDoc = RunScript(cfg, "AANGETROFFENASBESTFOTO|Asbest|||||||||||||" & lsTonen & "|||||||11#9#|")
-        Assert.EndsWith("Asbest|Golfplaten dak|/|Dakbeschot|/", lsDoc)
+        Assert.EndsWith("AsbestBron|Golfplaten dak|/Materiaal|Dakbeschot|/", lsDoc)
+    End Sub
+
+    ''' <summary>
+    ''' The found-asbestos chapter of VOORBEELD's report, one table a source number: each field's
+    ''' label beside its value, the values of both sources that share the number, and with sample
+    ''' names on each sample followed by its lab result.
+    ''' </summary>
+    <Fact>
+    Public Sub FoundAsbestosChapter_LabelsTheFieldsAndMergesTheSourceNumber()
+        Dim cfg = LoadProject(Path.Combine(RepoDir(), "013_SolneDor", "config", "Projecten", "VOORBEELD", "VOORBEELD.apr"))
+        ' A second source in the kitchen with the same number; a sample of each, M1 analysed.
+        Global1.RedimVariabelenRecord2(2)
+        Global1.giNrRecord2(1) = 2
+        Global1.gsObjectNaam(1, 2) = "Vloertegels"
+        Global1.gsObjectBronnummer(1, 2) = "1"
+        Global1.gsObjectSoortAsbest(1, 1) = "Chrysotiel" : Global1.gsObjectSoortAsbest(1, 2) = "Amosiet"
+        Global1.gsObjectIndex(1, 1) = "1" : Global1.gsObjectIndex(1, 2) = "2"
+        Global5.giNr14Records = 2
+        Global5.gs14Records = {"", "14|1|1|M1|", "14|2|1|M2|"}
+        Global5.giNrAnalyseMonsters = 1
+        Global5.gsAnalyseMonsters = {Nothing, New Global5.DefAnalysemonsters With {.Index = 1, .AnlMons = "M1"}}
+        Global5.giNrAnalyseResultaten = 1
+        Global5.gsAnalyseResultaten = {Nothing, New Global5.DefAnalyseResultaten With {.IndexKoppelAnalysemonsters = 1, .AnalyseNaam = "Chrysotiel", .Meetwaarde = "2-5 %"}}
+        Try
+            ' Flags 5, 11, 14 and 30 shown, one table a source number, sample names on.
+            Dim laTonen = New String("0"c, 55).ToCharArray()
+            For Each liFlag In {5, 11, 14, 30} : laTonen(liFlag - 1) = "1"c : Next
+            Dim lsDoc = RunScript(cfg, "HOOFDSTUK|Aangetroffen asbest|", "AANGETROFFENASBESTFOTO||||||||||||||" & New String(laTonen) & "||||||1|30#11#5#14#||1|")
+            Assert.EndsWith("Aangetroffen asbestBronnummer|1|/Bron|Vloerzeil of Vloertegels|/Asbestsoort(en)|Chrysotiel of Amosiet|/Analyseresultaten|M1: Chrysotiel 2-5 %M2: geen|/", lsDoc)
+        Finally
+            Global5.giNrAnalyseMonsters = 0
+            Global5.giNrAnalyseResultaten = 0
+        End Try
     End Sub
 
     <Fact>
