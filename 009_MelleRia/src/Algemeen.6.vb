@@ -2,6 +2,11 @@ Imports RALVORIA.General.iniFile
 
 Partial Public Class Algemeen
 
+    ''' <summary>
+    ''' Each input control that SetControlsAlgemeen laid out, with its section, default and label as
+    ''' it laid them out last; the program checks its mandatory fields over them.
+    ''' </summary>
+    Public ReadOnly loVeldenShowHide As New Dictionary(Of Object, Object())
 
     ''' <summary>
     ''' Acts only when lsModus is "Show". liTop is advanced past the row just placed, so successive
@@ -18,6 +23,7 @@ Partial Public Class Algemeen
         Dim lsverplichtRapportage As String
 
         If lsModus = "Show" Then
+            If Not IsNothing(txTextbox) Then loVeldenShowHide(txTextbox) = {lsSection, lsDefault, lbLabel}
             Dim lbOverruleHideStyle As Boolean = False
             Dim lbShowOverruled As Boolean = False
             Dim lbOverruleVerplicht As Boolean = False

@@ -295,26 +295,6 @@ Partial Public Class Rapportage
     End Function
 
     ''' <summary>
-    ''' The fields that ShowHideRapportage.ini marks mandatory ([Section] Mandatory=1) must be
-    ''' filled before the project closes.
-    ''' </summary>
-    Private Function ValideerInvoerConformShowHideRapportage(ByVal lsModus As String) As Boolean
-        Return ValidateControlsInvoerShowHide(Me)
-    End Function
-
-    Private Function ValidateControlsInvoerShowHide(ByVal frm As Form) As Boolean
-        For Each lsControl As String In {"txtLocatieOmschrijving", "txtBouwgeschiedenis", "txtAfwOnregelm", "txtMotOnvol", "txtRed0Onderzoek"}
-            Dim loControl() As Control = frm.Controls.Find(lsControl, True)
-            If loControl.Length > 0 AndAlso loControl(0).Visible AndAlso IniFileShowHideRapportage.GetString(lsControl, "Mandatory", "0") = "1" AndAlso loControl(0).Text.Trim = "" Then
-                MsgBox(TEKST(108) & ": " & lsControl, MsgBoxStyle.Information, gsSoftwareNaam)
-                loControl(0).Focus()
-                Return False
-            End If
-        Next
-        Return True
-    End Function
-
-    ''' <summary>
     ''' The exclusions and limitations of type B hang on an inventory of type B.
     ''' </summary>
     Private Sub SetTypeBAfhankelijkUitsluitingBeperking()

@@ -41,6 +41,9 @@ Partial Module ShowHide
                 Exit Sub
             End If
 
+            ' A new layout: the fields that an earlier form laid out go.
+            gsRALVORIAAlgemeen.loVeldenShowHide.Clear()
+
             ' Tabs are shown or hidden by their ini key through SetTabAlgemeen. These calls pass
             ' "1" as the second argument, and the later GerichtOp and invoice tabs pass "0".
             Opstarten.gsRALVORIAAlgemeen.SetTabAlgemeen("UitsluitingenBeperkingenProject", "1", frm.TabConclusie, frm.tabpageUitsluitingenEnBeperkingen)
