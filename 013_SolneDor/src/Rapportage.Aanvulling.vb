@@ -324,10 +324,51 @@ Partial Public Class Rapportage
     ''' <summary>
     ''' Stores the source shown in the form back in its arrays, as FillBrongegevens reads them.
     ''' NameChanged tells whether the name changed; AddressField stays -1.
+    ''' On a per-address view (gsShowBronForAddress, the address's index in gs3Records) the values
+    ''' go into that address's 5-record instead, at the positions FillBrongegevens reads (28 count,
+    ''' 26 quantity, 27 unit, 72 method, 13 reachability, 14 fixing, 6 inspector, 7 date; with
+    ''' gsExtraVeldenPerAdres also 18, 19, 29, 74 and 54), made where there is none, and the matrix
+    ''' shows them; the base source's arrays stay as they are.
     ''' </summary>
     Private Function SaveBrongegevens(ByVal lsTreeIndex As String, ByRef NameChanged As Boolean, ByRef AddressField As Integer) As Boolean
         Dim liRuimte As Integer = CInt(Val(lsTreeIndex))
         Dim liBron As Integer = CInt(Val(lsTreeIndex.Substring(lsTreeIndex.IndexOf("B") + 1)))
+        If gbComplex And gsShowBronForAddress <> "" Then
+            NameChanged = False
+            Dim lsSleutel As String = "5|" & gsRALVORIAGeneral.GetField(gs3Records(CInt(gsShowBronForAddress)), 13) & "|" & gsObjectIndex(liRuimte, liBron) & "|"
+            Dim liRecord As Integer = 0
+            For liZoek As Integer = 1 To giNr5Records
+                If gs5Records(liZoek).StartsWith(lsSleutel) Then
+                    liRecord = liZoek
+                    Exit For
+                End If
+            Next
+            If liRecord = 0 Then
+                giNr5Records += 1
+                ReDim Preserve gs5Records(giNr5Records)
+                liRecord = giNr5Records
+                gs5Records(liRecord) = lsSleutel
+            End If
+            Dim lsRecord As String = gs5Records(liRecord)
+            gsRALVORIAGeneral.SetField(lsRecord, 28, txtBronHoevNumAantal.Text)
+            gsRALVORIAGeneral.SetField(lsRecord, 26, txtBronHoevNumHoeveelheid.Text)
+            gsRALVORIAGeneral.SetField(lsRecord, 27, cmbBronHoevNumEenheid.Text)
+            gsRALVORIAGeneral.SetField(lsRecord, 72, CStr(cmbBronHoeveelheidMethode.Items.IndexOf(cmbBronHoeveelheidMethode.Text) + 1))
+            gsRALVORIAGeneral.SetField(lsRecord, 13, cmbBronBereikbaarheid.Text)
+            gsRALVORIAGeneral.SetField(lsRecord, 14, cmbBronBevestiging.Text)
+            gsRALVORIAGeneral.SetField(lsRecord, 6, cmbBronUitvoerendInspecteur.Text.Replace(", ", "#"))
+            gsRALVORIAGeneral.SetField(lsRecord, 7, txtBronUitvoering.Text)
+            If gsExtraVeldenPerAdres = "1" Then
+                gsRALVORIAGeneral.SetField(lsRecord, 18, cmbBronOppervlakteStructuur.Text)
+                gsRALVORIAGeneral.SetField(lsRecord, 19, cmbBronConditieOppervlakte.Text)
+                gsRALVORIAGeneral.SetField(lsRecord, 29, (cmbBronRisicoklasse.Text.Replace("2A", "4") & "#" & cmbBronRisicoklasse2.Text.Replace("2A", "4")).TrimEnd("#"c))
+                gsRALVORIAGeneral.SetField(lsRecord, 74, txtRisicoklasseToelichting.Text.Replace(vbCrLf, "##").Replace(vbLf, "##"))
+                gsRALVORIAGeneral.SetField(lsRecord, 54, If(optRisicoBinnensanering.Checked, "1", If(optRisicoBuitensanering.Checked, "2", "")))
+            End If
+            gs5Records(liRecord) = lsRecord
+            ComplexAddressesLoadFrom3RecordSub("", -1)
+            Return True
+        End If
         NameChanged = gsObjectNaam(liRuimte, liBron) <> txtBronNaam.Text
         gsObjectNaam(liRuimte, liBron) = txtBronNaam.Text
         gsObjectOmschrijving(liRuimte, liBron) = txtBeschrijving.Text
@@ -403,8 +444,8 @@ Partial Public Class Rapportage
     End Function
 
     ''' <summary>
-    ''' Puts the cell's source at its address (a new 5-record from the source's own data) or takes it
-    ''' off, then refreshes the matrix.
+    ''' Puts the cell's source at its address (a new 5-record from the source's own data: the first
+    ''' click on an empty cell) or takes it off (the cell's menu), then refreshes the matrix.
     ''' </summary>
     Private Sub ComplexBronOpAdres(ByVal liRij As Integer, ByVal liKolom As Integer, ByVal lbToevoegen As Boolean)
         If liRij < 0 Or liKolom < 1 Then Exit Sub
@@ -432,9 +473,31 @@ Partial Public Class Rapportage
         mbRechtsKlik = e.Button = MouseButtons.Right
     End Sub
 
+    ''' <summary>
+    ''' A left click on a cell opens its source for its address: gsShowBronForAddress becomes the
+    ''' row's gs3Records index and the source's tree node is selected, which shows the per-address
+    ''' page. A cell without a 5-record first gets the base source's one when
+    ''' ComplexBasisbronToewijzenBijEersteKlik is "1".
+    ''' </summary>
     Private Sub dgvComplexInventory_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvComplexInventory.CellContentClick
         If e.RowIndex < 0 Or e.ColumnIndex < 1 Or mbRechtsKlik Then Exit Sub
-        ComplexBronOpAdres(e.RowIndex, e.ColumnIndex, Complex5Record(e.RowIndex, e.ColumnIndex, "", "") = 0)
+        Dim lsAdresIndex As String = GetField(dgvComplexInventory.Rows(e.RowIndex).Cells(0).Tag, 1)
+        Dim lsAdres As String = "", lsBron As String = ""
+        If Complex5Record(e.RowIndex, e.ColumnIndex, lsAdres, lsBron) = 0 AndAlso gsRALVORIAAlgemeen.ComplexBasisbronToewijzenBijEersteKlik = "1" Then
+            ComplexBronOpAdres(e.RowIndex, e.ColumnIndex, True)
+        End If
+        For liRuimte As Integer = 1 To giNrRecord1
+            For liBron As Integer = 1 To giNrRecord2(liRuimte)
+                If gsObjectIndex(liRuimte, liBron) = lsBron Then
+                    Dim loNode() As TreeNode = treeProject.Nodes.Find("N5R" & liRuimte & "B" & liBron, True)
+                    If loNode.Length = 0 Then Exit Sub
+                    gsShowBronForAddress = lsAdresIndex
+                    gsShowBronForAddressSet = "0"
+                    treeProject.SelectedNode = loNode(0)
+                    Exit Sub
+                End If
+            Next
+        Next
     End Sub
 
     ''' <summary>A right click on a cell opens the sources menu on it (its Tag "row|column|").</summary>

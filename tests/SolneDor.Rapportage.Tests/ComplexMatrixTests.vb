@@ -3,7 +3,8 @@ Imports System.Reflection
 
 ''' <summary>
 ''' The complex overview of the complex sample (two addresses, two sources): the matrix and its export,
-''' a source put at an address with a click and one taken off with the grid's menu, saved and reopened;
+''' a cell opened with a click on its source's per-address page, whose count, quantity and unit go to
+''' that address's record with Opslaan, and a source taken off with the grid's menu, saved and reopened;
 ''' the complex pages keep their content when the tree comes back to them.
 ''' The matrix export is a licensed option: the test sets its flag. The sample is put back afterwards.
 ''' </summary>
@@ -15,6 +16,16 @@ Public Class ComplexMatrixTests
     Private Shared Function Vijf() As IEnumerable(Of String)
         Return gs5Records.Skip(1).Take(giNr5Records)
     End Function
+
+    ''' <summary>A left click on the matrix cell (row, column), as the mouse gives it.</summary>
+    Private Shared Sub Links(dgv As DataGridView, liRij As Integer, liKolom As Integer)
+        Dim loCel As Rectangle = dgv.GetCellDisplayRectangle(liKolom, liRij, False)
+        Dim loLinks As New MouseEventArgs(MouseButtons.Left, 1, loCel.X + 5, loCel.Y + 5, 0)
+        Roep(dgv, "OnMouseDown", loLinks)
+        Roep(dgv, "OnMouseUp", loLinks)
+        Roep(dgv, "OnMouseClick", loLinks)
+        Application.DoEvents()
+    End Sub
 
     <Fact>
     Public Sub MatrixListsEachAddressWithItsSourcesAndARemovalIsSaved()
@@ -31,14 +42,36 @@ Public Class ComplexMatrixTests
                                Dim d As String = gsExcelDelimiter
                                Dim laRegels = File.ReadAllLines(gsDirProjectAktueel & "\" & gsProjnaam & " Complexmatrix.csv")
                                Assert.Equal({"Kerkstraat 1" & d & "1" & d & "1x10 m2" & d & d & d & d, "Kerkstraat 3" & d & "2" & d & d & d & "1x10 m2" & d & d}, laRegels.Skip(2).Take(2))
-                               ' A click on the empty cell puts the second source at the first address.
-                               Dim loLeeg As Rectangle = dgv.GetCellDisplayRectangle(2, 0, False)
-                               Dim loLinks As New MouseEventArgs(MouseButtons.Left, 1, loLeeg.X + 5, loLeeg.Y + 5, 0)
-                               Roep(dgv, "OnMouseDown", loLinks)
-                               Roep(dgv, "OnMouseUp", loLinks)
-                               Roep(dgv, "OnMouseClick", loLinks)
+                               ' A click on Kerkstraat 1's empty cell opens the second source for that address, which
+                               ' first gets the source's own record: the per-address page, titled with the address.
+                               Dim lsBasis As String = gsObjectHoeveelheidGetal(1, 2)
+                               Links(dgv, 0, 2)
                                Assert.Contains(Vijf(), Function(r) r.StartsWith("5|ADR1|2|"))
-                               Assert.Equal("ffff0000", dgv.Rows(0).Cells(2).Style.BackColor.Name)
+                               Assert.Equal("N5R1B2", frm.treeProject.SelectedNode.Name)
+                               Assert.Same(frm.tabpageBronPerAddress, frm.tabBronnenSub.SelectedTab)
+                               Assert.Equal("Kerkstraat 1", frm.lblBronPerAdresAdres2.Text)
+                               Assert.Equal("Adres: 1", frm.tabpageBronPerAddress.Text)
+                               ' Its count, quantity and unit, saved with Opslaan, go to that address's record; the
+                               ' matrix comes back and its cell shows them.
+                               Dim lsKomma As String = gsRALVORIAAlgemeen.CHIDigit
+                               frm.txtBronHoevNumAantal.Text = "3"
+                               frm.txtBronHoevNumHoeveelheid.Text = "7" & lsKomma & "5"
+                               frm.cmbBronHoevNumEenheid.Text = "m2"
+                               frm.btnOpslaan.PerformClick()
+                               Application.DoEvents()
+                               Assert.Equal("N2T22", frm.treeProject.SelectedNode.Name)
+                               Assert.True(dgv.Visible)
+                               Assert.Equal("3x7" & lsKomma & "5 m2", dgv.Rows(0).Cells(2).Value & "")
+                               Dim lsRecord As String = Vijf().First(Function(r) r.StartsWith("5|ADR1|2|"))
+                               Assert.Equal({"3", "7" & lsKomma & "5", "m2"}, {GetField(lsRecord, 28), GetField(lsRecord, 26), GetField(lsRecord, 27)})
+                               ' The source opened from the tree keeps its own quantity.
+                               Assert.Equal(lsBasis, gsObjectHoeveelheidGetal(1, 2))
+                               frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N5R1B2", True)(0)
+                               Application.DoEvents()
+                               Assert.False(frm.tabBronnenSub.TabPages.Contains(frm.tabpageBronPerAddress))
+                               Assert.Equal(lsBasis, frm.txtBronHoevNumHoeveelheid.Text)
+                               frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N2T22", True)(0)
+                               Application.DoEvents()
                                ' The grid's menu on the first cell takes the first source off it.
                                Dim loCel As Rectangle = dgv.GetCellDisplayRectangle(1, 0, False)
                                Dim loRechts As New MouseEventArgs(MouseButtons.Right, 1, loCel.X + 5, loCel.Y + 5, 0)
@@ -64,7 +97,14 @@ Public Class ComplexMatrixTests
                                Assert.Equal({"5|ADR2|2|", "5|ADR1|2|"}, Vijf().Select(Function(r) r.Substring(0, 9)))
                                frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N2T22", True)(0)
                                Application.DoEvents()
-                               Assert.Equal({"", "x "}, {frm.dgvComplexInventory.Rows(0).Cells(1).Value & "", frm.dgvComplexInventory.Rows(0).Cells(2).Value & ""})
+                               Dim dgv As DataGridView = frm.dgvComplexInventory
+                               Dim lsKomma As String = gsRALVORIAAlgemeen.CHIDigit
+                               Assert.Equal({"", "3x7" & lsKomma & "5 m2"}, {dgv.Rows(0).Cells(1).Value & "", dgv.Rows(0).Cells(2).Value & ""})
+                               Assert.Equal("1x10 m2", dgv.Rows(1).Cells(2).Value & "")
+                               ' The per-address page shows the saved values again.
+                               Links(dgv, 0, 2)
+                               Assert.Same(frm.tabpageBronPerAddress, frm.tabBronnenSub.SelectedTab)
+                               Assert.Equal({"3", "7" & lsKomma & "5", "m2"}, {frm.txtBronHoevNumAantal.Text, frm.txtBronHoevNumHoeveelheid.Text, frm.cmbBronHoevNumEenheid.Text})
                            End Sub, lsProject:="VOORBEELDCOMPLEX")
         Finally
             gsFlagComplexmatrixExport = "0"
