@@ -43,9 +43,15 @@ Public Class ComplexAddresses
         menu.Items.AddRange(New ToolStripItem() {tstrpClose, ToolStripSeparator1, tstrpMnAdd, tstrpMnDelete})
         Dim top As Integer = 10
         lblStreet = NewLabel("lblStreet", top) : txtStreet = NewTextBox("txtStreet", top, False)
+        ' Letter and addition stand on the house number's row, to its right; the addition box is stretched to the panel's edge later.
+        Dim rij As Integer = top
         lblNumber = NewLabel("lblNumber", top) : txtNumber = NewTextBox("txtNumber", top, False)
-        lblNumberLetter = NewLabel("lblNumberLetter", top) : txtNumberLetter = NewTextBox("txtNumberLetter", top, False)
-        lblNumberAddition = NewLabel("lblNumberAddition", top) : txtNumberAddition = NewTextBox("txtNumberAddition", top, False)
+        lblNumberLetter = NewLabel("lblNumberLetter", rij) : txtNumberLetter = NewTextBox("txtNumberLetter", rij, False)
+        rij = lblNumber.Top
+        lblNumberAddition = NewLabel("lblNumberAddition", rij) : txtNumberAddition = NewTextBox("txtNumberAddition", rij, False)
+        txtNumber.Width = 60
+        lblNumberLetter.SetBounds(200, lblNumberLetter.Top, 55, lblNumberLetter.Height) : txtNumberLetter.SetBounds(260, txtNumberLetter.Top, 40, txtNumberLetter.Height)
+        lblNumberAddition.SetBounds(310, lblNumberAddition.Top, 85, lblNumberAddition.Height) : txtNumberAddition.Left = 400
         lblPostcode = NewLabel("lblPostcode", top) : txtPostcode = NewTextBox("txtPostcode", top, False)
         lblPlace = NewLabel("lblPlace", top) : txtPlace = NewTextBox("txtPlace", top, False)
         lblDescriptionCD = NewLabel("lblDescriptionCD", top) : txtDescriptionCD = NewTextBox("txtDescriptionCD", top, True)
@@ -61,12 +67,12 @@ Public Class ComplexAddresses
         tabpageAddress.Controls.AddRange(New Control() {lblPicture, btnStandaardtekstenDescription, btnStandaardtekstenDescriptionCD, btnMaakFotoComplexAddress, btnSelectFotoComplexAddress, flowpanelFotoComplexAddress})
         tabData.TabPages.Add(tabpageAddress)
         tabData.SetBounds(5, 1, 600, 500)
-        btnOpslaan = New Button With {.Name = "btnOpslaan", .Top = 520, .Left = 520}
-        btnCancel = New Button With {.Name = "btnCancel", .Top = 520, .Left = 440}
-        btnDelete = New Button With {.Name = "btnDelete", .Top = 520, .Left = 360}
-        btnAddItem = New Button With {.Name = "btnAddItem", .Top = 520, .Left = 280}
-        btnAdd2 = New Button With {.Name = "btnAdd2", .Top = 520, .Left = 200}
-        btnAddSubCom = New Button With {.Name = "btnAddSubCom", .Top = 520, .Left = 120}
+        btnOpslaan = New Button With {.Name = "btnOpslaan", .Top = 520, .Left = 720, .Width = 90}
+        btnCancel = New Button With {.Name = "btnCancel", .Top = 520, .Left = 625, .Width = 90}
+        btnDelete = New Button With {.Name = "btnDelete", .Top = 520, .Left = 530, .Width = 90}
+        btnAddItem = New Button With {.Name = "btnAddItem", .Top = 520, .Left = 365, .Width = 160}
+        btnAdd2 = New Button With {.Name = "btnAdd2", .Top = 520, .Left = 200, .Width = 160}
+        btnAddSubCom = New Button With {.Name = "btnAddSubCom", .Top = 520, .Left = 35, .Width = 160}
         SplitContainer1.Panel1.Controls.Add(treeOverzicht)
         SplitContainer1.Panel2.Controls.AddRange(New Control() {tabData, btnOpslaan, btnCancel, btnDelete, btnAddItem, btnAdd2, btnAddSubCom})
         Controls.Add(menu)

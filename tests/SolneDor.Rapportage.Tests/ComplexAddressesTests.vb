@@ -18,9 +18,16 @@ Public Class ComplexAddressesTests
                                               End If
                                               lbGeklikt = True
                                               Dim loPagina As Control = loForm.Controls.Find("tabpageAddress", True)(0)
-                                              For Each lsVeld In {"txtStreet", "txtNumber", "txtPostcode", "txtPlace"}
+                                              For Each lsVeld In {"txtStreet", "txtPostcode", "txtPlace", "txtNumberAddition"}
                                                   Dim loVeld As Control = loForm.Controls.Find(lsVeld, True)(0)
                                                   Assert.True(loVeld.Visible AndAlso loVeld.Width > 100 AndAlso loVeld.Right < loPagina.Width, lsVeld & " " & loVeld.Bounds.ToString & " " & loPagina.Bounds.ToString)
+                                              Next
+                                              ' Letter and addition stand beside the house number on its row, none over another.
+                                              Dim loVorige As Control = loForm.Controls.Find("txtNumber", True)(0)
+                                              For Each lsVeld In {"lblNumberLetter", "txtNumberLetter", "lblNumberAddition", "txtNumberAddition"}
+                                                  Dim loVeld As Control = loForm.Controls.Find(lsVeld, True)(0)
+                                                  Assert.True(loVeld.Visible AndAlso loVeld.Left >= loVorige.Right AndAlso Math.Abs(loVeld.Top - loVorige.Top) < 5, lsVeld & " " & loVeld.Bounds.ToString & " " & loVorige.Bounds.ToString)
+                                                  loVorige = loVeld
                                               Next
                                               Assert.Equal("1234AB", loForm.Controls.Find("txtPostcode", True)(0).Text)
                                               loForm.Controls.Find("txtNumber", True)(0).Text = "5"
