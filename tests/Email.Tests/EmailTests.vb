@@ -114,6 +114,30 @@ Public Class EmailTests
             mail.EmailSummaryOfSentEmail("127.0.0.1", 25, "inventarisatie@example.nl", "Inventarisatie", "", "0", "0", "", "", -1)
         End Using
         Assert.Equal(1, liRows)
+
+        ' The address book deletes the stored recipient once its question is answered Yes; the next time it is gone.
+        Dim lsQuestion As String = ""
+        Using tmrAddress = WhenOpen("formSelectAddressOfDatabase", Sub(f)
+                                                                       Using tmrYes = WhenOpen("MessageBoxForm", Sub(m)
+                                                                                                                     lsQuestion = CStr(m.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m))
+                                                                                                                     m.DialogResult = DialogResult.Yes
+                                                                                                                 End Sub)
+                                                                           CType(Member(f, "btnDelete"), Button).PerformClick()
+                                                                       End Using
+                                                                       liRows = CType(Member(f, "grdKlanten"), DataGridView).Rows.Count
+                                                                       f.Close()
+                                                                   End Sub)
+            Using tmr = WhenOpen("formCreateEmailAndSend", Sub(f)
+                                                               CType(Member(f, "btnSearchNameAndMail"), Button).PerformClick()
+                                                               f.Close()
+                                                           End Sub)
+                mail.EmailCreateAndSend("127.0.0.1", 25, "inventarisatie@example.nl", "Inventarisatie", "", "0", "0", "", "")
+            End Using
+        End Using
+        Assert.StartsWith("Weet u zeker dat u de volgende ontvanger uit de database wilt verwijderen?", lsQuestion)
+        Assert.Contains("klant@example.nl", lsQuestion)
+        Assert.Equal(0, liRows)
+        Assert.Equal(0, Query(lsDirs(1) & "EMailDatabaseAddresses.mdb", "SELECT * FROM EmailAddress").Rows.Count)
     End Sub
 
     <Fact>
