@@ -484,35 +484,7 @@ Partial Public Class Rapportage
 
                                                 '2. Certificaatnummer
                                                 c = c + 1
-                                                Header(c) = ""
-                                                ' The first project whose Index matches the sample's
-                                                ' link is used. Its Certificaatnummer is preferred,
-                                                ' then RapportNummer, then RapportNummer2.
-                                                If giNrAnalyseProjecten > 0 Then
-                                                    For ic As Integer = 1 To giNrAnalyseProjecten
-                                                        If gsAnalyseProjecten(ic).Index = gsAnalyseMonsters(i).IndexKoppelAnalyseprojecten Then
-                                                            If IsNothing(gsAnalyseProjecten(ic).Certificaatnummer) = False AndAlso gsAnalyseProjecten(ic).Certificaatnummer <> "" Then
-                                                                Header(c) = gsAnalyseProjecten(ic).Certificaatnummer
-                                                            ElseIf IsNothing(gsAnalyseProjecten(ic).RapportNummer) = False AndAlso gsAnalyseProjecten(ic).RapportNummer <> "" Then
-                                                                Header(c) = gsAnalyseProjecten(ic).RapportNummer
-                                                            ElseIf IsNothing(gsAnalyseProjecten(ic).RapportNummer2) = False AndAlso gsAnalyseProjecten(ic).RapportNummer2 <> "" Then
-                                                                Header(c) = gsAnalyseProjecten(ic).RapportNummer2
-                                                            End If
-                                                            Exit For
-                                                        End If
-                                                    Next
-                                                End If
-
-                                                ' The sample's own certificate number is appended
-                                                ' after a "/". When it is empty, the laboratory ID
-                                                ' is appended instead, if present.
-                                                If gsAnalyseMonsters(i).AnlMonsCertificaatNummer = "" AndAlso gsAnalyseMonsters(i).idAnlMonsLaboratorium <> "" Then
-                                                    If Header(c) <> "" Then Header(c) &= "/"
-                                                    Header(c) &= gsAnalyseMonsters(i).idAnlMonsLaboratorium
-                                                ElseIf gsAnalyseMonsters(i).AnlMonsCertificaatNummer <> "" Then
-                                                    If Header(c) <> "" Then Header(c) &= "/"
-                                                    Header(c) &= gsAnalyseMonsters(i).AnlMonsCertificaatNummer
-                                                End If
+                                                Header(c) = AnalyseCertificaat(i)
 
                                                 '3. Monstersoort tonen, of het AnlMons als dit niet het eerste record van het monster is
                                                 c = c + 1
@@ -632,4 +604,77 @@ Partial Public Class Rapportage
             Next v
         End With
     End Sub
+
+    ''' <summary>
+    ''' The certificate of analysis sample i (an index in gsAnalyseMonsters) as the results overview
+    ''' shows it.
+    ''' </summary>
+    Function AnalyseCertificaat(ByVal i As Integer) As String
+        Dim lsCertificaat As String = ""
+        ' The first project whose Index matches the sample's
+        ' link is used. Its Certificaatnummer is preferred,
+        ' then RapportNummer, then RapportNummer2.
+        If giNrAnalyseProjecten > 0 Then
+            For ic As Integer = 1 To giNrAnalyseProjecten
+                If gsAnalyseProjecten(ic).Index = gsAnalyseMonsters(i).IndexKoppelAnalyseprojecten Then
+                    If IsNothing(gsAnalyseProjecten(ic).Certificaatnummer) = False AndAlso gsAnalyseProjecten(ic).Certificaatnummer <> "" Then
+                        lsCertificaat = gsAnalyseProjecten(ic).Certificaatnummer
+                    ElseIf IsNothing(gsAnalyseProjecten(ic).RapportNummer) = False AndAlso gsAnalyseProjecten(ic).RapportNummer <> "" Then
+                        lsCertificaat = gsAnalyseProjecten(ic).RapportNummer
+                    ElseIf IsNothing(gsAnalyseProjecten(ic).RapportNummer2) = False AndAlso gsAnalyseProjecten(ic).RapportNummer2 <> "" Then
+                        lsCertificaat = gsAnalyseProjecten(ic).RapportNummer2
+                    End If
+                    Exit For
+                End If
+            Next
+        End If
+
+        ' The sample's own certificate number is appended
+        ' after a "/". When it is empty, the laboratory ID
+        ' is appended instead, if present.
+        If gsAnalyseMonsters(i).AnlMonsCertificaatNummer = "" AndAlso gsAnalyseMonsters(i).idAnlMonsLaboratorium <> "" Then
+            If lsCertificaat <> "" Then lsCertificaat &= "/"
+            lsCertificaat &= gsAnalyseMonsters(i).idAnlMonsLaboratorium
+        ElseIf gsAnalyseMonsters(i).AnlMonsCertificaatNummer <> "" Then
+            If lsCertificaat <> "" Then lsCertificaat &= "/"
+            lsCertificaat &= gsAnalyseMonsters(i).AnlMonsCertificaatNummer
+        End If
+        Return lsCertificaat
+    End Function
+
+    ''' <summary>
+    ''' The samples of the source (room j, source i), its 14-records, joined with the lab results as
+    ''' FillAnalyseresultatenOverzicht joins them: an analysis sample of the sample's own name, or
+    ''' the one a visual sample ("5#code") refers to unless gsToonAnalyseResultatenVoorVM is "0".
+    ''' One record "sample|type|analysis sample|result" (indexes in gsAnalyseMonsters and
+    ''' gsAnalyseResultaten) for each result, and one with result 0 for a sample without results
+    ''' (and analysis sample 0 for a sample that has none).
+    ''' </summary>
+    Function MonstersMetAnalyseresultaten(ByVal j As Integer, ByVal i As Integer) As List(Of String)
+        Dim lsTypen As String = "", lsOmschrijvingen As String = ""
+        ' Unformatted, the names and types both start with "|", so sample a is field a + 1 of each.
+        Dim lsMonsters As String = Algemeen.GetMonsterNamen14Record(j, i, lsTypen, lsOmschrijvingen, False)
+        Dim lsRegels As New List(Of String)
+        Dim a As Integer = 1
+        Do
+            a += 1
+            Dim lsMonster As String = GetField(lsMonsters, a)
+            If lsMonster = "" Then Exit Do
+            Dim lsType As String = GetField(lsTypen, a)
+            Dim lsRegel As String = lsMonster & "|" & lsType & "|0|0"
+            For k As Integer = 1 To giNrAnalyseMonsters
+                If gsAnalyseMonsters(k).AnlMons.ToLower = lsMonster.ToLower OrElse (gsToonAnalyseResultatenVoorVM <> "0" AndAlso lsType.ToLower = "5#" & gsAnalyseMonsters(k).AnlMons.ToLower) Then
+                    lsRegel = lsMonster & "|" & lsType & "|" & k & "|0"
+                    For r As Integer = 1 To giNrAnalyseResultaten
+                        If gsAnalyseResultaten(r).IndexKoppelAnalysemonsters = gsAnalyseMonsters(k).Index Then
+                            lsRegels.Add(lsMonster & "|" & lsType & "|" & k & "|" & r)
+                            lsRegel = ""
+                        End If
+                    Next
+                End If
+            Next
+            If lsRegel <> "" Then lsRegels.Add(lsRegel)
+        Loop
+        Return lsRegels
+    End Function
 End Class

@@ -188,67 +188,133 @@ Partial Public Class Rapportage
     End Sub
 
     ''' <summary>
-    ''' Adds a per-address quantity (field 28 of a 5-record) to dbTotaal; a quantity in another
-    ''' unit (field 27) than the source's is reported in lsMelding and left out.
+    ''' Adds a quantity, count lsHoeveelheid times amount lsDimensie (fields 28 and 26 of a 5-record,
+    ''' or a source's count and amount), to dbTotaal; a quantity in another unit (lsEenheid) than
+    ''' the source's is reported in lsMelding and left out.
     ''' </summary>
     Private Sub SMARTAddHoeveelheid(ByRef dbTotaal As Double, ByVal lsHoeveelheid As String, ByVal lsDimensie As String, ByVal lsEenheid As String, ByVal lsEenheidBron As String, ByVal lsLogFile As String, ByVal lsExtra As String, ByRef lsMelding As String)
-        If Not IsNumeric(lsHoeveelheid) Then Exit Sub
+        Dim dbHoeveelheid As Double
+        Try
+            dbHoeveelheid = gsRALVORIAGeneral.CheckAndChangeDecimalSeparator(lsHoeveelheid) * gsRALVORIAGeneral.CheckAndChangeDecimalSeparator(lsDimensie)
+        Catch ex As Exception
+            Exit Sub
+        End Try
         If lsEenheid <> "" AndAlso lsEenheidBron <> "" AndAlso lsEenheid.ToLower <> lsEenheidBron.ToLower Then
             lsMelding &= lsHoeveelheid & " " & lsEenheid & " <> " & lsEenheidBron & vbCrLf
             Exit Sub
         End If
         If dbTotaal < 0 Then dbTotaal = 0
-        dbTotaal += CDbl(lsHoeveelheid)
-        If lsLogFile <> "" Then gsRALVORIASmartKoppeling.ToLogSmart("Hoeveelheid adres " & lsHoeveelheid & " " & lsEenheid)
+        dbTotaal += dbHoeveelheid
+        If lsLogFile <> "" Then gsRALVORIASmartKoppeling.ToLogSmart("Hoeveelheid adres " & lsHoeveelheid & " x " & lsDimensie & " " & lsEenheid)
     End Sub
 
     ''' <summary>
-    ''' The risk class of pass liPass (1 first removal method, 2 second) goes into the per-address
-    ''' record: field 29 or 30.
+    ''' The risk class of pass liPass (1 first removal method, 2 second) goes into field 29 of the
+    ''' per-address record, which holds "first#second" as the source's stored class does.
     ''' </summary>
     Private Sub SMARTSetRisicoklasseComplexAdres(ByVal liRecord As Integer, ByVal liPass As Integer, ByVal lsRisicoklasse As String)
-        gsRALVORIAGeneral.SetField(gs5Records(liRecord), If(liPass <= 1, 29, 30), lsRisicoklasse)
+        Dim lsKlassen() As String = (gsRALVORIAGeneral.GetField(gs5Records(liRecord), 29) & "#").Split("#"c)
+        If liPass = 2 Then
+            lsRisicoklasse = lsKlassen(0) & "#" & lsRisicoklasse
+        ElseIf lsKlassen(1) <> "" Then
+            lsRisicoklasse &= "#" & lsKlassen(1)
+        End If
+        gsRALVORIAGeneral.SetField(gs5Records(liRecord), 29, lsRisicoklasse)
     End Sub
 
     ''' <summary>
-    ''' The analysed samples of the source (its samples named in
-    ''' gsObjectMonstergeanalyseerd): "GEENMONSTERS" without samples, "GEENANALYSES" when none has a
-    ''' result, else "OK" with the certificate number.
+    ''' The lab results of the source with index lsBronIndex (its samples joined with their results
+    ''' by MonstersMetAnalyseresultaten) for SMART. A result's name is matched to
+    ''' SMART_Analysenamen.dat (Chrysotiel or Amfibool), its value to the list of its sample's kind:
+    ''' a kleefmonster's (type 3) to SMART_AnalyseresultatenKleef.dat, giving the contamination and
+    ''' its certificate, any other's to SMART_AnalyseresultatenMateriaal.dat, giving the percentage
+    ''' and the certificate. An unknown name or value is asked once. "GEENMONSTERS" without samples,
+    ''' "GEENANALYSES" when no result matched, else "OK".
     ''' </summary>
     Private Function SmartBepaalAnalyseresultaten(ByVal lsLogFile As String, ByRef loVoortgang As RALVORIA.General.Voortgang, ByVal lsBronIndex As String, ByVal lsModus As String,
                                                   ByRef lsCertificaatnummer As String, ByRef lsPercentageAmfibool As String, ByRef lsPercentageChrysotiel As String,
                                                   ByRef lsCertificaatnummerVerontreiniging As String, ByRef lsVerontreinigingAmfibool As String, ByRef lsVerontreinigingChrysotiel As String) As String
-        Dim liRuimte As Integer = CInt(Val(lblRuimteTreeviewIndex.Text))
-        Dim liBron As Integer = CInt(Val(lblBronTreeviewIndex.Text.Substring(lblBronTreeviewIndex.Text.IndexOf("B") + 1)))
-        Dim lsMonsters As String = gsObjectMonstergeanalyseerd(liRuimte, liBron)
-        If String.IsNullOrEmpty(lsMonsters) Then Return "GEENMONSTERS"
-        Dim lbGevonden As Boolean = False
-        If gsAnalyseMonsters IsNot Nothing Then
-            For Each loMonster As IxdeRa.AnalyseResultaten.DefAnalysemonsters In gsAnalyseMonsters
-                If loMonster.AnlMons <> "" AndAlso Array.IndexOf(lsMonsters.Split("|"c, ","c), loMonster.AnlMons) > -1 Then
-                    lbGevonden = True
-                    lsCertificaatnummer = loMonster.AnlMonsCertificaatNummer
-                End If
+        lsCertificaatnummer = "" : lsPercentageAmfibool = "" : lsPercentageChrysotiel = ""
+        lsCertificaatnummerVerontreiniging = "" : lsVerontreinigingAmfibool = "" : lsVerontreinigingChrysotiel = ""
+        Dim lsRegels As New List(Of String)
+        For liRuimte As Integer = 1 To giNrRecord1
+            For liBron As Integer = 1 To giNrRecord2(liRuimte)
+                If gsObjectIndex(liRuimte, liBron) = lsBronIndex Then lsRegels = MonstersMetAnalyseresultaten(liRuimte, liBron)
             Next
+        Next
+        If lsRegels.Count = 0 Then
+            If lsLogFile <> "" Then gsRALVORIASmartKoppeling.ToLogSmart(TEKST(4350))
+            Return "GEENMONSTERS"
         End If
-        If lsLogFile <> "" Then gsRALVORIASmartKoppeling.ToLogSmart("Analyseresultaten bron " & lsBronIndex & ": " & lsMonsters)
-        Return If(lbGevonden, "OK", "GEENANALYSES")
+        Dim lsResultaat As String = "GEENANALYSES"
+        For Each lsRegel As String In lsRegels
+            Dim liResultaat As Integer = CInt(GetField(lsRegel, 4))
+            If liResultaat = 0 Then Continue For
+            Dim lbKleef As Boolean = GetField(lsRegel, 2) = "3"
+            Dim lsNaam As String = gsRALVORIASmartKoppeling.MatchSmartEnum(gsAnalyseResultaten(liResultaat).AnalyseNaam, 1, "SMART_Analysenamen.dat", loVoortgang, TEKST(4343), gsDirConfigCentraal, gsSoftwareNaam, Me, True, "")
+            If lsNaam = "" Or lsNaam = "FALSE" Then Continue For
+            Dim lsWaarde As String = gsRALVORIASmartKoppeling.MatchSmartEnum(gsAnalyseResultaten(liResultaat).Meetwaarde, 1, If(lbKleef, "SMART_AnalyseresultatenKleef.dat", "SMART_AnalyseresultatenMateriaal.dat"), loVoortgang, TEKST(4344), gsDirConfigCentraal, gsSoftwareNaam, Me, True, "")
+            If lsWaarde = "" Or lsWaarde = "FALSE" Then Continue For
+            Select Case lsNaam.ToLower
+                Case "chrysotiel"
+                    If lbKleef Then lsVerontreinigingChrysotiel = lsWaarde Else lsPercentageChrysotiel = lsWaarde
+                Case "amfibool"
+                    If lbKleef Then lsVerontreinigingAmfibool = lsWaarde Else lsPercentageAmfibool = lsWaarde
+                Case Else
+                    Continue For
+            End Select
+            If lbKleef Then
+                lsCertificaatnummerVerontreiniging = AnalyseCertificaat(CInt(GetField(lsRegel, 3)))
+            Else
+                lsCertificaatnummer = AnalyseCertificaat(CInt(GetField(lsRegel, 3)))
+            End If
+            lsResultaat = "OK"
+            If lsLogFile <> "" Then gsRALVORIASmartKoppeling.ToLogSmart("Analyseresultaat bron " & lsBronIndex & ", monster " & GetField(lsRegel, 1) & ": " & lsNaam & " " & lsWaarde)
+        Next
+        Return lsResultaat
     End Function
 
     ''' <summary>
-    ''' Asks the SMART service the risk-class report of the source(s) and lists the PDF it writes.
+    ''' Fetches from the SMART service the report PDF of each risk-class request (45-record) of the
+    ''' source that the user picks, or of every request, adds them to the SMART documents and lists
+    ''' them; the page that the caller locked is usable again.
     ''' </summary>
     Private Sub btnRisicoKlasseSmartGetPDFSub(ByRef ProjectData As RALVORIA.Smart.RALVORIA_Smart_Functions.SmartProjectData, ByRef loVoortgang As RALVORIA.General.Voortgang, ByVal lsLogFile As String, ByVal lsMode As String)
-        Dim lsPDF As String = gsDirProjectAktueel & "SMART_" & gsProjnaam & ".pdf"
-        ' One source asks for the report of its own 45-records (field 2 is the source index), all for every one.
-        Dim ls45Records() As String = If(gs45Records, {}).Take(giNr45Records + 1).Where(Function(r, i) i = 0 OrElse lsMode = "PDFOPVRAGENALL" OrElse gsRALVORIAGeneral.GetField(r, 2) = lblBronIndexAlgemeen.Text).ToArray
-        Dim loResult = gsRALVORIASmartKoppeling.GetRisicoklasseSmart(ProjectData, loVoortgang, ls45Records.Length - 1, ls45Records, lsPDF)
-        loVoortgang?.Close()
-        If loResult.Code <> 0 Then
-            MsgBox(loResult.Message, MsgBoxStyle.Information, gsSoftwareNaam)
-        ElseIf File.Exists(lsPDF) AndAlso Not lstSMARTBijlagePDFs.Items.Contains(lsPDF) Then
-            lstSMARTBijlagePDFs.Items.Add(lsPDF)
+        ' Field 2 of a 45-record is the source index, field 4 the request's code in SMART.
+        Dim ls45Records As List(Of String) = If(gs45Records, {}).Skip(1).Take(giNr45Records).Where(Function(r) lsMode = "PDFOPVRAGENALL" OrElse gsRALVORIAGeneral.GetField(r, 2) = lblBronIndexAlgemeen.Text).ToList
+        Dim lsMelding As String = ""
+        If ls45Records.Count = 0 Then
+            lsMelding = TEKST(4337)
+        Else
+            If lsMode = "PDFOPVRAGEN" Then
+                Dim lsKeuzes() As String = ls45Records.Select(Function(r) gsRALVORIAGeneral.GetField(r, 4) & " (" & gsRALVORIAGeneral.GetField(r, 31) & ")").ToArray
+                loVoortgang?.Hide()
+                Dim lsGekozen() As String = gsRALVORIAGeneral.InputBoxSelectionListMulti(lsKeuzes, Nothing, TEKST(4338), TEKST(4339), "1", Nothing, Me)
+                ls45Records = ls45Records.Where(Function(r, i) lsGekozen IsNot Nothing AndAlso lsGekozen.Contains(lsKeuzes(i))).ToList
+            End If
+            Dim lsOpgehaald As String = ""
+            For Each ls45Record As String In ls45Records
+                Dim lsPDF As String = gsDirProjectAktueel & "SMART_" & gsProjnaam & "_" & gsRALVORIAGeneral.GetField(ls45Record, 3) & ".pdf"
+                Dim loResult = gsRALVORIASmartKoppeling.GetRisicoklasseSmart(ProjectData, loVoortgang, 1, {"", ls45Record}, lsPDF)
+                If loResult.Code <> 0 Then
+                    lsMelding = loResult.Message
+                    Exit For
+                End If
+                If lsLogFile <> "" Then gsRALVORIASmartKoppeling.ToLogSmart("PDF opgehaald: " & lsPDF)
+                optSMARTBijlagePDF.Checked = True
+                If Not lstSMARTBijlagePDFs.Items.Contains(lsPDF) Then lstSMARTBijlagePDFs.Items.Add(lsPDF)
+                lsOpgehaald &= vbCrLf & lsPDF
+            Next
+            If lsOpgehaald <> "" Then
+                lsMelding = TEKST(4340) & lsOpgehaald & If(lsMelding <> "", vbCrLf & vbCrLf & lsMelding, "")
+                SetControlsProjectChange(True, 0)
+            End If
         End If
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+        Me.UseWaitCursor = False
+        tabpageBronConclusie2.Enabled = True
+        loVoortgang?.Close()
+        If lsMelding <> "" Then MsgBox(lsMelding, MsgBoxStyle.Information, gsSoftwareNaam)
     End Sub
 
     ''' <summary>
@@ -272,13 +338,44 @@ Partial Public Class Rapportage
     End Sub
 
     ''' <summary>
-    ''' Fills the samples list of the source (room j, source i): its analysed samples.
+    ''' Lists the samples of the source (room j, source i) with their lab results on its "Monsters en
+    ''' analyses" page, in the results overview's columns but Bron: the sample and its certificate,
+    ''' which the page's handler reads, its material, then one row for each analysis and result.
     ''' </summary>
     Private Sub FillMonstersEnAnalyses(ByVal j As Integer, ByVal i As Integer)
         lstMonsterToonAanvullendeInformatie.Items.Clear()
-        For Each lsMonster As String In If(gsObjectMonstergeanalyseerd(j, i), "").Split("|"c, ","c)
-            If lsMonster <> "" Then lstMonsterToonAanvullendeInformatie.Items.Add(lsMonster)
-        Next
+        lblMonsterToonAanvullendeInformatie.Text = ""
+        btnMonsterToonAanvullendeInformatie.Enabled = False
+        With lstvMonstersEnAnalyses
+            .Clear()
+            .View = View.Details
+            .Columns.Add("Monstercode", 125)
+            .Columns.Add("Certificaat", 125)
+            .Columns.Add("Materiaal", 125)
+            .Columns.Add("Analyse", 250)
+            .Columns.Add("Resultaat", 200)
+            Dim lsVorige As String = ""
+            For Each lsRegel As String In MonstersMetAnalyseresultaten(j, i)
+                Dim lsMonster As String = GetField(lsRegel, 1)
+                Dim liAnalysemonster As Integer = CInt(GetField(lsRegel, 3))
+                Dim liResultaat As Integer = CInt(GetField(lsRegel, 4))
+                Dim lsRij() As String = {"", "", "", "", ""}
+                ' As in the overview, a sample's further results leave its first columns blank.
+                If lsMonster & "|" & liAnalysemonster <> lsVorige Then
+                    lsRij(0) = lsMonster
+                    If liAnalysemonster > 0 Then
+                        lsRij(1) = AnalyseCertificaat(liAnalysemonster)
+                        lsRij(2) = If(gsAnalyseMonsters(liAnalysemonster).AnlMons.ToLower = lsMonster.ToLower, gsAnalyseMonsters(liAnalysemonster).Monstersoort, TEKST(2402) & " " & gsAnalyseMonsters(liAnalysemonster).AnlMons)
+                    End If
+                End If
+                lsVorige = lsMonster & "|" & liAnalysemonster
+                If liResultaat > 0 Then
+                    lsRij(3) = gsAnalyseResultaten(liResultaat).AnalyseNaam
+                    lsRij(4) = gsAnalyseResultaten(liResultaat).Meetwaarde
+                End If
+                .Items.Add(New ListViewItem(lsRij))
+            Next
+        End With
     End Sub
 
     ''' <summary>

@@ -13,13 +13,7 @@ Public Class RapportageJobsTests
         ' The script keys, as Sub Main sets them at its start.
         TRANSSCRPT()
         ' Each job starts from the project as shipped.
-        Dim lsProject = DirConfig & "Projecten/VOORBEELD/", lsOrigineel = DirConfig & "VOORBEELD.orig/"
-        If Not Directory.Exists(lsOrigineel) Then Directory.Move(lsProject, lsOrigineel)
-        If Directory.Exists(lsProject) Then Directory.Delete(lsProject, True)
-        Directory.CreateDirectory(lsProject)
-        For Each lsBestand In Directory.GetFiles(lsOrigineel)
-            File.Copy(lsBestand, lsProject & Path.GetFileName(lsBestand))
-        Next
+        HerstelProject("VOORBEELD")
         MetOpenProject(loJob, DialogResult.Yes, lDialoog)
         Return New List(Of String)(Meldingen)
     End Function
@@ -151,16 +145,6 @@ Public Class RapportageJobsTests
                        laFasen.Add(lsStand())
                    End Sub)
         Assert.Equal({"1,1,1,0,2-5%", "2,2,2,0", "1,1,1,1"}, laFasen.ToArray)
-    End Sub
-
-    ''' <summary>A result file of the project as a lab writes it, with the shipped lab schema (the shipped schema folder is relative to the folder the program starts in).</summary>
-    Private Shared Sub SchrijfUitslag(ByVal lsBestand As String)
-        File.WriteAllText(gsDirConfigCentraal & "LaboratoriumAlgemeen.ini", File.ReadAllText(gsDirConfigCentraal & "LaboratoriumAlgemeen.ini").Replace("./013_SolneDor/config/", DirConfig))
-        Dim loLab As New IxdeRa.AnalyseResultaten With {.Activation = "ACTIVATION_KEY_PLACEHOLDER"}
-        Dim laMonsters() As IxdeRa.AnalyseResultaten.DefAnalysemonsters = {Nothing, New IxdeRa.AnalyseResultaten.DefAnalysemonsters With {.Index = 1, .idAnlMons = "1", .idAnlMonsLaboratorium = "11", .AnlMons = "M1"}}
-        Dim laUitslagen() As IxdeRa.AnalyseResultaten.DefAnalyseResultaten = {Nothing, New IxdeRa.AnalyseResultaten.DefAnalyseResultaten With {.IndexKoppelAnalysemonsters = 1, .AnalyseNaam = "Chrysotiel", .Meetwaarde = "2-5%"}}
-        Assert.Equal("OK", loLab.SchrijfXMLAnalyseresultaten(New IxdeRa.AnalyseResultaten.DefAnalyseprojecten With {.IDOpdracht = "7", .IdOpdrachtLaboratorium = "8", .ProjectCode = "VOORBEELD", .Certificaatnummer = "C-1"},
-                                                              1, laMonsters, 1, laUitslagen, lsBestand, gsDirConfigCentraal & "ALXML-R_1_0_0.XSD"))
     End Sub
 
     <Fact>
@@ -334,6 +318,30 @@ Public Class RapportageJobsTests
                    End Sub)
         loKeuze.Dispose()
         Assert.Equal("K1,1,M1", lsStand)
+    End Sub
+
+    ''' <summary>A source's "Monsters en analyses" page lists its samples with their lab results; selecting one shows its photos' button.</summary>
+    <Fact>
+    Public Sub SourcesSamplesPageListsItsSamplesWithTheirResults()
+        Dim lsStand As New List(Of String)
+        MetProject(Sub(frm)
+                       ' Fieldwork: source Plaat (index 7) with sample M1 and its photo (key in field 19), source Dak without samples.
+                       File.WriteAllLines(gsDirProjectAktueel & "veld.asb", {"0|Kantoor|2|Kerkweg|1234AB|Utrecht|Piet|01-12-2026|Klant BV||||||||3|", "1|Kelder|", "2|Plaat|" & New String("|"c, 35) & "7|", "2|Dak|" & New String("|"c, 35) & "8|", "14|7|1|M1|" & New String("|"c, 14) & "F1|", "18|F1|m1.jpg|"})
+                       frm.txtASBbestand.Text = gsDirProjectAktueel & "veld.asb"
+                       frm.btnSelecteerASBBestand.PerformClick()
+                       SchrijfUitslag(gsDirProjectAktueel & "R_VOORBEELD_1.xml")
+                       frm.ANLCMDAddNew(gsDirProjectAktueel & "R_VOORBEELD_1.xml", "R_VOORBEELD_1.xml")
+                       For Each lsBron In {"N5R1B2", "N5R1B1"}
+                           frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find(lsBron, True)(0)
+                           Application.DoEvents()
+                           frm.tabBronnenSub.SelectedTab = frm.tabpageBronMonstersEnAnalyses
+                           lsStand.Add(String.Join(";", frm.lstvMonstersEnAnalyses.Items.Cast(Of ListViewItem).Select(Function(r) String.Join(",", r.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(k) k.Text)))))
+                       Next
+                       frm.lstvMonstersEnAnalyses.Items(0).Selected = True
+                       Application.DoEvents()
+                       lsStand.Add(frm.btnMonsterToonAanvullendeInformatie.Enabled & "," & frm.lblMonsterToonAanvullendeInformatieMonster.Text)
+                   End Sub)
+        Assert.Equal({"", "M1,C-1/11,,Chrysotiel,2-5%", "True,M1"}, lsStand.ToArray)
     End Sub
 
     ''' <summary>The shipped wizard steps are the example client's set, each with the parameters its step handler reads.</summary>

@@ -5,20 +5,26 @@
 ''' The link is a licensed option: the test sets its flag and loads it as the start does.
 ''' </summary>
 Public Class SmartTests
-    ''' <summary>Each SMART question asked: the program's value is matched by hand to the stand-in's plate product and dismantling.</summary>
+    ''' <summary>Each SMART question asked: the program's value is matched by hand to the stand-in's plate product and dismantling, an analysis to amphibole 1-5%.</summary>
     Private Shared ReadOnly Gevraagd As New List(Of String)
 
     Private Shared Sub KiesSmart(loDialoog As Form)
         Dim loLijst As ComboBox = loDialoog.Controls.OfType(Of ComboBox).FirstOrDefault
+        Dim loVerzoeken As CheckedListBox = loDialoog.Controls.OfType(Of CheckedListBox).FirstOrDefault
         If loLijst IsNot Nothing AndAlso loLijst.SelectedIndex < 0 Then
             Gevraagd.Add(loDialoog.Controls("lblQuestion").Text)
-            loLijst.SelectedItem = loLijst.Items.Cast(Of String).First(Function(r) r.StartsWith("PRD-AC-PLAAT|") OrElse r.StartsWith("HND-DEMONTEREN|"))
+            loLijst.SelectedItem = loLijst.Items.Cast(Of String).First(Function(r) r.StartsWith("PRD-AC-PLAAT|") OrElse r.StartsWith("HND-DEMONTEREN|") OrElse r.StartsWith("Amfibool|") OrElse r.StartsWith("1-5%|"))
+        ElseIf loVerzoeken IsNot Nothing Then
+            ' The requests offered for a report, all ticked: taken as offered.
+            Gevraagd.Add(loDialoog.Text & ": " & String.Join(",", loVerzoeken.CheckedItems.Cast(Of String)))
         End If
-        loDialoog.DialogResult = If(loLijst Is Nothing, DialogResult.Cancel, DialogResult.OK)
+        loDialoog.DialogResult = If(loLijst Is Nothing AndAlso loVerzoeken Is Nothing, DialogResult.Cancel, DialogResult.OK)
     End Sub
 
-    Private Shared Sub MetSmart(loActie As Action(Of Rapportage, SmartServer.SmartServer))
+    Private Shared Sub MetSmart(loActie As Action(Of Rapportage, SmartServer.SmartServer), Optional lsProject As String = "VOORBEELD", Optional loVoor As Action(Of Rapportage) = Nothing)
         Start()
+        ' A request saves the project: each test starts from it as shipped.
+        HerstelProject(lsProject)
         Dim loServer As New SmartServer.SmartServer(18095, gsDirConfigCentraal)
         loServer.Start()
         Try
@@ -32,6 +38,7 @@ Public Class SmartTests
             Next
             Gevraagd.Clear()
             MetOpenProject(Sub(frm)
+                               If loVoor IsNot Nothing Then loVoor(frm)
                                frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N5R1B1", True)(0)
                                Application.DoEvents()
                                frm.txtLocatieStreet.Text = "Kerkstraat"
@@ -48,7 +55,7 @@ Public Class SmartTests
                                frm.cmbBronVerwijdermethode.Text = "Containment"
                                frm.optBronHechtgebondenHechtgebonden.Checked = True
                                loActie(frm, loServer)
-                           End Sub, DialogResult.Yes, AddressOf KiesSmart)
+                           End Sub, DialogResult.Yes, AddressOf KiesSmart, lsProject)
         Finally
             loServer.Stop()
         End Try
@@ -92,16 +99,71 @@ Public Class SmartTests
                  End Sub)
     End Sub
 
+    ''' <summary>Without a request the report's fetch says so; after one it offers that request and fetches its report into the SMART documents. The page stays usable.</summary>
     <Fact>
-    Public Sub ReportOfTheSourcesClassIsFetchedIntoTheSmartDocuments()
+    Public Sub ReportOfTheSourcesRequestIsFetchedIntoTheSmartDocuments()
         MetSmart(Sub(frm, loServer)
+                     Roep(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartGetPDF)
+                     Assert.StartsWith("Er is geen opvraging van Risicoklasse bekend", Meldingen.Single)
+                     Assert.True(frm.tabpageBronConclusie2.Enabled)
                      Roep(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartBepalen)
                      Roep(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartGetPDF)
-                     Dim lsPdf As String = frm.lstSMARTBijlagePDFs.Items.Cast(Of String).Single(Function(p) p.EndsWith("SMART_VOORBEELD.pdf"))
+                     Assert.Equal("Selecteer de Risicoklasse bepaling(en) voor de PDF('s): " & GetField(gs45Records(1), 4) & " (Containment)", Gevraagd.Last)
+                     Dim lsPdf As String = frm.lstSMARTBijlagePDFs.Items.Cast(Of String).Single
+                     Assert.StartsWith("De volgende PDF's van de Risicoklasse bepaling zijn uit SMA-rt opgehaald", Meldingen.Last)
+                     Assert.Contains(lsPdf, Meldingen.Last)
                      Dim lsInhoud As String = File.ReadAllText(lsPdf)
                      Assert.StartsWith("%PDF", lsInhoud)
                      Assert.Contains(": Risicoklasse 4 \(hechtgebonden", lsInhoud)
+                     Assert.True(frm.tabpageBronConclusie2.Enabled)
                  End Sub)
+    End Sub
+
+    ''' <summary>The lab result of the source's sample goes to SMART; its unknown analysis name and value are asked once.</summary>
+    <Fact>
+    Public Sub LabResultOfTheSourcesSampleReachesTheRequest()
+        MetSmart(Sub(frm, loServer)
+                     Roep(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartBepalen)
+                     Assert.Contains("""PercentageAmfibool"":""1-5%""", loServer.Ontvangen.Single)
+                     Assert.Contains("""Certificaatnummer"":""C-1/11""", loServer.Ontvangen.Single)
+                     Assert.Contains("voor de naam van het analyseresultaat: 'Amosiet'", Gevraagd)
+                     Assert.Contains("voor de waarde van het analyseresultaat: '2-5%'", Gevraagd)
+                     Roep(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartBepalen)
+                     Assert.Contains("""PercentageAmfibool"":""1-5%""", loServer.Ontvangen(1))
+                     Assert.Equal(4, Gevraagd.Count)
+                 End Sub, "VOORBEELD", Sub(frm)
+                                           ' Fieldwork with source Plaat (index 7) and its sample M1, whose lab result is then read.
+                                           File.WriteAllLines(gsDirProjectAktueel & "veld.asb", {"0|Kantoor|2|Kerkweg|1234AB|Utrecht|Piet|01-12-2026|Klant BV||||||||3|", "1|Kelder|", "2|Plaat|" & New String("|"c, 35) & "7|", "14|7|1|M1|"})
+                                           frm.txtASBbestand.Text = gsDirProjectAktueel & "veld.asb"
+                                           frm.btnSelecteerASBBestand.PerformClick()
+                                           SchrijfUitslag(gsDirProjectAktueel & "R_VOORBEELD_1.xml", "Amosiet")
+                                           frm.ANLCMDAddNew(gsDirProjectAktueel & "R_VOORBEELD_1.xml", "R_VOORBEELD_1.xml")
+                                       End Sub)
+    End Sub
+
+    ''' <summary>In a complex, with the summing option (the default), the quantity sent is the sum of the source's addresses, count times amount.</summary>
+    <Fact>
+    Public Sub QuantityOfAComplexSourceIsTheSumOfItsAddresses()
+        MetSmart(Sub(frm, loServer)
+                     ' A number of its own: the other source, with none, adds nothing by number.
+                     frm.txtBronnummer.Text = "B1"
+                     Roep(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartBepalen)
+                     Assert.Contains("""Hoeveelheid"":""20""", loServer.Ontvangen.Single)
+                 End Sub, "VOORBEELDCOMPLEX", Sub(frm)
+                                                  ' The source is on both addresses, each 1 x 10 m2.
+                                                  gs5Records(2) = gs5Records(2).Replace("5|ADR2|2|", "5|ADR2|1|")
+                                              End Sub)
+    End Sub
+
+    ''' <summary>In a complex, the classes of both removal methods stand in the address's record as "first#second".</summary>
+    <Fact>
+    Public Sub ClassesOfBothRemovalMethodsStandInTheComplexAddress()
+        MetSmart(Sub(frm, loServer)
+                     frm.cmbBronVerwijdermethode2.Text = "Slopen"
+                     Roep(frm, "btnBronRisicoKlasseSmart", frm.btnBronRisicoKlasseSmartBepalen)
+                     Assert.Equal(2, loServer.Ontvangen.Count)
+                     Assert.Equal({"4#4", ""}, {GetField(gs5Records(1), 29), GetField(gs5Records(1), 30)})
+                 End Sub, "VOORBEELDCOMPLEX")
     End Sub
 
     <Fact>

@@ -88,4 +88,25 @@ Public Module ProjectForm
     Public Sub Roep(loForm As Form, lsHandler As String, loSender As Object, Optional loArgs As EventArgs = Nothing)
         loForm.GetType().GetMethod(lsHandler, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(loForm, {loSender, If(loArgs, EventArgs.Empty)})
     End Sub
+
+    ''' <summary>Puts the test's copy of a shipped project back as shipped: a job may have saved it.</summary>
+    Public Sub HerstelProject(lsProject As String)
+        Dim lsMap = DirConfig & "Projecten/" & lsProject & "/", lsOrigineel = DirConfig & lsProject & ".orig/"
+        If Not Directory.Exists(lsOrigineel) Then Directory.Move(lsMap, lsOrigineel)
+        If Directory.Exists(lsMap) Then Directory.Delete(lsMap, True)
+        Directory.CreateDirectory(lsMap)
+        For Each lsBestand In Directory.GetFiles(lsOrigineel)
+            File.Copy(lsBestand, lsMap & Path.GetFileName(lsBestand))
+        Next
+    End Sub
+
+    ''' <summary>A result file of the project as a lab writes it, sample M1 with one result, with the shipped lab schema (the shipped schema folder is relative to the folder the program starts in).</summary>
+    Public Sub SchrijfUitslag(ByVal lsBestand As String, Optional lsAnalyse As String = "Chrysotiel", Optional lsWaarde As String = "2-5%")
+        File.WriteAllText(gsDirConfigCentraal & "LaboratoriumAlgemeen.ini", File.ReadAllText(gsDirConfigCentraal & "LaboratoriumAlgemeen.ini").Replace("./013_SolneDor/config/", DirConfig))
+        Dim loLab As New IxdeRa.AnalyseResultaten With {.Activation = "ACTIVATION_KEY_PLACEHOLDER"}
+        Dim laMonsters() As IxdeRa.AnalyseResultaten.DefAnalysemonsters = {Nothing, New IxdeRa.AnalyseResultaten.DefAnalysemonsters With {.Index = 1, .idAnlMons = "1", .idAnlMonsLaboratorium = "11", .AnlMons = "M1"}}
+        Dim laUitslagen() As IxdeRa.AnalyseResultaten.DefAnalyseResultaten = {Nothing, New IxdeRa.AnalyseResultaten.DefAnalyseResultaten With {.IndexKoppelAnalysemonsters = 1, .AnalyseNaam = lsAnalyse, .Meetwaarde = lsWaarde}}
+        Assert.Equal("OK", loLab.SchrijfXMLAnalyseresultaten(New IxdeRa.AnalyseResultaten.DefAnalyseprojecten With {.IDOpdracht = "7", .IdOpdrachtLaboratorium = "8", .ProjectCode = "VOORBEELD", .Certificaatnummer = "C-1"},
+                                                              1, laMonsters, 1, laUitslagen, lsBestand, gsDirConfigCentraal & "ALXML-R_1_0_0.XSD"))
+    End Sub
 End Module
