@@ -162,6 +162,8 @@ Partial Module Database
             frmInlezen = Nothing
             FileClose(iBestand)
             On Error GoTo 0
+            ' The room counter goes with the room arrays that EraseRecords1/2 erased.
+            giNrRecord1 = 0
             MsgBox("ASB bestand niet in te lezen! Versie wordt niet ondersteund door Asbest Rapportage 2014." & vbNewLine _
                  & vbNewLine & "Lees het ASB  bestand eerst in in Asbest Inventarisatie en laat het converteren naar de nieuwste versie.",
                 MsgBoxStyle.Information, gsSoftwareNaam)

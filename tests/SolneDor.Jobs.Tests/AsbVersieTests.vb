@@ -3,13 +3,20 @@ Partial Public Class RapportageJobsTests
     <Fact>
     Public Sub AsbFileInAnUnsupportedVersionIsRefusedAndTheFormStaysUsable()
         Dim lbBruikbaar As Boolean
+        Dim lsBoom As String = ""
         Dim laBoxes = MetProject(Sub(frm)
                                      File.WriteAllLines(gsDirProjectAktueel & "oud.asb", {"0|Kantoor|2|Kerkweg|1234AB|Utrecht|Piet|01-12-2026|Klant BV||||||||2|", "1|Kelder|Stookruimte|"})
                                      frm.txtASBbestand.Text = gsDirProjectAktueel & "oud.asb"
                                      frm.btnSelecteerASBBestand.PerformClick()
                                      lbBruikbaar = frm.Enabled AndAlso frm.Visible
+                                     ' A file of version 3 is read after the refusal, through the same button.
+                                     File.WriteAllLines(gsDirProjectAktueel & "goed.asb", {"0|Voorbeeld||Voorbeeldstraat||Voorbeeldstad|||Voorbeeld Opdrachtgever||||||||3|", "1|Keuken|", "2|Vloerzeil|"})
+                                     frm.txtASBbestand.Text = gsDirProjectAktueel & "goed.asb"
+                                     frm.btnSelecteerASBBestand.PerformClick()
+                                     lsBoom = String.Join(",", frm.treeProject.Nodes.Find("N5R1", True).Select(Function(n) n.Text & ">" & n.Nodes(0).Text))
                                  End Sub)
-        Assert.StartsWith("ASB bestand niet in te lezen! Versie wordt niet ondersteund", laBoxes.Last())
+        Assert.StartsWith("ASB bestand niet in te lezen! Versie wordt niet ondersteund", laBoxes(1))
         Assert.True(lbBruikbaar)
+        Assert.Equal("Keuken>Vloerzeil", lsBoom)
     End Sub
 End Class
