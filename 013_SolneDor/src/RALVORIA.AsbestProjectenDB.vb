@@ -80,10 +80,10 @@ Namespace Global.RALVORIA.AsbestProjectenDB
 
         ''' <summary>
         ''' Lists the projects of archive state lsArchief ("0" active, "1" archived) in the grid and
-        ''' selects lsLastSelected when it is there.
+        ''' selects lsLastSelected when it is there. It shows no progress: its callers hide no progress
+        ''' window after it.
         ''' </summary>
         Public Sub LoadCloudItems(ByVal lsLastSelected As String, ByVal lsDatagrid As DataGridView, ByVal lsArchief As String, ByVal Projnaam As String, ByVal lsFase As String)
-            Voortgang("Projecten ophalen", "Projecten")
             lsDatagrid.DataSource = Tabel("SELECT * FROM Projecten WHERE Archief=@p0 ORDER BY ProjectCode", lsArchief)
             For Each loRij As DataGridViewRow In lsDatagrid.Rows
                 If loRij.Cells("ProjectCode").Value.ToString = lsLastSelected Then

@@ -28,6 +28,11 @@ Public Class CloudTests
         Next
     End Sub
 
+    ''' <summary>A progress window left on screen, as one over the main menu's list.</summary>
+    Private Shared Function VoortgangZichtbaar() As Boolean
+        Return Application.OpenForms.OfType(Of RALVORIA.General.Voortgang).Any(Function(f) f.Visible)
+    End Function
+
     ''' <summary>The program's global values, by name, as text.</summary>
     Private Shared Function Globalen() As Dictionary(Of String, String)
         Dim loWaarden As New Dictionary(Of String, String)
@@ -80,6 +85,7 @@ Public Class CloudTests
                            loOpgeslagen = Globalen()
                        End Sub, DialogResult.OK)
         Assert.Empty(Meldingen)
+        Assert.False(VoortgangZichtbaar())
         Dim loRij = frmHoofdmenu.grdvInventarisaties.Rows.Cast(Of DataGridViewRow).Single(Function(r) r.Cells("ProjectCode").Value.ToString = "VOORBEELD")
         Assert.Equal({"Cloudtest BV", "Voorbeeldstraat 1", "Voorbeeldstad", "Type A", "PRE2017TYPEA"}, {"Opdrachtgever", "Locatie", "Plaatsnaam", "InvPlan", "InvPlanCode"}.Select(Function(k) loRij.Cells(k).Value.ToString))
         Assert.Equal("Cloudtest BV", loOpgeslagen("gsOpdrachtgeverNaam"))
@@ -108,6 +114,7 @@ Public Class CloudTests
         Uitvoeren("INSERT INTO Projecten (ProjectCode, Archief) VALUES (@p0, '0')", "VOORBEELD")
         gbrapportagesFromCloud = True
         LoadDbItems("", "", frmHoofdmenu.grdvInventarisaties, "0", "")
+        Assert.False(VoortgangZichtbaar())
         Dim lsGeopend As String = ""
         MetOpenProject(Sub(frm) lsGeopend = gsProjnaam, DialogResult.OK)
         gbrapportagesFromCloud = False
@@ -156,6 +163,7 @@ Public Class CloudTests
             mod_AsbestProjectenDB.ArchiveProject(loVan, liRichting.ToString)
             Assert.Contains("ARCHIEFTEST", Codes(loLijsten(liRichting)))
             Assert.DoesNotContain("ARCHIEFTEST", Codes(loLijsten(1 - liRichting)))
+            Assert.False(VoortgangZichtbaar())
         Next
         frmHoofdmenu.Hide()
         gbrapportagesFromCloud = False
