@@ -46,6 +46,8 @@ Public Class Deskresearchbronnen
     Friend WithEvents chkOpnemenRapport As System.Windows.Forms.CheckBox
     Friend WithEvents lblGevalideerd As System.Windows.Forms.Label
     Friend WithEvents pnlGevalideerd As System.Windows.Forms.Panel
+    Friend WithEvents optGevalideerdJa As System.Windows.Forms.RadioButton
+    Friend WithEvents optGevalideerdNee As System.Windows.Forms.RadioButton
     Friend WithEvents lstTypeShadow As System.Windows.Forms.ListBox
     Friend WithEvents btnOpslaan As System.Windows.Forms.Button
     Private liRecord As Integer = -1
@@ -98,6 +100,8 @@ Public Class Deskresearchbronnen
         Me.chkOpnemenRapport = New System.Windows.Forms.CheckBox With {.Name = "chkOpnemenRapport"}
         Me.lblGevalideerd = New System.Windows.Forms.Label With {.Name = "lblGevalideerd"}
         Me.pnlGevalideerd = New System.Windows.Forms.Panel With {.Name = "pnlGevalideerd"}
+        Me.optGevalideerdJa = New System.Windows.Forms.RadioButton With {.Name = "optGevalideerdJa", .Text = "Ja"}
+        Me.optGevalideerdNee = New System.Windows.Forms.RadioButton With {.Name = "optGevalideerdNee", .Text = "Nee"}
         Me.lstTypeShadow = New System.Windows.Forms.ListBox With {.Name = "lstTypeShadow", .Visible = False}
         Me.btnOpslaan = New System.Windows.Forms.Button With {.Name = "btnOpslaan", .Text = "Opslaan"}
         ' The tree on the left; title and type above the rows that ShowHide stacks from 115 down
@@ -129,6 +133,9 @@ Public Class Deskresearchbronnen
         Me.lblGevalideerd.SetBounds(330, 255, 190, 24)
         Me.lblGevalideerd.Text = "Gevalideerd:"
         Me.pnlGevalideerd.SetBounds(530, 253, 420, 24)
+        Me.optGevalideerdJa.SetBounds(0, 0, 100, 22)
+        Me.optGevalideerdNee.SetBounds(110, 0, 100, 22)
+        Me.pnlGevalideerd.Controls.AddRange(New System.Windows.Forms.Control() {Me.optGevalideerdJa, Me.optGevalideerdNee})
         Me.lblNaamGeinterviewde.SetBounds(330, 290, 190, 24)
         Me.lblNaamGeinterviewde.Text = "Naam geïnterviewde:"
         Me.txtNaamGeinterviewde.SetBounds(530, 288, 420, 24)
@@ -177,7 +184,8 @@ Public Class Deskresearchbronnen
 
     ''' <summary>
     ''' Shows the "11|" record of the chosen node: 2 title, 4 type, 5 document, 6 in the report,
-    ''' 7 conclusion, 8 type code, 11 place, 12 function, 13 phone, 14 origin, 16 name, 18 year.
+    ''' 7 conclusion, 8 type code, 11 place, 12 function, 13 phone, 14 origin, 16 name, 17 validated
+    ''' ("1"/"0"), 18 year.
     ''' </summary>
     Private Sub treeOverzicht_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles treeOverzicht.AfterSelect
         liRecord = If(e.Node.Name.StartsWith("N1I"), CInt(e.Node.Name.Substring(3)), -1)
@@ -192,6 +200,8 @@ Public Class Deskresearchbronnen
         txtTelefoonnummer.Text = GetField(lsRecord, 13)
         txtHerkomstDocument.Text = GetField(lsRecord, 14)
         txtNaamGeinterviewde.Text = GetField(lsRecord, 16)
+        optGevalideerdJa.Checked = GetField(lsRecord, 17) = "1"
+        optGevalideerdNee.Checked = Not optGevalideerdJa.Checked
         txtJaar.Text = GetField(lsRecord, 18)
     End Sub
 
@@ -221,6 +231,7 @@ Public Class Deskresearchbronnen
         SetField(lsRecord, 13, txtTelefoonnummer.Text)
         SetField(lsRecord, 14, txtHerkomstDocument.Text)
         SetField(lsRecord, 16, txtNaamGeinterviewde.Text)
+        SetField(lsRecord, 17, If(optGevalideerdJa.Checked, "1", "0"))
         SetField(lsRecord, 18, txtJaar.Text)
         gsDeskresearchRecords(liRecord) = lsRecord
         treeOverzicht.Nodes("N0").Nodes("N1I" & liRecord.ToString).Text = txtTitel.Text

@@ -164,4 +164,35 @@ Public Class FormulierVraag
         Me.DialogResult = DialogResult.Cancel
     End Sub
 
+    ''' <summary>
+    ''' Shows the question's information text that the caller put in lblToelichtingInformatie or
+    ''' lblOpmerkingInformatie.
+    ''' </summary>
+    Private Sub btnInformatieTonen_Click(sender As Object, e As EventArgs) Handles btnInformatieTonenToelichting.Click, btnInformatieTonenOpmerking.Click
+        MsgBox(If(sender Is btnInformatieTonenToelichting, lblToelichtingInformatie, lblOpmerkingInformatie).Text, MsgBoxStyle.Information, gsSoftwareNaam)
+    End Sub
+
+    ''' <summary>
+    ''' Offers the standard texts of the question's extension (lblToelichtingExtensieStandaardteksten
+    ''' or lblOpmerkingExtensieStandaardteksten, e.g. "*.TLC") in the large editor, as the project
+    ''' form's StandaardTeksten_Click does; OK puts the edited text in the box.
+    ''' </summary>
+    Private Sub btnStandaardTeksten_Click(sender As Object, e As EventArgs) Handles btnStandaardTekstenToelichting.Click, btnStandaardTekstenOpmerking.Click
+        Dim lbToelichting As Boolean = sender Is btnStandaardTekstenToelichting
+        Dim txtVeld As TextBox = If(lbToelichting, txtToelichting, txtOpmerking)
+        Dim frm As New InvoerGroot
+        With frm
+            .Text = TEKST(108) & ": '" & If(lbToelichting, lblToelichting, lblOpmerking).Text & "'"
+            .Icon = frmHoofdmenu.Icon
+            SetSplitterInvoerGroot(frm)
+            For Each loBestand As IO.FileInfo In New IO.DirectoryInfo(IO.Path.GetDirectoryName(gsDirConfigCentraal)).GetFiles(If(lbToelichting, lblToelichtingExtensieStandaardteksten, lblOpmerkingExtensieStandaardteksten).Text, IO.SearchOption.TopDirectoryOnly)
+                .filStandaardTeksten.Items.Add(loBestand.Name)
+            Next
+            .txtGroot.Text = txtVeld.Text
+            .ShowDialog()
+            If .cmdOK.Enabled = False Then txtVeld.Text = Trim(.txtGroot.Text)
+            SaveSplitterInvoerGroot(frm)
+        End With
+    End Sub
+
 End Class

@@ -186,6 +186,47 @@ Public Class ProjectDialogTests
                    End Sub)
     End Sub
 
+    ''' <summary>
+    ''' A question with an information text and a standard-text extension for its explanation: the
+    ''' information button shows the text, and a standard text picked in the large editor becomes the
+    ''' explanation in the question's 16 record.
+    ''' </summary>
+    <Fact>
+    Public Sub FormulierVraagShowsItsInformationAndTakesAStandardText()
+        MetOpenProject(Sub(frm)
+                       File.WriteAllText(gsDirConfigCentraal & "Kelder.TLC", "Zie de kelder.")
+                       Dim liData As Integer = gsFormulierData.Length
+                       ReDim Preserve gsFormulierData(liData)
+                       giNr16Records = 0
+                       ReDim gs16Records(0)
+                       frm.lstFormulier.Items.Clear()
+                       frm.lstFormulierSchaduw.Items.Clear()
+                       frm.lstFormulier.Tag = liData
+                       frm.lstFormulier.Items.Add(New ListViewItem({"Is er asbest?"}))
+                       ' explanation asked (18) with its caption (19), standard texts *.TLC (21) and an information text (22)
+                       frm.lstFormulierSchaduw.Items.Add(String.Join("|", {"Is er asbest?", "V1", "1", "", "1", "0", "", "1", "", "", "", "", "", "", "", "", "", "1", "Waarom?", "", "TLC", "Kijk ook onder de vloer."}) & "|")
+                       Dim loHandle As IntPtr = frm.lstFormulier.Handle
+                       frm.lstFormulier.Items(0).Selected = True
+                       Answer(DialogResult.OK, "FormulierVraag", Sub(f)
+                                                                     Dim d As FormulierVraag = f
+                                                                     d.btnInformatieTonenToelichting.PerformClick()
+                                                                     d.btnStandaardTekstenToelichting.PerformClick()
+                                                                     d.btnOK.PerformClick()
+                                                                 End Sub)
+                       Roep(frm, "lstFormulier_MouseClick", frm.lstFormulier, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+                       Answer(DialogResult.None)
+                       Assert.Equal(1, giNr16Records)
+                       Assert.Contains("|Zie de kelder.|", gs16Records(1))
+                   End Sub, DialogResult.OK, Sub(f)
+                                                 Dim d = TryCast(f, InvoerGroot)
+                                                 If d Is Nothing Then Exit Sub
+                                                 d.filStandaardTeksten.SelectedIndex = d.filStandaardTeksten.Items.IndexOf("Kelder.TLC")
+                                                 Roep(d, "filStandaardTeksten_DoubleClick", d.filStandaardTeksten)
+                                                 d.cmdOK.PerformClick()
+                                             End Sub)
+        Assert.Equal({"Kijk ook onder de vloer."}, Meldingen)
+    End Sub
+
     <Fact>
     Public Sub InvoerGrootEditsTheLongTextWithTheStandardTexts()
         MetOpenProject(Sub(frm)
@@ -223,7 +264,7 @@ Public Class ProjectDialogTests
                        gsDeskresearchRecords(1) = "11|Tekening|01-01-2024|Documenten|tekening.pdf|1||10|01-01-2024||||||||0||"
                        frm.FillBronnenDeskresearch()
                        frm.lstDeskresearchbron.SelectedIndex = 0
-                       Dim lsType As String = "", lsDocument As String = ""
+                       Dim lsType As String = "", lsDocument As String = "", lbNietGevalideerd As Boolean
                        Answer(DialogResult.OK, "Deskresearchbronnen", Sub(f)
                                                                           Dim d As Deskresearchbronnen = f
                                                                           lsType = d.cmbType.Text
@@ -231,6 +272,8 @@ Public Class ProjectDialogTests
                                                                           d.txtTitel.Text = "Bouwtekening"
                                                                           d.cmbType.SelectedIndex = d.cmbType.Items.IndexOf("Interview bewoners")
                                                                           d.txtNaamGeinterviewde.Text = "Bewoner"
+                                                                          lbNietGevalideerd = d.optGevalideerdNee.Checked
+                                                                          d.optGevalideerdJa.Checked = True
                                                                           d.btnOpslaan.PerformClick()
                                                                       End Sub)
                        frm.btnDeskresearchbron_Click(frm.btnDeskresearchbronEdit, EventArgs.Empty)
@@ -239,7 +282,8 @@ Public Class ProjectDialogTests
                        Assert.Equal("tekening.pdf", lsDocument)
                        Assert.Equal({"Bouwtekening"}, frm.lstDeskresearchbron.Items.Cast(Of String).ToArray())
                        Dim lsRecord As String = gsDeskresearchRecords(1)
-                       Assert.Equal({"Interview bewoners", "tekening.pdf", "1", "Bewoner", "0"}, {GetField(lsRecord, 4), GetField(lsRecord, 5), GetField(lsRecord, 8), GetField(lsRecord, 16), GetField(lsRecord, 17)})
+                       Assert.True(lbNietGevalideerd)
+                       Assert.Equal({"Interview bewoners", "tekening.pdf", "1", "Bewoner", "1"}, {GetField(lsRecord, 4), GetField(lsRecord, 5), GetField(lsRecord, 8), GetField(lsRecord, 16), GetField(lsRecord, 17)})
                    End Sub)
     End Sub
 End Class
