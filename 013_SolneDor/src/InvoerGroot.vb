@@ -41,6 +41,20 @@ Public Class InvoerGroot
         Me.Close()
     End Sub
 
+    ''' <summary>
+    ''' The edited fields go into "|"-separated records where "##" stands for a line break, so "|" and
+    ''' "#" are kept out: typed ones here, pasted or inserted ones in TextChanged.
+    ''' </summary>
+    Private Sub txtGroot_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtGroot.KeyPress
+        If e.KeyChar = "|" Or e.KeyChar = "#" Then
+            e.Handled = True
+        End If
+    End Sub
+
+    Private Sub txtGroot_TextChanged(sender As Object, e As EventArgs) Handles txtGroot.TextChanged
+        gsRALVORIAGeneral.CheckPipeAndHashInText(sender)
+    End Sub
+
     Private Sub filStandaardTeksten_DoubleClick(sender As Object, e As EventArgs) Handles filStandaardTeksten.DoubleClick
         If filStandaardTeksten.SelectedIndex < 0 Then Exit Sub
         Dim lsTekst As String = IO.File.ReadAllText(IO.Path.Combine(IO.Path.GetDirectoryName(gsDirConfigCentraal), filStandaardTeksten.SelectedItem.ToString), System.Text.Encoding.Default)

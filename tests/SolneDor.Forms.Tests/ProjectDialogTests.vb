@@ -50,6 +50,37 @@ Public Class ProjectDialogTests
                    End Sub)
     End Sub
 
+    ''' <summary>The carrier's description edited in the large editor: a typed "|" does not appear, and the record keeps its fields.</summary>
+    <Fact>
+    Public Sub DigitaleInformatiedragersLargeEditorKeepsThePipeOut()
+        MetOpenProject(Sub(frm)
+                       giNrDigitaleInformatiedragers = 1
+                       ReDim gsDigitaleInformatiedragers(1)
+                       gsDigitaleInformatiedragers(1) = "33|USB-1|Foto's|2019|20200101000000|"
+                       frm.FillDigitaleInformatiedragers()
+                       frm.lstDigInformatiedragers.SelectedIndex = 0
+                       Answer(DialogResult.OK, "DigitaleInformatiedragers", Sub(f)
+                                                                                Dim d As DigitaleInformatiedragers = f
+                                                                                d.btnStandaardtekstenOmschrijving.PerformClick()
+                                                                                d.btnOpslaan.PerformClick()
+                                                                            End Sub)
+                       frm.btnDigInformatiedragers_Click(frm.btnDigInformatiedragers, EventArgs.Empty)
+                       Answer(DialogResult.None)
+                       Assert.Equal("33|USB-1|Foto's en video|2019|20200101000000|", gsDigitaleInformatiedragers(1))
+                   End Sub, lDialoog:=Sub(f)
+                                          Dim d = TryCast(f, InvoerGroot)
+                                          If d Is Nothing Then Exit Sub
+                                          ' typed at the end: each key as the box gets it, inserted unless its KeyPress handles it
+                                          d.txtGroot.SelectionStart = d.txtGroot.TextLength
+                                          For Each lcToets In " en| video"
+                                              Dim loToets As New KeyPressEventArgs(lcToets)
+                                              GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d.txtGroot, {loToets})
+                                              If Not loToets.Handled Then d.txtGroot.SelectedText = lcToets
+                                          Next
+                                          d.cmdOK.PerformClick()
+                                      End Sub)
+    End Sub
+
     <Fact>
     Public Sub ValidatieMetingenShowsTheMeasurementAndSavesTheChange()
         MetOpenProject(Sub(frm)
