@@ -9,9 +9,8 @@ Partial Public Class RapportageJobsTests
                                      frm.txtASBbestand.Text = gsDirProjectAktueel & "oud.asb"
                                      frm.btnSelecteerASBBestand.PerformClick()
                                      lbBruikbaar = frm.Enabled AndAlso frm.Visible
-                                     ' A file of version 3 is read after the refusal, through the same button.
-                                     File.WriteAllLines(gsDirProjectAktueel & "goed.asb", {"0|Voorbeeld||Voorbeeldstraat||Voorbeeldstad|||Voorbeeld Opdrachtgever||||||||3|", "1|Keuken|", "2|Vloerzeil|"})
-                                     frm.txtASBbestand.Text = gsDirProjectAktueel & "goed.asb"
+                                     ' The shipped inventory file (version 3) is read after the refusal, through the same button.
+                                     frm.txtASBbestand.Text = gsDirProjectAktueel & "VOORBEELD.asb"
                                      frm.btnSelecteerASBBestand.PerformClick()
                                      lsBoom = String.Join(",", frm.treeProject.Nodes.Find("N5R1", True).Select(Function(n) n.Text & ">" & n.Nodes(0).Text))
                                  End Sub)
