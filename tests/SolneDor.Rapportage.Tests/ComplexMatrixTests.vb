@@ -51,6 +51,15 @@ Public Class ComplexMatrixTests
                                Assert.Same(frm.tabpageBronPerAddress, frm.tabBronnenSub.SelectedTab)
                                Assert.Equal("Kerkstraat 1", frm.lblBronPerAdresAdres2.Text)
                                Assert.Equal("Adres: 1", frm.tabpageBronPerAddress.Text)
+                               ' Each caption stands on its box's row; the date and inspector boxes show, empty as they are.
+                               Dim laRijen As Control() = {frm.lblBronPerAdresAdres, frm.lblBronPerAdresAdres2, frm.lblBronPerAdresBron, frm.lblBronPerAdresBron2,
+                                   frm.lblBronHoev, frm.txtBronHoevNumAantal, frm.lblBronBereikbaarheid, frm.cmbBronBereikbaarheid, frm.lblBronBevestiging,
+                                   frm.cmbBronBevestiging, frm.lblBronUitvoering, frm.txtBronUitvoering, frm.lblBronUitvoerendInspecteur, frm.cmbBronUitvoerendInspecteur}
+                               For i As Integer = 0 To laRijen.Length - 1 Step 2
+                                   Assert.True(laRijen(i).Visible AndAlso laRijen(i + 1).Visible AndAlso laRijen(i + 1).Parent Is frm.tabpageBronPerAddress, laRijen(i).Name)
+                                   Assert.InRange(laRijen(i + 1).Top - laRijen(i).Top, -2, 2)
+                               Next
+                               Assert.True({frm.txtBronUitvoering, frm.cmbBronUitvoerendInspecteur}.All(Function(l) l.BorderStyle <> BorderStyle.None))
                                ' Its count, quantity and unit, saved with Opslaan, go to that address's record; the
                                ' matrix comes back and its cell shows them.
                                Dim lsKomma As String = gsRALVORIAAlgemeen.CHIDigit
@@ -70,6 +79,7 @@ Public Class ComplexMatrixTests
                                Application.DoEvents()
                                Assert.False(frm.tabBronnenSub.TabPages.Contains(frm.tabpageBronPerAddress))
                                Assert.Equal(lsBasis, frm.txtBronHoevNumHoeveelheid.Text)
+                               Assert.False(frm.lblBronUitvoering.Bounds.IntersectsWith(frm.lblBronHoeveelheid.Bounds))
                                frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N2T22", True)(0)
                                Application.DoEvents()
                                ' The grid's menu on the first cell takes the first source off it.
