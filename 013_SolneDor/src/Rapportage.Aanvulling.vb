@@ -96,21 +96,61 @@ Partial Public Class Rapportage
     End Sub
 
     ''' <summary>
-    ''' Exports the inventory case to LAVS (from the menu and from ExporttoLAVS).
+    ''' Exports the inventory case to LAVS (from the menu and from ExporttoLAVS): a complex address by
+    ''' address (its 3-records: 2 the kind, 3 street or part name, 4-6 number, letter and addition, 7
+    ''' postcode, 8 place, 13 its id), with the attachments. Success is recorded as status "4".
     ''' </summary>
     Private Sub mnLAVSExport_Click(sender As Object, e As EventArgs) Handles mnLAVSExport.Click
         Dim lsToelichting As String = ""
         SaveProjectgegevens()
-        Dim loVoortgang As New RALVORIA.General.Voortgang()
-        Dim lsResultaat As String = LAVS.LAVSBijwerkenInventarisatieZaak("LAVSBijwerkenInventarisatieZaak", txtLAVSZaaknummerProject.Text.ToUpper.Trim, lsToelichting, True, loVoortgang, gbComplex, New BRABEVIO.BRABEVIO_Export.StructureComplexPart)
-        If lsResultaat = "OK" Then
-            ' Then the report, sketches, maps and photos go with the case as attachments.
-            Dim liRapport As Integer = 0
-            lsResultaat = LAVS.LAVSToevoegenBijlage("LAVSToevoegenBijlage", txtLAVSZaaknummerProject.Text.ToUpper.Trim, loVoortgang, gbComplex, New BRABEVIO.BRABEVIO_Export.StructureComplexPart, liRapport, 0, {})
+        ' The parts are 1-based, as LAVSToevoegenBijlage reads them; a project that is no complex has one part without an address.
+        Dim laDelen(If(gbComplex, giNr3Records, 1)) As BRABEVIO.BRABEVIO_Export.StructureComplexPart
+        If Not gbComplex Then laDelen(1) = New BRABEVIO.BRABEVIO_Export.StructureComplexPart With {.huisletter = "", .huisToevoeging = ""}
+        For liAdres As Integer = 1 To If(gbComplex, giNr3Records, 0)
+            With laDelen(liAdres)
+                .Type = CInt(Val(GetField(gs3Records(liAdres), 2)))
+                .Straatnaam = GetField(gs3Records(liAdres), 3)
+                .complexDeelNaam = .Straatnaam
+                .huisnummer = GetField(gs3Records(liAdres), 4)
+                .huisletter = GetField(gs3Records(liAdres), 5)
+                .huisToevoeging = GetField(gs3Records(liAdres), 6)
+                .Postcode = GetField(gs3Records(liAdres), 7)
+                .Plaatsnaam = GetField(gs3Records(liAdres), 8)
+                .UniqueID = GetField(gs3Records(liAdres), 13)
+                .ForceExportAddress = "0"
+            End With
+        Next
+        Dim lbBron As Boolean = False
+        For liDeel As Integer = 1 To laDelen.Length - 1
+            For liRuimte As Integer = 1 To giNrRecord1
+                For liBron As Integer = 1 To giNrRecord2(liRuimte)
+                    If gsObjectOpnemenLAVSExport(liRuimte, liBron) <> "0" AndAlso LAVS.BronHoortBijAdres(gbComplex, laDelen(liDeel), liRuimte, liBron) Then lbBron = True
+                Next
+            Next
+        Next
+        If Not lbBron Then
+            MsgBox(TEKST(3413), MsgBoxStyle.Information, gsSoftwareNaam)
+            Exit Sub
         End If
-        ' A refused or failed setup has closed the progress form already and handed back Nothing.
-        loVoortgang?.Close()
-        If lsResultaat <> "OK" AndAlso lsResultaat <> "" Then MsgBox(lsResultaat, MsgBoxStyle.Information, gsSoftwareNaam)
+        Dim lsResultaat As String = "OK"
+        ' Then the report, sketches, maps and photos go with the case as attachments (the report, sketches and maps once).
+        Dim liRapport As Integer = 0
+        For liDeel As Integer = 1 To laDelen.Length - 1
+            Dim loVoortgang As New RALVORIA.General.Voortgang()
+            lsResultaat = LAVS.LAVSBijwerkenInventarisatieZaak("LAVSBijwerkenInventarisatieZaak", txtLAVSZaaknummerProject.Text.ToUpper.Trim, lsToelichting, True, loVoortgang, gbComplex, laDelen(liDeel))
+            If lsResultaat = "OK" Then lsResultaat = LAVS.LAVSToevoegenBijlage("LAVSToevoegenBijlage", txtLAVSZaaknummerProject.Text.ToUpper.Trim, loVoortgang, gbComplex, laDelen(liDeel), liRapport, laDelen.Length - 1, laDelen)
+            ' A refused or failed setup has closed the progress form already and handed back Nothing.
+            loVoortgang?.Close()
+            If lsResultaat <> "OK" Then Exit For
+        Next
+        If lsResultaat = "OK" Then
+            gsLAVSStatusExport = "4"
+            gsLAVSDatumExport = Format(Now, "yyyyMMddHHmmss").ToString
+            Call LAVS.FillLAVSStatus()
+            ProjectValideerEnSlaOp("TUSSENTIJDS")
+        ElseIf lsResultaat <> "" Then
+            MsgBox(lsResultaat, MsgBoxStyle.Information, gsSoftwareNaam)
+        End If
     End Sub
 
     ''' <summary>
