@@ -5,13 +5,14 @@ Imports BRABEVIO.LAVSReference
 ''' against the LAVS stand-in (stubs/LavsServer) that LAVS Algemeen.ini names. The program hands
 ''' 012 an activation value that 012 does not accept, so the export stops at that check: nothing
 ''' may reach the service, and the project form must come through it. The other tests begin behind
-''' that check: they hand 012 the value it accepts, as 012's own tests do.
+''' that check: once 012 has judged the program's value, the test grants its access.
 ''' </summary>
 Public Class LavsTests
     Const Zaak As String = "INVENTARISATIE-0000001"
 
-    Public Shared Sub Activatie(ByRef gsActivation As String)
-        gsActivation = "ERJS782190FGBV34678Q0DG9CSSS2HCFPLM68KJDOPFT"
+    ''' <summary>Behind the check: once 012 has judged the program's value, its access stands granted.</summary>
+    Public Shared Sub Activatie(ByRef ___lbToegangAkkoord As Boolean)
+        ___lbToegangAkkoord = True
     End Sub
 
     Private Shared Sub MetLavs(lsProject As String, lbAchterCheck As Boolean, loActie As Action(Of Rapportage, LavsServer.LavsServer))
@@ -19,7 +20,7 @@ Public Class LavsTests
         Dim loServer As New LavsServer.LavsServer(18734)
         loServer.Start()
         Dim loHarmony As New HarmonyLib.Harmony("LavsTests")
-        If lbAchterCheck Then loHarmony.Patch(GetType(BRABEVIO.BRABEVIO_Export).GetMethod("LAVSSetBerichtAlgemeen1"), New HarmonyLib.HarmonyMethod(GetType(LavsTests).GetMethod("Activatie")))
+        If lbAchterCheck Then loHarmony.Patch(GetType(BRABEVIO.BRABEVIO_Export).GetProperty("Activation").SetMethod, postfix:=New HarmonyLib.HarmonyMethod(GetType(LavsTests).GetMethod("Activatie")))
         Try
             File.WriteAllText(gsDirConfigCentraal & "LAVS Algemeen.ini", "[Bedrijf]" & vbCrLf & "EntityConcernedIdType=3" & vbCrLf & "EntityConcernedId=12345678" & vbCrLf & "Organisatie=Test BV" & vbCrLf &
                               "[General]" & vbCrLf & "TypeVerbindingMaken=2" & vbCrLf & "EndPointInrichtingOpen=" & loServer.Url & vbCrLf)
