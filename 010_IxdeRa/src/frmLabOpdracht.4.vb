@@ -508,6 +508,7 @@ Partial Public Class frmLabOpdracht
         VoortgangsScherm.Close()
         VoortgangsScherm.Dispose()
         VoortgangsScherm = Nothing
+        Enabled = True
         Close()
         Exit Sub
 

@@ -83,6 +83,7 @@ Public Class LabOpdrachtTests
     Private Function VerstuurOpdracht(ByVal lsConfig As String, ByVal lsComm As String, ByVal lsProject As String) As IxdeRa.frmLabOpdracht.OpdrachtResult
         With OpenOpdracht(lsConfig, lsComm, lsProject, NewFolder("werk"))
             .Controls.OfType(Of ToolStrip)().First().Items("tstrpSaveAndClose").PerformClick()
+            Assert.True(.IsDisposed)
             Return .GetResult
         End With
     End Function
