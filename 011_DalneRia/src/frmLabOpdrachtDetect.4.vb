@@ -67,8 +67,8 @@ Partial Public Class frmLabOpdrachtDetect
         Dim HulpMonstercodesFiltered As String
 
         ToDump("Start Aanmaken Détect laboratoriumopdracht")
-        ' The form stays disabled for the whole run. Every early exit re-enables it. The normal
-        ' path closes the form instead.
+        ' The form stays disabled for the whole run. Every exit re-enables it; the normal path
+        ' then closes the form.
         Me.Enabled = False
         Application.DoEvents()
 
@@ -818,6 +818,7 @@ Partial Public Class frmLabOpdrachtDetect
         VoortgangScherm = Nothing
 
         ' Closing the form ends the run. The requests made are left in lsResultSessie.
+        Me.Enabled = True
         Me.Close()
 
     End Sub

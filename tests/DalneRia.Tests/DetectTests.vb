@@ -58,6 +58,7 @@ Public Class DetectTests
         Dim lsProject As String = NewFolder("project")
         Dim frm = OpenOpdracht(lsProject, "0107654321", "14|1|1|M1|||Plaatmateriaal")
         frm.Controls.OfType(Of ToolStrip)().First().Items("tstrpSaveAndClose").PerformClick()
+        Assert.True(frm.IsDisposed)
 
         ' The form hands the request to CommunicatieDetect with another activation code than the one
         ' that class accepts, so the order is written and kept as not sent.
