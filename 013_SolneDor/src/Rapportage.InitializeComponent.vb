@@ -1683,6 +1683,11 @@ Partial Class Rapportage
         Me.lblOmvangKort.Name = "lblOmvangKort"
         Me.btnCancel.Name = "btnCancel"
         Me.btnOpslaan.Name = "btnOpslaan"
+        ' Hidden as treeProject_AfterSelect hides them on every node, so the open form's menu bar and
+        ' toolbar stand as they do after a selection.
+        Me.mnOpdrachtenEnResultaten.Visible = False
+        Me.toolstripToonResultaten.Visible = False
+        Me.toolstripToonResultatenSep.Visible = False
         Me.btnCancel.Enabled = False
         Me.btnOpslaan.Enabled = False
         Me.tstrpMnSave.Name = "tstrpMnSave"
