@@ -18,6 +18,11 @@ Module Opstarten
         CloseProgram = ""
 
         Application.EnableVisualStyles()
+        ' Under Mono, a WinForms synchronization context on this thread (the forms of this module have made one)
+        ' takes the replies of the web services' calls made on it, which then wait out their timeout. Nothing
+        ' here posts to one.
+        WindowsFormsSynchronizationContext.AutoInstall = False
+        Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
 
         ' INITIALISATIES en introductie bericht 
         On Error Resume Next

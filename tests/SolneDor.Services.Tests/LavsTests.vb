@@ -17,6 +17,9 @@ Public Class LavsTests
 
     Private Shared Sub MetLavs(lsProject As String, lbAchterCheck As Boolean, loActie As Action(Of Rapportage, LavsServer.LavsServer))
         Start()
+        ' Each test starts from the shipped project, behind the general part's check: its state is shared, and an export's log resets it (009 checks it again with a code of its own).
+        HerstelProject(lsProject)
+        GetType(RALVORIA.General.iniFile).Assembly.GetType("RALVORIA.General.Module1").GetField("gbActivated").SetValue(Nothing, True)
         Dim loServer As New LavsServer.LavsServer(18734)
         loServer.Start()
         Dim loHarmony As New HarmonyLib.Harmony("LavsTests")
@@ -59,8 +62,9 @@ Public Class LavsTests
                                               Assert.Equal(2, loRapport.ComplexAddressOrPartInfo.Cast(Of BijlageAdressen).Single.adres.Length)
                                               Assert.StartsWith("Export uitgevoerd", frm.lblLAVSStatusWaarde.Text)
                                           End Sub)
-        ' The status and its date are saved with the project.
+        ' The status and its date are saved with the project, and so is the complex.
         Dim laApr = File.ReadAllLines(DirConfig & "Projecten/VOORBEELDCOMPLEX/VOORBEELDCOMPLEX.apr")
+        Assert.Contains("4|Voorbeeldcomplex|Kerkstraat 1-3|Twee woningen|Voorbeeldstad|", laApr.Single(Function(r) r.StartsWith("4|")))
         Dim liZaak As Integer = Array.IndexOf(laApr, Zaak)
         Assert.Equal("4", laApr(liZaak + 1))
         Assert.Equal(gsLAVSDatumExport, laApr(liZaak + 4))

@@ -6,6 +6,7 @@
 Public Class QRStickerTests
     Private Shared Function MaakSticker(lsQRInstellingen As String) As String
         Start()
+        HerstelProject("VOORBEELD")
         File.WriteAllText(gsDirConfigCentraal & "ConfigAlgemeen.ini", lsQRInstellingen)
         gsFlagQRDownload = "1"
         LoadInstanceQRDownloadDLL(gsDirConfigCentraal)

@@ -6,14 +6,19 @@
 Public Module Opstart
     Private mbGestart As Boolean
     Public DirConfig As String
+    Public Repo As String
 
     Public Sub Start()
         If mbGestart Then Exit Sub
         mbGestart = True
+        ' As Sub Main does, with no WinForms synchronization context.
+        WindowsFormsSynchronizationContext.AutoInstall = False
+        Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
         Dim lsRepo As String = AppDomain.CurrentDomain.BaseDirectory
         While Not Directory.Exists(Path.Combine(lsRepo, "013_SolneDor"))
             lsRepo = Path.GetDirectoryName(lsRepo.TrimEnd("/"c))
         End While
+        Repo = lsRepo & "/"
         DirConfig = Path.Combine(Path.GetTempPath(), "solnedor-" & Guid.NewGuid().ToString("N")) & "/"
         KopieerMap(Path.Combine(lsRepo, "013_SolneDor/config"), DirConfig)
         File.WriteAllText(DirConfig & "Asbestrp.ini", File.ReadAllText(DirConfig & "Asbestrp.ini").Replace("./013_SolneDor/config/", DirConfig))

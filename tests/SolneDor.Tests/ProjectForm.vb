@@ -89,10 +89,9 @@ Public Module ProjectForm
         loForm.GetType().GetMethod(lsHandler, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(loForm, {loSender, If(loArgs, EventArgs.Empty)})
     End Sub
 
-    ''' <summary>Puts the test's copy of a shipped project back as shipped: a job may have saved it.</summary>
+    ''' <summary>Puts the test's copy of a shipped project back as shipped, from the shipped folder: a job may have saved it.</summary>
     Public Sub HerstelProject(lsProject As String)
-        Dim lsMap = DirConfig & "Projecten/" & lsProject & "/", lsOrigineel = DirConfig & lsProject & ".orig/"
-        If Not Directory.Exists(lsOrigineel) Then Directory.Move(lsMap, lsOrigineel)
+        Dim lsMap = DirConfig & "Projecten/" & lsProject & "/", lsOrigineel = Repo & "013_SolneDor/config/Projecten/" & lsProject & "/"
         If Directory.Exists(lsMap) Then Directory.Delete(lsMap, True)
         Directory.CreateDirectory(lsMap)
         For Each lsBestand In Directory.GetFiles(lsOrigineel)
