@@ -33,6 +33,7 @@ Public Module Opstart
         Dim liFout As Integer
         LAADTEKST(liFout)
         LoadInstanceApplicationDLL(gsDirConfigCentraal)
+        gsLogPermission = gsRALVORIAApplications.LogPermissionRead(gsDirConfigCentraal & "ConfigAlgemeen.ini")
         ReadIni("START")
         ReadLijsten()
         LoadInstanceAsbestosDLL(gsDirConfigCentraal)
