@@ -181,7 +181,7 @@ Public Class RALVORIA_Barcode_Functions
             With .cmbTypeOfMonster.Items
                 .Clear()
                 If Not IsNothing(ChoiceTypeOfMonster) Then
-                    If ChoiceTypeOfMonster.Length > 0 Then
+                    If ChoiceTypeOfMonster.Length > 1 Then
                         ' Only element 1 decides whether any choices are shown; if it is empty,
                         ' later elements are ignored.
                         If Not IsNothing(ChoiceTypeOfMonster(1)) Then
@@ -253,7 +253,7 @@ Public Class RALVORIA_Barcode_Functions
         If Not lbResult Then Return Nothing
 
         'Error !
-        If IsNothing(NrBarcodeInfo) OrElse NrBarcodeInfo < 1 Then Return ""
+        If IsNothing(NrBarcodeInfo) OrElse NrBarcodeInfo < 1 Then lfrmShowBarcodesAndScan.Dispose() : Return ""
 
         gsRALVORIAGeneral.HideKeyboard("1", False)
 
