@@ -213,8 +213,10 @@ Friend Class ShowBarcodesAndScan
                 liKeepLookingForNode = CInt(lsNodename.Substring(1))
             Catch ex As Exception
             End Try
+            Dim liMaxSampleNumber As Integer = MaxSampleNumber(treeInformation.Nodes)
             While True
                 liKeepLookingForNode = liKeepLookingForNode + 1
+                If liKeepLookingForNode > liMaxSampleNumber Then Exit While
                 tnFound = treeInformation.Nodes.Find("M" & liKeepLookingForNode.ToString, True)
                 If tnFound.Length > 0 Then
                     treeInformation.SelectedNode = tnFound(0)
@@ -267,5 +269,15 @@ Friend Class ShowBarcodesAndScan
     Private Sub tstrpAnnuleren_Click(sender As System.Object, e As System.EventArgs) Handles tstrpAnnuleren.Click
         Me.Close()
     End Sub
+
+    Private Function MaxSampleNumber(ByVal nodes As TreeNodeCollection) As Integer
+        Dim liMax As Integer = -1
+        For Each tn As TreeNode In nodes
+            Dim liNumber As Integer
+            If tn.Name.StartsWith("M") AndAlso Integer.TryParse(tn.Name.Substring(1), liNumber) AndAlso liNumber > liMax Then liMax = liNumber
+            liMax = Math.Max(liMax, MaxSampleNumber(tn.Nodes))
+        Next
+        Return liMax
+    End Function
 
 End Class
