@@ -36,10 +36,11 @@ Partial Module Module1
         Call AddToApexField("Address", lsAPRDataClient.Address, drRow, 250)
         ' Town is expected to hold a 7-character zip code, one separator character, then the town
         ' name. For "ABCD EF Springfield" the zip becomes "ABCD EF" and the town "Springfield". A
-        ' value shorter than 8 characters throws ArgumentOutOfRangeException, and Nothing throws
-        ' NullReferenceException; neither is caught here.
-        Dim lsTown As String = lsAPRDataClient.Town.Substring(8)
-        Dim lsZipCode As String = lsAPRDataClient.Town.Substring(0, 7)
+        ' value shorter than 8 characters, or Nothing, is stored whole as the town with an empty
+        ' zip code.
+        Dim lsTownFull As String = If(lsAPRDataClient.Town, "")
+        Dim lsTown As String = If(lsTownFull.Length >= 8, lsTownFull.Substring(8), lsTownFull)
+        Dim lsZipCode As String = If(lsTownFull.Length >= 8, lsTownFull.Substring(0, 7), "")
         Call AddToApexField("ZIPCode", lsZipCode, drRow, 25)
         Call AddToApexField("Town", lsTown, drRow, 100)
         Call AddToApexField("Phone", lsAPRDataClient.Phone, drRow, 25)
@@ -76,6 +77,7 @@ Partial Module Module1
                 MsgBox(gRALVORIAGeneralDll.SetText(48, gsTranslationAPEX(48), gsShowTranslationNumbers), MsgBoxStyle.Information, gsSoftwareName)
             End If
             lsError.Code = RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.NoClientInventoryName
+            lsError.Message = "Client"
             If gsLogFile <> "" Then
                 gRALVORIAGeneralDll.ToLog("CreateApexXmlTableClientInventory Error A " & gRALVORIAGeneralDll.SetText(48, gsTranslationAPEX(48), gsShowTranslationNumbers))
             End If
