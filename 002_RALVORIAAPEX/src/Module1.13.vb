@@ -121,7 +121,7 @@ Partial Module Module1
                                 If gsLogFile <> "" Then
                                     ' The ID checks log with their own prefix plus the table name.
                                     ' Every other check logs a letter after "Error" (B, C, E, F,
-                                    ' G, I, K, L, M, N, O), each used once in this function, which
+                                    ' G, H, I, K, L, M, N, O), each used once in this function, which
                                     ' tells the failing check apart in the log. Keep new letters
                                     ' unique.
                                     gRALVORIAGeneralDll.ToLog("CreateApexXmlTableSubLocation Error ID " & gRALVORIAGeneralDll.SetText(92, gsTranslationAPEX(92), gsShowTranslationNumbers) & " SubLocation")
@@ -615,11 +615,25 @@ Partial Module Module1
                                                                 End If
                                                             End If
 
+                                                            liIDSample = -1
                                                             Try
                                                                 liIDSample = drRow.Item("Sample_Id")
                                                             Catch ex As Exception
 
                                                             End Try
+                                                            If liIDSample = -1 Then
+                                                                If gbShowMessage = True Then
+                                                                    MsgBox(gRALVORIAGeneralDll.SetText(92, gsTranslationAPEX(92), gsShowTranslationNumbers) & " Sample", MsgBoxStyle.Information, gsSoftwareName)
+                                                                End If
+
+                                                                lsError.Code = RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.NoID
+                                                                lsError.Message = "Sample"
+                                                                If gsLogFile <> "" Then
+                                                                    gRALVORIAGeneralDll.ToLog("CreateApexXmlTableSublocationSources Error H " & gRALVORIAGeneralDll.SetText(92, gsTranslationAPEX(92), gsShowTranslationNumbers) & " Sample")
+                                                                End If
+
+                                                                Return lsError
+                                                            End If
 
                                                             ' Add Documents connected to Photos
                                                             If IsNothing(lsAPRDataSubLocationsSources(liSubLocationOrg).Sources(liSourceOrg).Samples(liSampleOrg).NrPhoto) = False AndAlso lsAPRDataSubLocationsSources(liSubLocationOrg).Sources(liSourceOrg).Samples(liSampleOrg).NrPhoto > 0 AndAlso IsNothing(lsAPRDataSubLocationsSources(liSubLocationOrg).Sources(liSourceOrg).Samples(liSampleOrg).PhotoInfo) = False Then
