@@ -167,7 +167,7 @@ Partial Module Module1
                 If lbFoundDocument = True Then
                     liNrRecords = liNrRecords + 1
                     ReDim Preserve lsRecords(liNrRecords)
-                    If Concerns.ToLower = "PROJECTDRAWINGS".ToLower Then
+                    If IsNothing(Concerns) = False AndAlso Concerns.ToLower = "PROJECTDRAWINGS".ToLower Then
                         ' Only the project-drawings case builds a full 54 record. Its stamp ends
                         ' in hundredths of a second (ff), giving 16 digits. Every other case
                         ' stores just the file name.
