@@ -108,7 +108,7 @@ Partial Module Module1
         Try
             ' FileMode.Open fails when the file does not exist. The exception text is returned in
             ' Message.
-            loFilestream = New FileStream(lsFileToConvert, FileMode.Open)
+            loFilestream = New FileStream(lsFileToConvert, FileMode.Open, FileAccess.Read)
         Catch ex As Exception
             If gbShowMessage Then
                 MsgBox(gRALVORIAGeneralDll.SetText(21, gsTranslationAPEX(21), gsShowTranslationNumbers) + " '" + lsFile + "' " + gRALVORIAGeneralDll.SetText(22, gsTranslationAPEX(22), gsShowTranslationNumbers), vbInformation + MsgBoxStyle.OkOnly, gsSoftwareName)
@@ -525,8 +525,6 @@ Partial Module Module1
         lsInventorySubject = lsInventorySubject.Replace("|", "#")
         gRALVORIAGeneralDll.SetField(lsRecord, 22, lsInventorySubject)
 
-        '28 PreparedByEnriaImport
-        gRALVORIAGeneralDll.SetField(lsRecord, 28, "0")
         '29 ReasonForInventory
         gRALVORIAGeneralDll.SetField(lsRecord, 29, gRALVORIAGeneralDll.GetDataField("ReasonForInventory", drOrderHeader).Replace(vbNewLine, "##"))
 
@@ -1542,7 +1540,7 @@ Partial Module Module1
                 ' own type 41 line.
                 lsFieldValue = gRALVORIAGeneralDll.GetDataField("LAVS_id", drOrderHeader)
 
-                If lsFieldValue = lsLAVSId AndAlso lsInventorySubject.Trim <> "" Then
+                If lsFieldValue = lsLAVSId AndAlso lsFieldValue.Trim <> "" Then
                     liCount41 += 1
 
                     ReDim Preserve lsRecord41(liCount41)
@@ -1704,7 +1702,7 @@ Partial Module Module1
                     End If
 
                     lsFieldValue = gRALVORIAGeneralDll.GetDataField("VerificationOfRemoval", drOrderHeader)
-                    gRALVORIAGeneralDll.SetField(lsRecord35, 17, lsFieldValue)
+                    gRALVORIAGeneralDll.SetField(lsRecord35, 8, lsFieldValue)
 
                 End If
 
