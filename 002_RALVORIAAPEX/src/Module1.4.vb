@@ -294,9 +294,9 @@ Partial Module Module1
         End If
         If OpenTable(myAPRDataset, myLocationTable, "Location", "1", myLocationRow, 0, myError) = False Then Return myError
         If OpenTable(myAPRDataset, myOwnerTable, "Owner", "0", myRow, 0, myError) = False Then Return myError
-        ' sLocationId is read from the row OpenTable returned for Owner, not from myLocationRow.
+        ' sLocationId is read from myLocationRow.
         ' It selects the owner row, the previous-research records and the location photos.
-        sLocationId = gRALVORIAGeneralDll.GetDataField("Location_Id", myRow)
+        sLocationId = gRALVORIAGeneralDll.GetDataField("Location_Id", myLocationRow)
 
         If Not (IsNothing(myOwnerTable)) AndAlso Not (IsNothing(myRow)) AndAlso myOwnerTable.Rows.Count > 0 Then
             For myCounter = 1 To myOwnerTable.Rows.Count
