@@ -72,7 +72,7 @@ Partial Module Module1
 
         ' Open File
         Try
-            fsData = New FileStream(lsFileToConvert, FileMode.Open)
+            fsData = New FileStream(lsFileToConvert, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
         Catch ex As Exception
             If gbShowMessage Then MsgBox(gRALVORIAGeneralDll.SetText(21, gsTranslationAPEX(21), gsShowTranslationNumbers) & " '" & sFileName & "' " & gRALVORIAGeneralDll.SetText(22, gsTranslationAPEX(22), gsShowTranslationNumbers), vbInformation + vbOKOnly, gsSoftwareName)
             lsError.Code = RALVORIA_ApeX_Functions.CreateASBFileFromApexXml_ResultCode.XMLCouldNotBeOpened
