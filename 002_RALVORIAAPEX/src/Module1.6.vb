@@ -112,10 +112,9 @@ Partial Module Module1
         Dim filestreamFi As FileStream
         Dim lsFileData() As String
         Try
-            ' FileMode.Open requires the file to exist. This constructor asks for read and write
-            ' access, so a read-only file, or one held open by another process, ends in
-            ' FileCannotBeOpened.
-            filestreamFi = New FileStream(FileToConvert, FileMode.Open)
+            ' FileMode.Open requires the file to exist. Only read access is asked for, and other
+            ' processes may keep the file open, so a read-only file can still be read.
+            filestreamFi = New FileStream(FileToConvert, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
             readerFi = New StreamReader(filestreamFi, Encoding.Default)
 
             ' Lines are split on CRLF only. A file with bare LF line ends gives a single element
@@ -347,7 +346,7 @@ Partial Module Module1
         For li_FileNumber = 0 To lsFileData.Length - 1
             If lsFileData(li_FileNumber).StartsWith("29|") Then
                 ls_FieldData = lsFileData(li_FileNumber)
-                lb_ReadInventory = True
+                lb_ReadInventory = False
                 If TypeOfDataStorage = RALVORIA_ApeX_Functions.TypeOfDataStorage.DataStorage Then
                     lb_ReadInventory = True
                 Else
@@ -362,7 +361,7 @@ Partial Module Module1
                     ReDim Preserve lsAPRDataPrevInventories(NrPreviousInventories)
                     With lsAPRDataPrevInventories(NrPreviousInventories)
                         .IDOrg = ""
-                        .ID = li_InsertChecklist.ToString
+                        .ID = NrPreviousInventories.ToString
                         If gRALVORIAGeneralDll.GetField(ls_FieldData, 9) <> "" Then .ReportTitle = gRALVORIAGeneralDll.GetField(ls_FieldData, 9).Replace("##", vbCrLf)
                         If gRALVORIAGeneralDll.GetField(ls_FieldData, 6) <> "" Then .ReportNumber = gRALVORIAGeneralDll.GetField(ls_FieldData, 6).Replace("##", vbCrLf)
                         If gRALVORIAGeneralDll.GetField(ls_FieldData, 2) <> "" Then .PerformedBy = gRALVORIAGeneralDll.GetField(ls_FieldData, 2).Replace("##", vbCrLf)
@@ -786,7 +785,7 @@ Partial Module Module1
         For li_FileNumber = 0 To lsFileData.Length - 1
             If lsFileData(li_FileNumber).StartsWith("11|") Then
                 ls_FieldData = lsFileData(li_FileNumber)
-                lb_ReadInventory = True
+                lb_ReadInventory = False
                 If TypeOfDataStorage = RALVORIA_ApeX_Functions.TypeOfDataStorage.DataStorage Then
                     If gRALVORIAGeneralDll.GetField(ls_FieldData, 2) <> "" Then lb_ReadInventory = True
                 Else
@@ -863,7 +862,7 @@ Partial Module Module1
         For li_FileNumber = 0 To lsFileData.Length - 1
             If lsFileData(li_FileNumber).StartsWith("11|") Then
                 ls_FieldData = lsFileData(li_FileNumber)
-                lb_ReadInventory = True
+                lb_ReadInventory = False
                 If TypeOfDataStorage = RALVORIA_ApeX_Functions.TypeOfDataStorage.DataStorage Then
                     If gRALVORIAGeneralDll.GetField(ls_FieldData, 2) <> "" Then lb_ReadInventory = True
                 Else
@@ -1648,6 +1647,7 @@ Partial Module Module1
                 End If
             End If
         Next
+        FillStructureFromASBFile = lsCreateApexXMLFromDataFileResult
     End Function
 
     ''' <summary>
