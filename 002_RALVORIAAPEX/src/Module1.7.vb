@@ -265,6 +265,8 @@ Partial Module Module1
                 CreateApexXMLFromAPRFileSub.Code = RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.XSDNotCorrect
                 CreateApexXMLFromAPRFileSub.Message = ex.Message
                 If gsLogFile <> "" Then gRALVORIAGeneralDll.ToLog("CreateApexXMLFromAPRFileSub Error J " & ex.Message)
+                If Not IsNothing(lsReader) Then lsReader.Close()
+                lsFileXSD.Close()
                 Exit Function
 
             End Try
@@ -528,6 +530,7 @@ Partial Module Module1
 
 
                     System.IO.File.Delete(lsFileToCreate)
+                    liTemp = 2
 
                     ' CreateNew fails if the file exists, so the Delete above must come first. The
                     ' lines are written back with the same Default encoding used to read them.
@@ -547,8 +550,13 @@ Partial Module Module1
 
 
             Catch ex As Exception
-                ' A failure while stamping the version only sets liTemp. The written XML stays and
-                ' the result code is not changed.
+                ' A failure before the written XML is deleted only sets liTemp. The written XML
+                ' stays and the result code is not changed.
+                If liTemp = 2 Then
+                    CreateApexXMLFromAPRFileSub.Code = RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.XMLCouldNotBeCreated
+                    CreateApexXMLFromAPRFileSub.Message = ex.Message
+                    Exit Function
+                End If
                 liTemp = 1
             End Try
 
