@@ -87,9 +87,9 @@ Partial Module Module1
         Dim loFileStream = New System.IO.FileStream(lsFileToConvert, IO.FileMode.Open)
         Dim loFileReader = New System.IO.StreamReader(loFileStream, System.Text.Encoding.Default)
 
-        ' The file is split on CRLF only. If it has LF-only line breaks, it becomes one element,
-        ' and "<apex" is found only when the file starts with it.
-        Dim laContent = Split(loFileReader.ReadToEnd(), vbCrLf)
+        ' The file is split on LF, so both CRLF and LF-only line breaks give one element per line.
+        ' A trailing CR is removed by Trim in the check below.
+        Dim laContent = Split(loFileReader.ReadToEnd(), vbLf)
 
         loFileReader.Close()
 
@@ -117,6 +117,8 @@ Partial Module Module1
                         If lsLine.ToLower.LastIndexOf(">".ToLower) > -1 Then
 
                             lsLine = lsLine.Substring(0, lsLine.ToLower.LastIndexOf(">"))
+
+                            lsLine = lsLine.Trim().Split(" "c)(0)
 
                             lsLine = lsLine.Replace("""", "")
 
@@ -148,8 +150,8 @@ Partial Module Module1
         If (lsReturnVersion <> "") Then
             ' Cut the string of at each point
             If lsReturnVersion.LastIndexOf(".") > -1 Then
-                ' Only the part after the last dot is dropped. Example: "1.39.0" becomes "1.39".
-                lsVersion = lsReturnVersion.Substring(0, lsReturnVersion.LastIndexOf("."))
+                ' Only the major part before the first dot is kept. Example: "1.39.0" becomes "1".
+                lsVersion = lsReturnVersion.Substring(0, lsReturnVersion.IndexOf("."))
             Else
                 lsVersion = lsReturnVersion
             End If
