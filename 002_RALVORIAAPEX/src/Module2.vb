@@ -271,6 +271,7 @@ Module Module2
         Dim lsIDDossier As String
         Dim lsNaam As String
         Dim lsShowInReport As Boolean
+        Dim lsFlagText As String
         Dim lbOK As Boolean
         Dim lsUniqueIndex As String
         Dim liPreviousInventory_Id As Integer
@@ -341,11 +342,12 @@ Module Module2
                         gRALVORIAGeneralDll.SetField(ls29Records(liNr29Records), 9, gRALVORIAGeneralDll.GetDataField("ReportTitle", drRowData).Replace(vbCrLf, "##"))
 
                         'tonen in rapport
-                        lsShowInReport = gRALVORIAGeneralDll.GetDataField("ShowInReport", drRowData)
+                        lsFlagText = gRALVORIAGeneralDll.GetDataField("ShowInReport", drRowData)
+                        lsShowInReport = String.IsNullOrWhiteSpace(lsFlagText) = False AndAlso CBool(lsFlagText)
                         ' lsShowInReport is a Boolean, so VB converts the field text on
-                        ' assignment. "True" and "False" in any case and numeric text convert; any
-                        ' other text, including an empty string, throws InvalidCastException and
-                        ' there is no Try around it.
+                        ' assignment. "True" and "False" in any case and numeric text convert; an
+                        ' empty field counts as False, and any other text throws
+                        ' InvalidCastException and there is no Try around it.
                         If lsShowInReport = False Then
                             gRALVORIAGeneralDll.SetField(ls29Records(liNr29Records), 10, "0")
                         Else
@@ -353,7 +355,8 @@ Module Module2
                         End If
 
                         'update van bestaand rapport
-                        lsShowInReport = gRALVORIAGeneralDll.GetDataField("UpdateOfExistingReport", drRowData)
+                        lsFlagText = gRALVORIAGeneralDll.GetDataField("UpdateOfExistingReport", drRowData)
+                        lsShowInReport = String.IsNullOrWhiteSpace(lsFlagText) = False AndAlso CBool(lsFlagText)
                         If lsShowInReport = True Then
                             gRALVORIAGeneralDll.SetField(ls29Records(liNr29Records), 11, "1")
                         Else
@@ -697,7 +700,7 @@ Module Module2
                                     ' A date value that ends in " 0:00:00" keeps only its date
                                     ' part, so a date without a time is written without the
                                     ' midnight time.
-                                    lsTemp = lsTemp.Replace("0:00:00", "").Trim
+                                    lsTemp = lsTemp.Replace(" 0:00:00", "").Trim
                                     gRALVORIAGeneralDll.SetField(ls11Records(liNr11Records), 3, lsTemp) ' "DatumVermelding"
 
                                     'type
@@ -805,7 +808,7 @@ Module Module2
                                     gRALVORIAGeneralDll.SetField(ls11Records(liNr11Records), 2, gRALVORIAGeneralDll.GetDataField("Title", drRowData).Replace(vbCrLf, "##") & "")  '"VermeldingCursus"
                                     'datum van vermelding
                                     lsTemp = gRALVORIAGeneralDll.GetDataField("DateOfRecording", drRowData).Replace(vbCrLf, "##")
-                                    lsTemp = lsTemp.Replace("0:00:00", "").Trim
+                                    lsTemp = lsTemp.Replace(" 0:00:00", "").Trim
                                     gRALVORIAGeneralDll.SetField(ls11Records(liNr11Records), 3, lsTemp) ' "DatumVermelding"
 
                                     'type
