@@ -492,7 +492,7 @@ Partial Module ModuleV20
                                                                     If Not OpenTable(mydataset, mydataTableOwner, "Owner", "0", drRowSubLocation, 0, CreateASBFileFromApexXml_Result) Then
                                                                         Return CreateASBFileFromApexXml_Result
                                                                     Else
-                                                                        lsLocation_Id = gRALVORIAGeneralDll.GetDataField("Location_Id", drRowSubLocation)
+                                                                        lsLocation_Id = gRALVORIAGeneralDll.GetDataField("Location_Id", drRowLocation)
                                                                         ' The owner is the first row with a non-blank Name
                                                                         ' whose Location_Id equals lsLocation_Id. When none
                                                                         ' matches, drRowOwner stays unset, and the owner
