@@ -248,7 +248,7 @@ Partial Module ModuleV20
                 Dim liSubLocation As Integer
                 Dim liSource As Integer
                 Dim nrSubLocations As Integer = RowsSubLocation.Count
-                For liSubLocation = 1 To nrSubLocations
+                For liSubLocation = 1 To nrSubLocations - 1
                     If RowsSubLocation(liSubLocation).nrSources > 0 Then
                         Dim nrSources As Integer = RowsSubLocation(liSubLocation).nrSources
                         For liSource = 1 To nrSources
@@ -371,6 +371,7 @@ Partial Module ModuleV20
             If Not IsNothing(dt) AndAlso Not IsNothing(r) AndAlso dt.Rows.Count > 0 Then
                 'add every record to control doubles
                 Dim lsMemory As String = "|"
+                Dim lTitleRecords As New Dictionary(Of String, Integer)
                 For liIndex = 1 To dt.Rows.Count
                     r = dt.Rows(liIndex - 1)
                     lsID = gRALVORIAGeneralDll.GetDataField(lsFieldIDName, r)
@@ -382,7 +383,7 @@ Partial Module ModuleV20
                     ' With memory "|asbest|", the title "Asbest" is a repeat, but "asbest dak" is
                     ' not.
                     If lsMemory.ToLower.IndexOf("|" & lsTitle.ToLower & "|") >= 0 Then
-                        'title already present: add this location to the last record
+                        'title already present: add this location to the record holding that title
                         If lbComplex = True Then
                             lsData = gRALVORIAGeneralDll.GetDataField(lsFieldIDName, r)
                             If dtTableInventory.Rows.Count > 0 Then
@@ -395,12 +396,12 @@ Partial Module ModuleV20
                                             Dim rLocation As DataRow = dtTableLocation.Rows(tel3)
                                             Dim lsLocationID As String = gRALVORIAGeneralDll.GetDataField("Location_id", rLocation)
                                             If lsLocationID = lsData Then
-                                                lsData = gRALVORIAGeneralDll.GetField(ls13Records(liNr13Records), 11)
+                                                lsData = gRALVORIAGeneralDll.GetField(ls13Records(lTitleRecords(lsTitle.ToLower)), 11)
                                                 ' Appends this location's 1-based row position to
                                                 ' field 11, each followed by "#". A record that
                                                 ' already holds "2#" becomes "2#5#" when a repeat
                                                 ' title is found at the fifth location row.
-                                                gRALVORIAGeneralDll.SetField(ls13Records(liNr13Records), 11, lsData & (tel3 + 1).ToString & "#")
+                                                gRALVORIAGeneralDll.SetField(ls13Records(lTitleRecords(lsTitle.ToLower)), 11, lsData & (tel3 + 1).ToString & "#")
                                                 Exit For
                                             End If
                                         Next
@@ -413,6 +414,7 @@ Partial Module ModuleV20
                     End If
                     lsMemory &= lsTitle.ToLower & "|"
                     liNr13Records += 1
+                    lTitleRecords(lsTitle.ToLower) = liNr13Records
                     ReDim Preserve ls13Records(liNr13Records)
                     ls13Records(liNr13Records) = "13|"
                     'title
