@@ -43,7 +43,7 @@ Partial Module ModuleV20
         Try
             ' A file that cannot be opened ends the conversion with XMLCouldNotBeOpened and the
             ' exception text in Message.
-            myFil = New System.IO.FileStream(lsFileToConvert, FileMode.Open)
+            myFil = New System.IO.FileStream(lsFileToConvert, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
         Catch ex As Exception
             If gbShowMessage = True Then MsgBox(gRALVORIAGeneralDll.SetText(21, gsTranslationAPEX(21), gsShowTranslationNumbers) & " '" & lsNameConvertedFile & "' " & gRALVORIAGeneralDll.SetText(22, gsTranslationAPEX(22), gsShowTranslationNumbers), vbInformation, gsSoftwareName)
             myReturn.Code = RALVORIA_ApeX_Functions.CreateASBFileFromApexXml_ResultCode.XMLCouldNotBeOpened
@@ -684,7 +684,6 @@ Partial Module ModuleV20
         lsAddress = lsAddress.Replace("|", "#")
 
         gRALVORIAGeneralDll.SetField(lsTypeOfSourceAndVerificationOfRemoval, 22, "F=" & lsAddress)
-        gRALVORIAGeneralDll.SetField(lsTypeOfSourceAndVerificationOfRemoval, 28, "0")
         gRALVORIAGeneralDll.SetField(lsTypeOfSourceAndVerificationOfRemoval, 29, gRALVORIAGeneralDll.GetDataField("ReasonForInventory", drRow).Replace(vbCrLf, "##"))
         Dim lsProjectIinformationLimitedPurpose As String = "21|"
         lsProjectIinformationLimitedPurpose &= gRALVORIAGeneralDll.GetDataField("ProjectSpecificRestrictions", drRow).Replace(vbCrLf, "##")
@@ -1757,7 +1756,7 @@ Partial Module ModuleV20
                     drRow = dsTable.Rows.Item(idx - 1)
                     Dim lsSublocationId As String = gRALVORIAGeneralDll.GetDataField("LAVS_id", drRow)
                     If lsSublocationId = lsLAVSid Then
-                        If lsNameAddressField.Trim <> "" Then
+                        If Not lsLAVS Is Nothing Then
                             lAnalysisDossiers += 1
                             ReDim Preserve laAnalysisDossiers(lAnalysisDossiers)
                             laAnalysisDossiers(lAnalysisDossiers) = "41|"
@@ -1913,7 +1912,7 @@ Partial Module ModuleV20
                                 gRALVORIAGeneralDll.SetField(lsAccountancyForExtra, 6, gRALVORIAGeneralDll.GetDataField("RemediationHandbookRemarks", drRow).Replace(vbCrLf, "##"))
                             End If
                             lsAddress = gRALVORIAGeneralDll.GetDataField("VerificationOfRemoval", drRow)
-                            gRALVORIAGeneralDll.SetField(lsVerificationOfRemovalDetail, 17, lsAddress)
+                            gRALVORIAGeneralDll.SetField(lsVerificationOfRemovalDetail, 8, lsAddress)
 
                         End If
                     End If
