@@ -192,6 +192,7 @@ LBL_RETRY:
             CreateApexXMLFromAPRFile_Result.Code = CreateApexXMLFromDataFile_ResultCode.XSDNotCorrect
             CreateApexXMLFromAPRFile_Result.Message = ex.Message
             If gsLogFile <> "" Then gRALVORIAGeneralDll.ToLog("CreateApexXMLFromAPRFileSub Error J " & ex.Message)
+            XMLStr.Close()
             Return CreateApexXMLFromAPRFile_Result
         End Try
         Try
@@ -422,6 +423,7 @@ LBL_RETRY:
         lsDataApeXVersionXSD = lsDataApeXVersionXSD.Substring(0, lsDataApeXVersionXSD.LastIndexOf("."))
         Dim lilezen As Integer = 0
         Dim lsData() As String = New String(0) {}
+        Dim lbFileDeleted As Boolean = False
         Try
             Dim rdr As New System.IO.FileStream(lsFileToCreate, IO.FileMode.Open)
             Dim drdr As New System.IO.StreamReader(rdr, System.Text.Encoding.Default)
@@ -450,6 +452,7 @@ LBL_RETRY:
                 ' The file is deleted and rebuilt line by line with the same Encoding.Default it
                 ' was read with. WriteLine adds a CRLF after every element, including the last.
                 System.IO.File.Delete(lsFileToCreate)
+                lbFileDeleted = True
                 rdr = New System.IO.FileStream(lsFileToCreate, IO.FileMode.CreateNew)
                 swrt = New System.IO.StreamWriter(rdr, System.Text.Encoding.Default)
                 swrt.NewLine = vbCrLf
@@ -460,8 +463,15 @@ LBL_RETRY:
                 rdr.Close()
             End If
         Catch ex As Exception
-            ' A failure while stamping the version does not change the returned code.
+            ' A failure before the file is deleted does not change the returned code. A failure
+            ' after the delete means the file was not rewritten, and is returned as an error.
             lilezen = 1
+            If lbFileDeleted Then
+                CreateApexXMLFromAPRFile_Result.Code = CreateApexXMLFromDataFile_ResultCode.XMLCouldNotBeCreated
+                CreateApexXMLFromAPRFile_Result.Message = ex.Message
+                If gsLogFile <> "" Then gRALVORIAGeneralDll.ToLog("CreateApexXMLFromAPRFileSub Error L " & ex.Message)
+                Return CreateApexXMLFromAPRFile_Result
+            End If
         End Try
 
         If gsLogFile <> "" Then gRALVORIAGeneralDll.ToLog("CreateApexXMLFromAPRFileSub End")
