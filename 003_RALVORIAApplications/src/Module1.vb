@@ -330,20 +330,24 @@ Module Module1
             .Key = mbytKey
             .IV = mbytIV
         End With
-        Dim objBeveiligeStreamRr As New CryptoStream(objEncryptedStream, objRijndael.CreateDecryptor, CryptoStreamMode.Read)
+        Dim objDecryptor As ICryptoTransform = objRijndael.CreateDecryptor
+        Dim objBeveiligeStreamRr As New CryptoStream(objEncryptedStream, objDecryptor, CryptoStreamMode.Read)
 
         'De beveiligd stream ontsleutelen
-        With objBeveiligeStreamRr
+        Try
+            With objBeveiligeStreamRr
 
-            'Neem de bytes uit de beveiligde stream
-            lngAantalBytes = .Read(bytEncrypted, 0, CInt(objEncryptedStream.Length))
+                'Neem de bytes uit de beveiligde stream
+                lngAantalBytes = .Read(bytEncrypted, 0, CInt(objEncryptedStream.Length))
 
-            'the whole block is read - close the CryptoStream object
-            If lngAantalBytes > 0 Then .Close()
+                'the whole block is read - close the CryptoStream object
+                If lngAantalBytes > 0 Then .Close()
 
-            On Error GoTo 0
-
-        End With
+            End With
+        Finally
+            objBeveiligeStreamRr.Close()
+            objDecryptor.Dispose()
+        End Try
 
         'converteer array van de bytes naar de output stream
         objTekstStream.Write(bytEncrypted, 0, lngAantalBytes)
@@ -375,8 +379,8 @@ Module Module1
         Dim return_color As System.Drawing.Color
         Dim lsTemp As String = lsRGBColor
 
-        ' default to black
-        Dim tmpColor As Color = Drawing.Color.Black
+        ' default to the supplied color
+        Dim tmpColor As Color = DefaultColor
 
         Try
 
@@ -394,12 +398,10 @@ Module Module1
 
                 If liRed = -1 Or liGreen = -1 Or liBlue = -1 Then
                     'incorrect values
-                    liRed = 0
-                    liGreen = 0
-                    liBlue = 255    'blue
+                    tmpColor = DefaultColor
+                Else
+                    tmpColor = System.Drawing.Color.FromArgb(liRed, liGreen, liBlue)
                 End If
-
-                tmpColor = System.Drawing.Color.FromArgb(liRed, liGreen, liBlue)
 
             Else
 
