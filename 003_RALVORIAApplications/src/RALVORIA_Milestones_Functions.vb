@@ -198,6 +198,11 @@ Public Class RALVORIA_Milestones_Functions
                                 End If
                             End If
                         Catch ex As Exception
+                            SFTPCloseSession(sftpSession)
+                            Try
+                                Directory.Delete(gsRALVORIAGeneral.ProperPath(StrPath) & FolderName, True)
+                            Catch exDelete As Exception
+                            End Try
                             MsgBox(gsRALVORIAGeneral.SetText(208, gsTranslationRALVORIAApp(208), gsShowTranslationNumbers), MsgBoxStyle.Information, gsSoftwarename)
                             Return False
                         End Try
@@ -268,6 +273,7 @@ Public Class RALVORIA_Milestones_Functions
                             Dim lsConfirmation As String = ini.GetString("Communication", "ConfirmationType2", "")
                             If SendConfirmation(lsConfirmation, FolderName, StatusInfo) = False Then
                             End If
+                            Return True
                         End If
                     Catch ex As Exception
                     End Try
@@ -384,6 +390,7 @@ Public Class RALVORIA_Milestones_Functions
                 StatusInfo.StatusMessage = StatusMessage.ConfirmationSent
             End If
             Try
+                WebBrowser.Dispose()
                 WebBrowser = Nothing
             Catch ex As Exception
             End Try
@@ -606,12 +613,18 @@ Public Class RALVORIA_Milestones_Functions
                         ' longer than five. "P1.xml" gives "P1", while "a.xml" is left whole.
                         If FolderName.Length > 5 Then FolderName = FolderName.Substring(0, FolderName.Length - 4)
                         Dim remoteFile As RemoteFileInfo
+                        Dim lsRemotePath As String = ini.GetString("Communication", "sFTPSubFolder", "")
+                        If lsRemotePath <> "" Then lsRemotePath = lsRemotePath & "/"
+                        If ini.GetString("Communication", "SlashForFolder", "0") = "1" Then lsRemotePath = "/" & lsRemotePath
+                        lsRemotePath = lsRemotePath & FolderName & "/" & FileCreated
                         Try
-                            remoteFile = sftpSession.GetFileInfo("/" & FolderName & "/" & FileCreated)
+                            If sftpSession.FileExists(lsRemotePath) Then remoteFile = sftpSession.GetFileInfo(lsRemotePath)
                         Catch ex As Exception
+                            SFTPCloseSession(sftpSession)
+                            Return StatusMessage.None
                         End Try
-                        ' GetFileInfo raises when the remote file is absent. That exception is
-                        ' swallowed, so remoteFile stays Nothing and the result is FilesProcessed.
+                        ' When the remote file is absent, remoteFile stays Nothing and the result
+                        ' is FilesProcessed. Any other error gives None.
                         If IsNothing(remoteFile) Then
                             SFTPCloseSession(sftpSession)
                             Return StatusMessage.FilesProcessed
@@ -873,15 +886,17 @@ Public Class RALVORIA_Milestones_Functions
                 If giNrMileStonesExported > 0 Then
                     For IsUitvoer = 1 To giNrMileStonesExported
                         Dim sValue As String = gsRALVORIAGeneral.GetField(gsMileStonesExported(IsUitvoer), 3)
+                        If sValue.ToLower = status.ToLower Then gevonden = True
                     Next IsUitvoer
                 End If
                 If gevonden = False Then
                     'mijlpaal is niet uitgevoerd
                     MsgBox("Er moet een export gedaan worden van de mijlpaal " & name)
                     ValidateRequired = False
-                    Exit Do
+                    Exit Function
                 End If
             End If
         Loop
+        Return True
     End Function
 End Class

@@ -101,6 +101,11 @@ Public Class Session
         Return Nothing
     End Function
 
+    Public Function FileExists(ByVal path As String) As Boolean
+        CheckOpened()
+        Return False
+    End Function
+
     Public Function RemoveFiles(ByVal path As String) As RemovalOperationResult
         CheckOpened()
         Return New RemovalOperationResult
