@@ -92,6 +92,10 @@ Public Class RALVORIA_QRDownload_Functions
         End If
         Dim liConfigSet As Integer = 1
         liConfigSet = GetQRConfigSet(INIFile, Opdrachtgever)
+        If liConfigSet = -1 Then
+            Errors.Code = GetGUIDQRDownload_Type.NOTOK
+            Return ""
+        End If
         Dim oInifile As New iniFile(INIFile)
         Dim lsGUIDTechnique As String = oInifile.GetString("QRCode" & liConfigSet, "GUIDTechnique", "1")
         ' Any value other than "2" means local generation. The normalised value is written back so
@@ -232,10 +236,11 @@ Public Class RALVORIA_QRDownload_Functions
                     Catch ex As Exception
 
                     End Try
-                    If IsNothing(myGUID) = True Or myGUID.ToString = "" Then
+                    If myGUID = System.Guid.Empty Or liID = -1 Then
                         MsgBox(gsRALVORIAGeneral.SetText(94, gsTranslationRALVORIAApp(94), gsShowTranslationNumbers), MsgBoxStyle.Information, lsSoftwareName)
                         Errors.Message = ""
                         Errors.Code = GetGUIDQRDownload_Type.CANNOTREADFROMDATABASE
+                        MySqlConnection.Dispose()
                         Return ""
                     End If
                     Dim lsGUID As String = myGUID.ToString
@@ -260,6 +265,7 @@ Public Class RALVORIA_QRDownload_Functions
                             MsgBox(gsRALVORIAGeneral.SetText(97, gsTranslationRALVORIAApp(97), gsShowTranslationNumbers) & " " & exMysql.ToString, MsgBoxStyle.Information, lsSoftwareName)
                             Errors.Message = ""
                             Errors.Code = GetGUIDQRDownload_Type.CANNOTDELETERECORD
+                            MySqlConnection.Dispose()
                             Return ""
                         End Try
                     End If
@@ -268,6 +274,7 @@ Public Class RALVORIA_QRDownload_Functions
                 MsgBox(gsRALVORIAGeneral.SetText(93, gsTranslationRALVORIAApp(93), gsShowTranslationNumbers) & " " & ex.Message.ToString, MsgBoxStyle.Information, lsSoftwareName)
                 Errors.Message = ""
                 Errors.Code = GetGUIDQRDownload_Type.CANNOTREADDATABASE
+                MySqlConnection.Dispose()
                 Return ""
             End Try
             Dim lsReturnID As Integer = -1
@@ -313,6 +320,7 @@ Public Class RALVORIA_QRDownload_Functions
                 MsgBox(gsRALVORIAGeneral.SetText(98, gsTranslationRALVORIAApp(98), gsShowTranslationNumbers) & " " & exMysql.Message.ToString, MsgBoxStyle.Information, lsSoftwareName)
                 Errors.Message = ""
                 Errors.Code = GetGUIDQRDownload_Type.CANNOTWRITETODATABASE
+                MySqlConnection.Dispose()
                 Return ""
             End Try
             Try
@@ -333,7 +341,7 @@ Public Class RALVORIA_QRDownload_Functions
 
                     End Try
                     If IsNothing(myGUID) = False Then
-                        If myGUID.ToString <> "" Then
+                        If myGUID <> System.Guid.Empty Then
                             Try
                                 MySqlConnection.Dispose()
                             Catch ex As Exception
@@ -342,18 +350,21 @@ Public Class RALVORIA_QRDownload_Functions
                         End If
                     End If
                 End If
-                If IsNothing(myGUID) Then
+                If myGUID = System.Guid.Empty Then
                     MsgBox(gsRALVORIAGeneral.SetText(93, gsTranslationRALVORIAApp(93), gsShowTranslationNumbers) & " Cannot read UUID", MsgBoxStyle.Information, lsSoftwareName)
                     Errors.Message = ""
                     Errors.Code = GetGUIDQRDownload_Type.CANNOTREADDATABASE
+                    MySqlConnection.Dispose()
                     Return ""
                 End If
             Catch ex As MySqlException
                 MsgBox(gsRALVORIAGeneral.SetText(93, gsTranslationRALVORIAApp(93), gsShowTranslationNumbers) & " " & ex.Message.ToString, MsgBoxStyle.Information, lsSoftwareName)
                 Errors.Message = ""
                 Errors.Code = GetGUIDQRDownload_Type.CANNOTREADDATABASE
+                MySqlConnection.Dispose()
                 Return ""
             End Try
+            MySqlConnection.Dispose()
         End If
         Return ""
     End Function
@@ -397,7 +408,7 @@ Public Class RALVORIA_QRDownload_Functions
         colForeGroundColor = GetColorFromINIFile(lsTemp, Color.Black)
         Dim lsQRLogoFile As String = oInifile.GetString("QRCode" & liConfigSet, "LogoFile", "")
         ' A logo name without a backslash is looked up in the folder of the INI file.
-        If lsQRLogoFile.LastIndexOf("\") < 0 Then lsQRLogoFile = gsRALVORIAGeneral.ProperPath(INIFile.Substring(0, INIFile.LastIndexOf("\"))) & lsQRLogoFile
+        If lsQRLogoFile.LastIndexOf("\") < 0 AndAlso INIFile.LastIndexOf("\") >= 0 Then lsQRLogoFile = gsRALVORIAGeneral.ProperPath(INIFile.Substring(0, INIFile.LastIndexOf("\"))) & lsQRLogoFile
         Dim liQRLogoBasePercent As Integer = 30
         Dim liQRFrame As Integer = 34
         Dim colQRLogoFrameColor As Color = System.Drawing.Color.White
@@ -438,8 +449,8 @@ Public Class RALVORIA_QRDownload_Functions
         Dim ImageLogo As Image = Nothing
 
         If lsQRLogoFile <> "" Then
+            Dim objGraphics As Graphics = Nothing
             Try
-                Dim objGraphics As Graphics
                 objGraphics = System.Drawing.Graphics.FromImage(MyqrCodeImage)
                 ' Example: a 330 px code with frame 34 gives a white square of 112 px starting at
                 ' 109, centred.
@@ -449,6 +460,7 @@ Public Class RALVORIA_QRDownload_Functions
                 liQRLogoStartY = (MyqrCodeImage.Height - FrameImageHeight) / 2
                 Dim brushForeGround = New SolidBrush(colQRLogoFrameColor)
                 objGraphics.FillRectangle(brushForeGround, New Rectangle(liQRLogoStartX, liQRLogoStartY, FrameImageWidth, FrameImageHeight))
+                brushForeGround.Dispose()
                 ' If loading or drawing the logo fails, the catch below keeps the code with the
                 ' white frame already painted and no logo.
                 ImageLogo = Image.FromFile(lsQRLogoFile)
@@ -480,6 +492,8 @@ Public Class RALVORIA_QRDownload_Functions
                 End Try
             Catch ex As Exception
 
+            Finally
+                If objGraphics IsNot Nothing Then objGraphics.Dispose()
             End Try
         End If
         Try
@@ -487,6 +501,8 @@ Public Class RALVORIA_QRDownload_Functions
             MyqrCodeImage.Save(FileToSave, System.Drawing.Imaging.ImageFormat.Jpeg)
         Catch ex As Exception
             Return CreateQRSticket_Type.QRCOULDNOTBECREATED
+        Finally
+            MyqrCodeImage.Dispose()
         End Try
         If System.IO.File.Exists(FileToSave) = False Then
             Return CreateQRSticket_Type.QRNOTCREATED
@@ -564,7 +580,11 @@ Public Class RALVORIA_QRDownload_Functions
         End If
         liStartYImage = 0
         'Teken het logo
-        e.Graphics.DrawImage(objImage, liStartXImage, liStartYImage, liBreedteImage, liHoogteImage)
+        Try
+            e.Graphics.DrawImage(objImage, liStartXImage, liStartYImage, liBreedteImage, liHoogteImage)
+        Finally
+            objImage.Dispose()
+        End Try
         ' The address must contain at least one CrLf. Text before the last one is the first row
         ' and text after it is the last row. Without one, LastIndexOf gives -1 and Substring
         ' throws.
@@ -591,6 +611,7 @@ Public Class RALVORIA_QRDownload_Functions
             If liLengthFirstRow < liBreedteImage And liLengthLastRow < liBreedteImage Then
                 If liHeightFirstRow + liHeightLastRow + 4 + liHoogteImage < e.Graphics.VisibleClipBounds.Height Then Exit While
             End If
+            objFont.Dispose()
             liFontSizeUsed -= 1
         End While
         Dim liXPosition As Integer = 0
@@ -602,6 +623,7 @@ Public Class RALVORIA_QRDownload_Functions
         liXPosition = CInt(liStartXImage + (liBreedteImage - liLengthLastRow) / 2)
         If liXPosition < liStartXImage Then liXPosition = liStartXImage
         e.Graphics.DrawString(lsLastRow, objFont, Brushes.Black, liXPosition, 1 + liHoogteImage + liHeightFirstRow + 1)
+        objFont.Dispose()
 
         Try
             objImage.Dispose()
