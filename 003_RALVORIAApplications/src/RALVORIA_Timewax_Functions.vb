@@ -397,7 +397,7 @@ restartActivity:
         End Try
         If IsNothing(drData) Then
             Results.Valid = False
-            Results.ErrorCode = ResultFunctionErrorCodes.ErrorAddingCompany
+            Results.ErrorCode = ResultFunctionErrorCodes.TimewaxStatusNotSet
             Results.ErrorText = gsRALVORIAGeneral.SetText(68, gsTranslationRALVORIAApp(68), gsShowTranslationNumbers)
             Return Results
         Else
@@ -531,7 +531,7 @@ EndDepartmentDefined:
                 sDepartmentCode(iNrLinesDepartment) = lOrganisationalUnitCode
             End If
         End If
-        Dim Dialog01 As New TimewaxSelectProjectData
+        Using Dialog01 As New TimewaxSelectProjectData
         Dim ReturnData As String = ""
         With Dialog01
             .Text = gsRALVORIAGeneral.SetText(84, gsTranslationRALVORIAApp(84), gsShowTranslationNumbers)
@@ -684,6 +684,7 @@ EndDepartmentDefined:
                     lvVoortgang.Show()
                 End If
                 Dim Value As String = .cmbProjectsjabloon.Text
+                If iNrLinesAddProjectData = 1 Then Value = sProjectTemplate(1)
                 ProjectDataStructure.ProjectTemplate = Value
                 For i = 1 To iNrLinesAddProjectData
                     ' Planning and resource flags are only ever set to "1" here, never cleared, so
@@ -724,6 +725,7 @@ EndDepartmentDefined:
             End If
 
         End With
+        End Using
     End Function
     Public Structure CalenderData
         Dim DateValue As String
