@@ -11,8 +11,8 @@ Friend NotInheritable Class Splash
             ListBoxProgress.Text = text
             ' Paints at once, so the message shows even while the UI thread stays busy.
             ListBoxProgress.Update()
+            ListBoxProgress.Visible = True
         End If
-        ListBoxProgress.Visible = True
     End Sub
 
     Private Sub Splash_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
