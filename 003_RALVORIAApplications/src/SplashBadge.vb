@@ -12,9 +12,8 @@ Partial Friend NotInheritable Class SplashBadge
 
             ListBoxProgress.Text = text
             ListBoxProgress.Update()
+            ListBoxProgress.Visible = True
         End If
-
-        ListBoxProgress.Visible = True
     End Sub
 
 
