@@ -24,15 +24,15 @@ Module Timewax_Module
         Dim fnReturn As ResultFunction
         Dim sPostData As String = ""
         sPostData = "<request>"
-        sPostData = sPostData & "<client>" & lsTokenData.Client & "</client>"
-        sPostData = sPostData & "<username>" & lsTokenData.Username & "</username>"
-        sPostData = sPostData & "<password>" & lsTokenData.Password & "</password>"
+        sPostData = sPostData & "<client>" & CheckForXMLSIKB(lsTokenData.Client) & "</client>"
+        sPostData = sPostData & "<username>" & CheckForXMLSIKB(lsTokenData.Username) & "</username>"
+        sPostData = sPostData & "<password>" & CheckForXMLSIKB(lsTokenData.Password) & "</password>"
         sPostData = sPostData & "</request>"
 
         If gsLogFile <> "" Then gsRALVORIAGeneral.ToLog("---------------- XML bericht start getToken")
         ' The password is masked by replacing the exact element built above before logging. The
         ' request that is sent still carries it.
-        If gsLogFile <> "" Then gsRALVORIAGeneral.ToLog(sPostData.Replace("<password>" & lsTokenData.Password & "</password>", "<password>*****</password>"))
+        If gsLogFile <> "" Then gsRALVORIAGeneral.ToLog(sPostData.Replace("<password>" & CheckForXMLSIKB(lsTokenData.Password) & "</password>", "<password>*****</password>"))
         If gsLogFile <> "" Then gsRALVORIAGeneral.ToLog("---------------- XML bericht Eind")
         If gsLogFile <> "" Then gsRALVORIAGeneral.ToLog("")
         ' The token request is the only call without a token. The empty Modus means only the
@@ -549,22 +549,25 @@ Module Timewax_Module
         Dim backstr As String = ""
         Try
             Dim req As HttpWebRequest = WebRequest.Create(URL)
-            Dim buffer As Byte() = Encoding.ASCII.GetBytes(xmlString)
+            Dim buffer As Byte() = Encoding.UTF8.GetBytes(xmlString)
 
 
             req.Method = "POST"
             req.ContentType = "text/xml;charset=utf-8"
             req.ContentLength = buffer.Length
-            Dim PostData As Stream = req.GetRequestStream()
-            PostData.Write(buffer, 0, buffer.Length)
-            PostData.Close()
+            Using PostData As Stream = req.GetRequestStream()
+                PostData.Write(buffer, 0, buffer.Length)
+                PostData.Close()
+            End Using
 
-            Dim HttpWResp As HttpWebResponse = req.GetResponse()
-            Dim HttpWResp_stream As StreamReader = New StreamReader(HttpWResp.GetResponseStream(),
-              System.Text.Encoding.Default)
-            backstr = HttpWResp_stream.ReadToEnd()
-            HttpWResp_stream.Close()
-            HttpWResp.Close()
+            Using HttpWResp As HttpWebResponse = req.GetResponse()
+                Using HttpWResp_stream As StreamReader = New StreamReader(HttpWResp.GetResponseStream(),
+                  System.Text.Encoding.UTF8)
+                    backstr = HttpWResp_stream.ReadToEnd()
+                    HttpWResp_stream.Close()
+                End Using
+                HttpWResp.Close()
+            End Using
         Catch ex As Exception
             gsRALVORIAGeneral.ToLog("Error SentAndReadTimewax A: " & ex.Message)
         End Try
@@ -767,8 +770,8 @@ Module Timewax_Module
         If gsLogFile <> "" Then gsRALVORIAGeneral.ToLog("ActivityAdd Valid = " & sValid)
         If sValid.ToLower = "yes" Then
             'Test uitlezen
-            If gsLogFile <> "" Then
-                ' Runs only when a log file is set. Each row becomes one line of "column: value, "
+            If gsLogFile <> "" AndAlso Not IsNothing(lsTableData) Then
+                ' Runs only when a log file is set and a list table came back. Each row becomes one line of "column: value, "
                 ' pairs in column order.
                 gsRALVORIAGeneral.ToLog("Received entries = " & lsTableData.Rows.Count)
                 For TellerEntries As Integer = 0 To lsTableData.Rows.Count - 1
