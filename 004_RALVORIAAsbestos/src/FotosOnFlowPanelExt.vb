@@ -42,6 +42,14 @@ Module FotosOnFlowPanelExt
         ' or more appends a single photo to what is already shown.
         If liShow = -1 Then
             giNrobjThumbComplAddr = 0
+            If Not IsNothing(objThumbComplAddr) Then
+                For Each loThumb As PictureBox In objThumbComplAddr
+                    If Not IsNothing(loThumb) AndAlso Not IsNothing(loThumb.Image) AndAlso loThumb.Image IsNot loThumb.ErrorImage AndAlso loThumb.Image IsNot loThumb.InitialImage Then loThumb.Image.Dispose()
+                Next
+            End If
+            While FlowPanel.Controls.Count > 0
+                FlowPanel.Controls(0).Dispose()
+            End While
             ReDim objThumbComplAddr(giNrobjThumbComplAddr)
             ReDim objThumbComplAddrButtonDel(giNrobjThumbComplAddr)
             ReDim objThumbComplAddrPnl(giNrobjThumbComplAddr)
@@ -340,10 +348,15 @@ Module FotosOnFlowPanelExt
                 ' The image is set again from the file through a stream. If opening or decoding
                 ' fails, the image from Load stays and the error is ignored.
                 myFileStream = New System.IO.FileStream(lsFileTakeDisplay, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-                .Image = System.Drawing.Image.FromStream(myFileStream)
+                Dim myMemoryStream As New System.IO.MemoryStream()
+                myFileStream.CopyTo(myMemoryStream)
+                myMemoryStream.Position = 0
+                .Image = System.Drawing.Image.FromStream(myMemoryStream)
                 myFileStream.Close()
             Catch ex As Exception
 
+            Finally
+                If Not IsNothing(myFileStream) Then myFileStream.Close()
             End Try
 
             .Visible = True
@@ -487,12 +500,12 @@ Module FotosOnFlowPanelExt
 
                 ' Disposing the picture box also disposes its child buttons, including the one
                 ' that was clicked. A new box is built at the same index once the editor closes.
+                gsRALVORIAGeneral.ToLog("Start Editor")
+                Process1 = System.Diagnostics.Process.Start(StartInfo)
                 obThumb.Dispose()
                 If IsNothing(gformComplexAddresses) = False Then
                     gformComplexAddresses.Hide()
                 End If
-                gsRALVORIAGeneral.ToLog("Start Editor")
-                Process1 = System.Diagnostics.Process.Start(StartInfo)
                 ' Blocks the UI thread until the editor exits. The form stays hidden for that time
                 ' and is shown again afterwards.
                 Process1.WaitForExit()
@@ -859,7 +872,9 @@ oppieppen:
                         myFile = gsProjnaam & "_PHOTO_" & lsEnria & "_" & liNr.ToString & "." & .FileName.Substring(.FileName.LastIndexOf(".") + 1)
                     End If
                 End While
+                liToestelGevondenCount = 0
                 System.IO.File.Copy(.FileName, gsDirProject & myFile, True)
+                If liToestelGevondenCount = 1 Then Exit Sub
                 lsFile = myFile
                 lsLastInitDirectory = .FileName
                 ' Stores the folder including its trailing backslash or slash for the next call.
@@ -874,7 +889,7 @@ oppieppen:
         End With
         Exit Sub
 ' Any error inside the dialog block resumes at the next statement, so the steps after a failing
-' one still run.
+' one still run, except that a failed copy ends the sub.
 Errortje:
         liToestelGevondenCount = 1
         Resume Next
