@@ -50,6 +50,7 @@ Partial Public Class RALVORIA_Asbestos_Functions
 				.Columns(1).HeaderText = gsRALVORIAGeneral.SetText(432, gsTranslationRALVORIAAsbestos(432), gsShowTranslationNumbers)
 				Dim MaxWidthLabel As Integer = 100
 				Dim MaxWidthValue As Integer = 100
+				If gvHiddenForm IsNot Nothing Then gvHiddenForm.Dispose()
 				gvHiddenForm = New HiddenForm
 				Dim WidthValue As Integer
 
@@ -131,6 +132,7 @@ Partial Public Class RALVORIA_Asbestos_Functions
 			End With
 			.ShowDialog()
 		End With
+		frmDetails.Dispose()
 		' Nothing ever sets sResult, so this always returns an empty string once the dialog
 		' closes.
 		Return sResult
