@@ -321,7 +321,7 @@ Partial Public Class RALVORIA_Asbestos_Functions
                                 MaxW = gvHiddenForm.lblWeetNiet.Width
                                 .Text = BronInfo
                                 If gvHiddenForm.lblWeetNiet.Width > MaxW Then MaxW = gvHiddenForm.lblWeetNiet.Width
-                                If MaxW + 5 < 100 Then MaxW = 100
+                                If MaxW < 100 Then MaxW = 100
                             End With
                             lsBronButton.Width = MaxW + 10
                             If gsRALVORIAAlgemeen.StatusRuimteBronComplexActive = "1" Then
