@@ -277,6 +277,8 @@ DoItAgain:
       InvestigationPlansCreatePre2017Section("Plan2", "TypeBPre2017", "Type B", "PRE2017TYPEB", "PRE2017TYPEB")
       InvestigationPlansCreateSection("Plan3", "Complex", "Complex", "CmplxDef")
       InvestigationPlansCreateSection("Plan4", "Address", "Address", "AddDef")
+      ' Read again only when the defaults could be written, so an unwritable file does not loop.
+      If InvestigationPlansFile.GetString("Plan1", "Description", "") <> "" Then GoTo DoItAgain
     End If
 
     'Every investigation plan must have a unique ID:
