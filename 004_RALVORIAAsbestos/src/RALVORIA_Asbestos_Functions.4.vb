@@ -106,16 +106,16 @@ Partial Public Class RALVORIA_Asbestos_Functions
             giNietReagerenOpzetChange = -1
             If cmbOnderzoekOpzet.SelectedIndex = -1 Then
                 For i As Integer = 1 To giNrInvestigationPlans
-                    ' Plan i is taken to sit at combo position i - 1. If that position does not
-                    ' exist, the setter throws and the next plan flagged DefaultPlan is tried.
-                    If gsInvestigationPlan(i).DefaultPlan = "1" Then
+                    ' Plan i is looked up in the combo by its description. If it is not listed,
+                    ' the next plan flagged DefaultPlan is tried.
+                    If gsInvestigationPlan(i).DefaultPlan = "1" AndAlso cmbOnderzoekOpzet.Items.IndexOf(gsInvestigationPlan(i).Description) > -1 Then
                         Try
                             If Modus <> "CHANGEOPTION" Then
                                 giNietReagerenOpzetChange = i
                             End If
                             ' In CHANGEOPTION mode the marker stays -1 during this change; in
                             ' other modes it carries the plan index.
-                            cmbOnderzoekOpzet.SelectedIndex = i - 1
+                            cmbOnderzoekOpzet.SelectedIndex = cmbOnderzoekOpzet.Items.IndexOf(gsInvestigationPlan(i).Description)
                         Catch ex As Exception
                             Continue For
                         End Try
@@ -225,6 +225,7 @@ ZoekNew:
         If giInvestigationPlanSelected > -1 Then
             If gsInvestigationPlan(giInvestigationPlanSelected).Pre2017 = "1" Then
                 objListDoel.SelectionMode = System.Windows.Forms.SelectionMode.MultiSimple
+                objListDoel.Tag = ""
                 objListDoel.Items.Add("Voor het verwijderen van uitsluitend in dit rapport onder type A geïnventariseerde asbesthoudende materialen")
                 objListDoel.Items.Add("Voor aansluitend uitvoeren Type B onderzoek ter verificatie vermoedelijke aanwezig asbest in voorafgaande Type A onderzoek")
                 objListDoel.Items.Add("Voor het vaststellen van de gebruiksintegriteit gehele gebouw met asbestinventarisatierapport Type-G")
@@ -252,7 +253,7 @@ ZoekNew:
                         rFileStream.Close()
                         aFileStream.Close()
                         On Error GoTo 0
-                        If Not IsNothing(sGeschiktheid) And sGeschiktheid.Length > 0 Then
+                        If Not IsNothing(sGeschiktheid) AndAlso sGeschiktheid.Length > 0 Then
                             For i As Integer = 0 To sGeschiktheid.Length - 1
                                 Dim sGeschiktheidtemp As String = ""
                                 If Not IsNothing(sGeschiktheid(i)) Then
@@ -306,7 +307,7 @@ ZoekNew:
                 Dim sGeschiktheid1() As String
                 On Error Resume Next
                 Dim aFileStream1 As FileStream
-                aFileStream1 = New FileStream(gsDirConfigCentral & "Geschiktheid.DAT", FileMode.Open)
+                aFileStream1 = New FileStream(gsDirConfigCentral & "Geschiktheid.DAT", FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                 Dim rFileStream1 As New System.IO.StreamReader(aFileStream1, System.Text.Encoding.Default)
                 sGeschiktheid1 = Split(rFileStream1.ReadToEnd, vbCrLf)
                 rFileStream1.Close()
