@@ -60,7 +60,7 @@ Partial Public Class RALVORIA_Asbestos_Functions
             If File.Exists(gsDirConfigCentral & "DrawingsType.dat") Then
                 On Error Resume Next
                 Dim fs As New System.IO.FileStream(gsDirConfigCentral & "DrawingsType.dat", _
-                System.IO.FileMode.Open)
+                System.IO.FileMode.Open, System.IO.FileAccess.Read)
                 Dim sr As New StreamReader(fs, System.Text.Encoding.Default)
                 ' Rows are split on CRLF only, and the text is decoded with the system ANSI code
                 ' page.
@@ -124,9 +124,9 @@ Partial Public Class RALVORIA_Asbestos_Functions
                         Node(0).Expand()
                     End If
                 Else
-                    ' Without a preselected index, the first record is selected only when there
-                    ' are at least two records.
-                    If .Nodes(0).Nodes.Count > 1 Then
+                    ' Without a preselected index, the first record is selected whenever there
+                    ' is at least one record.
+                    If .Nodes(0).Nodes.Count > 0 Then
                         Dim N As TreeNode
                         N = .Nodes(0).Nodes(0)
                         .SelectedNode = N
