@@ -101,11 +101,9 @@ Partial Public Class RALVORIA_Asbestos_Functions
         Else
 
             If IsNothing(gsListTypeAsbestDat) Then
-                ' The cache is set to an empty array before the file is opened, so the field is no
-                ' longer Nothing from here on and this block does not run again for this instance.
-                gsListTypeAsbestDat = New String() {}
-
-                fs = New IO.FileStream(gsRALVORIAGeneral.CheckCfgMap(ConfigTypeAsbest, DirConfigCentral, DirConfig), IO.FileMode.Open)
+                ' The cache is set to an empty array once the file has been read, so the field is no
+                ' longer Nothing from then on and this block does not run again for this instance.
+                fs = New IO.FileStream(gsRALVORIAGeneral.CheckCfgMap(ConfigTypeAsbest, DirConfigCentral, DirConfig), IO.FileMode.Open, IO.FileAccess.Read)
                 strm = New IO.StreamReader(fs, System.Text.Encoding.Default)
                 ' Lines are split on vbNewLine (CR+LF), so a file that uses only LF comes back as
                 ' a single entry. The text is read with Encoding.Default, which on .NET Framework
@@ -113,6 +111,7 @@ Partial Public Class RALVORIA_Asbestos_Functions
                 gsListFile = Split(strm.ReadToEnd(), vbNewLine)
                 strm.Close()
                 fs.Close()
+                gsListTypeAsbestDat = New String() {}
 
                 If Not IsNothing(gsListFile) Then
                     If gsListFile.Length > 0 Then
@@ -592,6 +591,7 @@ Partial Public Class RALVORIA_Asbestos_Functions
 
         End If
 
+        Return result
     End Function
 
 End Class
