@@ -200,7 +200,8 @@ Partial Public Class RALVORIA_Asbestos_Functions
                         Dim gsRisicobeoordelingPunten As String
                         Dim gsRisicobeoordelingPunten2 As String
 
-                        Dim frm As New RisicobeoordelingDetails
+                        Dim vetFont As Font = Nothing
+                        Using frm As New RisicobeoordelingDetails
 
                         gsRisicobeoordelingPunten = gsRALVORIAGeneral.SetText(363, gsTranslationRALVORIAAsbestos(363), gsShowTranslationNumbers)
                         gsRisicobeoordelingTerm = gsRALVORIAGeneral.SetText(362, gsTranslationRALVORIAAsbestos(362), gsShowTranslationNumbers)
@@ -337,7 +338,8 @@ Partial Public Class RALVORIA_Asbestos_Functions
                                 ' cell. ApplyStyle merges it into each cell's own style, so the
                                 ' total cell's BackColor set afterwards is kept.
                                 Dim style As New DataGridViewCellStyle
-                                style.Font = New Font("Microsoft Sans Serif", 11, FontStyle.Bold)
+                                vetFont = New Font("Microsoft Sans Serif", 11, FontStyle.Bold)
+                                style.Font = vetFont
 
                                 .Rows.Add()
                                 .Rows(.Rows.Count - 1).Cells(0).Value = gsRALVORIAGeneral.SetText(387, gsTranslationRALVORIAAsbestos(387), gsShowTranslationNumbers)
@@ -377,7 +379,7 @@ Partial Public Class RALVORIA_Asbestos_Functions
                             .lblConclusie1.Text = ""
                             .lblConclusie2.Text = ""
                             .lblConclusie1.ForeColor = Color.Black
-                            .lblConclusie1.Font = New Font("Microsoft Sans Serif", 11, FontStyle.Bold)
+                            .lblConclusie1.Font = vetFont
 
                             If RisicobeoordelingPunten > 20 Then
                                 .lblConclusie1.Text = tmp + " 1"
@@ -398,6 +400,8 @@ Partial Public Class RALVORIA_Asbestos_Functions
                             .ShowDialog()
 
                         End With
+                        End Using
+                        vetFont.Dispose()
                         ' Hoofd Form tonen met Details
 
                         StelRisicoklasseIn = "NOMSG"
