@@ -92,7 +92,7 @@ Partial Public Class RALVORIA_Asbestos_Functions
             ' the project.
             If (ArchiveLocation & ProjectCode & "\").ToLower = ProjectDirectory.ToLower Then
                 ResultStructure.Code = ResultCode_General.ConfiguratiePathSameAsProjectpath
-                ResultStructure.Message = gsRALVORIAGeneral.SetText(411, gsTranslationRALVORIAAsbestos(400), gsShowTranslationNumbers)
+                ResultStructure.Message = gsRALVORIAGeneral.SetText(411, gsTranslationRALVORIAAsbestos(411), gsShowTranslationNumbers)
                 gsRALVORIAGeneral.ToLog("ArchiveProject Error A1=" & ResultStructure.Message)
                 Return ResultStructure
             End If
@@ -164,13 +164,15 @@ Partial Public Class RALVORIA_Asbestos_Functions
         Dim ProjectFile = ArchiveLocation & ProjectCode & ".asb"
         Dim TotBestandInhoud() As String
         Try
-            Dim TotBestand As New System.IO.FileStream(ProjectFile, IO.FileMode.Open)
-            Dim TotSR As New System.IO.StreamReader(TotBestand, System.Text.Encoding.Default)
+            Using TotBestand As New System.IO.FileStream(ProjectFile, IO.FileMode.Open)
+            Using TotSR As New System.IO.StreamReader(TotBestand, System.Text.Encoding.Default)
             ' Lines are split on CRLF only; a trailing CRLF yields a last empty element, which
             ' the writer skips.
             TotBestandInhoud = Split(TotSR.ReadToEnd, vbCrLf)
             TotSR.Close()
             TotBestand.Close()
+            End Using
+            End Using
         Catch ex As Exception
             ResultStructure.Code = ResultCode_General.EdittingProjectFileError
             ResultStructure.Message = gsRALVORIAGeneral.SetText(403, gsTranslationRALVORIAAsbestos(403), gsShowTranslationNumbers) & " " & ex.Message.ToString
@@ -224,8 +226,8 @@ Partial Public Class RALVORIA_Asbestos_Functions
 
         Try
             ' Create truncates an existing file.
-            Dim TotWBestand As New System.IO.FileStream(ProjectFile, IO.FileMode.Create)
-            Dim TotWSW As New System.IO.StreamWriter(TotWBestand, System.Text.Encoding.Default)
+            Using TotWBestand As New System.IO.FileStream(ProjectFile, IO.FileMode.Create)
+            Using TotWSW As New System.IO.StreamWriter(TotWBestand, System.Text.Encoding.Default)
             TotWSW.NewLine = vbCrLf
             ' Rewrites every non-empty line except "80|" lines, keeping their order. Then only
             ' the first "80|" line is appended at the end, so blank lines and extra "80|"
@@ -243,6 +245,8 @@ Partial Public Class RALVORIA_Asbestos_Functions
             Next
             TotWSW.Close()
             TotWBestand.Close()
+            End Using
+            End Using
         Catch ex As Exception
             ResultStructure.Code = ResultCode_General.EdittingProjectFileError
             ResultStructure.Message = gsRALVORIAGeneral.SetText(404, gsTranslationRALVORIAAsbestos(404), gsShowTranslationNumbers) & " " & ex.Message.ToString
