@@ -247,9 +247,10 @@ Partial Public Class RALVORIA_Asbestos_Functions
                 End If
                 If giNr3Records > 0 Then
                     For iIndex = 1 To giNr3Records
-                        ' Unlike the first pass, an empty field 12 is not replaced by "1" here. It
-                        ' matches no type-6 record and falls through to node N2I1.
+                        ' As in the first pass, an empty field 12 is replaced by "1" here, so it
+                        ' finds the same node as in the first pass.
                         sComplex = gsRALVORIAGeneral.GetField(gs3Records(iIndex), 12)
+                        If IsNothing(sComplex) = True OrElse sComplex = "" Then sComplex = "1"
                         sComplexIndex = ""
                         For q = 1 To giNr6Records
                             If gsRALVORIAGeneral.GetField(gs6Records(q), 2) = sComplex Then
@@ -397,7 +398,7 @@ Partial Public Class RALVORIA_Asbestos_Functions
             .btnStandaardtekstenDescriptionCD.Left = .txtExplanation.Left + .txtExplanation.Width + 10
 
             .btnSelectFotoComplexAddress.Left = .btnStandaardtekstenDescriptionCD.Left + .btnStandaardtekstenDescriptionCD.Width - .btnSelectFotoComplexAddress.Width
-            .btnMaakFotoComplexAddress.Left = .btnSelectFotoComplexAddress.Left - .btnSelectFotoComplexAddress.Width - 10
+            .btnMaakFotoComplexAddress.Left = .btnSelectFotoComplexAddress.Left - .btnMaakFotoComplexAddress.Width - 10
 
             .WindowState = FormWindowState.Maximized
 
@@ -463,21 +464,17 @@ Partial Public Class RALVORIA_Asbestos_Functions
             lMaxStraat = -1
             lMaxHuisnummer = -1
             lMaxHuisnummerLetter = -1
-            ' Number and letter widths come only from records whose field 2 is "1" (main address),
-            ' while the street width comes from every record.
+            ' Number, letter and street widths come from every record.
             For Index3Record As Integer = 1 To Nr3Records
                 'HuisnummerLetter
-                sItem = gsRALVORIAGeneral.GetField(ls3Records(Index3Record), 2) 'hoofdadres wel/niet
-                If sItem = "1" Then
-                    sItem = gsRALVORIAGeneral.GetField(ls3Records(Index3Record), 5)
-                    If sItem <> "" Then
-                        If lMaxHuisnummerLetter < sItem.Length Then lMaxHuisnummerLetter = sItem.Length
-                    End If
-                    'Huisnummer
-                    sItem = gsRALVORIAGeneral.GetField(ls3Records(Index3Record), 4)
-                    If sItem <> "" Then
-                        If lMaxHuisnummer < sItem.Length Then lMaxHuisnummer = sItem.Length
-                    End If
+                sItem = gsRALVORIAGeneral.GetField(ls3Records(Index3Record), 5)
+                If sItem <> "" Then
+                    If lMaxHuisnummerLetter < sItem.Length Then lMaxHuisnummerLetter = sItem.Length
+                End If
+                'Huisnummer
+                sItem = gsRALVORIAGeneral.GetField(ls3Records(Index3Record), 4)
+                If sItem <> "" Then
+                    If lMaxHuisnummer < sItem.Length Then lMaxHuisnummer = sItem.Length
                 End If
                 'Max straatnaam
                 sItem = gsRALVORIAGeneral.GetField(ls3Records(Index3Record), 3)
@@ -493,13 +490,13 @@ Partial Public Class RALVORIA_Asbestos_Functions
                 sSort = ""
                 'Straat
                 sItem = gsRALVORIAGeneral.GetField(ls3Records(Index3Record), 3)
-                ' The street is left-padded with "0" to one more than the longest street, so every
-                ' key starts with at least one "0" and shorter names sort before longer ones that
+                ' The street is right-padded with "0" to one more than the longest street, so every
+                ' street part ends with at least one "0" and shorter names sort before longer ones that
                 ' share their start. Example: longest street 10 chars gives width 11; "Kerkstraat"
-                ' becomes "0Kerkstraat", number "7" with width 2 becomes "07", and an empty letter
-                ' with width 1 becomes "0", giving "0Kerkstraat070".
+                ' becomes "Kerkstraat0", number "7" with width 2 becomes "07", and an empty letter
+                ' with width 1 becomes "0", giving "Kerkstraat0070".
                 While sItem.Length < lMaxStraat
-                    sItem = "0" & sItem
+                    sItem = sItem & "0"
                 End While
                 sSort = sSort & sItem
                 'Huisnummer
