@@ -3,6 +3,8 @@ Imports System.Data.SqlClient
 
 Partial Public Class RALVORIA_Asbestos_Functions
 
+    Private mToolTipNorm As ToolTip
+
 
 #Region "Inspectie bij"
 
@@ -16,9 +18,8 @@ Partial Public Class RALVORIA_Asbestos_Functions
         Dim i As Integer
 
         With ListboxOmvang
-            ' With SelectionMode.One each later SelectedIndices.Add replaces the earlier
-            ' selection, so after restoring only the last matched entry stays selected.
-            .SelectionMode = SelectionMode.One
+            ' The selection mode stays as OmvangLoadListbox set it, so a multi-select list keeps
+            ' every restored entry selected.
             .SelectedItems.Clear()
 
             ' The default scope file, used when the plan names none or its own file cannot be
@@ -208,7 +209,8 @@ Partial Public Class RALVORIA_Asbestos_Functions
 
         ' Labels are cleared first so that with no plan selected (-1) they stay empty.
         NormLabel.Text = ""
-        ToolTipNorm = New ToolTip
+        If IsNothing(mToolTipNorm) Then mToolTipNorm = New ToolTip
+        ToolTipNorm = mToolTipNorm
         ToolTipNorm.SetToolTip(NormLabel, "")
         ' OpzetLabel may be Nothing; it is then left alone.
         If Not IsNothing(OpzetLabel) Then
@@ -267,7 +269,6 @@ Partial Public Class RALVORIA_Asbestos_Functions
             End If
             NormLabel.Text = TextString
             ' The tooltip repeats the full text, which may be too long to show in the label.
-            ToolTipNorm = New ToolTip
             ToolTipNorm.SetToolTip(NormLabel, TextString)
             If Not IsNothing(OpzetLabel) Then
                 OpzetLabel.Text = gsInvestigationPlan(giInvestigationPlanSelected).Description
