@@ -236,6 +236,8 @@ Partial Module ALGEMEE1
                                 lsDatumOK = False
                                 Exit For
                             End If
+                        Else
+                            Exit For
                         End If
                     Else
                         Exit For
