@@ -49,6 +49,7 @@ Partial Module ALGEMEE1
 		hs = FreeFile
 		'UPGRADE_WARNING: FileOpen-object waarde blijft op andere locatie bewaard. Klik hier voor meer informatie. 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="92AFD2B3-1E57-4CB5-9F33-4AB2FCBE8ED2"'
 		FileOpen(hs, PROJECT, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
+		On Error GoTo L1
 		' The first two lines of the project file are skipped.
 		dum = LineInput(hs)
 		dum = LineInput(hs)
@@ -100,13 +101,13 @@ Partial Module ALGEMEE1
 		' A blank name skips the check entirely and keeps the blank value.
 		If Trim(gsAnalysesNaamBestand) <> "" Then
 			FLAG = 0
-			' Errors from this open go to L0. On Error GoTo 0 right after it restores normal error
+			' Errors from this open go to L0. On Error GoTo L1 right after it restores the read's error
 			' handling for the rest of the read.
 			On Error GoTo L0
 			cc = FreeFile
 			'UPGRADE_WARNING: FileOpen-object waarde blijft op andere locatie bewaard. Klik hier voor meer informatie. 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="92AFD2B3-1E57-4CB5-9F33-4AB2FCBE8ED2"'
 			FileOpen(cc, gsAnalysesNaamBestand, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
-			On Error GoTo 0
+			On Error GoTo L1
 			If FLAG = 1 Then
 				' arg2 keeps the name as stored, so the message shows that name and not the one
 				' with the project folder in front.
@@ -119,7 +120,7 @@ Partial Module ALGEMEE1
 				cc = FreeFile
 				'UPGRADE_WARNING: FileOpen-object waarde blijft op andere locatie bewaard. Klik hier voor meer informatie. 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="92AFD2B3-1E57-4CB5-9F33-4AB2FCBE8ED2"'
 				FileOpen(cc, gsAnalysesNaamBestand, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
-				On Error GoTo 0
+				On Error GoTo L1
 				If FLAG = 1 Then
 					Call SetgsMessage("Het analyseresultatenbestand '" + arg2 + "' dat is opgeslagen in de projectdatabase is niet beschikbaar of het pad ontbreekt. Selecteer het bestand opnieuw via het scherm 'Gegevens over analyseresultaten'. De bestandsnaam wordt leeggemaakt.", MsgBoxStyle.Exclamation, Nothing)
 					gsAnalysesNaamBestand = ""
@@ -324,6 +325,7 @@ Partial Module ALGEMEE1
 		End If
 		'UPGRADE_WARNING: Close werd opgewaardeerd naar FileSystem.FileClose. Klik hier voor meer informatie. 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="1EED5EF3-D08F-4FCF-A13D-48587DB1A2CD"'
 		FileClose(hs)
+		On Error GoTo 0
 		' Runs after the file is closed, so the risk fields below always start from these fixed
 		' values whatever the file held.
 		gsMethodeRisicopunten = "1998"
@@ -352,6 +354,11 @@ Partial Module ALGEMEE1
 L0: 
 		FLAG = 1
 		Resume Next
+' Error target for the rest of the read: closes the project file and passes the error on.
+L1:
+		Dim ex As Exception = Err.GetException()
+		FileClose(hs)
+		Throw ex
 	End Sub
 
 End Module
