@@ -16,6 +16,7 @@ Partial Module ALGEMEE1
 
         fAPR = FreeFile()
         FileOpen(fAPR, PROJECT, OpenMode.Input, OpenAccess.Read, OpenShare.[Shared])
+        On Error GoTo readfail
 
         ' The first two lines are read and discarded.
         sTemp = LineInput(fAPR)
@@ -49,8 +50,8 @@ Partial Module ALGEMEE1
         gsContFore = LineInput(fAPR)
         gsContLast = LineInput(fAPR)
         gsKlantAdres = LineInput(fAPR)
-        ' No error handler is active here, so a missing DLIM makes the read run past end of file
-        ' and the error reaches the caller.
+        ' A missing DLIM makes the read run past end of file. The readfail handler closes the
+        ' project file and passes the error on to the caller.
         Do
             sTemp = LineInput(fAPR)
             If sTemp = DLIM Then Exit Do
@@ -73,11 +74,11 @@ Partial Module ALGEMEE1
         If Trim(gsAnalysesNaamBestand) <> "" Then
             s = 0
             ' While this handler is armed, a failed open sets s to 1 and execution continues at
-            ' the On Error GoTo 0 line.
+            ' the On Error GoTo readfail line.
             On Error GoTo notexists
             fn = FreeFile()
             FileOpen(fn, gsAnalysesNaamBestand, OpenMode.Input, OpenAccess.Read, OpenShare.[Shared])
-            On Error GoTo 0
+            On Error GoTo readfail
             If s = 1 Then
                 ' pp keeps the name as stored, so the warning shows what the file contained rather
                 ' than the prefixed path.
@@ -87,7 +88,7 @@ Partial Module ALGEMEE1
                 On Error GoTo notexists
                 fn = FreeFile()
                 FileOpen(fn, gsAnalysesNaamBestand, OpenMode.Input, OpenAccess.Read, OpenShare.[Shared])
-                On Error GoTo 0
+                On Error GoTo readfail
                 If s = 1 Then
                     SetgsMessage("Het analyseresultatenbestand '" & pp & "' dat is opgeslagen in de projectdatabase is niet beschikbaar of het pad ontbreekt. Selecteer het bestand opnieuw via het scherm 'Gegevens over analyseresultaten'. De bestandsnaam wordt leeggemaakt.", vbExclamation, Nothing)
                     gsAnalysesNaamBestand = ""
@@ -307,6 +308,7 @@ Partial Module ALGEMEE1
             Next i
         End If
         FileClose(fAPR)
+        On Error GoTo 0
 
         ' --------------------------------------------
         ' Initialisation of new variables
@@ -344,5 +346,10 @@ notexists:
         s = 1
         ' Resume Next goes back to the statement after the failed FileOpen.
         Resume Next
+
+readfail:
+        Dim readErr As Exception = Err.GetException()
+        FileClose(fAPR)
+        Throw readErr
     End Sub
 End Module
