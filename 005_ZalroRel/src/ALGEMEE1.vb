@@ -375,6 +375,7 @@ Partial Module ALGEMEE1
         Dim lsYearMonth0 As String
         Dim liPosMonth0 As Integer
         Dim lsMonth0 As String
+        Dim loRuweDatums As New Dictionary(Of String, String)
 
         For liTemp = 1 To liLen
             If Mid(lsDATUMVOORBEELD, liTemp, 1) < "0" Or Mid(lsDATUMVOORBEELD, liTemp, 1) > "9" Then
@@ -443,6 +444,9 @@ Partial Module ALGEMEE1
             If liPOSYEAR < 1970 Then
                 lsDATUMECHT = "20" & Mid(lsDATUMECHT, 3)
             End If
+            If Not loRuweDatums.ContainsKey(lsDATUMECHT) Then
+                loRuweDatums.Add(lsDATUMECHT, lsDatumRecords(liECHTETEL))
+            End If
             lbISUNIEK = True
             ' Global5.SortList and SortlistID are never cleared in this routine, so keys left from
             ' earlier calls count as duplicates and are printed again with this call's dates.
@@ -508,17 +512,19 @@ Partial Module ALGEMEE1
             liCOMMA = liCOMMA + 1
             If OPMAAK = "1" Then
                 DATATEKST(lsMAANDECHT, lsMAAND, lsJAAR, lsOPMAAK1)
+            ElseIf loRuweDatums.ContainsKey(lsDATUMECHT) Then
+                lsOPMAAK1 = loRuweDatums(lsDATUMECHT)
             Else
-                lsOPMAAK1 = lsDatumRecords(liECHTETEL)
+                lsOPMAAK1 = CStr(DateSerial(CInt(lsJAAR), CInt(lsMAAND), CInt(lsMAANDECHT)))
             End If
             If liECHTETEL = liTeller Then
-                STROUT = STROUT & Space(1) & VERTAAL.TRANSOUT(8) & Space(1) & lsOPMAAK1 & Space(1) & lsJAAR
+                STROUT = STROUT & If(liTeller > 1, Space(1) & VERTAAL.TRANSOUT(8), ",") & Space(1) & lsOPMAAK1 & Space(1) & lsJAAR
             Else
                 STROUT = STROUT & ", " & lsOPMAAK1
             End If
         Next
-        ' Every date except the last is added with a leading ", ", so the first two characters cut
-        ' here are that separator.
+        ' Every date except the last, and a lone date, is added with a leading ", ", so the first
+        ' two characters cut here are that separator.
         STROUT = Mid(Trim(STROUT), 3)
         ' lsDatumRecords is Static, so it is shrunk here to leave nothing for the next call.
         ReDim lsDatumRecords(0)
