@@ -745,6 +745,8 @@ Module Algemeen
             ' below.
             If lszin = "" And Not lszin = "X" Then
                 lszin = "Tijdens het onderzoek zijn van @NR asbestverdachte materialen materiaalmonsters genomen ter karakterisering op de aanwezigheid van asbest. De monsters zijn in een door RvA Testen geaccrediteerd laboratorium geanalyseerd."
+            ElseIf Trim(lszin) = "X" Then
+                lszin = ""
             End If
 
             If InStr(lszin, "@NR") > 0 Then
@@ -756,12 +758,16 @@ Module Algemeen
 
             If lszin = "" And Not lszin = "X" Then
                 lszin = "Tijdens het onderzoek is van asbestverdachte materialen één materiaalmonster genomen ter karakterisering op de aanwezigheid van asbest. Het monster is in een door RvA Testen geaccrediteerd laboratorium geanalyseerd."
+            ElseIf Trim(lszin) = "X" Then
+                lszin = ""
             End If
         Else
             lszin = lsNiet
 
             If lszin = "" And Not lszin = "X" Then
                 lszin = "Tijdens het onderzoek zijn geen asbestverdachte materialen bemonsterd."
+            ElseIf Trim(lszin) = "X" Then
+                lszin = ""
             End If
         End If
 
@@ -1500,6 +1506,7 @@ errfile:
                 If Not lsSCA.Trim = "" Then lsSCACodes = lsSCACodes & lsSCA & " "
                 lsSCACodes = lsSCACodes & TVSCA(liCount)
                 lsSCACodes = lsSCACodes & "|"
+                lsGeboortedatums = lsGeboortedatums & TVGebr(liCount) & "|"
 
             Next
 
@@ -1512,6 +1519,9 @@ errfile:
 
             lsSCACodes = gsRALVORIAGeneral.SetFormatTextWithPipeForMessage(lsSCACodes, VERTAAL.TEKSTEN(5))
             If lsGebr = "1" AndAlso Not lsSCACodes = "" Then lsSCACodes = lsSCACodes & "~"
+
+            lsGeboortedatums = gsRALVORIAGeneral.SetFormatTextWithPipeForMessage(lsGeboortedatums, VERTAAL.TEKSTEN(5))
+            If lsGebr = "1" AndAlso Not lsGeboortedatums = "" Then lsGeboortedatums = lsGeboortedatums & "~"
 
         End If
 
