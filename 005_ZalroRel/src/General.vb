@@ -24,7 +24,7 @@ Public Module General
 
         If lsTemp <> "" Then
 
-            Replace(lsTemp, "\\", "\", 2, -1, CompareMethod.Text)
+            lsTemp = Left(lsTemp, 1) & Replace(lsTemp, "\\", "\", 2, -1, CompareMethod.Text)
 
             If Right(lsTemp, 1) <> "\" Then lsTemp = lsTemp & "\"
 
