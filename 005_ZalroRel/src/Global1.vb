@@ -563,7 +563,7 @@ L0:
 
         ' [CRLF] markers become "~", which is Enter for SendKeys and a paragraph mark in the
         ' command path.
-        If lsIn.IndexOf("[CRLF]") > 0 Then
+        If lsIn.IndexOf("[CRLF]") > -1 Then
             lsIn = lsIn.Replace("[CRLF]", "~")
         End If
 
@@ -639,8 +639,8 @@ L0:
 
             ' ^{TAB} has to be replaced before {TAB}, or a "^" would be left in front of the tab
             ' character.
-            If InStr(x.ToUpper(), "^{TAB}") > 0 Then x = Replace(x, "^{TAB}", Chr(9), 1, -1)
-            If InStr(x.ToUpper(), "{TAB}") > 0 Then x = Replace(x, "{TAB}", Chr(9), 1, -1)
+            If InStr(x.ToUpper(), "^{TAB}") > 0 Then x = Replace(x, "^{TAB}", Chr(9), 1, -1, CompareMethod.Text)
+            If InStr(x.ToUpper(), "{TAB}") > 0 Then x = Replace(x, "{TAB}", Chr(9), 1, -1, CompareMethod.Text)
             ' Chr(11) is Word's manual line break and Chr(31) its optional hyphen.
             If InStr(x, "+~") > 0 Then x = Replace(x, "+~", Chr(11), 1, -1)
             If InStr(x, "^-") > 0 Then x = Replace(x, "^-", Chr(31), 1, -1)
@@ -760,7 +760,7 @@ L0:
                             x = x.Substring(x.IndexOf("]") + 1)
                             I = I + 1
                             ReDim Preserve APSTROF(I)
-                            APSTROF(I) = "[EditBookmark .Name= " & Chr(34) & sBookmarkname & Chr(34) & ", .SortBy = 0, .Add" & Chr(34) & "]"
+                            APSTROF(I) = "[EditBookmark .Name= " & Chr(34) & sBookmarkname & Chr(34) & ", .SortBy = 0, .Add]"
                         End If
 
                         GoTo L0
@@ -1363,9 +1363,13 @@ L0:
     ''' VoortgangRapportfrm.
     ''' </summary>
     Public Function Pixels2TwipsX(ByRef Width As Integer) As Double
-        Pixels2TwipsX = (Width * 1440) / VoortgangRapportfrm.CreateGraphics.DpiX
+        Using g As System.Drawing.Graphics = VoortgangRapportfrm.CreateGraphics
+            Pixels2TwipsX = (Width * 1440) / g.DpiX
+        End Using
     End Function
     Public Function Pixels2TwipsY(ByRef Height As Integer) As Double
-        Pixels2TwipsY = (Height * 1440) / VoortgangRapportfrm.CreateGraphics.DpiY
+        Using g As System.Drawing.Graphics = VoortgangRapportfrm.CreateGraphics
+            Pixels2TwipsY = (Height * 1440) / g.DpiY
+        End Using
     End Function
 End Module
