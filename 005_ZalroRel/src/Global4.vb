@@ -200,23 +200,34 @@ Public Module Global4
             Kill(starten.gsDirConfigCentraal & "miras.bak")
             FileCopy(starten.gsDirConfigCentraal & "miras.dot", starten.gsDirConfigCentraal & "miras.bak")
             Kill(starten.gsDirConfigCentraal & "miras.dot")
+            liError = 0
             If lbMaakBak = True Then
                 FileCopy(starten.gsDirConfigCentraal & "miras.8", starten.gsDirConfigCentraal & "miras.dot")
             Else
                 FileCopy(starten.gsDirConfigCentraal & "miras.6", starten.gsDirConfigCentraal & "miras.dot")
             End If
+            If liError <> 0 Then
+                FileCopy(starten.gsDirConfigCentraal & "miras.bak", starten.gsDirConfigCentraal & "miras.dot")
+            End If
         Else
             Kill(starten.CFDIR & "\miras.bak")
             FileCopy(starten.CFDIR & "\miras.dot", starten.CFDIR & "\miras.bak")
             Kill(starten.CFDIR & "\miras.dot")
+            liError = 0
             If lbMaakBak = True Then
                 FileCopy(starten.CFDIR & "\miras.8", starten.CFDIR & "\miras.dot")
             Else
                 FileCopy(starten.CFDIR & "\miras.6", starten.CFDIR & "\miras.dot")
             End If
+            If liError <> 0 Then
+                FileCopy(starten.CFDIR & "\miras.bak", starten.CFDIR & "\miras.dot")
+            End If
         End If
 
         On Error GoTo 0
+        If liError <> 0 Then
+            Algemeen.SetgsMessage("Het Word-sjabloon kon niet worden vervangen. Controleer de sjabloonbestanden in de configuratiemap.", MsgBoxStyle.Exclamation)
+        End If
         Application.DoEvents()
         Exit Sub
 
