@@ -541,7 +541,7 @@ Partial Public Module STARTRAP
 
             If Trim(gsKlantLand) = "" Then
 
-                VERTAAL.TRANSMSG(88, "Land klant", "", "")
+                VERTAAL.TRANSMSG(370, "Land klant", "", "")
 
                 GoTo 1
 
@@ -1318,6 +1318,8 @@ Partial Public Module STARTRAP
         End If
 
         K = 1
+
+        IFout = 1
 
         Resume Next
 
