@@ -452,6 +452,7 @@ Module TXTALG
                     End If
                     If ANTMODE6 > 0 Then
                         lsMonsterAfkorting = lsMonsterAfkorting & " ("
+                        TEXTTAB = "|"
                         If giNr10Records > 0 Then
                             For IOLMON = 1 To giNr10Records
                                 ' Only 10-records with field 6 "1" or empty count, and only those
@@ -631,6 +632,7 @@ Module TXTALG
                     End If
                 End If
 8100:           If TEXTVERW = "3" Then
+                    OUTSTRS(lsMonsterAfkorting & vbCrLf)
                 Else
                 End If
             Loop
@@ -687,9 +689,9 @@ Module TXTALG
 
         Next
 
-        ' Removes the last character, which is the closing "~" when the last item matched the
-        ' pattern.
-        formatted = formatted.Substring(0, formatted.Length - 1)
+        ' Removes the last character when it is the closing "~", which happens when the last item
+        ' matched the pattern.
+        If formatted.EndsWith("~") Then formatted = formatted.Substring(0, formatted.Length - 1)
 
         Return formatted
     End Function
