@@ -1069,6 +1069,7 @@ Partial Module VERTAAL
                     ' The number must be exactly the first four characters, which matches the zero
                     ' padding used when writing. A shorter key such as "150=x" makes CShort fail
                     ' on "150=".
+                    i = iMax + 1
                     i = CShort(Left(s, 4))
                     ' The text starts at character 6, after the four-digit number and one
                     ' separator. The fifth character is not checked, so "0150=abc" and "0150:abc"
