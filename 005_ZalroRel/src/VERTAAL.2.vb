@@ -238,7 +238,7 @@ Partial Module VERTAAL
 									 MsgBoxStyle.OkOnly
 				result.Header = "Fout"
 			ElseIf TAALOPER = "UK" Then
-				result.MessageText = "P.O. Box and Town/City must be supplied."
+				result.MessageText = "Postal Code and Town/City must be supplied."
 				result.MessageType = CShort(MsgBoxStyle.Exclamation) +
 									 MsgBoxStyle.OkOnly
 				result.Header = "Error"
