@@ -535,7 +535,7 @@ Partial Module VERTAAL
             TRANSMSG2.MessageType = MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation
             TRANSMSG2.Header = "Fout"
          ElseIf TAALOPER = "UK" Then
-            TRANSMSG2.MessageText = "The number of standard heightening materials in file " & MSGP1 & " > maximum - first " & MSGP2 & " gebruikt"
+            TRANSMSG2.MessageText = "The number of standard heightening materials in file " & MSGP1 & " > maximum - first " & MSGP2 & " used"
             TRANSMSG2.MessageType = MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation
             TRANSMSG2.Header = "Error"
          End If
@@ -545,7 +545,7 @@ Partial Module VERTAAL
             TRANSMSG2.MessageType = MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation
             TRANSMSG2.Header = "Fout"
          ElseIf TAALOPER = "UK" Then
-            TRANSMSG2.MessageText = "The number of standard metalling materials in file " & MSGP1 & " > maximum - first " & MSGP2 & " gebruikt"
+            TRANSMSG2.MessageText = "The number of standard metalling materials in file " & MSGP1 & " > maximum - first " & MSGP2 & " used"
             TRANSMSG2.MessageType = MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation
             TRANSMSG2.Header = "Error"
          End If
@@ -555,7 +555,7 @@ Partial Module VERTAAL
             TRANSMSG2.MessageType = MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation
             TRANSMSG2.Header = "Fout"
          ElseIf TAALOPER = "UK" Then
-            TRANSMSG2.MessageText = "The number of standard mains and cables in file " & MSGP1 & " > maximum - first " & MSGP2 & " gebruikt"
+            TRANSMSG2.MessageText = "The number of standard mains and cables in file " & MSGP1 & " > maximum - first " & MSGP2 & " used"
             TRANSMSG2.MessageType = MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation
             TRANSMSG2.Header = "Error"
          End If
@@ -961,7 +961,7 @@ Partial Module VERTAAL
             S = gsSoftwareNaam & " genereert standaard kolombreedtes en scheidingslijnen "
             S = S & "voor tabellen gebaseerd op het standaard lettertype "
             S = S & "(" & MSGP1 & "). Dit garandeerd een goede layout. "
-            S = S & "U heeft een ander lettertype gekozen (" & MSGP1
+            S = S & "U heeft een ander lettertype gekozen (" & MSGP2
             S = S & ") welke de bovengenoemde layout kan verstoren."
             TRANSMSG2.MessageText = S
             TRANSMSG2.MessageType = MsgBoxStyle.OkOnly + MsgBoxStyle.Information
@@ -970,7 +970,7 @@ Partial Module VERTAAL
             S = "Asbest Report generates standard column widths and separating lines "
             S = S & "for tables based on the standard font "
             S = S & "(" & MSGP1 & "). This guarantees an acceptable layout. "
-            S = S & "You have chosen a different font (" & MSGP1
+            S = S & "You have chosen a different font (" & MSGP2
             S = S & ") that could disturb the afore mentioned layout."
             TRANSMSG2.MessageText = S
             TRANSMSG2.MessageType = MsgBoxStyle.OkOnly + MsgBoxStyle.Information
