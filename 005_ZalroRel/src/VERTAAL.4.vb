@@ -328,7 +328,7 @@ Partial Module VERTAAL
                 oResult.MessageText = "Het oude configuratie bestand wordt bewaard als CONFIG.OUD. Neem contact op met uw " + gsSoftwareNaam + " beheerder om CONFIG.DAT aan te passen voor WordPerfect NL (indien beschikbaar)"
                 oResult.MessageType = MsgBoxStyle.OkOnly
                 oResult.Header = "Melding"
-            ElseIf TAALREPT = "UK" Then
+            ElseIf TAALOPER = "UK" Then
                 oResult.MessageText = "The old configuration file has been saved as CONFIG.OUD. Please contact your Asbest Report administrator to have CONFIG.DAT adapted if WordPerfect NL is available."
                 oResult.MessageType = MsgBoxStyle.OkOnly
                 oResult.Header = "Message"
@@ -338,7 +338,7 @@ Partial Module VERTAAL
                 oResult.MessageText = "Neem contact op met uw " + gsSoftwareNaam + " beheerder om het CONFIG.DAT bestand aan te passen"
                 oResult.MessageType = MsgBoxStyle.OkOnly
                 oResult.Header = "Melding"
-            ElseIf TAALREPT = "UK" Then
+            ElseIf TAALOPER = "UK" Then
                 oResult.MessageText = "Please ask your Asbest Report administrator to adapt the CONFIG.DAT file"
                 oResult.MessageType = MsgBoxStyle.OkOnly
                 oResult.Header = "Message"
@@ -350,7 +350,7 @@ Partial Module VERTAAL
                 ' Unlike the other Exclamation messages, 229 keeps the informational header
                 ' "Melding"/"Message" rather than "Fout"/"Error".
                 oResult.Header = "Melding"
-            ElseIf TAALREPT = "UK" Then
+            ElseIf TAALOPER = "UK" Then
                 oResult.MessageText = "The Asbest Report configuration file CONFIG.DAT is not valid - please contact your Asbest Report administrator"
                 oResult.MessageType = MsgBoxStyle.Exclamation
                 oResult.Header = "Message"
