@@ -140,7 +140,7 @@ Partial Module VERTAAL
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Fout"
             ElseIf TAALOPER = "UK" Then
-                ResultChoice.MessageText = "By changing the number of analysis you may need to control the ........ between the analysis and samples in the screen 'Composite' ground samples. Do you want to keep the new values?"
+                ResultChoice.MessageText = "By changing the number of analysis you may need to check and adjust the links between the analysis and samples in the screen 'Composite' ground samples."
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Error"
             End If
@@ -160,7 +160,7 @@ Partial Module VERTAAL
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Fout"
             ElseIf TAALOPER = "UK" Then
-                ResultChoice.MessageText = "Surroundings must be specified."
+                ResultChoice.MessageText = "Financial situation must be described."
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Error"
             End If
@@ -236,7 +236,7 @@ Partial Module VERTAAL
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Fout"
             ElseIf TAALOPER = "UK" Then
-                ResultChoice.MessageText = "Too many (>" + MSGP1 + ") sample numbers in drilling logs"
+                ResultChoice.MessageText = "Too many (>" + MSGP1 + ") selected items in the list of humus-like components"
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Error"
             End If
@@ -258,7 +258,7 @@ Partial Module VERTAAL
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Fout"
             ElseIf TAALOPER = "UK" Then
-                ResultChoice.MessageText = "Table with analytical results is too big"
+                ResultChoice.MessageText = "At least 1 usage form must be selected."
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Error"
             End If
