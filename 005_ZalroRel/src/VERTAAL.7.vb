@@ -130,10 +130,11 @@ Partial Module VERTAAL
                         Else
                             ' The English wording has no "circa", unlike the Dutch text.
                             TMPSTR = ", of which " & Format$(Val(gsOppervlakBebouwd), "############") & " m"
-                            ' Only mode 3 is told apart here. All other modes, 2 and 5 included,
-                            ' get the "+^=" wrapping, so changing the modes in one language branch
-                            ' does not change the other.
-                            If TEXTVERW = "3" Then
+                            ' Same marker rules as the Dutch branch. Changing the modes in one
+                            ' language branch does not change the other.
+                            If TEXTVERW = "2" Or TEXTVERW = "5" Then
+                                TMPSTR = TMPSTR & "`2`"
+                            ElseIf TEXTVERW = "3" Then
                                 TMPSTR = TMPSTR & "2"
                             Else
                                 TMPSTR = TMPSTR & "+^=2+^="
