@@ -100,7 +100,7 @@ Partial Module WORD0
                     If lsPDFTemp.LastIndexOf("\") > 0 Then
                         lsTemp = lsPDFTemp.Substring(lsPDFTemp.LastIndexOf("\") + 1)
                         If file.Exists(gsDirProject & lsTemp) Then
-                            lsTemp = gsDirProject & lsTemp
+                            lsPDFTemp = gsDirProject & lsTemp
                         End If
                     End If
                 End If
@@ -263,6 +263,14 @@ Partial Module WORD0
                 End If
 
                 lsPDFTemp = lsPDF(liX)
+                If file.Exists(lsPDFTemp) = False Then
+                    If lsPDFTemp.LastIndexOf("\") > 0 Then
+                        lsTemp = lsPDFTemp.Substring(lsPDFTemp.LastIndexOf("\") + 1)
+                        If file.Exists(gsDirProject & lsTemp) Then
+                            lsPDFTemp = gsDirProject & lsTemp
+                        End If
+                    End If
+                End If
 
                 If gbMakeDataDump Then
                     lsError = "Test=" & lsPDFTemp
