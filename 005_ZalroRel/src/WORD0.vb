@@ -396,9 +396,15 @@ Partial Module WORD0
                                 lsMonster = Mid(lsPlaats, j + 1, k - j - 1)
                                 lsPlaatsProduct = Mid(lsPlaats, 1, j - 1)
                                 lsPlaatsPunten = lsMonster
-                                ' The bracket text must convert with CShort, or the conversion
-                                ' throws and no class is set.
-                                liPuntenTotaal = liPuntenTotaal + CShort(lsMonster)
+                                ' Bracket text that does not convert with CShort marks the
+                                ' total like an unknown place.
+                                Try
+                                    liPuntenTotaal = liPuntenTotaal + CShort(lsMonster)
+                                Catch ex As InvalidCastException
+                                    liPuntenTotaal = 1000
+                                Catch ex As OverflowException
+                                    liPuntenTotaal = 1000
+                                End Try
                             Else
                                 lsPlaatsProduct = lsPlaats
                                 liPuntenTotaal = 1000
