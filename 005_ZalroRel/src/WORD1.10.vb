@@ -136,6 +136,9 @@ Partial Module WORD1
             lsBarcodeBron = ""
             lsBarcodeRuimte = ""
             lsVisueleWaarnemingenRuimte = ""
+            lsVisueleWaarnemingenPotRisicoRuimte = ""
+            lsRuimteMonstersMinLucht = ""
+            lsRuimteMonstersMinKleef = ""
             lsWaardeAfmetingenRuimte = ""
             lsRuimteCode = ""
             lsBronCodeOverzicht = ""
@@ -370,6 +373,24 @@ Partial Module WORD1
                 lsVisueleWaarnemingenRuimte = Left(lsVisueleWaarnemingenRuimte, InStrRev(lsVisueleWaarnemingenRuimte, "|") - 1) & " en " & Mid(lsVisueleWaarnemingenRuimte, InStrRev(lsVisueleWaarnemingenRuimte, "|") + 1)
             End If
             lsVisueleWaarnemingenRuimte = Replace(lsVisueleWaarnemingenRuimte, "|", ", ")
+
+            If lsVisueleWaarnemingenPotRisicoRuimte <> "" Then lsVisueleWaarnemingenPotRisicoRuimte = Mid(lsVisueleWaarnemingenPotRisicoRuimte, 2)
+            If InStr(lsVisueleWaarnemingenPotRisicoRuimte, "|") > 0 Then
+                lsVisueleWaarnemingenPotRisicoRuimte = Left(lsVisueleWaarnemingenPotRisicoRuimte, InStrRev(lsVisueleWaarnemingenPotRisicoRuimte, "|") - 1) & " en " & Mid(lsVisueleWaarnemingenPotRisicoRuimte, InStrRev(lsVisueleWaarnemingenPotRisicoRuimte, "|") + 1)
+            End If
+            lsVisueleWaarnemingenPotRisicoRuimte = Replace(lsVisueleWaarnemingenPotRisicoRuimte, "|", ", ")
+
+            If lsRuimteMonstersMinLucht <> "" Then lsRuimteMonstersMinLucht = Mid(lsRuimteMonstersMinLucht, 2)
+            If InStr(lsRuimteMonstersMinLucht, "|") > 0 Then
+                lsRuimteMonstersMinLucht = Left(lsRuimteMonstersMinLucht, InStrRev(lsRuimteMonstersMinLucht, "|") - 1) & " en " & Mid(lsRuimteMonstersMinLucht, InStrRev(lsRuimteMonstersMinLucht, "|") + 1)
+            End If
+            lsRuimteMonstersMinLucht = Replace(lsRuimteMonstersMinLucht, "|", ", ")
+
+            If lsRuimteMonstersMinKleef <> "" Then lsRuimteMonstersMinKleef = Mid(lsRuimteMonstersMinKleef, 2)
+            If InStr(lsRuimteMonstersMinKleef, "|") > 0 Then
+                lsRuimteMonstersMinKleef = Left(lsRuimteMonstersMinKleef, InStrRev(lsRuimteMonstersMinKleef, "|") - 1) & " en " & Mid(lsRuimteMonstersMinKleef, InStrRev(lsRuimteMonstersMinKleef, "|") + 1)
+            End If
+            lsRuimteMonstersMinKleef = Replace(lsRuimteMonstersMinKleef, "|", ", ")
 
             If lsBarcodeBron <> "" Then lsBarcodeBron = Mid(lsBarcodeBron, 2)
             If InStr(lsBarcodeBron, "|") > 0 Then
