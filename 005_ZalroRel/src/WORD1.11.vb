@@ -812,7 +812,7 @@ Partial Module WORD1
                                     ' the order, even when the page column is hidden.
                                     i = i + 1
 
-                                    If Pagecoll <> "0" Then
+                                    If Pagecoll = "1" Then
                                         DoTab()
                                         OUTSTR(CStr(i) & VERTAAL.TEKST(664), WAIT)
                                     End If
