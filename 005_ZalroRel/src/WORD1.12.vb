@@ -305,7 +305,7 @@ ErrorHandler:
                             liPos = InStr(UCase(lsTitel), "FONT=")
                             If liPos > 0 Then
                                 lsTempTitel = Mid(lsTitel, liPos + Len("FONT="))
-                                If InStr(lsTempTitel, ",") > 0 Then lsTempTitel = Left(lsTempTitel, InStr(lsTempTitel, ","))
+                                If InStr(lsTempTitel, ",") > 0 Then lsTempTitel = Left(lsTempTitel, InStr(lsTempTitel, ",") - 1)
                                 lsStr = "[FormatFont .Points=""" & lsTempTitel & """]"
                                 LKE((lsStr))
                             End If
@@ -313,7 +313,7 @@ ErrorHandler:
                             liPos = InStr(UCase(lsTitel), "VOOR=")
                             If liPos > 0 Then
                                 lsTempTitel = Mid(lsTitel, liPos + Len("VOOR="))
-                                If InStr(lsTempTitel, ",") > 0 Then lsTempTitel = Left(lsTempTitel, InStr(lsTempTitel, ","))
+                                If InStr(lsTempTitel, ",") > 0 Then lsTempTitel = Left(lsTempTitel, InStr(lsTempTitel, ",") - 1)
                                 lsStr = "[FormatParagraph .Before=""" & lsTempTitel & " pt""]"
                                 LKE((lsStr))
                             End If
@@ -321,7 +321,7 @@ ErrorHandler:
                             liPos = InStr(UCase(lsTitel), "NA=")
                             If liPos > 0 Then
                                 lsTempTitel = Mid(lsTitel, liPos + Len("NA="))
-                                If InStr(lsTempTitel, ",") > 0 Then lsTempTitel = Left(lsTempTitel, InStr(lsTempTitel, ","))
+                                If InStr(lsTempTitel, ",") > 0 Then lsTempTitel = Left(lsTempTitel, InStr(lsTempTitel, ",") - 1)
                                 lsStr = "[FormatParagraph .After=""" & lsTempTitel & " pt""]"
                                 LKE((lsStr))
                             End If
@@ -329,7 +329,7 @@ ErrorHandler:
                             liPos = InStr(UCase(lsTitel), "LEFT=")
                             If liPos > 0 Then
                                 lsTempTitel = Mid(lsTitel, liPos + Len("LEFT="))
-                                If InStr(lsTempTitel, ",") > 0 Then lsTempTitel = Left(lsTempTitel, InStr(lsTempTitel, ","))
+                                If InStr(lsTempTitel, ",") > 0 Then lsTempTitel = Left(lsTempTitel, InStr(lsTempTitel, ",") - 1)
                                 lsStr = "[FormatParagraph .LeftIndent=""" & lsTempTitel & " cm""]"
                                 LKE((lsStr))
                             End If
@@ -406,6 +406,8 @@ ErrorHandler:
             ReDim Preserve SortList(SortlistID)
             SortList(SortlistID) = CType(lsTemp2, String) & "|" & lsTemp
         Loop
+
+        If SortlistID > 1 Then Array.Sort(SortList, 1, SortlistID, StringComparer.Ordinal)
 
         lsTemp103 = ""
 
