@@ -176,8 +176,8 @@ Partial Module WORD1
                 cellWaar = cellWaar - (1 - cellOmv)
             ElseIf cellOmsch > 0 Then
                 cellOmsch = cellOmsch - (1 - cellOmv)
-            ElseIf cWvas > 0 Then
-                cWvas = cWvas - (1 - cellOmv)
+            ElseIf cellOnde > 0 Then
+                cellOnde = cellOnde - (1 - cellOmv)
             End If
             cellOmv = 1
         End If
