@@ -537,7 +537,7 @@ Partial Module WORD1
                     ANTW = "0"
                 End If
                 Call SetSymbolWW(ANTW, SYMBOOLGR, SYMBOOLAL, SYMBOOLST, SYMBOOLPT)
-                If FONTPT <> "" Then Call LKE("[FormatFont .Points=""" & FONTPT & """]")
+                If FONTPT <> "" Then Call LKE("[FormatFont .Points=""" & Str$(FONTSIZE) & """]")
                 Call OUTSTR(" " & SAM, WAIT)
                 DoTab()
                 Call LKE("[CenterPara]")
@@ -547,7 +547,7 @@ Partial Module WORD1
                     ANTW = "0"
                 End If
                 Call SetSymbolWW(ANTW, SYMBOOLGR, SYMBOOLAL, SYMBOOLST, SYMBOOLPT)
-                If FONTPT <> "" Then Call LKE("[FormatFont .Points=""" & FONTPT & """]")
+                If FONTPT <> "" Then Call LKE("[FormatFont .Points=""" & Str$(FONTSIZE) & """]")
                 Call OUTSTR(" " & SAM2, WAIT)
                 DoTab()
                 ' The follow-up column exists only in layout 2. An empty follow-up and a "0"
