@@ -41,11 +41,12 @@ Partial Module WORD1
                             RISICOKLASSE = gsRALVORIAGeneral.GetField(gs5Records(J500), 29)
                             RISICOKLASSE = RISICOKLASSE.Replace("#", "|")
                             CC = 0
+                            GETEXCLUDE = (RUBRIEK(5) = "1" AndAlso InStr(RESTANT, "|" + UCase(gsObjectBronnummer(J, K)) + "|") > 0)
                             ' Each of the first two fields is tested on its own, so one record can
                             ' add up to two to the count.
                             For CC = 1 To 2
                                 DETAIL2 = gsRALVORIAGeneral.GetField(RISICOKLASSE, CC)
-                                AL = True
+                                AL = Not GETEXCLUDE
                                 If RUBRIEK(3) = "0" Then
                                     If DETAIL2 <> "" Then AL = False
                                 Else
