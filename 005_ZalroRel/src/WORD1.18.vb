@@ -294,9 +294,9 @@ Partial Module WORD1
 
                                     ' From here on, lbSkipUpdate ends True only when the value at
                                     ' this position is switched on in the mask, and True means the
-                                    ' sample is counted. With an empty mask, Mid returns "" at
-                                    ' every position, so nothing is counted for this record.
-                                    lbSkipUpdate = False
+                                    ' sample is counted. With an empty mask, the flag stays True,
+                                    ' so every position is counted, as in the filter above.
+                                    If Not lsOpTeNemenMonsters = "" Then lbSkipUpdate = False
 
                                     If Mid(lsOpTeNemenMonsters, 1, 1) = "1" Then 'dan dus wel opnemen hoofdmonster. 
                                         If lsFieldMtx3 = "1" Then lbSkipUpdate = True
