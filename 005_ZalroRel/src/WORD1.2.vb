@@ -592,10 +592,16 @@ Partial Module WORD1
                     'Hierboven zijn de samenvatting per risicoklasse
                     '
                     For k = 1 To giNrRecord2(j)                 'i
-                        ' Unlike the building summary, the whole field is one class here. It is
-                        ' not split on "#", duplicate names are not checked, and only "4" lands in
-                        ' slot 4. So "2a", "2A" or a "#" list fall to slot 0.
-                        Select Case gsRisicoklasse(j, k)          'J(i, k)
+                        ' As in the building summary, the field may hold several classes separated
+                        ' by "#", and "4", "2a" and "2A" all land in slot 4. An empty field lands in
+                        ' slot 0, and duplicate names are not checked here.
+                        lsstring = gsRisicoklasse(j, k)
+                        teller2 = 0
+                        Do
+                            teller2 = teller2 + 1
+                            ElementADB = ALGEMEE1.gsRALVORIAGeneral.GetField(lsstring.Replace("#", "|"), CStr(teller2))
+                            If ElementADB = "" And teller2 > 1 Then Exit Do
+                        Select Case ElementADB          'J(i, k)
                             Case "1"
                                 If lsAsbestSamenvatting(1) <> "" Then lsAsbestSamenvatting(1) = lsAsbestSamenvatting(1) & "@"
                                 lsAsbestSamenvatting(1) = lsAsbestSamenvatting(1) & gsObjectNaam(j, k)
@@ -604,7 +610,7 @@ Partial Module WORD1
                                 If lsAsbestSamenvatting(2) <> "" Then lsAsbestSamenvatting(2) = lsAsbestSamenvatting(2) & "@"
                                 lsAsbestSamenvatting(2) = lsAsbestSamenvatting(2) & gsObjectNaam(j, k)
                                 lnAsbestSamenvatting(2) = lnAsbestSamenvatting(2) + 1
-                            Case "4"
+                            Case "4", "2a", "2A"
                                 If lsAsbestSamenvatting(4) <> "" Then lsAsbestSamenvatting(4) = lsAsbestSamenvatting(4) & "@"
                                 lsAsbestSamenvatting(4) = lsAsbestSamenvatting(4) & gsObjectNaam(j, k)
                                 lnAsbestSamenvatting(4) = lnAsbestSamenvatting(4) + 1
@@ -617,6 +623,7 @@ Partial Module WORD1
                                 lsAsbestSamenvatting(0) = lsAsbestSamenvatting(0) & gsObjectNaam(j, k)
                                 lnAsbestSamenvatting(0) = lnAsbestSamenvatting(0) + 1
                         End Select
+                        Loop
                     Next
                     For k = 0 To 4
                         If InStrRev(lsAsbestSamenvatting(k), "@") > 0 Then
@@ -650,7 +657,7 @@ Partial Module WORD1
                         ASBNAME = Left(ASBNAME, InStrRev(ASBNAME, "@") - 1) & " " & TEKST(5) & " " & Mid(ASBNAME, InStrRev(ASBNAME, "@") + 1)
                     End If
                     ASBNAME = Replace(ASBNAME, "@", ", ")
-                    If ASBNAME = "XXXXXX" Then
+                    If ASBNAME = "XXXXXX" Or ASBNAME = "" Then
                         OUTSTR(TEKST(333), WAIT)
                     Else
                         OUTSTR(TEKST(334) & " " & ASBNAME & ". ", WAIT)
