@@ -67,6 +67,7 @@ Partial Module WORD1
         End If
         If breinvullen = False Then
             ljV1 = "XXXXX"
+            lsV1SAVE = ljV1
         End If
         ' "ALL" inserts every qualifying photo. Any other mode inserts only the first "10|0|"
         ' record whose field 5 is "1".
@@ -196,6 +197,7 @@ Partial Module WORD1
                                         ljS1 = (breedteFoto / hoogteFoto) * lengte
                                     End If
                                 End If
+                                If Not IsNothing(AfbeeldingBitmap) Then AfbeeldingBitmap.Dispose()
                             End If
                             ' Row layout: teller counts the photos already on the current row.
                             ' When it reaches h, a "~" line break starts a new row; otherwise w
@@ -359,6 +361,7 @@ Partial Module WORD1
                                 ljS1 = (breedteFoto / hoogteFoto) * lengte
                             End If
                         End If
+                        If Not IsNothing(AfbeeldingBitmap) Then AfbeeldingBitmap.Dispose()
                     End If
                     If gbWordXP = True Then
                         FileCopy(DIR, gsTempNovNaam)
