@@ -51,6 +51,7 @@ Partial Module WORD1
         Dim lsMonsterNamen As String
         Dim lsToonPijlType As String
         Dim lsDiversFotoNr As String
+        Dim lsGeplaatsteRecords As String
         Dim bTonenDezeFotoOK As Boolean
         Dim bGevonden As Boolean
         Dim bToonTekst As Boolean
@@ -343,7 +344,7 @@ Partial Module WORD1
                     If bTonenDezeFotoOK = True And (lsTekstvak = "1" Or lsTekstvak = "2" Or lsTekstvak = "3" Or lsTekstvak = "4") Then
                         ' With a text box mode, a photo whose field 2 already occurs in
                         ' lsAlgemeneCommentaar is not counted again.
-                        If InStr(lsAlgemeneCommentaar, lsFotoIndex) > 0 Then bTonenDezeFotoOK = False
+                        If InStr(lsAlgemeneCommentaar, "|" & lsFotoIndex & "|") > 0 Then bTonenDezeFotoOK = False
                     End If
                     If bTonenDezeFotoOK = True Then
                         If GetField(lsRecords(lp6), 6) = "1" Or GetField(lsRecords(lp6), 6) = "" Then
@@ -548,8 +549,10 @@ Partial Module WORD1
             For lpObjectRuimte As Integer = lpVanObjectRuimte To lpTotObjectRuimte
                 lp2max = 0
                 lsAlgemeneCommentaar = "|" 'om terugkomen commentaar te voorkomen
-                ' Photos are placed by photo number: pass n looks for the record whose number is n
-                ' and falls back to record n in stored order when no record carries that number.
+                lsGeplaatsteRecords = "|"
+                ' Photos are placed by photo number: pass n looks for the record not yet placed
+                ' whose number is n and otherwise takes the first record not yet placed in stored
+                ' order, so each record is placed once.
                 ' lp2max starts again at 0 for each group.
                 For lp1 = 1 To lp4max
                     bTonenDezeFotoOK = False
@@ -558,7 +561,7 @@ Partial Module WORD1
                     If lsModus = "MONSTERS" Then
                         For lp3 = 1 To lp4max
                             lsDiversFotoNr = GetField(lsRecords(lp3), 5)
-                            If lsDiversFotoNr = CStr(lp2max) Then
+                            If lsDiversFotoNr = CStr(lp2max) And InStr(lsGeplaatsteRecords, "|" & CStr(lp3) & "|") = 0 Then
                                 bGevonden = True
                                 RecordNummer = lp3
                                 Exit For
@@ -567,7 +570,7 @@ Partial Module WORD1
                     Else
                         For lp3 = 1 To lp4max
                             lsDiversFotoNr = GetFotoNummerFoto(lp3)
-                            If lsDiversFotoNr = CStr(lp2max) Then
+                            If lsDiversFotoNr = CStr(lp2max) And InStr(lsGeplaatsteRecords, "|" & CStr(lp3) & "|") = 0 Then
                                 bGevonden = True
                                 RecordNummer = lp3
                                 Exit For
@@ -576,7 +579,14 @@ Partial Module WORD1
                     End If
                     If bGevonden = False Then
                         RecordNummer = lp1
+                        For lp3 = 1 To lp4max
+                            If InStr(lsGeplaatsteRecords, "|" & CStr(lp3) & "|") = 0 Then
+                                RecordNummer = lp3
+                                Exit For
+                            End If
+                        Next
                     End If
+                    lsGeplaatsteRecords = lsGeplaatsteRecords & CStr(RecordNummer) & "|"
                     If lsModus = "MONSTERS" Then
                         If lsTeTonen = "2" Then
                             lsConfig14Record = GetField(lsRecords(RecordNummer), 2)
@@ -741,7 +751,7 @@ Partial Module WORD1
                     ' placed; lsAlgemeneCommentaar is reset for every group.
                     If bTonenDezeFotoOK = True And (lsTekstvak = "1" Or lsTekstvak = "2" Or lsTekstvak = "3" Or lsTekstvak = "4") Then
                         lsConfig14Record = GetField(lsRecords(RecordNummer), 2)
-                        If InStr(lsAlgemeneCommentaar, lsConfig14Record) > 0 Then
+                        If InStr(lsAlgemeneCommentaar, "|" & lsConfig14Record & "|") > 0 Then
                             bTonenDezeFotoOK = False
                         Else
                             lsAlgemeneCommentaar = lsAlgemeneCommentaar & lsConfig14Record & "|"
@@ -809,9 +819,17 @@ Partial Module WORD1
                         ' "~", Enter in SendKeys notation.
                         If lsTekst = "3" Or lsTekst = "4" Then
                             If Trim(lsFototekst) <> "" Then
-                                lsOnderschrift = Trim(lsFototekst) & " " & GetFotoNummerFoto(RecordNummer)
+                                If lsModus = "MONSTERS" Then
+                                    lsOnderschrift = Trim(lsFototekst) & " " & GetField(lsRecords(RecordNummer), 5)
+                                Else
+                                    lsOnderschrift = Trim(lsFototekst) & " " & GetFotoNummerFoto(RecordNummer)
+                                End If
                             Else
-                                lsOnderschrift = "Afbeelding " & GetFotoNummerFoto(RecordNummer)
+                                If lsModus = "MONSTERS" Then
+                                    lsOnderschrift = "Afbeelding " & GetField(lsRecords(RecordNummer), 5)
+                                Else
+                                    lsOnderschrift = "Afbeelding " & GetFotoNummerFoto(RecordNummer)
+                                End If
                             End If
                             lsOmschrijving = ""
                             ' Content "5" adds nothing, "6" and "8" the room or "room, object"
@@ -1307,7 +1325,7 @@ Partial Module WORD1
                                                         If Trim(lsOmschrijving) <> "" Then
                                                             lsOnderschrift = lsOnderschrift & " (" & gsObjectNaam(lp1ObjectRuimte, lp0ObjectRuimte) & ")"
                                                         Else
-                                                            lsOnderschrift = lsOnderschrift & ": " & lsObjOfRuimte
+                                                            lsOnderschrift = lsOnderschrift & ": " & gsObjectNaam(lp1ObjectRuimte, lp0ObjectRuimte)
                                                         End If
                                                         bGevonden = True
                                                         Exit For
