@@ -27,7 +27,7 @@ Partial Module WORD1
             If InStr("|" & lsMonsterType14 & "|", "|5|") > 0 Or InStr("|" & lsMonsterType14 & "#", "|5#") > 0 Then lsMonsterFileName1 = "Interpretatie_Visueelmonsters.ini"
             ' If no type matched, the file name is empty and this tests the directory, which
             ' counts as missing.
-            If file.Exists(gsDirConfigCentraal & lsMonsterFileName1) = False Then
+            If file.Exists(ProperPath(gsDirConfigCentraal) & lsMonsterFileName1) = False Then
                 GenomenAsbestMonstersInterpretatie = VERTAAL.TEKST(1058)
             Else
                 Dim lsIniFileOld As String
