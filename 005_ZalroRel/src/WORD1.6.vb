@@ -16,6 +16,7 @@ Partial Module WORD1
         Dim iDegenFile As Short
         Dim iNrColumns As Short
         Dim iTell As Short
+        Dim iGeplaatst As Short
         Dim sInfo As String
         Dim spaceIvmTabstops As String
         Dim sFotonaam As String
@@ -220,6 +221,7 @@ Partial Module WORD1
             sINFO = "%{HOME}"
             OUTSTR(sINFO, WAIT)
             iTell = 0
+            iGeplaatst = 0
             ' The outer loop over records sets the order, so photos are placed in the order of the
             ' 10 records, not by room and object as in the counting loop.
             For iRecord = 1 To giNr10Records
@@ -245,15 +247,6 @@ Partial Module WORD1
                                         Application.DoEvents()
                                         VoortgangRapportfrm.BringToFront()
                                     End If
-                                    If iTell > 1 Then
-                                        DoTab()
-                                    End If
-                                    If FotoBijschriftOnderFoto = "1" Then
-                                        sINFO = "[BorderTop 1]"
-                                        LKE(sINFO)
-                                        sINFO = "[BorderBottom 1]"
-                                        LKE(sINFO)
-                                    End If
                                     sFotonaam = GetField(gs10Records(iX), 3)
                                     sFotoNaamKort = ""
                                     sVORMAT = ""
@@ -271,6 +264,16 @@ Partial Module WORD1
                                     On Error GoTo 0
                                     If iDegenFile = 0 Then
                                         FileClose(iFileNr)
+                                        iGeplaatst = iGeplaatst + 1
+                                        If iGeplaatst > 1 Then
+                                            DoTab()
+                                        End If
+                                        If FotoBijschriftOnderFoto = "1" Then
+                                            sINFO = "[BorderTop 1]"
+                                            LKE(sINFO)
+                                            sINFO = "[BorderBottom 1]"
+                                            LKE(sINFO)
+                                        End If
                                         On Error Resume Next
                                         If FotoMatenBreedte <> "" Or FotoMatenHoogte <> "" Then
                                             sInfo = gsDirProject & sFotonaam
@@ -372,7 +375,7 @@ Partial Module WORD1
                                         ' the last caption. The first spacer gets KeepWithNext=0
                                         ' so a page can break there while picture and caption stay
                                         ' together. Both spacers use the photo text size.
-                                        If iTell < iNrPhotos Then
+                                        If iGeplaatst < iNrPhotos Then
                                             DoTab()
                                             sINFO = "[FormatParagraph .KeepWithNext=0]"
                                             LKE(sINFO)
@@ -588,7 +591,7 @@ WriteTheFileError:
                     sDEL = VerwijderCodesUitvoerWord(gsRuimteNaam(i))
                     OUTSTR(sDEL, WAIT)
                     DoTab()
-                    sDEL = Trim(gsRuimteOmschrijving(i))
+                    sDEL = VerwijderCodesUitvoerWord(Trim(gsRuimteOmschrijving(i)))
                     OUTSTR(sDEL, WAIT)
                     If lsObjectenWeergeven = "1" Then
                         If giNrRecord2(i) > 0 Then
