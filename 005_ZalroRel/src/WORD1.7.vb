@@ -262,48 +262,48 @@ TT:
                 w3 = w3 + STEP5
                 STEP5 = 0
             End If
-            If STEP5 > 0 And w4 > 0 Then
-                w2 = w2 + STEP5
+            If STEP5 <> 0 And w4 > 0 Then
+                w4 = w4 + STEP5
                 STEP5 = 0
             End If
-            If STEP5 > 0 And w5 > 0 Then
-                w2 = w2 + STEP5
+            If STEP5 <> 0 And w5 > 0 Then
+                w5 = w5 + STEP5
                 STEP5 = 0
             End If
-            If STEP5 > 0 And w6 > 0 Then
-                w2 = w2 + STEP5
+            If STEP5 <> 0 And w6 > 0 Then
+                w6 = w6 + STEP5
                 STEP5 = 0
             End If
-            If STEP5 > 0 And w7 > 0 Then
-                w2 = w2 + STEP5
+            If STEP5 <> 0 And w7 > 0 Then
+                w7 = w7 + STEP5
                 STEP5 = 0
             End If
-            If STEP5 > 0 And w8 > 0 Then
-                w2 = w2 + STEP5
+            If STEP5 <> 0 And w8 > 0 Then
+                w8 = w8 + STEP5
                 STEP5 = 0
             End If
-            If STEP5 > 0 And w9 > 0 Then
-                w2 = w2 + STEP5
+            If STEP5 <> 0 And w9 > 0 Then
+                w9 = w9 + STEP5
                 STEP5 = 0
             End If
             If STEP5 > 0 And w19 > 0 Then
                 w2 = w2 + STEP5
                 STEP5 = 0
             End If
-            If STEP5 > 0 And w10 > 0 Then
-                w2 = w2 + STEP5
+            If STEP5 <> 0 And w10 > 0 Then
+                w10 = w10 + STEP5
                 STEP5 = 0
             End If
             If STEP5 <> 0 And w11 > 0 Then
-                w2 = w2 + STEP5
+                w11 = w11 + STEP5
                 STEP5 = 0
             End If
             If STEP5 <> 0 And w12 > 0 Then
-                w2 = w2 + STEP5
+                w12 = w12 + STEP5
                 STEP5 = 0
             End If
             If STEP5 <> 0 And w13 > 0 Then
-                w2 = w2 + STEP5
+                w13 = w13 + STEP5
                 STEP5 = 0
             End If
             If STEP5 <> 0 And w14 > 0 Then
@@ -738,7 +738,7 @@ TT:
                                                 sProcLine = ""
                                                 If lPosProc > 1 Then sProcLine = sProcLine & Left(sOmschrijving, lPosProc - 1)
                                                 sProcLine = sProcLine & vbNewLine
-                                                If lPosProc < Len(sOmschrijving) - 2 Then sProcLine = sProcLine & Mid(sOmschrijving, lPosProc + 2)
+                                                If lPosProc < Len(sOmschrijving) - 1 Then sProcLine = sProcLine & Mid(sOmschrijving, lPosProc + 2)
                                                 sOmschrijving = sProcLine
                                             Loop
                                             Do
@@ -747,7 +747,7 @@ TT:
                                                 sProcLine = ""
                                                 If lPosProc > 1 Then sProcLine = sProcLine & Left(sOmschrijving, lPosProc - 1)
                                                 sProcLine = sProcLine & vbNewLine & vbNewLine
-                                                If lPosProc < Len(sOmschrijving) - 1 Then sProcLine = sProcLine & Mid(sOmschrijving, lPosProc + 1)
+                                                If lPosProc < Len(sOmschrijving) Then sProcLine = sProcLine & Mid(sOmschrijving, lPosProc + 1)
                                                 sOmschrijving = sProcLine
                                             Loop
                                         End If
