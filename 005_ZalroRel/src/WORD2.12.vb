@@ -154,9 +154,9 @@ Partial Module WORD2
                 Dim zFound As Boolean = False
                 For zFf As Short = 0 To zx.Items.Count - 1
                     c1s2 = gsRALVORIAGeneral.GetField(zx.Items(zFf).ToString, 1)
-                    ' Before the rows are written, the whole stored selection is compared with
-                    ' each list name to see whether it is one of them.
-                    If c1s1.ToLower.Trim = "|" & c1s2.ToLower.Trim & "|" Then
+                    ' Before the rows are written, each list name is looked up in the stored
+                    ' selection to see whether the selection names a list entry.
+                    If InStr(c1s1.ToLower.Trim, "|" & c1s2.ToLower.Trim & "|") > 0 Then
                         zFound = True : Exit For
                     End If
                 Next
@@ -360,7 +360,7 @@ Partial Module WORD2
             ' Read errors are ignored. splitStrArr may then be Nothing, which the check below
             ' handles. Lines are split on CRLF only.
             On Error Resume Next
-            Dim fs As New IO.FileStream(gsDirConfigCentraal & zS2, IO.FileMode.Open)
+            Dim fs As New IO.FileStream(gsDirConfigCentraal & zS2, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
             Dim s As New IO.StreamReader(fs, System.Text.Encoding.Default)
             Dim splitStrArr() As String = Split(s.ReadToEnd(), vbCrLf)
             s.Close()
