@@ -130,6 +130,7 @@ Partial Module WORD2
             If InStr(KEUZEN, "|10|") > 0 Then KEUZENTEMP = KEUZENTEMP & "10|"
             If InStr(KEUZEN, "|11|") > 0 Then KEUZENTEMP = KEUZENTEMP & "11|"
             If InStr(KEUZEN, "|12|") > 0 Then KEUZENTEMP = KEUZENTEMP & "12|"
+            If InStr(KEUZEN, "|13|") > 0 Then KEUZENTEMP = KEUZENTEMP & "13|"
             KEUZEN = KEUZENTEMP
         End If
 
