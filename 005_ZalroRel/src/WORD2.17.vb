@@ -114,9 +114,6 @@ Partial Module WORD2
 				If strRECHTER <> "" And strRECHTER <> "0" Then
 					COLS = CShort(COLS + 1)
 				End If
-				If strNODE2 <> "" And strNODE2 <> "0" And strNODE2 <> "2" Then
-					COLS = CShort(COLS + 1)
-				End If
 				If strSysAfdSeq <> "" And strSysAfdSeq <> "0" Then
 					COLS = CShort(COLS + 1)
 				End If
