@@ -444,9 +444,9 @@ Partial Module WORD2
             ' "##" in the explanation marks a line break. It becomes "+~" when RUBRIEK(7) is "1"
             ' and CRLF otherwise.
             If RUBRIEK(7) = "1" Then
-                uTERMT = Replace(gsEerderUitgeverToelichting, "##", "+~")
+                uTERMT = Replace(uTERMT, "##", "+~")
             Else
-                uTERMT = Replace(gsEerderUitgeverToelichting, "##", vbCrLf)
+                uTERMT = Replace(uTERMT, "##", vbCrLf)
             End If
             OUTSTR(uTERMT, WAIT)
             uSTR = "[TableSelectRow]"
