@@ -277,76 +277,77 @@ Partial Module WORD2
                         sBeginEinddatumSplits = Left(sBeginEinddatumSplits, InStr(sBeginEinddatumSplits, "~") - 1)
                     End If
 
-                    ' j advances for every code 1 to 10 found in sActies, shown or hidden, so the
-                    ' nth weight in RUBRIEK(12) goes to the nth code in sActies order. If
+                    ' j advances only for shown codes 1 to 10 found in sActies, so the nth weight
+                    ' in RUBRIEK(12) goes to the nth shown code in sActies order; hidden codes keep
+                    ' their default weight. If
                     ' CorrigeerDecimaal raises, Resume Next skips the assignment and the default
                     ' weight stays. Weights above 20 are capped at 20.
                     Select Case sBeginEinddatumSplits
                         Case "1"
-                            j += 1
+                            If sShowA <> "0" Then j += 1 Else Exit Select
                             On Error Resume Next
                             sTemp = GetField(sDatumBeginEinde, CStr(j))
                             dHead = CorrigeerDecimaal(sTemp)
                             On Error GoTo 0
                             If dHead > 20 Then dHead = 20
                         Case "2"
-                            j += 1
+                            If sShowB <> "0" Then j += 1 Else Exit Select
                             On Error Resume Next
                             sTemp = GetField(sDatumBeginEinde, CStr(j))
                             dHead1 = CorrigeerDecimaal(sTemp)
                             On Error GoTo 0
                             If dHead1 > 20 Then dHead1 = 20
                         Case "3"
-                            j += 1
+                            If sShowD = "1" Then j += 1 Else Exit Select
                             On Error Resume Next
                             sTemp = GetField(sDatumBeginEinde, CStr(j))
                             dHead2 = CorrigeerDecimaal(sTemp)
                             On Error GoTo 0
                             If dHead2 > 20 Then dHead2 = 20
                         Case "4"
-                            j += 1
+                            If sShowC = "1" Then j += 1 Else Exit Select
                             On Error Resume Next
                             sTemp = GetField(sDatumBeginEinde, CStr(j))
                             dHead5 = CorrigeerDecimaal(sTemp)
                             On Error GoTo 0
                             If dHead5 > 20 Then dHead5 = 20
                         Case "5"
-                            j += 1
+                            If sShowE = "1" Then j += 1 Else Exit Select
                             On Error Resume Next
                             sTemp = GetField(sDatumBeginEinde, CStr(j))
                             dHead6 = CorrigeerDecimaal(sTemp)
                             On Error GoTo 0
                             If dHead6 > 20 Then dHead6 = 20
                         Case "6"
-                            j += 1
+                            If sShowF = "1" Then j += 1 Else Exit Select
                             On Error Resume Next
                             sTemp = GetField(sDatumBeginEinde, CStr(j))
                             dHead10 = CorrigeerDecimaal(sTemp)
                             On Error GoTo 0
                             If dHead10 > 20 Then dHead10 = 20
                         Case "7"
-                            j += 1
+                            If sShowG = "1" Then j += 1 Else Exit Select
                             On Error Resume Next
                             sTemp = GetField(sDatumBeginEinde, CStr(j))
                             dHead7 = CorrigeerDecimaal(sTemp)
                             On Error GoTo 0
                             If dHead7 > 20 Then dHead7 = 20
                         Case "8"
-                            j += 1
+                            If sShowH <> "0" Then j += 1 Else Exit Select
                             On Error Resume Next
                             sTemp = GetField(sDatumBeginEinde, CStr(j))
                             dHead11 = CorrigeerDecimaal(sTemp)
                             On Error GoTo 0
                             If dHead11 > 20 Then dHead11 = 20
                         Case "9"
-                            j += 1
+                            If sShowI = "1" Then j += 1 Else Exit Select
                             On Error Resume Next
                             sTemp = GetField(sDatumBeginEinde, CStr(j))
                             dHead8 = CorrigeerDecimaal(sTemp)
                             On Error GoTo 0
                             If dHead8 > 20 Then dHead8 = 20
                         Case "10"
-                            j += 1
+                            If sShowJ = "1" Then j += 1 Else Exit Select
                             On Error Resume Next
                             sTemp = GetField(sDatumBeginEinde, CStr(j))
                             dHead9 = CorrigeerDecimaal(sTemp)
@@ -514,7 +515,7 @@ Partial Module WORD2
             ' Om te checken dat we niet in een tabel schrijven
             If Trim(sCheckOpmmerkingGroot) <> "" Then
                 Call OUTSTR(sCheckOpmmerkingGroot, WAIT)
-                If sCheckOpmmerkingGroot.Substring(sCheckOpmmerkingGroot.Length - 2, 2) <> "+~" Then
+                If Right$(sCheckOpmmerkingGroot, 2) <> "+~" Then
                     sTemp = "~"
                     Call OUTSTR(sTemp, WAIT)
                 End If
@@ -860,11 +861,11 @@ Partial Module WORD2
                                             End If
                                         Else
                                             ' Otherwise the raw field is used, cut before the
-                                            ' first "0:00:00" so a date stored with a midnight
+                                            ' first " 0:00:00" so a date stored with a midnight
                                             ' time prints as the date alone.
                                             sBeginEindeDatum = GetField(gsEerderUitgevoerdOnderzoek(iLop), CStr(7))
-                                            If InStr(sBeginEindeDatum, "0:00:00") > 0 Then
-                                                sBeginEindeDatum = Trim(Left(sBeginEindeDatum, InStr(sBeginEindeDatum, "0:00:00") - 1))
+                                            If InStr(sBeginEindeDatum, " 0:00:00") > 0 Then
+                                                sBeginEindeDatum = Trim(Left(sBeginEindeDatum, InStr(sBeginEindeDatum, " 0:00:00") - 1))
                                             End If
                                         End If
                                         sOpmerking = Trim(sBeginEindeDatum)
