@@ -248,9 +248,18 @@ Partial Module WORD2
 
         ' One more row for the header.
         nrr = nrr + 1
-        ' Sets a right-aligned tab stop 0.3 cm inside the cell's width. The totals always use the
-        ' fourth column's width.
+        ' Sets a right-aligned tab stop 0.3 cm inside the cell's width. The totals use the width
+        ' of the last shown column in the order list.
         TABSPREADVPG = GrtKol40Prijs - 0.3  ' TAB op vierde kolom
+        NrKol = 0
+        Do
+            NrKol = NrKol + 1
+            sColumns = General.GetField(sColumnExt, NrKol)
+            If sColumns = "1" And sColumn10 <> "0" Then TABSPREADVPG = GrtKol10 - 0.3
+            If sColumns = "2" And sColumn20 <> "0" Then TABSPREADVPG = GrtKol20 - 0.3
+            If sColumns = "3" And sColumn20Prijs = "1" Then TABSPREADVPG = GrtKol20Prijs - 0.3
+            If sColumns = "4" And sColumn40Prijs = "1" Then TABSPREADVPG = GrtKol40Prijs - 0.3
+        Loop Until sColumns = ""
         TABEL = GrtKol20Prijs - 0.3 'TAB op derde kolom
         General.LKE("[TableInsertTable .NumColumns=" & Str(iKol) & ", .NumRows=" & Str(nrr) & "]")
         General.LKE("[TableSelectTable]")
@@ -390,7 +399,7 @@ YDFO:
                     DoTab()
                     General.LKE("[FormatTabs .ClearAll]")
                     General.LKE("[FormatTabs .Position = ""0 cm"", .Align = 0, .Leader = 0, .Set]")
-                    General.LKE("[FormatTabs .Position = """ & TABSPREADVPG & " cm"", .Align = 2, .Leader = 0, .Set]")
+                    General.LKE("[FormatTabs .Position = """ & (GrtKol40Prijs - 0.3) & " cm"", .Align = 2, .Leader = 0, .Set]")
                     sTyp = General.GetField(gs32Records(iBreuk), 6)
                     On Error Resume Next
                     sTyp = Format(General.GetField(gs32Records(iBreuk), 6), "0.00")
