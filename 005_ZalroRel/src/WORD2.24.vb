@@ -606,7 +606,7 @@ Partial Module WORD2
                                                     HuisLetterGemerktWW = General.GetField(gs3Records(IndQuery), "4")
                                                     If General.GetField(gs3Records(IndQuery), "5") <> "" Then HuisLetterGemerktWW = HuisLetterGemerktWW & General.GetField(gs3Records(IndQuery), "5")
                                                     If General.GetField(gs3Records(IndQuery), "6") <> "" Then HuisLetterGemerktWW = HuisLetterGemerktWW & General.GetField(gs3Records(IndQuery), "6")
-                                                    If strHuisletterCoderingsVeld.ToLower.IndexOf(HuisLetterGemerktWW.ToLower) < 0 Then strHuisletterCoderingsVeld = strHuisletterCoderingsVeld & HuisLetterGemerktWW & "|"
+                                                    If HuisLetterGemerktWW <> "" AndAlso strHuisletterCoderingsVeld.ToLower.IndexOf("|" & HuisLetterGemerktWW.ToLower & "|") < 0 Then strHuisletterCoderingsVeld = strHuisletterCoderingsVeld & HuisLetterGemerktWW & "|"
                                                 End If
                                             Next
                                             strHuisletterCoderingsVeld = gsRALVORIAGeneral.SetFormatTextWithPipeForMessage(strHuisletterCoderingsVeld, "en")
@@ -634,7 +634,7 @@ Partial Module WORD2
                                                         PlaatsweerTemp = General.GetField(gs3Records(IndQuery), "7") & " "
                                                     End If
                                                     If General.GetField(gs3Records(IndQuery), "8") <> "" Then PlaatsweerTemp = PlaatsweerTemp & General.GetField(gs3Records(IndQuery), "8")
-                                                    If strHuisletterCoderingsVeld.ToLower.IndexOf(PlaatsweerTemp.ToLower) < 0 Then strHuisletterCoderingsVeld = strHuisletterCoderingsVeld & PlaatsweerTemp & "|"
+                                                    If PlaatsweerTemp <> "" AndAlso strHuisletterCoderingsVeld.ToLower.IndexOf("|" & PlaatsweerTemp.ToLower & "|") < 0 Then strHuisletterCoderingsVeld = strHuisletterCoderingsVeld & PlaatsweerTemp & "|"
                                                 End If
                                             Next
                                             strHuisletterCoderingsVeld = gsRALVORIAGeneral.SetFormatTextWithPipeForMessage(strHuisletterCoderingsVeld, "en")
