@@ -204,13 +204,13 @@ Partial Module WORD2
                 For k = 1 To liNr3Records
                     If lsTextAdress = gsRALVORIAGeneral.GetField(gs3Records(k), 13) Then
                         ' Type "2" address records supply only the name from field 3. The others
-                        ' also supply number, letter and addition. CInt throws on an empty or
-                        ' non-numeric field 4, and that exception is not caught here.
+                        ' also supply number, letter and addition. An empty or non-numeric
+                        ' field 4 leaves the number at 0.
                         If gsRALVORIAGeneral.GetField(gs3Records(k), 2) = "2" Then
                             lpUniqueAddresses(liFound).Adresses(lpUniqueAddresses(liFound).NrAdresses).Address = gsRALVORIAGeneral.GetField(gs3Records(k), 3)
                         Else
                             lpUniqueAddresses(liFound).Adresses(lpUniqueAddresses(liFound).NrAdresses).Address = gsRALVORIAGeneral.GetField(gs3Records(k), 3)
-                            lpUniqueAddresses(liFound).Adresses(lpUniqueAddresses(liFound).NrAdresses).Number = CInt(gsRALVORIAGeneral.GetField(gs3Records(k), 4))
+                            lpUniqueAddresses(liFound).Adresses(lpUniqueAddresses(liFound).NrAdresses).Number = If(IsNumeric(gsRALVORIAGeneral.GetField(gs3Records(k), 4)), CInt(gsRALVORIAGeneral.GetField(gs3Records(k), 4)), 0)
                             lpUniqueAddresses(liFound).Adresses(lpUniqueAddresses(liFound).NrAdresses).Lettre = gsRALVORIAGeneral.GetField(gs3Records(k), 5)
                             lpUniqueAddresses(liFound).Adresses(lpUniqueAddresses(liFound).NrAdresses).Addition = gsRALVORIAGeneral.GetField(gs3Records(k), 6)
                         End If
@@ -280,8 +280,9 @@ Partial Module WORD2
                                 Dim m As Integer = 0
                                 Dim n As Integer
                                 Dim tmp As String
-                                ' Each address part is padded with leading "0" to a width at least
-                                ' as long as its longest value. This lets a plain string sort
+                                ' Each number, letter and addition part is padded with leading "0"
+                                ' to a width at least as long as its longest value, and the street
+                                ' name with trailing spaces. This lets a plain string sort
                                 ' order numbers by value. Example: numbers 7 and 12 get width 3,
                                 ' giving "007" and "012", so 7 sorts before 12.
                                 Dim lenAddress As Integer = 0
@@ -312,7 +313,7 @@ Partial Module WORD2
                                     Dim atemp As String = lpUniqueAddresses(k).Adresses(n).Address
                                     strP1 = strP1 & atemp & "|"
                                     Do Until Len(atemp) >= lenAddress
-                                        atemp = "0" & atemp
+                                        atemp = atemp & " "
                                     Loop
                                     strCompleet = strCompleet & atemp
                                     atemp = lpUniqueAddresses(k).Adresses(n).Number
@@ -516,7 +517,7 @@ Partial Module WORD2
                             lsTextCollumn = lsTextCollumn & " (" & gsRALVORIAGeneral.GetField(gs3Records(k), 3).Trim & ")"
                         Else
                             lpUniqueAddresses(liFound).Adresses(lpUniqueAddresses(liFound).NrAdresses).Address = gsRALVORIAGeneral.GetField(gs3Records(k), 3)
-                            lpUniqueAddresses(liFound).Adresses(lpUniqueAddresses(liFound).NrAdresses).Number = CInt(gsRALVORIAGeneral.GetField(gs3Records(k), 4))
+                            lpUniqueAddresses(liFound).Adresses(lpUniqueAddresses(liFound).NrAdresses).Number = If(IsNumeric(gsRALVORIAGeneral.GetField(gs3Records(k), 4)), CInt(gsRALVORIAGeneral.GetField(gs3Records(k), 4)), 0)
                             lpUniqueAddresses(liFound).Adresses(lpUniqueAddresses(liFound).NrAdresses).Lettre = gsRALVORIAGeneral.GetField(gs3Records(k), 5)
                             lpUniqueAddresses(liFound).Adresses(lpUniqueAddresses(liFound).NrAdresses).Addition = gsRALVORIAGeneral.GetField(gs3Records(k), 6)
                             lsTextCollumn = lsTextCollumn & " (" & (gsRALVORIAGeneral.GetField(gs3Records(k), 3) & " " & gsRALVORIAGeneral.GetField(gs3Records(k), 4) & gsRALVORIAGeneral.GetField(gs3Records(k), 5) & gsRALVORIAGeneral.GetField(gs3Records(k), 6)).Trim & ")"
