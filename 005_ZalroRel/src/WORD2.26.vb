@@ -205,7 +205,7 @@ Partial Module WORD2
                         If poging = 2 Then
                             Try
                                 'Bestand lezen uit SCA
-                                Dim myFileStream = New FileStream(uitvoerderssca, FileMode.Open)
+                                Dim myFileStream = New FileStream(uitvoerderssca, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                                 Dim oStreamReader = New StreamReader(myFileStream, System.Text.Encoding.Default)
                                 'Lijnen opsplitsen in tabel
                                 uitvoerdersLijnen = Split(oStreamReader.ReadToEnd, vbCrLf)
