@@ -532,7 +532,7 @@ Partial Module WORD2
                             OUTSTR("Vraag", WAIT)
                         End If
                     Case "3"
-                        If keuze3 = "1" Or keuze3 = "2" Or keuze3 = "3" Or keuze3 = "4" Then
+                        If keuze3 = "1" Then
                             If bGevonden = False Then
                                 DoTab()
                             End If
