@@ -532,7 +532,8 @@ Partial Module WORD2
             ' Every "_1" in the file name becomes "_*", so all numbered siblings in the same
             ' folder are inserted. Directory.GetFiles does not guarantee the order of the names it
             ' returns.
-            Dim arrFiles = Directory.GetFiles(FI.DirectoryName, FI.Name.Replace("_1", "_*"))
+            Dim arrFiles As String() = Directory.GetFiles(FI.DirectoryName, FI.Name.Replace("_1", "_*"))
+            Array.Sort(arrFiles, Function(a As String, b As String) If(a.Length <> b.Length, a.Length.CompareTo(b.Length), String.CompareOrdinal(a, b)))
 
             Dim teller As Short = 1
             For Each file As String In arrFiles
