@@ -167,7 +167,7 @@ Partial Module WORD2
         ' only where Omvang happens to contain "|n|".
         If Omvang.ToUpper.StartsWith("F=") AndAlso file.Exists(gsDirConfigCentraal & config_F_file) Then
             On Error Resume Next
-            fstream = New System.IO.FileStream(gsDirConfigCentraal & config_F_file, IO.FileMode.Open)
+            fstream = New System.IO.FileStream(gsDirConfigCentraal & config_F_file, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
             streamreader = New System.IO.StreamReader(fstream, System.Text.Encoding.Default)
             ' Lines are split on CR LF only, so a file with bare LF line ends yields a single
             ' line.
