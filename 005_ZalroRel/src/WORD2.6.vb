@@ -163,11 +163,10 @@ Partial Module WORD2
                                         If gsAnalyseResultaten(n).Meetwaarde <> "" Then
                                             l = l + 1
                                             j = j + 1
+                                            ' The sample is counted once, at its first linked
+                                            ' result that has a value.
+                                            Exit For
                                         End If
-                                        ' Only the first result linked to the sample is looked at.
-                                        ' If that result has a blank value, the sample is not
-                                        ' counted, even when later results have values.
-                                        Exit For
                                     End If
                                 Next
                             End If
@@ -353,7 +352,7 @@ Partial Module WORD2
                     On Error GoTo 0
                     If m > -1 Then
                         ' All results linked to the sample are gathered here, unlike the counting
-                        ' loop, which stops at the first one.
+                        ' loop, which stops at the first one with a value.
                         For n = 1 To giNrAnalyseResultaten
 
 
@@ -709,10 +708,10 @@ Partial Module WORD2
                             x = x + 1
 
 
-                            ' Each placed sample replaces lsRetourwaarde. With lsPrinten "0", only
-                            ' the text of the last placed sample is handed back.
+                            ' The first placed sample replaces lsRetourwaarde. With lsPrinten "0",
+                            ' later placed samples are added after it.
                             If lsPrinten = "0" Then
-                                lsRetourwaarde = lsMonsterAnm
+                                If x > 1 Then lsRetourwaarde = lsRetourwaarde & lsMonsterAnm Else lsRetourwaarde = lsMonsterAnm
                             Else
                                 OUTSTR(lsMonsterAnm, WAIT)
                             End If
@@ -775,7 +774,7 @@ Partial Module WORD2
 
 
                             If lsPrinten = "0" Then
-                                lsRetourwaarde = lsMonsterAnm
+                                If x > 1 Then lsRetourwaarde = lsRetourwaarde & lsMonsterAnm Else lsRetourwaarde = lsMonsterAnm
                             Else
                                 OUTSTR(lsMonsterAnm, WAIT)
                             End If
