@@ -311,22 +311,24 @@ Partial Module WORD2
                                 Catch ex As Exception
 
                                 End Try
-                                lsInfo = ""
+                                lsHechting = ""
                                 Try
                                     ' -1 marks a flow value that could not be converted. The
                                     ' volume is only computed when both begin and end flow were
                                     ' read, and the Label only carries the helper's output text.
                                     If ldblTot > -1 And ldblVan > -1 Then
                                         gsRALVORIAGeneral.SetBemonsterdVolumeLuchtmonsters(llabel, ldblVan, ldblTot, ldWat, ldWaar, "n.b.")
-                                        lsInfo = llabel.Text
+                                        lsHechting = llabel.Text
                                     End If
                                 Catch ex As Exception
 
                                 End Try
                                 ' If any input is missing or the helper produced no text, field 18
                                 ' is used instead.
-                                If lsInfo = "" Then
+                                If lsHechting = "" Then
                                     GetMonsterInfo14RecordSub(lsInfo, lsType, 18)
+                                ElseIf InStr(LCase(lsInfo), "|" & LCase(lsHechting) & "|") = 0 Then
+                                    lsInfo = lsInfo & lsHechting & "|"
                                 End If
                             End If
                         ElseIf lsModus = "FOTOS" Then
