@@ -172,10 +172,10 @@ Partial Module WORD2
                     If WpFontsizeKader <> "" Then LKE("[FormatFont .Points=""" & WpFontsizeKader & """]")
                     OUTSTR("^{TAB}", WAIT)
                     OUTSTR(DOELRAPPORT, WAIT)
-                    ' The 2x3 grid shows codes 6,5 / 3,4 / 1,2. Positions 1 and 3 move on to the
+                    ' The 2x3 grid shows codes 6,5 / 3,4 / 1,2. Positions 1, 3 and 5 move on to the
                     ' second column with a tab. Positions 2 and 4 get the "~" separator, and
                     ' position 6 gets none.
-                    If pos = 1 Or pos = 3 Then OUTSTR("^{TAB}", WAIT) Else If pos < 6 Then OUTSTR("~", WAIT)
+                    If pos = 1 Or pos = 3 Or pos = 5 Then OUTSTR("^{TAB}", WAIT) Else If pos < 6 Then OUTSTR("~", WAIT)
                 Next pos
             Else
                 For j = 1 To 6
