@@ -273,11 +273,11 @@ Partial Module WORD2
         ' override them when they lie between 0 and 20.
         Dim lsFotoKolom1 As String = "8"
         Dim lsFotoKolom2 As String = "8.3"
-        If VALSAFE(RUBRIEK(42)) < 0 Or VALSAFE(RUBRIEK(42)) > 20 Then
+        If Trim(RUBRIEK(42)) = "" Or VALSAFE(RUBRIEK(42)) < 0 Or VALSAFE(RUBRIEK(42)) > 20 Then
         Else
             lsFotoKolom1 = Trim(Str(VALSAFE(RUBRIEK(42))))
         End If
-        If VALSAFE(RUBRIEK(43)) < 0 Or VALSAFE(RUBRIEK(43)) > 20 Then
+        If Trim(RUBRIEK(43)) = "" Or VALSAFE(RUBRIEK(43)) < 0 Or VALSAFE(RUBRIEK(43)) > 20 Then
         Else
             lsFotoKolom2 = Trim(Str(VALSAFE(RUBRIEK(43))))
         End If
@@ -666,6 +666,7 @@ Partial Module WORD2
         Dim lsBronVeld02 As String = ""
         Dim lsBronVeld03 As String = ""
         Dim lsVerwerkt As String = ""
+        Dim lsPdfVerwerkt As String = "|"
         Dim lsBronVeld04 As String = ""
         Dim lsBronVeld05 As String = ""
         Dim lsBronVeld06 As String = ""
@@ -1257,6 +1258,9 @@ Partial Module WORD2
                                                 End If
                                             End If
                                         Next
+                                        If lbTonen Then
+                                            Exit For
+                                        End If
                                     Next
                                 Else
                                     If Trim(GetMonsterNamen14Record(liRecord1, liRecord2, lsMonsterUitslag, True, "")) <> "" Then
@@ -2016,10 +2020,9 @@ Partial Module WORD2
                                 End If
                             End If
                         End If
-                        ' This check runs for every record in the walk, whatever the display
-                        ' checks above decided. The file is looked up for each record, so
-                        ' records that share a bronnummer look up the same file.
-                        If Not String.IsNullOrEmpty(RUBRIEK(47)) Then
+                        ' This check runs only for records whose table was written above. The
+                        ' file for a bronnummer is placed once, even when records share it.
+                        If lbTonen AndAlso Not String.IsNullOrEmpty(RUBRIEK(47)) Then
                             ' When RUBRIEK(47) is not empty it must be numeric, because CDbl
                             ' raises an error on anything else.
                             If CDbl(RUBRIEK(47)) = 1 Then
@@ -2030,7 +2033,8 @@ Partial Module WORD2
                                 ' Slot 0 is left empty and the path goes in slot 1, to match
                                 ' the count of 1 passed to ConverteerEnPlaatsPDF.
                                 Dim PathList As String() = {"", SmartPhone_Name}
-                                If System.IO.File.Exists(PathList(1)) Then
+                                If System.IO.File.Exists(PathList(1)) AndAlso InStr(lsPdfVerwerkt, "|" + UCase(FilePDFSmartPhoneUploaded) + "|") = 0 Then
+                                    lsPdfVerwerkt = lsPdfVerwerkt + UCase(FilePDFSmartPhoneUploaded) + "|"
                                     ' SortList is put back after the call, because the sorted
                                     ' walk keeps reading SortList by index after the PDF has
                                     ' been placed.
