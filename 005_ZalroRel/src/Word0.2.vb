@@ -141,11 +141,13 @@ Partial Module WORD0
         Dim I As Integer
         Dim S As String
         Dim E As String
+        Dim P As Integer
         ' The paragraph index is offset by one from the STDCONC value.
         S = STDCONCPARA(STDCONC(ISTDC) + 1)
         If S = "" Then GoTo PRSTDCW1
+        P = 1
         Do
-            I = InStr(1, S, "+~")
+            I = InStr(P, S, "+~")
             If I < 1 Then Exit Do
 
             E = ""
@@ -153,10 +155,12 @@ Partial Module WORD0
             E = E & "+~"
             If I < Len(S) - 2 Then E = E & Mid(S, I + 2)
             S = E
+            P = I + 2
         Loop
 
+        P = 1
         Do
-            I = InStr(1, S, "~")
+            I = InStr(P, S, "~")
             If I < 1 Then Exit Do
 
             E = ""
@@ -164,6 +168,7 @@ Partial Module WORD0
             E = E & "~"
             If I < Len(S) - 1 Then E = E & Mid(S, I + 1)
             S = E
+            P = I + 1
         Loop
 
 ' The "~" is always written, so an empty text still produces output.
