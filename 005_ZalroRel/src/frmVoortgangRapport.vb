@@ -17,7 +17,7 @@ Public Class frmVoortgangRapport
             Return Value
         End Get
         Set(ByVal value As ProgressBar)
-            value = Algemeen2.VoortgangRapportfrm.ProgressBar1
+            Me.Value = value
         End Set
     End Property
     Public Property ProgressBarx2() As ProgressBar
@@ -32,7 +32,7 @@ Public Class frmVoortgangRapport
             Return Value
         End Get
         Set(ByVal value As ProgressBar)
-            value = Algemeen2.VoortgangRapportfrm.ProgressBar2
+            Me.Value = value
         End Set
     End Property
 
