@@ -26,10 +26,9 @@ Module modBlootstelling
         Using rGegevens As New IO.StreamReader(ObjAprName)
             LeesRegel = rGegevens.ReadLine()
 
-            ' In Visual Basic, a String compared with = to Nothing counts as an empty string.
-            ' Reading therefore stops at the first empty line as well as at end of file, and lines
-            ' after it are not loaded.
-            Do Until LeesRegel = Nothing
+            ' ReadLine returns Nothing only at end of file, so empty lines are kept and reading
+            ' continues past them.
+            Do Until LeesRegel Is Nothing
                 gsBLOData.Add(LeesRegel)
                 '-------------------------------------------------------
                 IF (Getfield(LeesRegel, 1) = "1") THEN
