@@ -483,8 +483,8 @@ Module starten
 
 
             If gsRALVORIAAsbestos.ReadInvestigationPlans(giNrInvestigationPlans, gsInvestigationPlan) = False Then
-                VerwerkRapportSub.Header = "Fout bij inlezen onderzoeksopzetten"
-                VerwerkRapportSub.Message = "Geen onderzoeksopzetten in te lezen!"
+                gsMessage.Header = "Fout bij inlezen onderzoeksopzetten"
+                gsMessage.Message = "Geen onderzoeksopzetten in te lezen!"
                 VerwerkRapportSub = gsMessage
                 Exit Function
             End If
@@ -1402,7 +1402,7 @@ ErrorSetLogicalDrive:
                 On Error GoTo 0
             Else
                 Call SetgsMessage("Het programma wordt nu afgesloten. Pas eventuele fouten in de opstartregel aan en probeer opnieuw.", vbExclamation, Nothing)
-                Stop
+                Call STOPAPP()
             End If
         End If
 
@@ -1584,7 +1584,7 @@ ErrorSetLogicalDrive:
             If file.Exists(ProperPath(gsDirConfigCentraal) & "DeskresearchItemsType.ini") Then
                 IniFile = ProperPath(gsDirConfigCentraal) & "DeskresearchItemsType.ini"
             Else
-                IniFile = CFDIR & "DeskresearchItemsType.ini"
+                IniFile = ProperPath(CFDIR) & "DeskresearchItemsType.ini"
             End If
             lp = 0
             Do
