@@ -25,7 +25,12 @@ Module MailMessageExtension
         ' FileMode.Create overwrites an existing file.
         Using fs = New System.IO.FileStream(FileName, System.IO.FileMode.Create)
             Dim ctor = t.GetConstructor(System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic, Nothing, New System.Type() {GetType(System.IO.Stream)}, Nothing)
-            Dim writer = ctor.Invoke(New Object() {fs})
+            Dim ctorArgs As Object() = New Object() {fs}
+            If ctor Is Nothing Then
+                ctor = t.GetConstructor(System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic, Nothing, New System.Type() {GetType(System.IO.Stream), GetType(Boolean)}, Nothing)
+                ctorArgs = New Object() {fs, True}
+            End If
+            Dim writer = ctor.Invoke(ctorArgs)
             Dim m = New System.Net.Mail.MailMessage().GetType().GetMethod("Send", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic)
             m.Invoke(msg, System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic, Nothing, New Object() {writer, True, True}, Nothing)
             Dim closeMethod = writer.[GetType]().GetMethod("Close", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic)
