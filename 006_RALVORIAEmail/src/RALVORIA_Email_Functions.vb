@@ -322,7 +322,7 @@ Public Class RALVORIA_Email_Functions
             .lblSearchNameAndMail2.Text = gsRALVORIAGeneral.SetText(8, gsTranslationEmail(8), gsShowTranslationNumbers)
             .lblSearchNameAndMail2.Visible = False
             .btnSearchNameAndMail2.Visible = True
-            .lblSubject.Text = gsRALVORIAGeneral.SetText(1, gsTranslationEmail(11), gsShowTranslationNumbers)
+            .lblSubject.Text = gsRALVORIAGeneral.SetText(11, gsTranslationEmail(11), gsShowTranslationNumbers)
             .btnSelectAttachment1.Text = gsRALVORIAGeneral.SetText(10, gsTranslationEmail(10), gsShowTranslationNumbers)
             .lblSelectAttachment1.Text = gsRALVORIAGeneral.SetText(10, gsTranslationEmail(10), gsShowTranslationNumbers)
             .lblSelectAttachment1.Visible = False
@@ -464,6 +464,7 @@ Public Class RALVORIA_Email_Functions
                     'niks doen
                 End Try
 
+                If lsResultEmailAddress <> "0" Or lsResultSaveEmailInDatabase <> "0" Then ResultCode.Result = SendEmail_ResultCode.NOTOK
                 'mail not send, but well written to database
                 If lsResultEmailAddress <> "0" = True And lsResultSaveEmailInDatabase = "0" Then
                     MsgBox(gsRALVORIAGeneral.SetText(29, gsTranslationEmail(29), gsShowTranslationNumbers), MsgBoxStyle.Information, lsSoftwareName)
@@ -582,7 +583,7 @@ Public Class RALVORIA_Email_Functions
             MsgBox(gsRALVORIAGeneral.SetText(5, gsTranslationEmail(5), gsShowTranslationNumbers), MsgBoxStyle.Information,
                 lsSoftwareName)
             gsRALVORIAGeneral.ToLog("EmailSummaryOfSentEmail: database does not exist and could not be created")
-            ResultCode.Result = SendEmail_ResultCode.DatabaseSentEmailNotAvailable
+            ResultCode.Result = SummarySentEmail_ResultCode.NOTOK
             ResultCode.Message = gsRALVORIAGeneral.SetText(5, gsTranslationEmail(5), gsShowTranslationNumbers)
             EmailSummaryOfSentEmail = ResultCode
             Exit Function
@@ -632,6 +633,10 @@ Public Class RALVORIA_Email_Functions
             ' shown.
             lsResult = LoadDatabaseSentEmail(formEmailSent, gsDirDatabaseSentEmail & "SentEmail.mdb")
             If lsResult <> "" Then
+                ResultCode.Result = SummarySentEmail_ResultCode.NOTOK
+                ResultCode.Message = lsResult
+                EmailSummaryOfSentEmail = ResultCode
+                formEmailSent.Dispose()
                 Exit Function
             End If
 
