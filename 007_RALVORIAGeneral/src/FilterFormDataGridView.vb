@@ -267,9 +267,14 @@ Public Class FilterFormDataGridView
             FilterDatagridviewUsingRowfilter(lsFilterUsed, lsRowFilterForStatusBar, psTypeOfFilter, psFilterDefaultIndex, lsSortColumn)
 
         Catch ex As Exception
+            SetFilterResetButtons()
+            Cursor.Current = Cursors.Default
+            Application.UseWaitCursor = False
+            gbWaitAutoRefresh.Checked = False
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, Me.lsSoftwareName)
+            Exit Sub
         End Try
-        ' Any exception above is swallowed, but the buttons are still updated and FilterChanged is
-        ' still raised.
+        ' Any exception above is reported and ends the handler without raising FilterChanged.
         SetFilterResetButtons()
         btnStopFilter.Enabled = True
         Cursor.Current = Cursors.Default
@@ -602,13 +607,13 @@ Public Class FilterFormDataGridView
                         End Try
                     End If
                     ' A run of entries on the same column joined by OR is wrapped in one pair of
-                    ' brackets. The toggle keeps the second entry of a run from opening another
+                    ' brackets. The flag keeps later entries of a run from opening another
                     ' bracket, and the bracket is closed by the entry whose successor is on
                     ' another column or is joined by AND. Example: 1 Name LIKE a, 2 OR Name LIKE
                     ' b, 3 AND City = x gives "(Name LIKE '%a%' OR Name LIKE '%b%') AND City =
                     ' 'x'".
                     If (lsheaderText = lsheaderTextNextItem AndAlso lsFilterRelationToPredecessor = "OR") Then
-                        If lbFilterOption = True Then
+                        If lbRemovePrevFilter = True Then
                             lbFilterOption = False
                         Else
                             lbFilterOption = True
@@ -652,19 +657,19 @@ Public Class FilterFormDataGridView
                     ' loaded. An option that matches none of them adds no condition.
                     If lsFilterOption.ToLower = gsRALVORIAGeneral.SetText(8, gsRALVORIAGeneral.gsTranslationTexts(8), "0").Trim.ToLower Then
                         ' <>
-                        lsResult = lsResult & lsFilterInColumn & " <> " & "'" & lsFilterText.Trim.Replace("'", "''") & "'"
+                        lsResult = lsResult & BracketColumnName(lsFilterInColumn) & " <> " & "'" & lsFilterText.Trim.Replace("'", "''") & "'"
                         pRowFilterStatusbar = pRowFilterStatusbar & "'" & lsheaderText & "' " & gsRALVORIAGeneral.SetText(12, gsRALVORIAGeneral.gsTranslationTexts(12), "0") & " '" & lsFilterText.Trim & "'"
                     ElseIf lsFilterOption.ToLower = gsRALVORIAGeneral.SetText(7, gsRALVORIAGeneral.gsTranslationTexts(7), "0").Trim.ToLower Then
                         ' =
-                        lsResult = lsResult & lsFilterInColumn & " = " & "'" & lsFilterText.Trim.Replace("'", "''") & "'"
+                        lsResult = lsResult & BracketColumnName(lsFilterInColumn) & " = " & "'" & lsFilterText.Trim.Replace("'", "''") & "'"
                         pRowFilterStatusbar = pRowFilterStatusbar & "'" & lsheaderText & "' " & gsRALVORIAGeneral.SetText(13, gsRALVORIAGeneral.gsTranslationTexts(13), "0") & " '" & lsFilterText.Trim & "'"
                     ElseIf lsFilterOption.ToLower = gsRALVORIAGeneral.SetText(10, gsRALVORIAGeneral.gsTranslationTexts(10), "0").Trim.ToLower Then
                         ' NOT LIKE
-                        lsResult = lsResult & lsFilterInColumn & " NOT LIKE " & "'%" & lsFilterText.Trim.Replace("'", "''") & "%'"
+                        lsResult = lsResult & BracketColumnName(lsFilterInColumn) & " NOT LIKE " & "'%" & lsFilterText.Trim.Replace("'", "''") & "%'"
                         pRowFilterStatusbar = pRowFilterStatusbar & "'" & lsheaderText & "' " & gsRALVORIAGeneral.SetText(14, gsRALVORIAGeneral.gsTranslationTexts(14), "0") & " '" & lsFilterText.Trim & "'"
                     ElseIf lsFilterOption.ToLower = gsRALVORIAGeneral.SetText(9, gsRALVORIAGeneral.gsTranslationTexts(9), "0").Trim.ToLower Then
                         ' LIKE
-                        lsResult = lsResult & lsFilterInColumn & " LIKE " & "'%" & lsFilterText.Trim.Replace("'", "''") & "%'"
+                        lsResult = lsResult & BracketColumnName(lsFilterInColumn) & " LIKE " & "'%" & EscapeLikeValue(lsFilterText.Trim.Replace("'", "''")) & "%'"
                         pRowFilterStatusbar = pRowFilterStatusbar & "'" & lsheaderText & "' " & gsRALVORIAGeneral.SetText(15, gsRALVORIAGeneral.gsTranslationTexts(15), "0") & " '" & lsFilterText.Trim & "'"
 
                     End If
@@ -971,14 +976,15 @@ Public Class FilterFormDataGridView
             pIniFileApplication.INIDelete(pSectionOfINIFile, "FilterOption" & i.ToString)
             pIniFileApplication.INIDelete(pSectionOfINIFile, "FilterRelationToPrevious" & i.ToString)
         Next
-        ' The stop path still applies any default filter, but FilterChanged below is raised with
-        ' an empty string.
+        ' The stop path still applies any default filter, and FilterChanged below is raised with
+        ' that default filter.
         btnStopFilter_Click(sender, e)
+        lsFilterUsed = pIniFileApplication.GetString(pSectionOfINIFile, "DefaultFilter", "")
         SetFilterResetButtons()
         Cursor.Current = Cursors.Default
         Application.UseWaitCursor = False
         Application.DoEvents()
-        ' lsFilterUsed is never assigned in this handler, so the event always carries "".
+        ' lsFilterUsed holds the default filter, or "" when none is configured.
         RaiseEvent FilterChanged(lsFilterUsed)
     End Sub
 
@@ -1113,5 +1119,21 @@ Public Class FilterFormDataGridView
             optFilterTypeAnd.Checked = True
         End If
     End Sub
+
+    Private Function BracketColumnName(ByVal pColumnName As String) As String
+        Return "[" & pColumnName.Replace("\", "\\").Replace("]", "\]") & "]"
+    End Function
+
+    Private Function EscapeLikeValue(ByVal pValue As String) As String
+        Dim sb As New StringBuilder()
+        For Each c As Char In pValue
+            If c = "*"c OrElse c = "%"c OrElse c = "["c OrElse c = "]"c Then
+                sb.Append("[").Append(c).Append("]")
+            Else
+                sb.Append(c)
+            End If
+        Next
+        Return sb.ToString
+    End Function
 
 End Class
