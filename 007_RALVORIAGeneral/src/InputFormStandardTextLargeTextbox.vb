@@ -123,7 +123,13 @@ errGetTemplate:
         ' Asks only when closing without OK after an edit. No cancels the close; Yes clears the
         ' result so GetResult returns "".
         If lsReturnValue <> "OK" And lblChanged.Text = "1" Then
-            If MsgBox(gsRALVORIAGeneral.SetText(3, gsTranslationTexts(3), "0"), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, lsSoftwareName) = MsgBoxResult.No Then
+            Dim lsQuestion As String
+            If gsTranslationTexts Is Nothing Then
+                lsQuestion = "Weet u zeker dat u de gegevens niet wilt opslaan? Ingevoerde data gaat daardoor verloren!" & vbCrLf & vbCrLf & "Wilt u doorgaan en data niet opslaan?"
+            Else
+                lsQuestion = gsRALVORIAGeneral.SetText(3, gsTranslationTexts(3), "0")
+            End If
+            If MsgBox(lsQuestion, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, lsSoftwareName) = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub
             Else
