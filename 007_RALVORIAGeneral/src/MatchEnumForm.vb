@@ -14,10 +14,12 @@ Friend Class MatchEnumForm
             lRALVORIA_General_Functions = New RALVORIA_General_Functions("YOUR_LICENSE_KEY", lLogstash_Loggen_Samenvatting)
         Catch ex As Exception
         End Try
-        loSize = lRALVORIA_General_Functions.StartUpPositionFormGetSmallestScreen()
-        ' The Point arguments are rounded to whole pixels. Example: a 1920x1080 screen with the
-        ' 702x404 form gives (609, 338).
-        Me.Location = New Point((loSize.Width - Me.Width) / 2, (loSize.Height - Me.Height) / 2)
+        If lRALVORIA_General_Functions IsNot Nothing Then
+            loSize = lRALVORIA_General_Functions.StartUpPositionFormGetSmallestScreen()
+            ' The Point arguments are rounded to whole pixels. Example: a 1920x1080 screen with the
+            ' 702x404 form gives (609, 338).
+            Me.Location = New Point((loSize.Width - Me.Width) / 2, (loSize.Height - Me.Height) / 2)
+        End If
 
     End Sub
 
