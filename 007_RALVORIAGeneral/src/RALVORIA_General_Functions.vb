@@ -482,7 +482,7 @@ Public Class RALVORIA_General_Functions
         Try
             If Not ProperPath = "" Then
                 ' 31-07-2013
-                Replace(ProperPath, "\\", "\", 2, -1, vbTextCompare)
+                ProperPath = Left(ProperPath, 1) & Replace(ProperPath, "\\", "\", 2, -1, vbTextCompare)
                 If Not Right(ProperPath, 1) = "\" Then ProperPath = ProperPath & "\"
             End If
         Catch ex As Exception
@@ -1332,6 +1332,7 @@ Melding_Onderwerp_Fout:
                 Dim g As Graphics
                 g = ShowForm.CreateGraphics()
                 liLabelHeight = CInt(Math.Ceiling(g.MeasureString(PictureData(li).Description, FontLabels, ThumbWidth).Height))
+                g.Dispose()
                 If liLabelHeight > liHeightLabels Then liHeightLabels = liLabelHeight
             Next
         Catch ex As Exception
@@ -1352,10 +1353,13 @@ Melding_Onderwerp_Fout:
 
                     ' 30-03-2013
                     liHeights(li) = (CInt(.Height / (.Width / ThumbWidth)))
+                    .Image.Dispose()
                 End With
+                pb.Dispose()
                 Dim g As Graphics
                 g = ShowForm.CreateGraphics()
                 liHeightsize = g.MeasureString(PictureData(li).Description, FontLabels, ThumbWidth)
+                g.Dispose()
                 liLabelHeight = CInt(Math.Ceiling(liHeightsize.Height))
                 If liLabelHeight > liHeightLabels Then liHeightLabels = liLabelHeight
                 If (liHeights(li) + liLabelHeight) > liHeight Then liHeight = liHeights(li) + liLabelHeight
@@ -1834,6 +1838,7 @@ Melding_Onderwerp_Fout:
             ResultSelectionlist = .cmbAnswer.Text
         End With
 
+        frmSelectionlist.Dispose()
         frmSelectionlist = Nothing
 
         System.Windows.Forms.Cursor.Current = CursorPrevious
@@ -1958,6 +1963,7 @@ Melding_Onderwerp_Fout:
             End If
         End With
 
+        frmSelectionlist.Dispose()
         frmSelectionlist = Nothing
 
         System.Windows.Forms.Cursor.Current = CursorPrevious
@@ -2017,6 +2023,7 @@ Melding_Onderwerp_Fout:
             ResultInputbox = .txtAnswer.Text
         End With
 
+        frmInputbox.Dispose()
         frmInputbox = Nothing
 
         System.Windows.Forms.Cursor.Current = CursorPrevious
@@ -2377,14 +2384,14 @@ EndOfFunction:
             ShowTranslationNumbers = "0"
             If Commandline.StartsWith("-NR") Then
                 ShowTranslationNumbers = "1"
-                Commandline = Commandline.Substring(4).Trim
+                Commandline = Mid(Commandline, 5).Trim
             End If
         End If
 
         ModusPrepare = False
         If Commandline.StartsWith("-VB") Then
             ModusPrepare = True
-            Commandline = Commandline.Substring(4).Trim
+            Commandline = Mid(Commandline, 5).Trim
         End If
 
         Return (CheckCommandline_ResultCode.OK)
@@ -2553,11 +2560,13 @@ EndOfFunction:
         Dim bKey As Byte()
         Dim bIV As Byte()
         Dim csCryptoStream As CryptoStream
+        Dim fsInput As FileStream = Nothing
+        Dim fsOutput As FileStream = Nothing
 
         Try
             InitializeKeyAndIVWithKeys(EncryptionKey, bKey, bIV)
-            Dim fsInput As New FileStream(strInputFile, FileMode.Open, FileAccess.Read)
-            Dim fsOutput As New FileStream(strOutputFile, FileMode.OpenOrCreate, FileAccess.Write)
+            fsInput = New FileStream(strInputFile, FileMode.Open, FileAccess.Read)
+            fsOutput = New FileStream(strOutputFile, FileMode.OpenOrCreate, FileAccess.Write)
 
             ' OpenOrCreate does not truncate. Without SetLength(0), a shorter output would keep
             ' the old file's trailing bytes.
@@ -2596,6 +2605,8 @@ EndOfFunction:
             fsInput.Close()
             fsOutput.Close()
         Catch
+            If Not IsNothing(fsInput) Then fsInput.Close()
+            If Not IsNothing(fsOutput) Then fsOutput.Close()
             Return (False)
         End Try
         Return (True)
@@ -3065,18 +3076,22 @@ CheckDirectory_Error:
                         ' A value of -1 is stored as 0.
                         If liValue = -1 Then liValue = 0
                         FormulierData(NrFormulierData).OpmaakVraag = liValue
+                        liValue = -1
                         liValue = CInt(IniFileWithStandardForms.GetString("LayoutGrid", _
                                                                    "Aanwezig", "0"))
                         If liValue = -1 Then liValue = 0
                         FormulierData(NrFormulierData).OpmaakAanwezig = liValue
+                        liValue = -1
                         liValue = CInt(IniFileWithStandardForms.GetString("LayoutGrid", _
                                                                    "Locatie", "0"))
                         If liValue = -1 Then liValue = 0
                         FormulierData(NrFormulierData).OpmaakLocatie = liValue
+                        liValue = -1
                         liValue = CInt(IniFileWithStandardForms.GetString("LayoutGrid", _
                                                                    "Antwoord", "50"))
                         If liValue = -1 Then liValue = 0
                         FormulierData(NrFormulierData).OpmaakAntwoord = liValue
+                        liValue = -1
                         liValue = CInt(IniFileWithStandardForms.GetString("LayoutGrid", _
                                                                    "NaderOnderzoek", "17"))
                         If liValue = -1 Then liValue = 0
@@ -3279,6 +3294,8 @@ CheckDirectory_Error:
                                         ' should have run before ReadOwnForms.
                                         ch_sleutelnaam = SetText(29, gsTranslationTexts(29), "0")
                                     End If
+                                    formGraphics.Dispose()
+                                    Title.Dispose()
                                     On Error GoTo 0
                                 End If
                                 If Not String.IsNullOrEmpty(ch_sleutelnaam) Then
@@ -3319,6 +3336,8 @@ CheckDirectory_Error:
                                         End If
                                         ch_sleutelnaam = SetText(30, gsTranslationTexts(30), "0")
                                     End If
+                                    formGraphics.Dispose()
+                                    Title.Dispose()
                                     On Error GoTo 0
                                 End If
                                 If Not String.IsNullOrEmpty(ch_sleutelnaam) Then
@@ -3547,9 +3566,9 @@ CheckDirectory_Error:
             sWriter.WriteLine("BEGIN:VEVENT")
             sWriter.WriteLine("DTSTART:" & da_begindatum.ToUniversalTime().ToString(FORMAT_STR))
             sWriter.WriteLine("DTEND:" & da_einddatum.ToUniversalTime().ToString(FORMAT_STR))
-            sWriter.WriteLine("DTSTAMP:" & Now)
+            sWriter.WriteLine("DTSTAMP:" & nowTest)
             sWriter.WriteLine("UID:" & Guid.NewGuid.ToString())
-            sWriter.WriteLine("CREATED:" & Now)
+            sWriter.WriteLine("CREATED:" & nowTest)
             ' "\n" is the iCalendar escape for a line break, so it is written as the two
             ' characters backslash and n.
             Description = "<!DOCTYPE HTML PUBLIC ""-//W3C//DTD HTML 3.2//EN"">\n<HTML>\n<HEAD>\n<META NAME=""Generator"" " & _
@@ -3558,7 +3577,7 @@ CheckDirectory_Error:
                           "<P DIR=LTR><SPAN LANG=""nl""><FONT SIZE=2 FACE=""Arial"">" & Description
             Description = Description & "</FONT></SPAN></P>\n\n</BODY>\n</HTML>"
             sWriter.WriteLine("X-ALT-DESC;FMTTYPE=text/html:" & Description)
-            sWriter.WriteLine("LAST-MODIFIED:" & Now)
+            sWriter.WriteLine("LAST-MODIFIED:" & nowTest)
             sWriter.WriteLine("LOCATION:" & Location)
             sWriter.WriteLine("SEQUENCE:0")
             sWriter.WriteLine("STATUS:CONFIRMED")
@@ -3613,9 +3632,9 @@ CheckDirectory_Error:
 
         Try
             ' Both times are cut to whole minutes before subtracting. The first DateDiff is the
-            ' fallback if the culture-dependent reparse throws.
-            Dim da_START As Date = CType(Format(StartTijd, "dd-MM-yyyy HH:mm"), Date)
-            Dim da_EIND As Date = CType(Format(EindTijd, "dd-MM-yyyy HH:mm"), Date)
+            ' fallback if the truncation throws.
+            Dim da_START As Date = New Date(StartTijd.Year, StartTijd.Month, StartTijd.Day, StartTijd.Hour, StartTijd.Minute, 0)
+            Dim da_EIND As Date = New Date(EindTijd.Year, EindTijd.Month, EindTijd.Day, EindTijd.Hour, EindTijd.Minute, 0)
             liSampleTime = DateDiff(DateInterval.Minute, StartTijd, EindTijd)
             liSampleTime = DateDiff(DateInterval.Minute, da_START, da_EIND)
         Catch ex As Exception : End Try
