@@ -204,10 +204,10 @@ Public Class RALVORIA_PostcodeNL_Functions
 
         ' The path uses the normalised postcode. The house number and addition go in as the caller
         ' passed them.
-        Dim lsRequest As String = "https://api.postcode.eu/nl/v1/addresses/postcode/" & Postcode & "/" & HouseNumber
+        Dim lsRequest As String = "https://api.postcode.eu/nl/v1/addresses/postcode/" & Uri.EscapeDataString(Postcode) & "/" & Uri.EscapeDataString(HouseNumber)
         ' The addition segment is added only when it is not empty. Nothing counts as empty here.
         If HouseNumberAddition <> "" Then
-            lsRequest = lsRequest & "/" & HouseNumberAddition
+            lsRequest = lsRequest & "/" & Uri.EscapeDataString(HouseNumberAddition)
         End If
         Dim lsJsonString As String = SentRequest(lsRequest)
 
@@ -267,9 +267,9 @@ Public Class RALVORIA_PostcodeNL_Functions
         End If
 
         ' Path order is city, street, house number, then the optional addition.
-        Dim lsRequest As String = "https://api.postcode.eu/nl/v1/addresses/exact/" & City & "/" & Street & "/" & HouseNumber
+        Dim lsRequest As String = "https://api.postcode.eu/nl/v1/addresses/exact/" & Uri.EscapeDataString(City) & "/" & Uri.EscapeDataString(Street) & "/" & Uri.EscapeDataString(HouseNumber)
         If HouseNumberAddition <> "" Then
-            lsRequest = lsRequest & "/" & HouseNumberAddition
+            lsRequest = lsRequest & "/" & Uri.EscapeDataString(HouseNumberAddition)
         End If
         Dim lsJsonString As String = SentRequest(lsRequest)
 
@@ -353,20 +353,20 @@ Public Class RALVORIA_PostcodeNL_Functions
             lsResult.ResultMessage = "No result received"
             Exit Sub
         End If
-        ' Specific status texts are tested before the generic "Error:" prefix below. SentRequest
+        ' Specific status codes are tested before the generic "Error:" prefix below. SentRequest
         ' puts "Error: " before every exception message, so moving the catch-all up would hide
         ' 404, 401 and 409. Both sides are lower-cased, so letter case does not matter.
-        If JsonString.ToLower.StartsWith("Error: The remote server returned an error: (404) Not Found".ToLower) = True Then
+        If JsonString.ToLower.StartsWith("Error: (404)".ToLower) = True Then
             lsResult.Result = GetPostcodeNLData_ResultCode.AddressNotFound
             lsResult.ResultMessage = JsonString
             Exit Sub
         End If
-        If JsonString.ToLower.StartsWith("Error: The remote server returned an error: (401) Unauthorized".ToLower) = True Then
+        If JsonString.ToLower.StartsWith("Error: (401)".ToLower) = True Then
             lsResult.Result = GetPostcodeNLData_ResultCode.APINotCorrectlyAuthorized
             lsResult.ResultMessage = JsonString
             Exit Sub
         End If
-        If JsonString.ToLower.StartsWith("Error: The remote server returned an error: (409) Conflict".ToLower) = True Then
+        If JsonString.ToLower.StartsWith("Error: (409)".ToLower) = True Then
             lsResult.Result = GetPostcodeNLData_ResultCode.AddressNotUniqueNl
             lsResult.ResultMessage = "Address not unique in The Netherlands, add province code"
             Exit Sub
@@ -428,10 +428,15 @@ Public Class RALVORIA_PostcodeNL_Functions
             CType(x, HttpWebRequest).Method = "GET"
             ' Basic authentication: "key:secret" is encoded as Base64.
             x.Headers.Add("Authorization", "Basic " + Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(lsAPIKey & ":" & lsAPISecret)))
-            Dim lsResponse As HttpWebResponse = CType(x.GetResponse(), HttpWebResponse)
-            Dim r As New StreamReader(lsResponse.GetResponseStream())
-            lsResult = r.ReadToEnd()
+            Using lsResponse As HttpWebResponse = CType(x.GetResponse(), HttpWebResponse)
+                Using r As New StreamReader(lsResponse.GetResponseStream())
+                    lsResult = r.ReadToEnd()
+                End Using
+            End Using
             lsResult = lsResult.Trim
+        Catch ex As WebException When TypeOf ex.Response Is HttpWebResponse
+            ' HTTP error statuses carry the numeric status code, independent of message language.
+            lsResult = "Error: (" & CInt(CType(ex.Response, HttpWebResponse).StatusCode).ToString & ") " & ex.Message
         Catch ex As Exception
             ' Every failure, including HTTP error statuses, comes back as text starting with
             ' "Error: ", which HandleResultRequest matches by prefix.
