@@ -251,6 +251,11 @@ L100:
                     iblock = J + 1
                     GoTo L100
                 Else
+                    ' A line without any | has no command field. The separator itself matches no
+                    ' command, so such a line is rejected as an invalid record type.
+                    If nkolom = 0 Then
+                        NBLOC(1) = SCRDEL
+                    End If
                     ' Only the command word is trimmed and upper-cased, so command matching
                     ' ignores case and surrounding spaces. All other fields are kept exactly as
                     ' written, spaces included.
