@@ -158,8 +158,9 @@ Partial Public Class Algemeen
         ' Without lbForceNew, an existing thumb is kept even if the source photo has changed
         ' since.
         If Not System.IO.File.Exists(lsFotonaamThumb) Then
+            Dim oDrawingImage As System.Drawing.Image = Nothing
+            Dim oBitmap As System.Drawing.Bitmap = Nothing
             Try
-                Dim oDrawingImage As System.Drawing.Image
 
                 oDrawingImage = System.Drawing.Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(lsFile)))
                 Dim ldDeler As Double = 1
@@ -184,7 +185,6 @@ Partial Public Class Algemeen
                 End If
 
 
-                Dim oBitmap As System.Drawing.Bitmap
                 ' New Bitmap takes width then height, so liThumbHeight holds the width and
                 ' liThumbWidth the height. The result is saved as JPEG whatever the source
                 ' extension.
@@ -198,6 +198,8 @@ Partial Public Class Algemeen
                 oDrawingImage = Nothing
 
             Catch ex As Exception
+                If oBitmap IsNot Nothing Then oBitmap.Dispose()
+                If oDrawingImage IsNot Nothing Then oDrawingImage.Dispose()
             End Try
         End If
         ' The result only reflects whether the thumb file exists now. Every swallowed error above
