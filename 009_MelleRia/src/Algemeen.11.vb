@@ -91,7 +91,7 @@ Partial Public Class Algemeen
                                         ' while ignoring case keeps "ABC" from matching a line for
                                         ' "ABCD". Only the first matching line counts, so a later
                                         ' duplicate never overrides it.
-                                        If lasAnswers(lny).ToUpper.StartsWith(lsValue.ToUpper() & "|") Then
+                                        If lasAnswers(lny).ToUpper.StartsWith(lsValue.Trim().ToUpper() & "|") Then
                                             lsAsbest = gsRALVORIAGeneral.GetField(lasAnswers(lny), 2)
                                             'lsAsbest gevonden
                                             lbAnswer = True
@@ -362,6 +362,8 @@ Partial Public Class Algemeen
                 End If
             Catch ex As Exception
                 ConvertDB = False
+                Cursor.Current = Cursors.Arrow
+                Exit Function
             End Try
 
             ' set tab for porogressform
@@ -370,7 +372,7 @@ Partial Public Class Algemeen
             System.Threading.Thread.Sleep(100)
             ' Data flows from the renamed old file into the template now at psSourceFileNamePath.
             ' Swapping the arguments would empty the old Registratie and fill it with the
-            ' template's rows. The ConvertDB = False settings above don't stop this step, so the
+            ' template's rows. A failed template copy doesn't stop this step, so the
             ' return value is decided only here and by CalculateTotalsForTheNewDB.
             If CopyData(lsNewDatabaseName, lsTempDatabaseName) = True Then
                 voortgang.ProgressFormChange(gsRALVORIAGeneral.SetText(3426, psTeksten(3426), "0") _
@@ -433,11 +435,12 @@ Partial Public Class Algemeen
         Dim DB_TableRegistratie_Test As OleDbConnection = New  _
         OleDbConnection(DB_Connection_String & psDestinationDBName)
         SyncLock DB_TableRegistratie_Test
+            Dim MyCommand As OleDbCommand = Nothing
             Try
                 DB_TableRegistratie_Test.Open()
                 'delete
                 lsSQL = "Delete from Registratie"
-                Dim MyCommand As OleDbCommand = New OleDbCommand(lsSQL,  _
+                MyCommand = New OleDbCommand(lsSQL,  _
                 DB_TableRegistratie_Test)
                 MyCommand.ExecuteNonQuery()
                 'add
@@ -449,6 +452,9 @@ Partial Public Class Algemeen
                 MyCommand.Dispose()
             Catch ex As Exception
                 CopyData = False
+            Finally
+                If MyCommand IsNot Nothing Then MyCommand.Dispose()
+                DB_TableRegistratie_Test.Dispose()
             End Try
         End SyncLock
     End Function
@@ -666,6 +672,10 @@ Partial Public Class Algemeen
             CalculateTotalsBy23RecordsTest.Dispose()
         Catch ex As Exception
             ' do nothing
+        Finally
+            DB_DataTable_Test.Dispose()
+            If loAdapter IsNot Nothing Then loAdapter.Dispose()
+            CalculateTotalsBy23RecordsTest.Dispose()
         End Try
     End Function
 #End Region
