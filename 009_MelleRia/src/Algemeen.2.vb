@@ -277,7 +277,7 @@ err_VerwijderProjectbestand:
         'In that case, do not change anything.
         'Otherwise, change only if necessary.
         If lsP <> "" Then
-            Replace(lsP, "\\", "\", 2, , CompareMethod.Text)
+            lsP = Left(lsP, 1) & Replace(lsP, "\\", "\", 2, , CompareMethod.Text)
             'On there must be one (and only one) "\" at the end
             If Right$(lsP, 1) <> "\" Then lsP = lsP & "\"
         End If
@@ -687,6 +687,7 @@ Err_Open:
             End Try
 
             Try
+                webserver.Dispose()
                 webserver = Nothing
             Catch ex As Exception
             End Try
@@ -711,7 +712,7 @@ Err_Open:
         End If
 
         Dim lsServer As String = ""
-        Dim myConnection As MySqlConnection
+        Dim myConnection As MySqlConnection = Nothing
         Try
             lsServer = "server=logserver.example;Port=3306;database=log_db;userid=log_user;password=<password>;SslMode=Required;Connect Timeout=3"
 
@@ -823,6 +824,10 @@ Err_Open:
             ' After any failure, every later call in this process only writes to the dump. The
             ' flag is public, so a caller can clear it.
             gbDONotLogDirect = True
+        Finally
+            If myConnection IsNot Nothing Then
+                myConnection.Dispose()
+            End If
         End Try
 
     End Sub
