@@ -183,8 +183,7 @@ Partial Public Class Algemeen
             ' A file already in the project folder is returned under its own name, with no
             ' collision check and no copy.
             If lsPath.ToLower = lsDirProjectAktueel.ToLower Then
-                If lsSoort <> "" Then lsNaamBestandNieuw = lsNaamBestandNieuw + "." + lsSoort
-                Return lsNaamBestandNieuw
+                Return lsFile.Substring(lsFile.LastIndexOf("\") + 1)
             End If
 
             If lsSoort <> "" Then
