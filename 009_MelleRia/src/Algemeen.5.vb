@@ -285,6 +285,7 @@ L1:
             WriteFileTCP.WriteLine(CStr(TimeOutAccept))
             WriteFileTCP.Close()
             WriteFileStream.Close()
+            llBO = True
         Catch ex As Exception
         End Try
         Return llBO
