@@ -242,7 +242,7 @@ Partial Public Class Algemeen
                     If lsMaand = "1" Then lsDateFormat = lsDateFormat & "M"
                 ElseIf Pos3 = 1 Then
                     lsDateFormat = lsDateFormat & "yy"
-                    If lsJaar = "1" Then lsDateFormat = lsDateFormat & "y"
+                    If lsJaar = "1" Then lsDateFormat = lsDateFormat & "yy"
                 End If
                 lsDateFormat = lsDateFormat & lsStapelTeken
                 If Pos1 = 2 Then
@@ -253,7 +253,7 @@ Partial Public Class Algemeen
                     If lsMaand = "1" Then lsDateFormat = lsDateFormat & "M"
                 ElseIf Pos3 = 2 Then
                     lsDateFormat = lsDateFormat & "yy"
-                    If lsJaar = "1" Then lsDateFormat = lsDateFormat & "y"
+                    If lsJaar = "1" Then lsDateFormat = lsDateFormat & "yy"
                 End If
                 lsDateFormat = lsDateFormat & lsStapelTeken
                 If Pos1 = 3 Then
