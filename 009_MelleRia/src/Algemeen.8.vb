@@ -249,6 +249,24 @@ Partial Public Class Algemeen
             For liTeller = 1 To liInspecteurs
                 Voortgang.ProgressFormChange(gsRALVORIAGeneral.SetText(3426, TEKSTEN(3426), "0"), gsRALVORIAGeneral.SetText(3432, TEKSTEN(3432), "0") & " " & lsInspecteurnamen(liTeller))
                 ResetSampleDetailVariableValues()
+                If lsMethodeBepalen = 2 And pnDetermineMethod <> 1 Then
+                    ' Only with stored method 2 and no forced method 1 can an inspector's
+                    ' own entry in colDetermineMethodByInspector replace
+                    ' liNrMethodeBepalen. If that entry is Nothing, a new
+                    ' DetermineMethodByInspector supplies the value.
+                    Dim lsInspecteur As String = lsInspecteurnamen(liTeller)
+                    If colDetermineMethodByInspector.Contains(lsInspecteur) Then
+                        Dim lsKey As String = lsInspecteur
+                        Dim myobjectDetail As Object = colDetermineMethodByInspector(lsKey)
+                        Dim rCpGType As DetermineMethodByInspector
+                        If myobjectDetail Is Nothing Then
+                            rCpGType = New DetermineMethodByInspector
+                        Else
+                            rCpGType = myobjectDetail
+                        End If
+                        Integer.TryParse(rCpGType.DetermineMethod, liNrMethodeBepalen)
+                    End If
+                End If
                 lsValue = "" : Dim lsResult As String = "1"
                 BlootstellingsRegistratieBepaalAantallen(liTeller, lsInspecteurnamen, liNr14Records, ls14records _
     , liRecords, lsRecords, lsValue, "", lsResult, TEKSTEN)
@@ -399,31 +417,9 @@ Partial Public Class Algemeen
                         'lsMethodeBepalen :1 geen vaste waarden: per inspecteur bepalen
                         'lsBlootstellingMethodeBepalen :1 vaste waarden
                         'lsBlootstellingMethodeBepalen :2 geen vaste waarden: detailwaarden gebruiken: eerst detectiewaarde en dan vullen
-                        If lsMethodeBepalen = 2 And pnDetermineMethod <> 1 Then
-                            ' Only with stored method 2 and no forced method 1 can an inspector's
-                            ' own entry in colDetermineMethodByInspector replace
-                            ' liNrMethodeBepalen. If that entry is Nothing, a new
-                            ' DetermineMethodByInspector supplies the value.
-                            Dim lsInspecteur As String = lsInspecteurnamen(liTeller)
-                            If colDetermineMethodByInspector.Contains(lsInspecteur) Then
-                                Dim lsKey As String = lsInspecteur
-                                Dim myobjectDetail As Object = colDetermineMethodByInspector(lsKey)
-                                Dim rCpGType As DetermineMethodByInspector
-                                If myobjectDetail Is Nothing Then
-                                    rCpGType = New DetermineMethodByInspector
-                                Else
-                                    rCpGType = myobjectDetail
-                                End If
-                                Integer.TryParse(rCpGType.DetermineMethod, liNrMethodeBepalen)
-                            End If
-                        End If
-
                         ' lsResult starts at "1" for every inspector. The value written is
                         ' whatever it holds after the counting call.
                         AddFieldInt(lrNewmonster, "MethodeBepalen", lsResult)
-                        ' Puts back the general method after an inspector-specific override, so
-                        ' the next inspector does not inherit the previous inspector's method.
-                        If lsMethodeBepalen = 2 And pnDetermineMethod <> 1 Then Integer.TryParse(lsMethodeBepalen, liNrMethodeBepalen)
                         ' The row joins the table only after every field is set. If any field
                         ' fails, the row is discarded and the error text is returned.
                         g_aDs.Tables(0).Rows.Add(lrNewmonster)
@@ -439,6 +435,9 @@ Partial Public Class Algemeen
                         GoTo Einde1
                     End Try
                 End If
+                ' Puts back the general method after an inspector-specific override, so
+                ' the next inspector does not inherit the previous inspector's method.
+                If lsMethodeBepalen = 2 And pnDetermineMethod <> 1 Then Integer.TryParse(lsMethodeBepalen, liNrMethodeBepalen)
 
             Next
             ' Reached only when every inspector has been processed. Each error branch jumps past
