@@ -70,7 +70,7 @@ Friend Class formSummarySentEmail
             .lblSearchNameAndMail2.Text = gsRALVORIAGeneral.SetText(8, gsTranslationEmail(8), gsShowTranslationNumbers)
             .lblSearchNameAndMail2.Visible = True
             .btnSearchNameAndMail2.Visible = False
-            .lblSubject.Text = gsRALVORIAGeneral.SetText(1, gsTranslationEmail(11), gsShowTranslationNumbers)
+            .lblSubject.Text = gsRALVORIAGeneral.SetText(11, gsTranslationEmail(11), gsShowTranslationNumbers)
             .btnSelectAttachment1.Text = gsRALVORIAGeneral.SetText(10, gsTranslationEmail(10), gsShowTranslationNumbers)
             .lblSelectAttachment1.Text = gsRALVORIAGeneral.SetText(10, gsTranslationEmail(10), gsShowTranslationNumbers)
             .lblSelectAttachment1.Visible = True
