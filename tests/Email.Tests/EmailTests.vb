@@ -138,6 +138,21 @@ Public Class EmailTests
         Assert.Contains("klant@example.nl", lsQuestion)
         Assert.Equal(0, liRows)
         Assert.Equal(0, Query(lsDirs(1) & "EMailDatabaseAddresses.mdb", "SELECT * FROM EmailAddress").Rows.Count)
+
+        ' With the server down the mail is only stored, and the result says it was not sent.
+        Dim liPortDown As Integer
+        Using smtp As New SmtpServer
+            liPortDown = smtp.Port
+        End Using
+        Using tmrBox = WhenOpen("MessageBoxForm", Sub(m) m.DialogResult = DialogResult.OK)
+            Using tmr = WhenOpen("formCreateEmailAndSend", Sub(f)
+                                                               CType(Member(f, "txtSendToEmail"), TextBox).Text = "klant@example.nl"
+                                                               CType(Member(f, "tstrpSendMail"), ToolStripButton).PerformClick()
+                                                           End Sub)
+                Assert.Equal(RALVORIA_Email_Functions.SendEmail_ResultCode.NOTOK, mail.EmailCreateAndSend("127.0.0.1", liPortDown, "inventarisatie@example.nl", "Inventarisatie", "", "0", "0", "", "", "Rapport P-002").Result)
+            End Using
+        End Using
+        Assert.Equal(1, mail.EmailCountNumberOfNotSentMail())
     End Sub
 
     <Fact>
