@@ -24,6 +24,7 @@ Public Class ReportingTests
     <Theory>
     <InlineData("TEKST|a|b|")>
     <InlineData("ONBEKEND|a|")>
+    <InlineData("TEKST")>
     Public Sub RowWithTooManyFieldsOrUnknownCommandIsRejected(row As String)
         Dim result As New RALVORIA_Reporting_Functions.ASB2APRFile_Result
         Assert.False(Check("TEKST|Inleiding|" & vbCrLf & row & vbCrLf, result))
