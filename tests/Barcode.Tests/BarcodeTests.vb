@@ -78,7 +78,7 @@ Public Class BarcodeTests
         Dim lsConfig As String = Path.GetTempFileName()
         File.WriteAllText(lsConfig, "[Barcode]" & vbCrLf & "LastValueCheckbox=1" & vbCrLf)
         b.ConfigFile = lsConfig
-        Dim info() As String = {Nothing, "1|x|Gebouw A|", "2|x|Kelder|1|1|", "3|x|M1|old|2|", "3|x|M2||2|", "3|x|M3||2|"}
+        Dim info() As String = {Nothing, "1|x|Gebouw A|", "2|x|Kelder|1|1|", "3|x|M1|old|2|", "3|x|M2||2|", "3|x|M3||2|", "1|x|Gebouw B|"}
         Dim res = WithDialog(Of Form, String)(
             Sub(frm)
                 Dim tree = Find(Of TreeView)(frm, "treeInformation")
@@ -92,8 +92,11 @@ Public Class BarcodeTests
                 WaitForScan()
                 Assert.Equal("M5", tree.SelectedNode.Name)
                 Find(Of CheckBox)(frm, "chkJumpToNextRed").Checked = False
+                ' A header with no sample after it keeps the selection.
+                tree.SelectedNode = tree.Nodes("R6")
+                Assert.Equal("R6", tree.SelectedNode.Name)
                 ClickClose(frm)
-            End Sub, Function() b.ShowBarcodesAndScan("Scan", "Info", "Klaar", "Spring", 5, info))
+            End Sub, Function() b.ShowBarcodesAndScan("Scan", "Info", "Klaar", "Spring", 6, info))
         Assert.Equal("OK", res)
         Assert.Equal("3|x|M1|old|2|", info(3))
         Assert.Equal("3|x|M2|n1|2|", info(4))
