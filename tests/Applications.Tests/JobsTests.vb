@@ -155,6 +155,18 @@ Public Class TimewaxTests
             Assert.False(result.Valid)
             Assert.Equal(RALVORIA_Timewax_Functions.ResultFunctionErrorCodes.ErrorGetToken, result.ErrorCode)
         End Using
+        ' Sign-in data and names go out as XML text in UTF-8: an ampersand and an accent arrive unchanged.
+        Using server As New TimewaxServer.TimewaxApi(port, "client", "user", "s&cret")
+            Dim folder = NewFolder()
+            Dim ok As Boolean
+            Dim timewax As New RALVORIA_Timewax_Functions("BWOIOVBIUWE8932JGML97656324&^%#SDJKE)", ok, folder, folder)
+            NewApplications(folder)
+            Dim data = CalendarData("s&cret")
+            data.Company.Name = "Caf" & ChrW(233) & " & Co"
+            Dim result = timewax.AddCalendarItem(data, "")
+            Assert.True(result.Valid, result.ErrorText)
+            Assert.Equal(data.Company.Name, server.Companies("C1"))
+        End Using
     End Sub
 
     <Fact>
