@@ -199,4 +199,29 @@ Public Class TimewaxTests
         Assert.Equal("TplB", New RALVORIA.General.iniFile(folder & "Timewax.ini").GetString("Last", "Template", ""))
     End Sub
 
+    <Fact>
+    Public Sub OnlyTemplateStaysWhenTheDialogAsksForTheManager()
+        Dim folder = NewFolder()
+        File.WriteAllText(folder & "Timewax.ini", "[Project]" & vbCrLf & "Template1=TplA" & vbCrLf & "ProjectManagerName1=Jan" & vbCrLf & "ProjectManagerCode1=J1" & vbCrLf &
+                          "ProjectManagerName2=Piet" & vbCrLf & "ProjectManagerCode2=P2" & vbCrLf & "DepartmentName1=Noord" & vbCrLf & "DepartmentCode1=N" & vbCrLf)
+        Dim ok As Boolean
+        Dim timewax As New RALVORIA_Timewax_Functions("BWOIOVBIUWE8932JGML97656324&^%#SDJKE)", ok, folder, folder)
+        NewApplications(folder)
+        ' The user confirms the manager that the dialog offers.
+        Dim answer As New Timer With {.Interval = 200}
+        AddHandler answer.Tick, Sub()
+                                    Dim dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "TimewaxSelectProjectData")
+                                    If dialog Is Nothing OrElse Not dialog.Visible Then Exit Sub
+                                    answer.Stop()
+                                    CType(dialog.Controls.Find("Button1", True)(0), Button).PerformClick()
+                                End Sub
+        answer.Start()
+        Dim project As New RALVORIA_Timewax_Functions.ProjectData
+        Dim answered = timewax.SelectProjectData(Nothing, project)
+        answer.Stop()
+        Assert.Equal("OK", answered)
+        Assert.Equal("TplA", project.ProjectTemplate)
+        Assert.Equal("J1", project.Projectmanager)
+    End Sub
+
 End Class
