@@ -477,9 +477,9 @@ Module Global1
             lbShowHide = True
             IniFile = gsDirConfigCentraal & "ShowHideRapportage.ini"
         End If
-        If Not lbShowHide And file.Exists(CFDIR & "ShowHideRapportage.ini") Then
+        If Not lbShowHide And file.Exists(ProperPath(CFDIR) & "ShowHideRapportage.ini") Then
             lbShowHide = True
-            IniFile = CFDIR & "ShowHideRapportage.ini"
+            IniFile = ProperPath(CFDIR) & "ShowHideRapportage.ini"
         End If
         If lbShowHide Then
             lsInhoud = GetAppSetting(lsVeldnaam, "Show", "0")
