@@ -16,4 +16,21 @@ Public Class ReadAndTextTests
         Assert.Contains("2|A. Smit|P101|20240402|", starten.gsBLOData)
     End Sub
 
+    <Fact>
+    Public Sub TranslationFile_WithALineWithoutNumber_KeepsTheTextsOfTheNumberedLines()
+        Dim cfg = Path.Combine(Path.GetTempPath(), "zalrorel_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(cfg)
+        IO.File.WriteAllLines(Path.Combine(cfg, "T.tra"), {"0150=Ja, zeker", "Losse regel zonder nummer"})
+        Dim laWas = VERTAAL.TEKSTEN, lsCfgWas = starten.CFDIR
+        Try
+            starten.CFDIR = cfg
+            VERTAAL.LAADTEKST(0, "T.tra")
+            Assert.Equal("Ja, zeker", VERTAAL.TEKSTEN(150))
+            Assert.Contains("0150=Ja, zeker", IO.File.ReadAllLines(Path.Combine(cfg, "T.tra")))
+        Finally
+            VERTAAL.TEKSTEN = laWas
+            starten.CFDIR = lsCfgWas
+        End Try
+    End Sub
+
 End Class
