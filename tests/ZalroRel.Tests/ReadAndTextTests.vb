@@ -33,4 +33,18 @@ Public Class ReadAndTextTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub DateList_WithOneDate_GivesThatDateWhole()
+        Dim lsWasOper = Global1.TAALOPER, lsWasRept = Global1.TAALREPT, lsUit = ""
+        Try
+            Global1.TAALOPER = "UK" : Global1.TAALREPT = "UK"
+            Global5.SortlistID = 0
+            ALGEMEE1.DATACOMMASPLITS("2020-02-05", lsUit, "1")
+            Assert.Equal("5 february 2020", lsUit)
+        Finally
+            Global1.TAALOPER = lsWasOper : Global1.TAALREPT = lsWasRept
+            Global5.SortlistID = 0
+        End Try
+    End Sub
+
 End Class
