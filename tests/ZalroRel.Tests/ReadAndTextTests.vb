@@ -47,4 +47,9 @@ Public Class ReadAndTextTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub QuantityList_WithoutFormulaMarkers_KeepsTheLastCharacter()
+        Assert.Equal("12 m2", TXTALG.FormatHoeveelheidAlternative("12 m2|"))
+    End Sub
+
 End Class
