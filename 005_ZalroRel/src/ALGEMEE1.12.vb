@@ -19,6 +19,7 @@ Partial Module ALGEMEE1
 
         FNR = FreeFile()
         FileOpen(FNR, PROJECT, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
+        On Error GoTo readfail
 
         TMPSTR = LineInput(FNR) 'versie
         TMPSTR = LineInput(FNR) '*****Algemene gegevens*****
@@ -996,6 +997,12 @@ Partial Module ALGEMEE1
         TMPSTR = LineInput(FNR)
 
         FileClose(FNR)
+        Exit Sub
+
+readfail:
+        Dim readErr As Exception = Err.GetException()
+        FileClose(FNR)
+        Throw readErr
     End Sub
 
     ''' <summary>

@@ -10,6 +10,7 @@ Partial Module ALGEMEE1
 
         Dim filenum As Integer = FreeFile() ' Next unused file number.
         FileOpen(filenum, PROJECT, OpenMode.Input, OpenAccess.Read, OpenShare.Shared) ' Open file.
+        On Error GoTo readfail
 
         ' Lees en toon de gegevens PROJECT
         t = LineInput(filenum)
@@ -75,7 +76,7 @@ Partial Module ALGEMEE1
             On Error GoTo com_error1
             n = FreeFile() ' Next unused file number.
             FileOpen(n, gsAnalysesNaamBestand, OpenMode.Input, OpenAccess.Read, OpenShare.Shared) ' Open file.
-            On Error GoTo 0
+            On Error GoTo readfail
             If ip = 1 Then
                 ' bestand bestaat niet, nieuwe test met pad gsDirProject toevoegen
                 ts = gsAnalysesNaamBestand
@@ -87,7 +88,7 @@ Partial Module ALGEMEE1
                 On Error GoTo com_error1
                 n = FreeFile() ' Next unused file number.
                 FileOpen(n, gsAnalysesNaamBestand, OpenMode.Input, OpenAccess.Read, OpenShare.Shared) ' Open file.
-                On Error GoTo 0
+                On Error GoTo readfail
                 If ip = 1 Then
                     ' bestand ook de directory project niet gevonden, fout tonenen naamsbestand leegmaken
                     SetgsMessage("Het analyseresultatenbestand '" & ts & "' dat is opgeslagen in de projectdatabase is niet beschikbaar of het pad ontbreekt. Selecteer het bestand opnieuw via het scherm 'Gegevens over analyseresultaten'." & _
@@ -282,6 +283,7 @@ Partial Module ALGEMEE1
         ' The project file is closed before the scoring fields are reset and the report is
         ' printed.
         FileClose(filenum)
+        On Error GoTo 0
 
         ' The scoring method is set to "1998" whatever the file contains.
         gsMethodeRisicopunten = "1998"
@@ -315,8 +317,13 @@ Partial Module ALGEMEE1
 com_error1:
         ip = 1
         ' Resume Next returns to the statement after the failed FileOpen, which is the On Error
-        ' GoTo 0 line.
+        ' GoTo readfail line.
         Resume Next
+
+readfail:
+        Dim readErr As Exception = Err.GetException()
+        FileClose(filenum)
+        Throw readErr
 
     End Sub
 End Module

@@ -21,6 +21,7 @@ Partial Module ALGEMEE1
 
         oParFile = FreeFile()
         FileOpen(oParFile, PROJECT, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
+        On Error GoTo readfail
 
         ' The first two lines of the file are skipped.
         sTekst = LineInput(oParFile)
@@ -79,12 +80,12 @@ Partial Module ALGEMEE1
             optreden = 0
             ' A failed FileOpen jumps to fileNotAvailable, which sets optreden to 1 and resumes at
             ' the next line. So optreden = 1 here means "the file could not be opened", and no
-            ' error reaches the caller. On Error GoTo 0 right after the open limits this to the
-            ' open call alone.
+            ' error reaches the caller. On Error GoTo readfail right after the open limits this to
+            ' the open call alone.
             On Error GoTo fileNotAvailable
             transpar1bestand = FreeFile()
             FileOpen(transpar1bestand, gsAnalysesNaamBestand, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
-            On Error GoTo 0
+            On Error GoTo readfail
 
             ' The name as stored could not be opened, so it is tried again with gsDirProject put
             ' in front. A file is only closed when its open succeeded.
@@ -98,7 +99,7 @@ Partial Module ALGEMEE1
                 On Error GoTo fileNotAvailable
                 transpar1bestand = FreeFile()
                 FileOpen(transpar1bestand, gsAnalysesNaamBestand, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
-                On Error GoTo 0
+                On Error GoTo readfail
 
                 If optreden = 1 Then
                     ' The message shows the name as stored in the project, not the prefixed path.
@@ -443,15 +444,21 @@ Partial Module ALGEMEE1
         ' The file is closed before printing, and the report is printed only after every record
         ' has been read.
         FileClose(oParFile)
+        On Error GoTo 0
         PRINTAPR()
         ' Keeps the normal path from running into the error handler below.
         Exit Sub
 
 ' Reached only through the On Error jumps around the two FileOpen calls. Resume Next goes back to
-' the On Error GoTo 0 after the open that failed.
+' the On Error GoTo readfail after the open that failed.
 fileNotAvailable:
         optreden = 1
         Resume Next
+
+readfail:
+        Dim readErr As Exception = Err.GetException()
+        FileClose(oParFile)
+        Throw readErr
     End Sub
 
 End Module

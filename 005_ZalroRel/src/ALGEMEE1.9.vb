@@ -9,8 +9,8 @@ Partial Module ALGEMEE1
 	''' <summary>
 	''' Reads the project export strictly in order, one field per line, so every read here must
 	''' match the writer line for line. A line equal to DLIM either ends a multi-line text or marks
-	''' a block of optional newer fields. Reading past the end of the file raises an error here,
-	''' because the error handler is only switched on around the two FileOpen calls.
+	''' a block of optional newer fields. Reading past the end of the file closes the file and
+	''' passes the error on to the caller.
 	''' </summary>
 	Sub READAPRV20()
 
@@ -27,6 +27,7 @@ Partial Module ALGEMEE1
 
 		FNR = FreeFile()
 		FileOpen(FNR, PROJECT, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
+		On Error GoTo readfail
 
 		TMPSTR = LineInput(FNR) 'Type v/h project
 		TMPSTR = LineInput(FNR) 'Projectnummer
@@ -136,7 +137,7 @@ Partial Module ALGEMEE1
 
 			R = FreeFile()
 			FileOpen(R, gsAnalysesNaamBestand, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
-			On Error GoTo 0
+			On Error GoTo readfail
 
 			' The first attempt uses the name as stored. The second prefixes gsDirProject by plain
 			' concatenation, so that folder must end with a path separator. Q keeps the stored
@@ -149,7 +150,7 @@ Partial Module ALGEMEE1
 				On Error GoTo INITERR
 				R = FreeFile()
 				FileOpen(R, gsAnalysesNaamBestand, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
-				On Error GoTo 0
+				On Error GoTo readfail
 				If nErr = 1 Then 'tried twice, leave it up to the inspector to add the correct file through the GUI
 					' gebruikersinvoer in scherm voor rapportgegevens toelaten.
 					Call SetgsMessage("Het analyseresultatenbestand '" + Q + "' dat is opgeslagen in de projectdatabase is niet beschikbaar of het pad ontbreekt. Selecteer het bestand opnieuw via het scherm 'Gegevens over analyseresultaten'. De bestandsnaam wordt leeggemaakt.", MsgBoxStyle.Exclamation, Nothing)
@@ -619,6 +620,7 @@ Partial Module ALGEMEE1
 
 		' The file is closed before printing, so PRINTAPR works only from the data loaded above.
 		FileClose(FNR)
+		On Error GoTo 0
 
 		PRINTAPR()
 
@@ -629,6 +631,11 @@ Partial Module ALGEMEE1
 INITERR:
 		nErr = 1
 		Resume Next
+
+readfail:
+		Dim readErr As Exception = Err.GetException()
+		FileClose(FNR)
+		Throw readErr
 
 	End Sub
 
