@@ -35,7 +35,7 @@ Module Algemeen
 
         ' If path not null issue a replace multiple \\ and If not Length then NullStr
         If ProperPath <> "" Then
-            Replace(ProperPath, "\\", "\", 2, -1, CompareMethod.Text)
+            ProperPath = Left(ProperPath, 1) & Replace(ProperPath, "\\", "\", 2, -1, CompareMethod.Text)
 
             ' If path not doen end with \ then add \
             If Right(ProperPath, 1) <> "\" Then ProperPath = ProperPath & "\"

@@ -31,7 +31,7 @@ Module AlgemeenDetect
 
         ProperPath = Trim(sPath)
         If ProperPath <> "" Then
-            Replace(ProperPath, "\\", "\", 2, -1, CompareMethod.Text)
+            ProperPath = Left(ProperPath, 1) & Replace(ProperPath, "\\", "\", 2, -1, CompareMethod.Text)
             If Right(ProperPath, 1) <> "\" Then ProperPath = ProperPath & "\"
         End If
 

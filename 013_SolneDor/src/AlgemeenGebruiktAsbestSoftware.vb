@@ -136,7 +136,7 @@ Foutoplossing:
         Dim lsTemp As String
         lsTemp = Trim(sPath)
         If lsTemp <> "" Then
-            Replace(lsTemp, "\\", "\", 2, -1, CompareMethod.Text)
+            lsTemp = Left(lsTemp, 1) & Replace(lsTemp, "\\", "\", 2, -1, CompareMethod.Text)
             If Right(lsTemp, 1) <> "\" Then
                 lsTemp = lsTemp & "\"
             End If

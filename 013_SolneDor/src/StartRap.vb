@@ -171,8 +171,7 @@ L3:
         Const PROCEDURE As String = "WWSCRIPT"
 
         ' Static, so values survive from earlier lines and earlier calls. A line with fewer fields
-        ' leaves older values in the higher slots, and a line with no "|" leaves CRDMSG(1) holding
-        ' an earlier key.
+        ' leaves older values in the higher slots.
         Static CRDMSG(50) As String
 
         'Script file:
@@ -267,7 +266,8 @@ L3:
                             Else
 
                                 ' The key is trimmed and upper-cased before it is compared with
-                                ' RECCODE and RECCODEUK.
+                                ' RECCODE and RECCODEUK. A line with no "|" has no key.
+                                If ISEP = 0 Then CRDMSG(1) = SEPRTR
                                 CRDMSG(1) = UCase(Trim(CRDMSG(1)))
                                 ' Set on every pass, including the key check, from fields 3 and 4
                                 ' of this line.
