@@ -209,10 +209,9 @@ Partial Module WORD2
                 Dim gevonden = False
                 For j = 0 To gstListboxInvestigationPlan.Items.Count - 1
                     DOELRAPPORT = gsRALVORIAGeneral.GetField(gstListboxInvestigationPlan.Items(j).ToString, 1)
-                    ' The whole selection is compared to a single entry's first field. It only
-                    ' matches when exactly one custom purpose is stored. In any other case the
-                    ' stored text is added as an extra entry.
-                    If (GEBRUIKBAAR.ToLower.Trim = "|" & DOELRAPPORT.ToLower.Trim & "|") Then
+                    ' Each entry's first field is looked up in the stored selection. When no
+                    ' entry is named, the stored text is added as an extra entry.
+                    If InStr(GEBRUIKBAAR.ToLower.Trim, "|" & DOELRAPPORT.ToLower.Trim & "|") > 0 Then
                         gevonden = True
                         Exit For
                     End If
