@@ -700,7 +700,7 @@ Partial Module WORD2
                                                     ' field 14 status codes of all records in that
                                                     ' street, without repeats.
                                                     MateriaalweerTemp = GetReportTextOfStatusCode(General.GetField(gs3Records(IndQuery), "14"), "COMPLEX")
-                                                    If strHuisletterCoderingsVeld.ToLower.IndexOf(MateriaalweerTemp.ToLower) < 0 Then strHuisletterCoderingsVeld = strHuisletterCoderingsVeld & MateriaalweerTemp & "|"
+                                                    If MateriaalweerTemp <> "" AndAlso strHuisletterCoderingsVeld.ToLower.IndexOf("|" & MateriaalweerTemp.ToLower & "|") < 0 Then strHuisletterCoderingsVeld = strHuisletterCoderingsVeld & MateriaalweerTemp & "|"
                                                 End If
                                             Next
                                             strHuisletterCoderingsVeld = gsRALVORIAGeneral.SetFormatTextWithPipeForMessage(strHuisletterCoderingsVeld, "en")
