@@ -547,7 +547,7 @@ Partial Module WORD2
                                     DATUMOK = False
                                     ' Title field: a comma-separated date value is rewritten, and
                                     ' split when SPLITSDATUMS is not "0". Any other value is cut
-                                    ' before "0:00:00" and trimmed, so a trailing midnight time
+                                    ' before " 0:00:00" and trimmed, so a trailing midnight time
                                     ' does not appear.
                                     VALDATESMETCOMMA(INLTITREF, DEVERIFSTR, DATUMOK)
                                     If DATUMOK Then
@@ -558,8 +558,8 @@ Partial Module WORD2
                                         End If
                                     Else
                                         INLTITREF = GetField(gsDeskresearchRecords(j), 3)
-                                        If InStr(INLTITREF, "0:00:00") > 0 Then
-                                            INLTITREF = Trim(Left(INLTITREF, InStr(INLTITREF, "0:00:00") - 1))
+                                        If InStr(INLTITREF, " 0:00:00") > 0 Then
+                                            INLTITREF = Trim(Left(INLTITREF, InStr(INLTITREF, " 0:00:00") - 1))
                                         End If
                                     End If
                                     TEKST = Trim(INLTITREF)
