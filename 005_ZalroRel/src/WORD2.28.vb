@@ -222,11 +222,11 @@ Partial Module WORD2
                         besteksel = Left(besteksel, InStr(besteksel, "~") - 1)
                     End If
                     ' The nth entry of the column list gets the nth width, so widths follow
-                    ' display order, not column number. The index advances for every listed entry
-                    ' 1 to 8, whether that column is shown or not.
+                    ' display order, not column number. The index advances only for the listed
+                    ' entries 1 to 8 that the count above counts; the others keep their default.
                     Select Case besteksel
                         Case "1"
-                            iAantalKeuzesInHeaderVraagenThema = iAantalKeuzesInHeaderVraagenThema + 1
+                            If keuze1 <> "0" Then iAantalKeuzesInHeaderVraagenThema += 1 Else Exit Select
                             ' If a width cannot be read or converted, the error is swallowed and
                             ' the default weight stays. The weight is a Short, so a fractional
                             ' width is rounded to a whole number. Only an upper cap of 20 applies.
@@ -236,49 +236,49 @@ Partial Module WORD2
                             On Error GoTo 0
                             If keuze1W > 20 Then keuze1W = 20
                         Case "2"
-                            iAantalKeuzesInHeaderVraagenThema = iAantalKeuzesInHeaderVraagenThema + 1
+                            If keuze2 = "1" Then iAantalKeuzesInHeaderVraagenThema += 1 Else Exit Select
                             On Error Resume Next
                             IngemetenJN = GetField(best_naam12W, iAantalKeuzesInHeaderVraagenThema)
                             keuze2W = CDbl(CorrigeerDecimaal(IngemetenJN))
                             On Error GoTo 0
                             If keuze2W > 20 Then keuze2W = 20
                         Case "3"
-                            iAantalKeuzesInHeaderVraagenThema = iAantalKeuzesInHeaderVraagenThema + 1
+                            If keuze3 <> "0" Then iAantalKeuzesInHeaderVraagenThema += 1 Else Exit Select
                             On Error Resume Next
                             IngemetenJN = GetField(best_naam12W, iAantalKeuzesInHeaderVraagenThema)
                             keuze3W = CDbl(CorrigeerDecimaal(IngemetenJN))
                             On Error GoTo 0
                             If keuze3W > 20 Then keuze3W = 20
                         Case "4"
-                            iAantalKeuzesInHeaderVraagenThema = iAantalKeuzesInHeaderVraagenThema + 1
+                            If keuze4 = "1" Then iAantalKeuzesInHeaderVraagenThema += 1 Else Exit Select
                             On Error Resume Next
                             IngemetenJN = GetField(best_naam12W, iAantalKeuzesInHeaderVraagenThema)
                             keuze4W = CDbl(CorrigeerDecimaal(IngemetenJN))
                             On Error GoTo 0
                             If keuze4W > 20 Then keuze4W = 20
                         Case "5"
-                            iAantalKeuzesInHeaderVraagenThema = iAantalKeuzesInHeaderVraagenThema + 1
+                            If keuze5 = "1" Then iAantalKeuzesInHeaderVraagenThema += 1 Else Exit Select
                             On Error Resume Next
                             IngemetenJN = GetField(best_naam12W, iAantalKeuzesInHeaderVraagenThema)
                             keuze5W = CDbl(CorrigeerDecimaal(IngemetenJN))
                             On Error GoTo 0
                             If keuze5W > 20 Then keuze5W = 20
                         Case "6"
-                            iAantalKeuzesInHeaderVraagenThema = iAantalKeuzesInHeaderVraagenThema + 1
+                            If keuze6 = "1" Then iAantalKeuzesInHeaderVraagenThema += 1 Else Exit Select
                             On Error Resume Next
                             IngemetenJN = GetField(best_naam12W, iAantalKeuzesInHeaderVraagenThema)
                             keuze6W = CDbl(CorrigeerDecimaal(IngemetenJN))
                             On Error GoTo 0
                             If keuze6W > 20 Then keuze6W = 20
                         Case "7"
-                            iAantalKeuzesInHeaderVraagenThema = iAantalKeuzesInHeaderVraagenThema + 1
+                            If keuze7 = "1" Then iAantalKeuzesInHeaderVraagenThema += 1 Else Exit Select
                             On Error Resume Next
                             IngemetenJN = GetField(best_naam12W, iAantalKeuzesInHeaderVraagenThema)
                             keuze7W = CDbl(CorrigeerDecimaal(IngemetenJN))
                             On Error GoTo 0
                             If keuze7W > 20 Then keuze7W = 20
                         Case "8"
-                            iAantalKeuzesInHeaderVraagenThema = iAantalKeuzesInHeaderVraagenThema + 1
+                            If keuze8 = "1" Then iAantalKeuzesInHeaderVraagenThema += 1 Else Exit Select
                             On Error Resume Next
                             IngemetenJN = GetField(best_naam12W, iAantalKeuzesInHeaderVraagenThema)
                             keuze8W = CDbl(CorrigeerDecimaal(IngemetenJN))
