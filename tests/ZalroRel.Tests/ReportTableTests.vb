@@ -13,4 +13,31 @@ Partial Public Class ReportTests
         Assert.Equal("-Einde", lsDoc)
     End Sub
 
+    ''' <summary>
+    ''' One table a source number with sample names only: a source that passes the filter is shown,
+    ''' also when a source of a later room with the same number is filtered out.
+    ''' </summary>
+    <Fact>
+    Public Sub FoundAsbestosTable_SharedNumber_KeepsTheSourceThatPasses()
+        Dim cfg = LoadProject()
+        ' A second room whose source has the same number B1 and is a technical installation.
+        Global1.giNrRecord1 = 2
+        Global1.RedimVariabelenRecord1()
+        Global1.gsRuimteNaam(2) = "Kelder"
+        Global1.giNrRecord2(2) = 1
+        Global1.gsObjectNaam(2, 1) = "Leidingisolatie"
+        Global1.gsObjectBronnummer(2, 1) = Global1.gsObjectBronnummer(1, 1)
+        Global1.gsObjectIndex(2, 1) = "2"
+        Global1.gsObjectTechnischeInstallatie(1, 1) = "0"
+        Global1.gsObjectTechnischeInstallatie(2, 1) = "1"
+        Global5.giNr14Records = 2
+        Global5.gs14Records = {"", "14|" & Global1.gsObjectIndex(1, 1) & "|1|M1|", "14|2|1|M2|"}
+        ' Flags 11 and 30 shown; sources with a sample only, one table a number, no installations.
+        Dim laTonen = New String("0"c, 55).ToCharArray()
+        laTonen(10) = "1"c : laTonen(29) = "1"c
+        Dim lsRegel = "AANGETROFFENASBESTFOTO|||||||||1|||||" & New String(laTonen) & "||||||1|30#11#|" & New String("|"c, 9) & "2|"
+        Dim lsDoc = RunScript(cfg, lsRegel)
+        Assert.Equal("Bronnummer|B1|/Bron|Golfplaten dak of Leidingisolatie|/", lsDoc)
+    End Sub
+
 End Class
