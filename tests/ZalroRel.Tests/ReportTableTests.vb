@@ -40,4 +40,14 @@ Partial Public Class ReportTests
         Assert.Equal("Bronnummer|B1|/Bron|Golfplaten dak of Leidingisolatie|/", lsDoc)
     End Sub
 
+    ''' <summary>The complex composition, one row a street: each house number of the street once.</summary>
+    <Fact>
+    Public Sub ComplexTable_OneRowAStreet_ListsEachHouseNumber()
+        Dim cfg = LoadProject()
+        ALGEMEE1.giNr3Records = 3
+        ALGEMEE1.gs3Records = {"", "3|1|Kerkstraat|12|", "3|1|Kerkstraat|2|", "3|1|Kerkstraat|12|"}
+        Dim lsDoc = RunScript(cfg, "COMPLEXSAMENSTELLINGTABEL|||||11000000|||||3|")
+        Assert.Equal("Straatnaam|Huisnummer|/Kerkstraat|12 en 2|/", lsDoc)
+    End Sub
+
 End Class
