@@ -23,7 +23,7 @@ Partial Module Module1
 
         Dim objFs As FileStream
         Try
-            objFs = New FileStream(FileToConvert, FileMode.Open)
+            objFs = New FileStream(FileToConvert, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
         Catch ex As Exception
             If gbShowMessage Then
                 MsgBox(gRALVORIAGeneralDll.SetText(21, gsTranslationAPEX(21), gsShowTranslationNumbers) & " '" & FileToConvert & "' " & gRALVORIAGeneralDll.SetText(22, gsTranslationAPEX(22), gsShowTranslationNumbers), MsgBoxStyle.Information Or MsgBoxStyle.OkOnly, gsSoftwareName)

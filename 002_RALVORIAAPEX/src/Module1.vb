@@ -84,7 +84,7 @@ Partial Module Module1
 
         ' The file must already exist, because FileMode.Open fails otherwise. Both streams are
         ' closed before dispatch, so the converter can open the same file again.
-        Dim loFileStream = New System.IO.FileStream(lsFileToConvert, IO.FileMode.Open)
+        Dim loFileStream = New System.IO.FileStream(lsFileToConvert, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
         Dim loFileReader = New System.IO.StreamReader(loFileStream, System.Text.Encoding.Default)
 
         ' The file is split on LF, so both CRLF and LF-only line breaks give one element per line.
