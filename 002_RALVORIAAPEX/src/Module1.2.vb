@@ -211,7 +211,7 @@ Partial Module Module1
         Try
             ldrOrderHeader = ldtOrderHeader.Rows(0)
             Dim dataValue As String = gRALVORIAGeneralDll.GetDataField("VersionXSD", ldrOrderHeader)
-            xsdVersion = CShort(gRALVORIAGeneralDll.CheckAndChangeDecimalSeparator(dataValue))
+            xsdVersion = Fix(CDbl(gRALVORIAGeneralDll.CheckAndChangeDecimalSeparator(dataValue)))
         Catch ex As Exception
 
         End Try

@@ -320,7 +320,7 @@ Partial Module Module1
         Dim iFileSchema As Integer = -1
         Try
             ' If the text does not convert, iFileSchema stays -1 and the V1 converter is used.
-            iFileSchema = CInt(gRALVORIAGeneralDll.CheckAndChangeDecimalSeparator(sFileSchema))
+            iFileSchema = Fix(CDbl(gRALVORIAGeneralDll.CheckAndChangeDecimalSeparator(sFileSchema)))
         Catch ex As Exception
 
         End Try

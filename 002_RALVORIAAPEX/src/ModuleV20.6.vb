@@ -151,9 +151,8 @@ Partial Module ModuleV20
         Try
             myDataRow = myTable.Rows.Item(0)
             Dim sVersionXSD As String = gRALVORIAGeneralDll.GetDataField("VersionXSD", myDataRow)
-            ' CShort rounds a fractional value to the nearest whole number, with halves going to
-            ' even. So 2.4 and 2.5 both give 2, and 2.6 gives 3.
-            iVersionXML = CShort(gRALVORIAGeneralDll.CheckAndChangeDecimalSeparator(sVersionXSD))
+            ' Only the whole part counts, so 2.4 and 2.6 both give 2.
+            iVersionXML = Fix(CDbl(gRALVORIAGeneralDll.CheckAndChangeDecimalSeparator(sVersionXSD)))
         Catch
             ' nothing
         End Try

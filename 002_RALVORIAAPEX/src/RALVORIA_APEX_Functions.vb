@@ -252,8 +252,8 @@ Partial Public Class RALVORIA_ApeX_Functions
         ' writer.
         Dim iVersionNumber As Integer = -1
         Try
-            ' CInt rounds a fractional value, so a version that converts to 1.6 counts as 2.
-            iVersionNumber = CInt(gRALVORIAGeneralDll.CheckAndChangeDecimalSeparator(sVersion))
+            ' Only the whole part counts, so a version that converts to 1.6 counts as 1.
+            iVersionNumber = Fix(CDbl(gRALVORIAGeneralDll.CheckAndChangeDecimalSeparator(sVersion)))
         Catch ex As Exception
 
         End Try
