@@ -3,7 +3,7 @@ Public Class ConversionTests
     ''' Fills the structures the way the program does before an export: one location with its
     ''' inventory, the "General" sub complex, one sublocation with one source.
     ''' </summary>
-    Shared Function WriteProjectXml(ByVal loApex As RALVORIA_ApeX_Functions, ByVal XmlFile As String, Optional ByVal Xsd As String = Nothing) As CreateApexXMLFromDataFile_Result
+    Shared Function WriteProjectXml(ByVal loApex As RALVORIA_ApeX_Functions, ByVal XmlFile As String, Optional ByVal Xsd As String = Nothing, Optional ByVal Client As APRDataStructure_CompanyData = Nothing, Optional ByVal EnriaImport As Boolean = False) As CreateApexXMLFromDataFile_Result
         Dim loProject As APRDataStructure_Project
         loProject.ID = "0"
         loProject.ProjectCode = "P4711"
@@ -13,6 +13,7 @@ Public Class ConversionTests
         loInventory.TypeOfInventory = "A"
         loInventory.TypeOfInventoryPre2017 = "False"
         loInventory.AdviceShortTerms = "eerste regel" & vbCrLf & "tweede regel"
+        loInventory.PreparedByEnriaImport = EnriaImport
         Dim laLocation(0) As APRDataStructure_Location
         laLocation(0).ID = "0"
         laLocation(0).LocationAddress = "Dorpsstraat"
@@ -41,7 +42,7 @@ Public Class ConversionTests
         Dim laDesk(0) As APRDataStructure_DeskResearchSources
         Dim laInterviews(0) As APRDataStructure_Interviews
         Return loApex.CreateApexXMLFromAPRFile(XmlFile, If(Xsd, XsdFile), CreateApexXMLFromAPRFile_ModeCreate.CreateNew,
-                                               loProject, laLocation, Nothing, 0, laPrev, loInventory, Nothing, Nothing, Nothing,
+                                               loProject, laLocation, Nothing, 0, laPrev, loInventory, Nothing, Nothing, Client,
                                                Nothing, 0, laDesk, 0, laInterviews, 1, laSub, loComplex, laSubComplex)
     End Function
 
@@ -107,5 +108,26 @@ Public Class ConversionTests
         Dim loResult = loApex.CreateAPRFileFromApexXml(lsFolder & "P4711.XML", lsFolder, XsdFile, Nothing, liCount)
         Assert.Equal(CreateASBFileFromApexXml_ResultCode.NoProjectCodeField, loResult.Code)
         Assert.Empty(Directory.GetFiles(lsFolder, "*.apr"))
+    End Sub
+
+    <Fact>
+    Sub ClientWithoutPlaceIsExportedByName()
+        Dim lsFolder = NewFolder()
+        Dim loClient As APRDataStructure_CompanyData
+        loClient.ID = "0"
+        loClient.Name = "Gemeente Ede"
+        Assert.Equal(CreateApexXMLFromDataFile_ResultCode.OK, WriteProjectXml(NewApex(lsFolder), lsFolder & "P4711.XML", Client:=loClient).Code)
+        Assert.Contains("<Name>Gemeente Ede</Name>", File.ReadAllText(lsFolder & "P4711.XML"))
+    End Sub
+
+    <Fact>
+    Sub EnriaImportFlagReachesTheAsbFile()
+        Dim lsFolder = NewFolder()
+        Dim loApex = NewApex(lsFolder)
+        Dim lsAsbFolder = NewFolder()
+        WriteProjectXml(loApex, lsFolder & "P4711.XML", EnriaImport:=True)
+        Assert.Equal(CreateASBFileFromApexXml_ResultCode.OK, loApex.CreateASBFileFromApexXml(lsFolder & "P4711.XML", "ASB", lsAsbFolder, XsdFile, Nothing).Code)
+        Dim lsRecord0 = Array.Find(File.ReadAllLines(Directory.GetFiles(lsAsbFolder)(0)), Function(l) l.StartsWith("0|"))
+        Assert.Equal("1", lsRecord0.Split("|"c)(27))
     End Sub
 End Class
