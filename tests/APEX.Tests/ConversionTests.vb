@@ -3,7 +3,7 @@ Public Class ConversionTests
     ''' Fills the structures the way the program does before an export: one location with its
     ''' inventory, the "General" sub complex, one sublocation with one source.
     ''' </summary>
-    Shared Function WriteProjectXml(ByVal loApex As RALVORIA_ApeX_Functions, ByVal XmlFile As String, Optional ByVal Xsd As String = Nothing, Optional ByVal Client As APRDataStructure_CompanyData = Nothing, Optional ByVal EnriaImport As Boolean = False) As CreateApexXMLFromDataFile_Result
+    Shared Function WriteProjectXml(ByVal loApex As RALVORIA_ApeX_Functions, ByVal XmlFile As String, Optional ByVal Xsd As String = Nothing, Optional ByVal Client As APRDataStructure_CompanyData = Nothing, Optional ByVal EnriaImport As Boolean = False, Optional ByVal EarlierReport As String = Nothing) As CreateApexXMLFromDataFile_Result
         Dim loProject As APRDataStructure_Project
         loProject.ID = "0"
         loProject.ProjectCode = "P4711"
@@ -38,11 +38,12 @@ Public Class ConversionTests
         laSub(1).Sources = laSource
         Dim loComplex As APRDataStructure_Complex
         loComplex.ID = "0"
-        Dim laPrev(0) As APRDataStructure_PreviousInventory
+        Dim laPrev(If(EarlierReport Is Nothing, 0, 1)) As APRDataStructure_PreviousInventory
+        If EarlierReport IsNot Nothing Then laPrev(1).ID = "1" : laPrev(1).ReportTitle = EarlierReport : laPrev(1).ShowInReport = True
         Dim laDesk(0) As APRDataStructure_DeskResearchSources
         Dim laInterviews(0) As APRDataStructure_Interviews
         Return loApex.CreateApexXMLFromAPRFile(XmlFile, If(Xsd, XsdFile), CreateApexXMLFromAPRFile_ModeCreate.CreateNew,
-                                               loProject, laLocation, Nothing, 0, laPrev, loInventory, Nothing, Nothing, Client,
+                                               loProject, laLocation, Nothing, laPrev.Length - 1, laPrev, loInventory, Nothing, Nothing, Client,
                                                Nothing, 0, laDesk, 0, laInterviews, 1, laSub, loComplex, laSubComplex)
     End Function
 
@@ -129,5 +130,14 @@ Public Class ConversionTests
         Assert.Equal(CreateASBFileFromApexXml_ResultCode.OK, loApex.CreateASBFileFromApexXml(lsFolder & "P4711.XML", "ASB", lsAsbFolder, XsdFile, Nothing).Code)
         Dim lsRecord0 = Array.Find(File.ReadAllLines(Directory.GetFiles(lsAsbFolder)(0)), Function(l) l.StartsWith("0|"))
         Assert.Equal("1", lsRecord0.Split("|"c)(27))
+    End Sub
+
+    <Fact>
+    Sub EarlierReportOfTheLocationReachesTheAprFile()
+        Dim lsFolder = NewFolder()
+        Dim loApex = NewApex(lsFolder)
+        Assert.Equal(CreateApexXMLFromDataFile_ResultCode.OK, WriteProjectXml(loApex, lsFolder & "P4711.XML", EarlierReport:="Rapport 2015").Code)
+        Assert.Equal(CreateASBFileFromApexXml_ResultCode.OK, loApex.CreateAPRFileFromApexXml(lsFolder & "P4711.XML", lsFolder, XsdFile, Nothing, 0).Code)
+        Assert.Contains("Rapport 2015", File.ReadAllText(lsFolder & "P4711.apr"))
     End Sub
 End Class
