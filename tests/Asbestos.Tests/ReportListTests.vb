@@ -58,6 +58,27 @@ Public Class ReportListTests
     End Sub
 
     <Fact>
+    Public Sub EveryScopeOfAPre2017PlanSurvivesSaveAndSet()
+        Dim dir As String = AsbestosFixture.NewConfigFolder()
+        Dim asbest = AsbestosFixture.NewInstance(dir)
+        Dim nr As Integer
+        Dim p = Plans(asbest, nr)
+        Dim pre2017 As Integer = Array.FindIndex(p, Function(x) x.Pre2017 = "1")
+        Dim lst As New ListBox
+        asbest.OmvangLoadListbox(lst, pre2017, nr, p)
+        lst.SetSelected(0, True)
+        lst.SetSelected(3, True)
+        Dim omvang As String = ""
+        asbest.OmvangSaveListbox(omvang, lst, pre2017, nr, p)
+        Assert.Equal("0|3|", omvang)
+
+        Dim lst2 As New ListBox
+        asbest.OmvangLoadListbox(lst2, pre2017, nr, p)
+        asbest.OmvangSetListbox(omvang, lst2, pre2017, nr, p)
+        Assert.Equal({0, 3}, lst2.SelectedIndices.Cast(Of Integer).ToArray)
+    End Sub
+
+    <Fact>
     Public Sub TypeOfInventoryNamesTheNormAndThePlan()
         Dim dir As String = AsbestosFixture.NewConfigFolder()
         Dim asbest = AsbestosFixture.NewInstance(dir)
