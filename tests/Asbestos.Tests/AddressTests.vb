@@ -18,6 +18,10 @@ Public Class AddressTests
         Dim records() As String = {"", "3|1|Dorpstraat|10||||||||A1|1|", "3|1|Kerkstraat|9||||||||A2|1|", "3|1|Kerkstraat|12||||||||A3|1|"}
         asbest.SortAddressesInComplex(3, records)
         Assert.Equal({"Dorpstraat|10", "Kerkstraat|9", "Kerkstraat|12"}, records.Skip(1).Select(Function(r) String.Join("|", r.Split("|"c).Skip(2).Take(2))).ToArray)
+        ' A shorter street name is sorted by its letters, not before every longer name.
+        records = {"", "3|1|Laan|1||||||||A1|1|", "3|1|Kerkstraat|2||||||||A2|1|"}
+        asbest.SortAddressesInComplex(2, records)
+        Assert.Equal({"Kerkstraat|2", "Laan|1"}, records.Skip(1).Select(Function(r) String.Join("|", r.Split("|"c).Skip(2).Take(2))).ToArray)
     End Sub
 
     <Fact>
