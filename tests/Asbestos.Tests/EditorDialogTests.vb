@@ -48,6 +48,24 @@ Public Class EditorDialogTests
     End Sub
 
     <Fact>
+    Public Sub AddressWithoutComplexIsShownUnderTheDefaultComplex()
+        Dim asbest = Instance(AsbestosFixture.NewConfigFolder())
+        Dim nr3 As Integer = 1, nr5 As Integer = 0, nr6 As Integer = 2, nr10 As Integer = 0
+        Dim r3() As String = {"", "3|1|Kerkstraat|12|||1234AB|Utrecht||uitleg|A1||U1|"}
+        Dim r5() As String = {""}, r6() As String = {"", "6|4|Noord|", "6|1|Hoofdcomplex|"}, r10() As String = {""}
+        Dim changed As Boolean
+        Dim complex As String = Nothing
+        Dim h = OnDialog(Of ComplexAddresses)(Sub(f) complex = CType(f.Controls.Find("treeOverzicht", True)(0), TreeView).SelectedNode.Parent.Text)
+        AddHandler Application.Idle, h
+        Try
+            asbest.EditComplexAddresses(nr3, r3, nr5, r5, nr6, r6, nr10, r10, 1, False, changed, "0", Nothing, -1)
+        Finally
+            RemoveHandler Application.Idle, h
+        End Try
+        Assert.Equal("Hoofdcomplex", complex)
+    End Sub
+
+    <Fact>
     Public Sub SelectedPhotoIsCopiedIntoTheProjectAndShownWithTheAddress()
         Dim dir As String = AsbestosFixture.NewConfigFolder()
         Dim asbest = Instance(dir)
