@@ -273,13 +273,12 @@ Partial Public Class RALVORIA_Asbestos_Functions
 
 
             If IsNothing(gsListSoortAsbestDat) Then
-                gsListSoortAsbestDat = New String() {}
-
-                fs = New IO.FileStream(gsRALVORIAGeneral.CheckCfgMap(ConfigSoortAsbest, DirConfigCentral, DirConfig), IO.FileMode.Open)
+                fs = New IO.FileStream(gsRALVORIAGeneral.CheckCfgMap(ConfigSoortAsbest, DirConfigCentral, DirConfig), IO.FileMode.Open, IO.FileAccess.Read)
                 strm = New IO.StreamReader(fs, System.Text.Encoding.Default)
                 gsListFile = Split(strm.ReadToEnd(), vbNewLine)
                 strm.Close()
                 fs.Close()
+                gsListSoortAsbestDat = New String() {}
 
                 If Not IsNothing(gsListFile) Then
                     If gsListFile.Length > 0 Then
@@ -379,13 +378,12 @@ Partial Public Class RALVORIA_Asbestos_Functions
         Else
 
             If IsNothing(gsListStructuurAsbestDat) Then
-                gsListStructuurAsbestDat = New String() {}
-
-                fs = New IO.FileStream(gsRALVORIAGeneral.CheckCfgMap(ConfigOppervlakteStructuur, DirConfigCentral, DirConfig), IO.FileMode.Open)
+                fs = New IO.FileStream(gsRALVORIAGeneral.CheckCfgMap(ConfigOppervlakteStructuur, DirConfigCentral, DirConfig), IO.FileMode.Open, IO.FileAccess.Read)
                 strm = New IO.StreamReader(fs, System.Text.Encoding.Default)
                 gsListFile = Split(strm.ReadToEnd(), vbNewLine)
                 strm.Close()
                 fs.Close()
+                gsListStructuurAsbestDat = New String() {}
 
                 If Not IsNothing(gsListFile) Then
                     If gsListFile.Length > 0 Then
@@ -498,13 +496,12 @@ Partial Public Class RALVORIA_Asbestos_Functions
         Else
 
             If IsNothing(gsListConditieAsbestDat) Then
-                gsListConditieAsbestDat = New String() {}
-
-                fs = New IO.FileStream(gsRALVORIAGeneral.CheckCfgMap(ConfigOppervlakteConditie, DirConfigCentral, DirConfig), IO.FileMode.Open)
+                fs = New IO.FileStream(gsRALVORIAGeneral.CheckCfgMap(ConfigOppervlakteConditie, DirConfigCentral, DirConfig), IO.FileMode.Open, IO.FileAccess.Read)
                 strm = New IO.StreamReader(fs, System.Text.Encoding.Default)
                 gsListFile = Split(strm.ReadToEnd(), vbNewLine)
                 strm.Close()
                 fs.Close()
+                gsListConditieAsbestDat = New String() {}
 
                 If Not IsNothing(gsListFile) Then
                     If gsListFile.Length > 0 Then
