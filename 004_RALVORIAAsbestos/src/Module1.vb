@@ -1061,7 +1061,7 @@ Module Module1
             ' DrawingsType.dat is read as CRLF-separated lines. Any read error leaves saItems1 as
             ' it was and falls through to the default type.
             On Error Resume Next
-            Dim fs1 As New FileStream(gsDirConfigCentral & "DrawingsType.dat", FileMode.Open)
+            Dim fs1 As New FileStream(gsDirConfigCentral & "DrawingsType.dat", FileMode.Open, FileAccess.Read)
             Dim sr1 As New StreamReader(fs1, Encoding.Default)
             Dim saItems1() As String
             saItems1 = Split(sr1.ReadToEnd(), vbCrLf)

@@ -247,7 +247,7 @@ ZoekNew:
                     If File.Exists(gsDirConfigCentral & "ASBESTRP.TRA") Then
                         Dim sGeschiktheid() As String
                         On Error Resume Next
-                        aFileStream = New FileStream(gsDirConfigCentral & "ASBESTRP.TRA", FileMode.Open)
+                        aFileStream = New FileStream(gsDirConfigCentral & "ASBESTRP.TRA", FileMode.Open, FileAccess.Read)
                         Dim rFileStream As New System.IO.StreamReader(aFileStream, System.Text.Encoding.Default)
                         sGeschiktheid = Split(rFileStream.ReadToEnd, vbCrLf)
                         rFileStream.Close()
@@ -625,7 +625,7 @@ ZoekNew:
                 End If
                 Dim sReikwijdte() As String
                 On Error Resume Next
-                aFileStream = New FileStream(gsDirConfigCentral & ReikwijdteFile, FileMode.Open)
+                aFileStream = New FileStream(gsDirConfigCentral & ReikwijdteFile, FileMode.Open, FileAccess.Read)
                 Dim rFileStream As New System.IO.StreamReader(aFileStream, System.Text.Encoding.Default)
                 sReikwijdte = Split(rFileStream.ReadToEnd, vbCrLf)
                 rFileStream.Close()
