@@ -581,6 +581,7 @@ ZoekNew:
         If giInvestigationPlanSelected > -1 Then
             If gsInvestigationPlan(giInvestigationPlanSelected).Pre2017 = "1" Then
                 objListOmvang.SelectionMode = System.Windows.Forms.SelectionMode.MultiSimple
+                objListOmvang.Tag = ""
                 objListOmvang.Items.Add("Gehele bouwwerk of object")
                 objListOmvang.Items.Add("Gedeelte van bouwwerk of object")
                 objListOmvang.Items.Add("Representatieve steekproef (bijvoorbeeld bij flatgebouwen, 10% voor vergunning)")
