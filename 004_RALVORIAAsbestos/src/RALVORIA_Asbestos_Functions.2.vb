@@ -36,6 +36,7 @@ Partial Public Class RALVORIA_Asbestos_Functions
 
         ' A fresh hidden form is created on every call. Its label is used only to measure text
         ' size for row heights and column widths.
+        If Not IsNothing(gvHiddenForm) Then gvHiddenForm.Dispose()
         gvHiddenForm = New HiddenForm
 
         Dim rEfstructuur As New System.Collections.Generic.Dictionary(Of String, Integer)

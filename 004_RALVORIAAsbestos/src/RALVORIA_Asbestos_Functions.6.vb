@@ -45,6 +45,7 @@ Partial Public Class RALVORIA_Asbestos_Functions
 
         ' Each call replaces the global form instances. They are cleared again after the dialog
         ' closes.
+        If Not IsNothing(gvHiddenForm) Then gvHiddenForm.Dispose()
         gvHiddenForm = New HiddenForm()
         gformProjectDrawings = New ProjectDrawings()
 

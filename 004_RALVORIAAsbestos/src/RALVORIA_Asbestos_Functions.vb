@@ -187,6 +187,7 @@ Partial Public Class RALVORIA_Asbestos_Functions
             EditComplexAddresses.Message = gsRALVORIAGeneral.SetText(1, gsTranslationRALVORIAAsbestos(1), gsShowTranslationNumbers)
             Exit Function
         End If
+        If Not IsNothing(gvHiddenForm) Then gvHiddenForm.Dispose()
         gvHiddenForm = New HiddenForm
         gformComplexAddresses = New ComplexAddresses
         With gformComplexAddresses
