@@ -112,11 +112,13 @@ Partial Public Class RALVORIA_Asbestos_Functions
         Try
             ' The file is read and written with Encoding.Default, the ANSI code page, so non-ASCII
             ' characters round-trip unchanged.
-            Dim NewFS As New System.IO.FileStream(lsProjectfileA, IO.FileMode.Open)
-            Dim NewSW As New System.IO.StreamReader(NewFS, System.Text.Encoding.Default)
+            Using NewFS As New System.IO.FileStream(lsProjectfileA, IO.FileMode.Open)
+            Using NewSW As New System.IO.StreamReader(NewFS, System.Text.Encoding.Default)
             lsProjectDataA = Split(NewSW.ReadToEnd(), vbCrLf)
             NewSW.Close()
             NewFS.Close()
+            End Using
+            End Using
         Catch ex As Exception
             rResult.Code = ResultCode_General.EdittingProjectFileError
             rResult.Message = gsRALVORIAGeneral.SetText(416, gsTranslationRALVORIAAsbestos(416), gsShowTranslationNumbers) & " " & ex.Message.ToString
@@ -168,8 +170,8 @@ Partial Public Class RALVORIA_Asbestos_Functions
             ' All lines except 80 records go first, then only the first 80 record as the final
             ' line. Empty lines are dropped. Example: "1|", "80|a", "", "5|", "80|b" becomes "1|",
             ' "5|", "80|a".
-            Dim NewFS As New System.IO.FileStream(lsProjectfileA, IO.FileMode.Create)
-            Dim NewWS As New System.IO.StreamWriter(NewFS, System.Text.Encoding.Default)
+            Using NewFS As New System.IO.FileStream(lsProjectfileA, IO.FileMode.Create)
+            Using NewWS As New System.IO.StreamWriter(NewFS, System.Text.Encoding.Default)
             NewWS.NewLine = vbCrLf
 
             'Eerst alle regels behalve de 80 vakken wegschrijven
@@ -196,6 +198,8 @@ Partial Public Class RALVORIA_Asbestos_Functions
 
             NewWS.Close()
             NewFS.Close()
+            End Using
+            End Using
         Catch ex As Exception
             rResult.Code = ResultCode_General.EdittingProjectFileError
             rResult.Message = gsRALVORIAGeneral.SetText(416, gsTranslationRALVORIAAsbestos(416), gsShowTranslationNumbers) & " " & ex.Message.ToString
@@ -218,10 +222,12 @@ Partial Public Class RALVORIA_Asbestos_Functions
             If File.Exists(lsMessage & ProjectCode & ".aprMOVE") Then File.Delete(lsMessage & ProjectCode & ".aprMOVE")
             Try
                 lFSSource = New FileStream(lsAPRFile, FileMode.Open)
+                Using lFSSource
                 lSWSource = New StreamReader(lFSSource, System.Text.Encoding.Default)
                 lsAPRData = Split(lSWSource.ReadToEnd(), vbCrLf)
                 lSWSource.Close()
                 lFSSource.Close()
+                End Using
             Catch ex As Exception
                 rResult.Code = ResultCode_General.EdittingProjectFileError
                 rResult.Message = gsRALVORIAGeneral.SetText(416, gsTranslationRALVORIAAsbestos(416), gsShowTranslationNumbers) & " " & ex.Message.ToString
@@ -242,8 +248,8 @@ Partial Public Class RALVORIA_Asbestos_Functions
             File.Move(lsAPRFile, lsMessage & ProjectCode & ".aprMOVE")
             'Het nieuwe projectbestand wegschrijven
             Try
-                Dim NewFS As New System.IO.FileStream(lsAPRFile, IO.FileMode.Create)
-                Dim NewWS As New System.IO.StreamWriter(NewFS, System.Text.Encoding.Default)
+                Using NewFS As New System.IO.FileStream(lsAPRFile, IO.FileMode.Create)
+                Using NewWS As New System.IO.StreamWriter(NewFS, System.Text.Encoding.Default)
                 NewWS.NewLine = vbCrLf
                 Dim lsNewLine As String
 
@@ -262,6 +268,8 @@ Partial Public Class RALVORIA_Asbestos_Functions
 
                 NewWS.Close()
                 NewFS.Close()
+                End Using
+                End Using
             Catch ex As Exception
                 rResult.Code = ResultCode_General.EdittingProjectFileError
                 rResult.Message = gsRALVORIAGeneral.SetText(416, gsTranslationRALVORIAAsbestos(416), gsShowTranslationNumbers) & " " & ex.Message.ToString
