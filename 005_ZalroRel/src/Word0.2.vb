@@ -153,7 +153,7 @@ Partial Module WORD0
             E = ""
             If I > 1 Then E = E & Left(S, I - 1)
             E = E & "+~"
-            If I < Len(S) - 2 Then E = E & Mid(S, I + 2)
+            If I < Len(S) - 1 Then E = E & Mid(S, I + 2)
             S = E
             P = I + 2
         Loop
@@ -166,7 +166,7 @@ Partial Module WORD0
             E = ""
             If I > 1 Then E = E & Left(S, I - 1)
             E = E & "~"
-            If I < Len(S) - 1 Then E = E & Mid(S, I + 1)
+            If I < Len(S) Then E = E & Mid(S, I + 1)
             S = E
             P = I + 1
         Loop
