@@ -379,9 +379,9 @@ Partial Module WORD1
                     ASBNAME = Left(ASBNAME, InStrRev(ASBNAME, "@") - 1) & " " & TEKST(5) & " " & Mid(ASBNAME, InStrRev(ASBNAME, "@") + 1)
                 End If
                 ASBNAME = Replace(ASBNAME, "@", ", ")
-                ' "XXXXXX" is only left when slot 0 was the only filled slot, so no object had
-                ' class 1, 2, 2A or 3.
-                If ASBNAME = "XXXXXX" Then
+                ' "XXXXXX" is only left when slot 0 was the only filled slot, and "" when no slot
+                ' was filled, so no object had class 1, 2, 2A or 3.
+                If ASBNAME = "XXXXXX" Or ASBNAME = "" Then
                     OUTSTR(TEKST(333), WAIT)
                 Else
                     OUTSTR(TEKST(334) & " " & ASBNAME & ". ", WAIT)
