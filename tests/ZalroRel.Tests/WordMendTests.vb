@@ -21,4 +21,17 @@ Partial Public Class ReportTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Photos numbered 1, 3 and 4 (photo 2 deleted): each is placed once, in the order of its
+    ''' number, with its own caption.
+    ''' </summary>
+    <Fact>
+    Public Sub PhotoAppendix_WithAGapInThePhotoNumbers_PlacesEachPhotoOnce()
+        Dim cfg = LoadProject()
+        Global1.giNr10Records = 3
+        Global1.gs10Records = {"", "10|0|a.jpg|Dak|0|1||1|", "10|0|b.jpg|Gevel|0|1||3|", "10|0|c.jpg|Kelder|0|1||4|"}
+        Dim lsDoc = RunScript(cfg, "FOTOSBIJLAGEN|1|")
+        Assert.Matches("Afbeelding 1: Dak.*Afbeelding 3: Gevel.*Afbeelding 4: Kelder", lsDoc)
+    End Sub
+
 End Class
