@@ -34,4 +34,18 @@ Partial Public Class ReportTests
         Assert.Matches("Afbeelding 1: Dak.*Afbeelding 3: Gevel.*Afbeelding 4: Kelder", lsDoc)
     End Sub
 
+    ''' <summary>
+    ''' The photo appendix of the suspected sources, where the first photo's file is missing: the
+    ''' table has the rows of the one photo found, its picture row and then its caption row.
+    ''' </summary>
+    <Fact>
+    Public Sub SuspectedSourcePhotos_WithAMissingPhotoFile_KeepPictureAndCaptionInTheirRows()
+        Dim cfg = LoadProject()
+        Global1.gsObjectVermoedenAsbest(1, 1) = "1"
+        IO.File.WriteAllText(Path.Combine(cfg, "b.jpg"), "x")
+        Global1.giNr10Records = 2
+        Global1.gs10Records = {"", "10|" & Global1.gsObjectIndex(1, 1) & "|a.jpg|Dak|0|1||1|", "10|" & Global1.gsObjectIndex(1, 1) & "|b.jpg|Gevel|0|1||2|"}
+        Assert.Matches("^\|/Afbeelding \d+ Gevel \|/$", RunScript(cfg, "TYPEBONDERZOEKFOTOBIJLAGE|"))
+    End Sub
+
 End Class
