@@ -13,7 +13,8 @@ Partial Module WORD0
     ''' <summary>
     ''' Splits one script line into RUBRIEK(1) to RUBRIEK(n) and returns n. Only text that ends in
     ''' a "|" is a field, so "KOP|A|B" gives 2 fields. RUBRIEK(1), the key, is trimmed and
-    ''' upper-cased. Returns MAXFLD + 1 when the line holds more than MAXFLD fields.
+    ''' upper-cased; a line with no "|" has no key. Returns MAXFLD + 1 when the line holds more
+    ''' than MAXFLD fields.
     ''' </summary>
     Private Function SplitScriptRegel(ByVal R1 As String, ByRef RUBRIEK() As String, ByVal MAXFLD As Integer) As Integer
         Dim ISEP, ISP1, ISP2 As Integer
@@ -26,6 +27,7 @@ Partial Module WORD0
             RUBRIEK(ISEP) = Mid$(R1, ISP1, ISP2 - ISP1)
             ISP1 = ISP2 + 1
         Loop
+        If ISEP = 0 Then RUBRIEK(1) = "|"
         RUBRIEK(1) = UCase(Trim(RUBRIEK(1)))
         Return ISEP
     End Function
