@@ -238,8 +238,8 @@ Partial Module WORD2
                         If [File].Exists(gsDirConfigCentraal & tweedeLezer) Then
                             bestand = gsDirConfigCentraal & tweedeLezer
                         End If
-                        If [File].Exists(CFDIR & tweedeLezer) Then
-                            bestand = CFDIR & tweedeLezer
+                        If [File].Exists(ProperPath(CFDIR) & tweedeLezer) Then
+                            bestand = ProperPath(CFDIR) & tweedeLezer
                         End If
                         If [File].Exists(tweedeLezer & ".jpg") Then
                             bestand = tweedeLezer & ".jpg"
@@ -265,17 +265,17 @@ Partial Module WORD2
                         If [File].Exists(gsDirConfigCentraal & tweedeLezer & ".bmp") Then
                             bestand = gsDirConfigCentraal & tweedeLezer & ".bmp"
                         End If
-                        If [File].Exists(CFDIR & tweedeLezer & ".jpg") Then
-                            bestand = CFDIR & tweedeLezer & ".jpg"
+                        If [File].Exists(ProperPath(CFDIR) & tweedeLezer & ".jpg") Then
+                            bestand = ProperPath(CFDIR) & tweedeLezer & ".jpg"
                         End If
-                        If [File].Exists(CFDIR & tweedeLezer & ".png") Then
-                            bestand = CFDIR & tweedeLezer & ".png"
+                        If [File].Exists(ProperPath(CFDIR) & tweedeLezer & ".png") Then
+                            bestand = ProperPath(CFDIR) & tweedeLezer & ".png"
                         End If
-                        If [File].Exists(CFDIR & tweedeLezer & ".gif") Then
-                            bestand = CFDIR & tweedeLezer & ".gif"
+                        If [File].Exists(ProperPath(CFDIR) & tweedeLezer & ".gif") Then
+                            bestand = ProperPath(CFDIR) & tweedeLezer & ".gif"
                         End If
-                        If [File].Exists(CFDIR & tweedeLezer & ".bmp") Then
-                            bestand = CFDIR & tweedeLezer & ".bmp"
+                        If [File].Exists(ProperPath(CFDIR) & tweedeLezer & ".bmp") Then
+                            bestand = ProperPath(CFDIR) & tweedeLezer & ".bmp"
                         End If
 
                         ' An image found on attempt 1 skips the table lookup.
