@@ -303,7 +303,7 @@ Module Module1
                     ElseIf Jaar = 1 Then
                         lsDateFormat = lsDateFormat & "yy"
                         If Jaarlengte = "1" Then
-                            lsDateFormat = lsDateFormat & "y"
+                            lsDateFormat = lsDateFormat & "yy"
                         End If
                     End If
                     lsDateFormat = lsDateFormat & Seperator
@@ -320,7 +320,7 @@ Module Module1
                     ElseIf Jaar = 2 Then
                         lsDateFormat = lsDateFormat & "yy"
                         If Jaarlengte = "1" Then
-                            lsDateFormat = lsDateFormat & "y"
+                            lsDateFormat = lsDateFormat & "yy"
                         End If
                     End If
                     lsDateFormat = lsDateFormat & Seperator
