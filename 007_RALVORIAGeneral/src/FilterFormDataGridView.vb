@@ -665,7 +665,7 @@ Public Class FilterFormDataGridView
                         pRowFilterStatusbar = pRowFilterStatusbar & "'" & lsheaderText & "' " & gsRALVORIAGeneral.SetText(13, gsRALVORIAGeneral.gsTranslationTexts(13), "0") & " '" & lsFilterText.Trim & "'"
                     ElseIf lsFilterOption.ToLower = gsRALVORIAGeneral.SetText(10, gsRALVORIAGeneral.gsTranslationTexts(10), "0").Trim.ToLower Then
                         ' NOT LIKE
-                        lsResult = lsResult & BracketColumnName(lsFilterInColumn) & " NOT LIKE " & "'%" & lsFilterText.Trim.Replace("'", "''") & "%'"
+                        lsResult = lsResult & BracketColumnName(lsFilterInColumn) & " NOT LIKE " & "'%" & EscapeLikeValue(lsFilterText.Trim.Replace("'", "''")) & "%'"
                         pRowFilterStatusbar = pRowFilterStatusbar & "'" & lsheaderText & "' " & gsRALVORIAGeneral.SetText(14, gsRALVORIAGeneral.gsTranslationTexts(14), "0") & " '" & lsFilterText.Trim & "'"
                     ElseIf lsFilterOption.ToLower = gsRALVORIAGeneral.SetText(9, gsRALVORIAGeneral.gsTranslationTexts(9), "0").Trim.ToLower Then
                         ' LIKE
@@ -895,6 +895,7 @@ Public Class FilterFormDataGridView
         ' toolbar buttons.
         If aantalFilters = 1 Then
             btnStopFilter_Click(sender, e)
+            lsFilterUsed = pIniFileApplication.GetString(pSectionOfINIFile, "DefaultFilter", "")
         Else
             Dim psTypeOfFilter As String = ""
             Dim psFilterDefaultIndex As String = ""
