@@ -987,10 +987,9 @@ Public Class RALVORIA_General_Functions
 
         If Not lsFileName = "" And Not lsFileNameExtension = "" Then
             ' The folders are compared ignoring case. A file already in the project folder is not
-            ' copied; only its adjusted name is returned.
+            ' copied; its own name is returned.
             If lsDirFile.ToLower = lsDirProject.ToLower Then
-                lsFileName = lsFileName & "." & lsFileNameExtension
-                lsFileReturn = lsFileName
+                lsFileReturn = lsFile.Substring(lsFile.LastIndexOf("\") + 1)
                 Return DragAndDropProcessFile_ResultCode.OK
             End If
 
@@ -2263,8 +2262,7 @@ EndOfFunction:
 
             ' Path already correct?
             If lsDirFile.ToLower = DirProjectActual.ToLower Then
-                lsFileName = lsFileName & "." & lsFileNameExtension
-                Return lsFileName
+                Return FileName.Substring(FileName.LastIndexOf("\") + 1)
             End If
 
             ' Prepare new filename
