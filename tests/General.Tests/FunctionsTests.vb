@@ -176,6 +176,15 @@ Public Class MiscTests
         Assert.Equal("225 liter", lbl.Text)
         f.SetBemonsterdVolumeLuchtmonsters(lbl, 0D, 3D, Now, Now.AddHours(1), "?")
         Assert.Equal("?", lbl.Text)
+        ' Across midnight under a month-first culture: one hour, not a month.
+        Dim loCulture = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
+        Try
+            f.SetBemonsterdVolumeLuchtmonsters(lbl, 2D, 2D, New DateTime(2020, 1, 5, 23, 30, 0), New DateTime(2020, 1, 6, 0, 30, 0), "?")
+            Assert.Equal("120 liter", lbl.Text)
+        Finally
+            Thread.CurrentThread.CurrentCulture = loCulture
+        End Try
     End Sub
 
     <Fact>
