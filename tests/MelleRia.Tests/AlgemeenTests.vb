@@ -115,3 +115,17 @@ Public Class ShowHideTests
         Assert.Equal("0", ini.GetString("ShowTab", "Foto", ""))
     End Sub
 End Class
+
+Public Class DragAndDropTests
+    <Fact>
+    Public Sub DroppedFileIsCopiedUnderTheProjectNameOrKeptWhenAlreadyInTheProject()
+        Dim lsSource = NewDir().Replace("/", "\"), lsProject = NewDir().Replace("/", "\")
+        File.WriteAllText(lsSource & "Room_thumb.jpg", "x")
+        File.WriteAllText(lsProject & "plan.pdf", "p")
+        Dim a = NewAlgemeen(NewDir())
+        Assert.Equal("P7_Room.jpg", a.DragAndDropBepaalFilenaam(lsSource & "Room_thumb.jpg", lsProject, False, "P7"))
+        Assert.Equal("x", File.ReadAllText(lsProject & "P7_Room.jpg"))
+        ' A file already in the project folder is used under its own name.
+        Assert.Equal("plan.pdf", a.DragAndDropBepaalFilenaam(lsProject & "plan.pdf", lsProject, False, "P7"))
+    End Sub
+End Class
