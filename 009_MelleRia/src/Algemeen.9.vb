@@ -53,9 +53,8 @@ Partial Public Class Algemeen
                 lsPerInspecteur = ""
                 Try
                     ' Each bucket adds count × configured minutes; for example, 3 material samples
-                    ' with a setting of "15" add 45. A non-numeric setting makes CInt throw, which
-                    ' skips the remaining buckets, but the partial total and lines are still
-                    ' written below.
+                    ' with a setting of "15" add 45. A non-numeric setting makes CInt throw, and
+                    ' the result is then "OK|002".
                     If liNrHechtgebondenMateriaal > 0 Then AddBlootstellingInspecteur(lsPerInspecteur, liNrHechtgebondenMateriaal, lsBlootstellingHechtgebondenMateriaal, TEKST(2887, TEKSTEN, "0"), TEKST(2891, TEKSTEN, "0"), TEKSTEN) : tijd += (liNrHechtgebondenMateriaal * CInt(lsBlootstellingHechtgebondenMateriaal))
                     If liNrHechtgebondenLucht > 0 Then AddBlootstellingInspecteur(lsPerInspecteur, liNrHechtgebondenLucht, lsBlootstellingHechtgebondenLucht, TEKST(2888, TEKSTEN, "0"), TEKST(2891, TEKSTEN, "0"), TEKSTEN) : tijd += (liNrHechtgebondenLucht * CInt(lsBlootstellingHechtgebondenLucht))
                     If liNrHechtgebondenKleef > 0 Then AddBlootstellingInspecteur(lsPerInspecteur, liNrHechtgebondenKleef, lsBlootstellingHechtgebondenKleef, TEKST(2889, TEKSTEN, "0"), TEKST(2891, TEKSTEN, "0"), TEKSTEN) : tijd += (liNrHechtgebondenKleef * CInt(lsBlootstellingHechtgebondenKleef))
@@ -70,7 +69,7 @@ Partial Public Class Algemeen
                     If liNrOnbekendHechtgebondenKleef > 0 Then AddBlootstellingInspecteur(lsPerInspecteur, liNrOnbekendHechtgebondenKleef, lsBlootstellingOnbekendKleef, TEKST(2889, TEKSTEN, "0"), TEKST(2893, TEKSTEN, "0"), TEKSTEN) : tijd += (liNrOnbekendHechtgebondenKleef * CInt(lsBlootstellingOnbekendKleef))
                     If liNrOnbekendHechtgebondenVeeg > 0 Then AddBlootstellingInspecteur(lsPerInspecteur, liNrOnbekendHechtgebondenVeeg, lsBlootstellingOnbekendVeeg, TEKST(2890, TEKSTEN, "0"), TEKST(2893, TEKSTEN, "0"), TEKSTEN) : tijd += (liNrOnbekendHechtgebondenVeeg * CInt(lsBlootstellingOnbekendVeeg))
                 Catch ex As Exception
-
+                    Return "OK|002"
                 End Try
                 ' Each inspector gets one entry: name#total#@summary lines|, with the lines joined
                 ' by newlines.
@@ -202,6 +201,7 @@ Partial Public Class Algemeen
         Dim lsSampleWallPartNr As String
         Dim oneDetermineMethodByInspector As DetermineMethodByInspector
         Dim arrlsDetermineMethodsByInspector() As String
+        Dim liMethodeStart As Integer = liNrMethodeBepalen
 
         ' The type is "1" or "2" from the method. It becomes "3" when a sample has no analyses or
         ' an estimate was used.
@@ -224,13 +224,14 @@ Partial Public Class Algemeen
                     lsPersInspecteur = ""
                     lsSampleDate = ""
                     lbUsesEstimate = False
+                    liNrMethodeBepalen = liMethodeStart
                     If liNrMethodeBepalen = 2 Then
                         lsPersDetermineMethod2 = GetField(ls14Records(liL), 4)
                         If AreThereAnalysesForThisSample(lsPersDetermineMethod2) = False Then
                             lbMethod3Sample = True
-                            ' liNrMethodeBepalen is class-level state, so switching to 3 here also
-                            ' holds for later samples and later calls. The check for 2 above then
-                            ' fails, and those samples skip this block.
+                            ' liNrMethodeBepalen is class-level state; switching to 3 here holds
+                            ' for the rest of this sample and is undone before the next sample
+                            ' and at the end.
                             liNrMethodeBepalen = 3
                             lsTypeBepaling = "3" 'in dit geval zaal bekijken!
                         Else
@@ -394,6 +395,7 @@ Partial Public Class Algemeen
                             ' the 14 record overrides it when filled; otherwise field 25 of the
                             ' linked record does.
                             lsPers2Gebondenheid = "2" 'hechtgebonden
+                            lsOpmerkingen = ""
                             lsSampleWallPartNr = GetField(ls14Records(liL), 9)
                             If lsSampleWallPartNr = "" Then
                                 lsSampleWallPartNr = GetField(ls14Records(liL), 2) 'monsternummer
@@ -411,6 +413,12 @@ Partial Public Class Algemeen
                                 Next liY
                             Else
                                 lsPers2Gebondenheid = lsSampleWallPartNr
+                                For liY = 1 To liRecords
+                                    If lsRecords(liY).StartsWith("2|") AndAlso GetField(lsRecords(liY), 38) = lsSampleNr Then
+                                        lsOpmerkingen = GetField(lsRecords(liY), 51)
+                                        Exit For
+                                    End If
+                                Next liY
                             End If
                             'methode bepalen via opmerkingen?
                             If liNrMethodeBepalen = 3 Then
@@ -510,6 +518,7 @@ Partial Public Class Algemeen
         Catch ex As Exception
 
         End Try
+        liNrMethodeBepalen = liMethodeStart
     End Sub
 
 
