@@ -368,7 +368,7 @@ Public Class InzienLabOpdracht
                             300, TXText_Formulier, True, False, False, True)
                 liRegelNr = 30
                 For i = 1 To liAantPagPonN
-                    If regel.Length < 30 + liAantPagPonN * 5 Then ReDim Preserve regel(30 + liAantPagPonN * 5)
+                    If regel.Length < 30 + liAantPagPonN * 10 Then ReDim Preserve regel(30 + liAantPagPonN * 10)
                     lbGereed = False
                     ' Only the last sample row gets a bottom border. Body rows have no other
                     ' borders, so the table is closed off once below the final row.
@@ -398,7 +398,7 @@ Public Class InzienLabOpdracht
                     TXText_Formulier.TableCellAttribute(200, liPos, 1, Tx4oleLib.TableCellAttributeConstants.txTableCellHorizontalExt, 2600)
                     TXText_Formulier.TableCellAttribute(200, liPos, 2, Tx4oleLib.TableCellAttributeConstants.txTableCellHorizontalExt, 2600)
                     TXText_Formulier.TableCellAttribute(200, liPos, 3, Tx4oleLib.TableCellAttributeConstants.txTableCellHorizontalExt, 3300)
-                    TXText_Formulier.TableCellAttribute(200, liPos, 3, Tx4oleLib.TableCellAttributeConstants.txTableCellHorizontalExt, 2600)
+                    TXText_Formulier.TableCellAttribute(200, liPos, 4, Tx4oleLib.TableCellAttributeConstants.txTableCellHorizontalExt, 2600)
                 Next
                 TXText_Formulier.SelStart = 999999999
                 TXText_Formulier.SelLength = 0
@@ -439,6 +439,7 @@ Public Class InzienLabOpdracht
                         New System.IO.FileStream(lsXSDOpdrachtbestandToUse, IO.FileMode.Open)
             Catch ex As Exception
 
+                If stringStream IsNot Nothing Then stringStream.Close()
                 createFile = "NOTOK"
                 Return createFile
 
@@ -460,6 +461,7 @@ Public Class InzienLabOpdracht
 
             Catch ex As Exception
 
+                stringStream.Close()
                 createFile = "NOTOK"
                 Return createFile
             Finally
@@ -525,6 +527,7 @@ Public Class InzienLabOpdracht
                     stringStream = New System.IO.FileStream(DirConfigCentraal & Me.lsAanbodbestand, IO.FileMode.Open)
                     lSTXTreader = New System.IO.FileStream(lsAanbodbestandXSD, IO.FileMode.Open)
                 Catch ex As Exception
+                    If stringStream IsNot Nothing Then stringStream.Close()
                     lbOK = False
                 End Try
                 If lbOK Then
@@ -537,6 +540,7 @@ Public Class InzienLabOpdracht
                         lDS_AanbodPakket.ReadXmlSchema(lXSDDr)
 
                     Catch ex As Exception
+                        stringStream.Close()
                         lbOK = False
                     Finally
                         lXSDDr.Close()
