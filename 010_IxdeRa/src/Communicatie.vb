@@ -90,6 +90,7 @@ Public Class Communicatie
 
             liNrData = 0
             ReDim lsData(liNrData)
+            Try
             Do While True
                 lsData1 = streamReader.ReadLine()
                 ' ReadLine returns Nothing at the end of the stream, and Len(Nothing) is 0. The
@@ -109,8 +110,13 @@ Public Class Communicatie
                 Next
             Loop
 
-            streamReader.Close()
-            ftpResponse.Close()
+            Catch ex As Exception
+                ' A failed listing returns "", which callers treat as not "OK".
+                Return ""
+            Finally
+                streamReader.Close()
+                ftpResponse.Close()
+            End Try
 
 
         End If
@@ -372,6 +378,7 @@ Public Class Communicatie
                         .UseBinary = True
                         Dim responseFileDate As System.Net.FtpWebResponse = .GetResponse
                         lFTPActualSize = responseFileDate.ContentLength
+                        responseFileDate.Close()
                     End With
 
                 Catch ex As Exception
