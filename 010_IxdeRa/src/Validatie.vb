@@ -134,6 +134,7 @@ Public Class Validatie
         oFileConfig = New iniFile(lsFileConfigLaboratorium)
 
         lsXSDOverheadbestand = ""
+        Dim lsXSDLocatie As String = lsXSDAanbodbestand
 
         ' 4.2.1.16
         Try
@@ -160,7 +161,7 @@ Public Class Validatie
             oVoortgang.Dispose()
             oVoortgang = Nothing
 
-            lsResult = "Er zijn geen XSD bestanden voor controle van de aanbodbestanden beschikbaar! Dit is nodig om de aanmelding te kunnen doen. Zorg dat deze beschikbaar komen, pas het zonodig aan in het configuratiescherm en probeer opnieuw. Betreft locatie: " & lsXSDAanbodbestand
+            lsResult = "Er zijn geen XSD bestanden voor controle van de aanbodbestanden beschikbaar! Dit is nodig om de aanmelding te kunnen doen. Zorg dat deze beschikbaar komen, pas het zonodig aan in het configuratiescherm en probeer opnieuw. Betreft locatie: " & lsXSDLocatie
             GoTo Einde
         End If
 
@@ -589,7 +590,7 @@ Einde:
 
         Dim oTablesObj As Object
         Dim oDataSet As DataSet
-        Dim oStream As FileStream
+        Dim oStream As FileStream = Nothing
         Dim oReader As XmlTextReader
         Dim oReader2 As XmlTextReader
         Dim oStream2 As FileStream
@@ -604,7 +605,7 @@ Einde:
         Try
             ' Read as text only to find the version attribute. Encoding.Default is the system
             ' ANSI code page.
-            Dim oStream3 As New FileStream(lsXMLBestand, FileMode.Open)
+            Dim oStream3 As New FileStream(lsXMLBestand, FileMode.Open, FileAccess.Read)
             Dim oReader3 As New StreamReader(oStream3, System.Text.Encoding.Default)
             ' Lines are split on CR LF. A file with LF-only endings stays one element, and the
             ' search below still works on it.
@@ -676,9 +677,10 @@ Einde:
         Try
             ' If no offer XSD was found, its empty name makes the second open throw, and the
             ' open-failure message is returned.
-            oStream = New FileStream(lsXMLBestand, FileMode.Open)
-            oStream2 = New FileStream(lsXSDAanbodbestandToUse, FileMode.Open)
+            oStream = New FileStream(lsXMLBestand, FileMode.Open, FileAccess.Read)
+            oStream2 = New FileStream(lsXSDAanbodbestandToUse, FileMode.Open, FileAccess.Read)
         Catch ex As Exception
+            If oStream IsNot Nothing Then oStream.Close()
             Return "XSD validatiebestand of XML bestand niet te openen! Neem contact op met de RALVORIA helpdesk voor een correcte versie. Aanmaken opdrachten is niet mogelijk." & vbCrLf & vbCrLf & "Laboratorium: " & lsLaboNaam & vbCrLf & "Melding: " & ex.Message
         End Try
 
@@ -696,6 +698,7 @@ Einde:
             oDataSet.ReadXmlSchema(oReader)
 
         Catch ex As Exception
+            oStream.Close()
             Return "XSD validatiebestand is niet correct! Neem contact op met de RALVORIA helpdesk voor een correcte versie. Aanmaken opdrachten is niet mogelijk." & vbCrLf & vbCrLf & "Laboratorium: " & lsLaboNaam & vbCrLf & "Betreft: " & lsXSDAanbodbestandToUse & vbCrLf & "Melding: " & ex.Message
         Finally
             oReader.Close()
