@@ -653,11 +653,17 @@ halen:
             Dim combo As ComboBox = CType(e.Control, ComboBox)
             ' Both combo columns share one handler, which tells them apart by the current cell's
             ' column.
-            AddHandler combo.SelectedIndexChanged, AddressOf DGVHandleComboBox_SelectedIndexChanged
+            RemoveHandler combo.SelectedIndexChanged, AddressOf DGVComboBox_SelectedIndexChanged
+            AddHandler combo.SelectedIndexChanged, AddressOf DGVComboBox_SelectedIndexChanged
         ElseIf dgvMonstersAanmelden.CurrentCell.ColumnIndex = dgvMonstersAanmelden.Columns("AnalysePakket").Index Then
             Dim combo As ComboBox = CType(e.Control, ComboBox)
-            AddHandler combo.SelectedIndexChanged, AddressOf DGVHandleComboBox_SelectedIndexChanged
+            RemoveHandler combo.SelectedIndexChanged, AddressOf DGVComboBox_SelectedIndexChanged
+            AddHandler combo.SelectedIndexChanged, AddressOf DGVComboBox_SelectedIndexChanged
         End If
+    End Sub
+
+    Private Sub DGVComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+        DGVHandleComboBox_SelectedIndexChanged(sender, e)
     End Sub
 
     Private Sub TabOpdracht_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabOpdracht.SelectedIndexChanged
