@@ -61,9 +61,10 @@ Partial Public Class frmLabOpdracht
         Try
             ' If either file fails to open, the urgency list and grid still show the previous
             ' lab's offer.
-            lsXMLFile = New FileStream(gsDirConfigCentral & lsAanbodBestandLaboratorium, FileMode.Open)
-            lsXSDFile = New FileStream(lsAanbodXSDBestand, FileMode.Open)
+            lsXMLFile = New FileStream(gsDirConfigCentral & lsAanbodBestandLaboratorium, FileMode.Open, FileAccess.Read)
+            lsXSDFile = New FileStream(lsAanbodXSDBestand, FileMode.Open, FileAccess.Read)
         Catch ex As Exception
+            If lsXMLFile IsNot Nothing Then lsXMLFile.Close()
             MsgBox("Validatiebestand voor aanmelden en/of het aanbodbestand is niet correct te openen! Laboratorium kan niet gebruikt worden voor aanmelden.", vbInformation, lsSoftwarenaam)
             Exit Sub
         End Try
@@ -76,6 +77,9 @@ Partial Public Class frmLabOpdracht
             loAanbodDataset.ReadXmlSchema(lsXSDread)
         Catch ex As Exception
             MsgBox("Definitiebestand voor Aanbod is niet correct te openen! Laboratorium kan niet gebruikt worden voor aanmelden.", vbInformation, lsSoftwarenaam)
+            lsXSDread.Close()
+            lsXSDFile.Close()
+            lsXMLFile.Close()
             Exit Sub
         End Try
         lsXSDread.Close()
@@ -105,6 +109,7 @@ Partial Public Class frmLabOpdracht
         Next
 
         cmbUrgentie.Items.Clear()
+        lstUrgentiesShadow.Items.Clear()
         'Vullen Urgentie
         Dim loTable As DataTable = loAanbodDataset.Tables("Urgentie")
         For Each drUrgentie As Object In loTable.Rows
@@ -134,6 +139,8 @@ Partial Public Class frmLabOpdracht
         ReDim lsValuesAanbod(liNrValuesAanbod)
         With lstDGVCbo
             .Items.Clear()
+            lstPakkettenShadow.Items.Clear()
+            lstPakkettenSamenstelling.Items.Clear()
 
             'Vullen Analysepakket en Samenstelling
             loTable = loAanbodDataset.Tables("Analysepakket")
