@@ -253,10 +253,10 @@ Partial Public Class frmLabOpdracht
                     If tempDirRecvfiles > 0 Then
                         For i As Integer = 1 To tempDirRecvfiles
                             ' The listing array is 1-based, running from 1 to tempDirRecvfiles.
-                            ' The matched account name is stored in lower case, so it is also
-                            ' added to the path in lower case.
+                            ' The matched account name is stored as listed, so it is added to
+                            ' the path with the case used on the server.
                             If lsfile(i).ToLower = lsFTPAccount.ToLower Then
-                                alleenUserAcc = lsfile(i).ToLower
+                                alleenUserAcc = lsfile(i)
                             ElseIf lsfile(i).ToLower = "opdracht" Or lsfile(i).ToLower = "opdrachten" Then
                                 gevondenOpdrDir = True
                                 If lsModusBevestiging = "3" Then
@@ -332,8 +332,11 @@ Partial Public Class frmLabOpdracht
         If lsModusBevestiging = "1" Then
             'Copy bestand naar communicatiemap laboratorium
             '**********************************************
-            If File.Exists(lsDirCommLab & lsConversieBestand) Then File.Delete(lsDirCommLab & lsConversieBestand)
-            File.Copy(lsDirProjectAlgemeen & lsConversieBestand, lsDirCommLab & lsConversieBestand, True)
+            Try
+                If File.Exists(lsDirCommLab & lsConversieBestand) Then File.Delete(lsDirCommLab & lsConversieBestand)
+                File.Copy(lsDirProjectAlgemeen & lsConversieBestand, lsDirCommLab & lsConversieBestand, True)
+            Catch ex As Exception
+            End Try
             System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(500)
             ' If the copy is missing, the order is abandoned. The working file is deleted, and no
@@ -433,6 +436,7 @@ Partial Public Class frmLabOpdracht
             Try
                 System.IO.File.Copy(lsDirProjectAlgemeen & lsConversieBestand, lsDirAanmeldingenNietVerzonden & lsConversieBestand, True)
             Catch ex As Exception
+                MsgBox("De opdracht kon niet in de map voor niet verzonden opdrachten worden geplaatst. Neem contact op met uw Helpdesk voor meer informatie.", MsgBoxStyle.Information, lsSoftwarenaam)
 
             End Try
             ' Assumes a four-character extension. For example, "name.xml" becomes "name.OINF".
@@ -500,7 +504,7 @@ Partial Public Class frmLabOpdracht
 
             ' Removes the working file only after the project copy and, if needed, the unsent copy
             ' exist. The order then lives in lsDirProjectAktueel.
-            System.IO.File.Delete(lsDirProjectAlgemeen & lsConversieBestand)
+            If Not (lsMeldingCommMap = lsModusWelAangemaaktNietVerzonden AndAlso Not File.Exists(lsDirAanmeldingenNietVerzonden & lsConversieBestand)) Then System.IO.File.Delete(lsDirProjectAlgemeen & lsConversieBestand)
         Catch ex As Exception
         End Try
         Call AddVoortgang("Gereed", VoortgangsScherm)
