@@ -237,6 +237,12 @@ Public Class AnalyseResultatenDetect
             End If
             LeesAnalyseresultatenEnMaakXML = "ERROR:" & ex.Message
             Exit Function
+        Finally
+            Try
+                liWebservice.Close()
+            Catch exClose As Exception
+                liWebservice.Abort()
+            End Try
         End Try
     End Function
 
@@ -668,7 +674,7 @@ Public Class AnalyseResultatenDetect
             Do
                 If IO.File.Exists(lsDirProjectAktueel & lsBestandsnaam & lsTel & ".pdf") = True Then
                     Try
-                        IO.File.Delete(lsDirProjectAktueel & lsBestandsnaam & ".pdf")
+                        IO.File.Delete(lsDirProjectAktueel & lsBestandsnaam & lsTel & ".pdf")
                     Catch ex As Exception
                         liTeller = liTeller + 1
                         lsTel = "_" & liTeller.ToString
@@ -721,6 +727,12 @@ Public Class AnalyseResultatenDetect
             End If
             HaalPDFCertificatenBestandOp = "NOTOK"
             Exit Function
+        Finally
+            Try
+                liWebservice.Close()
+            Catch exClose As Exception
+                liWebservice.Abort()
+            End Try
         End Try
 
     End Function
