@@ -93,7 +93,16 @@ Public Class CommunicatieDetect
                 ToDump(ex.Message.ToString)
                 Return "1"
             End If
-
+        Finally
+            Try
+                If loClient.State = CommunicationState.Faulted Then
+                    loClient.Abort()
+                Else
+                    loClient.Close()
+                End If
+            Catch
+                loClient.Abort()
+            End Try
         End Try
 
     End Function
