@@ -553,6 +553,8 @@ Public Class frmConfiguratieLaboratoriumDetect
                 Else
                     MsgBox(lvTekst.TEKST(16, TEKSTENDETECT, "0") & " " & ex.Message.ToString & vbCrLf & "ERR5", MsgBoxStyle.Information, lsSoftwarenaam)
                 End If
+            Finally
+                used.Abort()
             End Try
         End If
     End Sub
