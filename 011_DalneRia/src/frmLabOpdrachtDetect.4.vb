@@ -340,7 +340,7 @@ Partial Public Class frmLabOpdrachtDetect
                 For j2 = 1 To dgvMonstersAanmelden.Rows.Count - 1
                     Monsternummer = dgvMonstersAanmelden.Rows(j2 - 1).Cells("Analysepakket").Value
 
-                    If Monsternummer.ToLower = AnalyseMethodes(i).ToLower Then
+                    If Monsternummer.ToLower.Trim = AnalyseMethodes(i).ToLower.Trim Then
 
                         NrMateriaalMonsters = NrMateriaalMonsters + 1
                         ' NrMateriaalMonsters restarts at 0 for every method, so the first ReDim
@@ -385,7 +385,7 @@ Partial Public Class frmLabOpdrachtDetect
                 For j2 = 1 To dgvMonstersAanmelden.Rows.Count - 1
                     Monsternummer = dgvMonstersAanmelden.Rows(j2 - 1).Cells("Analysepakket").Value
 
-                    If Monsternummer.ToLower = AnalyseMethodes(i).ToLower Then
+                    If Monsternummer.ToLower.Trim = AnalyseMethodes(i).ToLower.Trim Then
 
                         NrMateriaalMonsters = NrMateriaalMonsters + 1
                         ' Same shrinking as the air branch: the array is cut back to this method's
@@ -426,6 +426,7 @@ Partial Public Class frmLabOpdrachtDetect
                 Next
             End If
 
+            OpdrachtDatumMonsternames = Nothing
             Try
                 OpdrachtDatumMonsternames = CDate(HulpMonsterDatum)
             Catch ex As Exception
@@ -457,7 +458,7 @@ Partial Public Class frmLabOpdrachtDetect
                     .Monsters = MateriaalMonsters
                 End If
 
-                If Not IsNothing(OpdrachtDatumMonsternames) Then
+                If OpdrachtDatumMonsternames <> Nothing Then
                     .DatumMonstername = OpdrachtDatumMonsternames
                 End If
 
@@ -682,7 +683,25 @@ Partial Public Class frmLabOpdrachtDetect
                     OpdrachtFileStream.Close()
 
                 Catch ex As Exception
+                    Try
+                        OpdrachtWriter.Close()
+                    Catch ex2 As Exception
+                    End Try
+                    Try
+                        File.Delete(lsDirProjectAktueel & BestandsNaam)
+                    Catch ex2 As Exception
+                    End Try
+                    ToDump("Schrijven opdrachtbestand mislukt: " & ex.Message)
 
+                    VoortgangScherm.Close()
+                    VoortgangScherm.Dispose()
+                    VoortgangScherm = Nothing
+
+                    MsgBox(ex.Message, MsgBoxStyle.Information, lsSoftwarenaam)
+
+                    Me.Enabled = True
+                    Application.DoEvents()
+                    Exit Sub
                 End Try
 
             End If
