@@ -355,7 +355,12 @@ Partial Public Class BRABEVIO_Export
                     ' exception fails the cast here and is swallowed by the empty catch, so the
                     ' error is still reported below.
                     Dim ex2 As System.Net.WebException = ex.InnerException
-                    Dim resp As String = New StreamReader(ex2.Response.GetResponseStream()).ReadToEnd()
+                    Dim resp As String = ""
+                    Using ex2Response As WebResponse = ex2.Response
+                        Using respReader As New StreamReader(ex2Response.GetResponseStream())
+                            resp = respReader.ReadToEnd()
+                        End Using
+                    End Using
                     ToDump("Innerexception ---", lsDatadumpfile)
                     ToDump(resp, lsDatadumpfile)
                     ToDump("Innerexception ---", lsDatadumpfile)
@@ -370,6 +375,16 @@ Partial Public Class BRABEVIO_Export
             ReturnResultaat = ProcessLAVSErrorMessages(ex.Message, ReturnResultaat, "DOWNLOADPROJECT")
 
 
+        Finally
+            Try
+                If ClientLAVS.State = CommunicationState.Faulted Then
+                    ClientLAVS.Abort()
+                Else
+                    ClientLAVS.Close()
+                End If
+            Catch exClose As Exception
+                ClientLAVS.Abort()
+            End Try
         End Try
         Return ReturnResultaat
     End Function
@@ -494,7 +509,9 @@ Partial Public Class BRABEVIO_Export
 
             Dim iSize As Integer = 0
 
-            File.Delete("D:\APPS\" & lcdirNaam & ".zip")
+            If File.Exists("D:\APPS\" & lcdirNaam & ".zip") Then
+                File.Delete("D:\APPS\" & lcdirNaam & ".zip")
+            End If
 
             Try
                 If File.Exists("D:\APPS\" & lcdirNaam & afdrukTekst & ".pdf") Then
