@@ -120,6 +120,7 @@ Partial Public Class BRABEVIO_Export
                     System.Threading.Thread.Sleep(50)
                 End If
                 loRetourResultaat = ProcessLAVSErrorMessages(ex.Message & "#" & loCertificateLocation.ToString & "#" & loCertificateStoreName.ToString & "#" & loCertificateFindType.ToString & "#" & lsCertificateFindValue, loRetourResultaat, "")
+                client.Abort()
                 Return loRetourResultaat
             End Try
         End If
@@ -191,7 +192,7 @@ Partial Public Class BRABEVIO_Export
 
                 Dim loStatusRetourResultaat As StructureRetourResultaat
                 Dim liCounterStatusOpvragen As Integer
-                ' Polling budget: each ONTVANGEN or VERWERKEN reply counts once. The sixth one
+                ' Polling budget: each reply that is not a final status counts once. The sixth one
                 ' ends the loop before sleeping, so at most five 500 ms pauses, about 2.5 s of
                 ' waiting plus call time.
                 Do
@@ -223,16 +224,14 @@ Partial Public Class BRABEVIO_Export
                             loRetourResultaat.Resultaat = EnumResultaatBerichten.OKMaarStatusNietSuccesvolVerwerktDoorLAVS
                             Exit Do
                         End If
-                        If loStatusRetourResultaat.StatusBericht.ToUpper = "ONTVANGEN" Or loStatusRetourResultaat.StatusBericht.ToUpper = "VERWERKEN" Then
-                            liCounterStatusOpvragen = liCounterStatusOpvragen + 1
-                            If liCounterStatusOpvragen >= 6 Then
-                                loRetourResultaat = ProcessLAVSErrorMessages("STATUSANTWOORD#ONTVANGENOFVERWERKEN", loRetourResultaat, "")
-                                loRetourResultaat.Resultaat = EnumResultaatBerichten.OKMaarStatusNogOpVerwerkenOfOntvangen
-                                Exit Do
-                            End If
-                            System.Threading.Thread.Sleep(500)
-                        End If
                     End If
+                    liCounterStatusOpvragen = liCounterStatusOpvragen + 1
+                    If liCounterStatusOpvragen >= 6 Then
+                        loRetourResultaat = ProcessLAVSErrorMessages("STATUSANTWOORD#ONTVANGENOFVERWERKEN", loRetourResultaat, "")
+                        loRetourResultaat.Resultaat = EnumResultaatBerichten.OKMaarStatusNogOpVerwerkenOfOntvangen
+                        Exit Do
+                    End If
+                    System.Threading.Thread.Sleep(500)
                 Loop
             ElseIf lsActieCommando <> "OPLEVEREN" Then
                 ' A missing reference id on a non-OPLEVEREN action still returns, but with its own
@@ -255,6 +254,12 @@ Partial Public Class BRABEVIO_Export
                 System.Threading.Thread.Sleep(50)
             End If
             loRetourResultaat = ProcessLAVSErrorMessages(ex.Message, loRetourResultaat, "")
+        End Try
+
+        Try
+            client.Close()
+        Catch
+            client.Abort()
         End Try
 
         ' This runs after success and after a caught failure, but not after the early returns
