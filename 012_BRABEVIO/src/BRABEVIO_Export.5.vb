@@ -366,7 +366,7 @@ Partial Public Class BRABEVIO_Export
                     .zaak.id = lsZaaknummer
 
                     '  Complex or address information
-                    ReDim .inventarisatieGegevens(1)
+                    ReDim .inventarisatieGegevens(0)
                     .inventarisatieGegevens(0) = New InventarisatieGegevens
 
                     With .inventarisatieGegevens(0)
@@ -503,8 +503,8 @@ Partial Public Class BRABEVIO_Export
                                 Thread.Sleep(50)
                             End If
 
-                            ' Polls until the status is processed, not processed, or still
-                            ' received or processing after 60 polls.
+                            ' Polls until the status is processed, not processed, or after 60
+                            ' polls with any other status or a failed status query.
                             Do
                                 Dim Resultaat As StructureRetourResultaat = StatusOpvraging()
                                 If Resultaat.Resultaat = EnumResultaatBerichten.OK Then
@@ -533,8 +533,8 @@ Partial Public Class BRABEVIO_Export
                                         RetourResultaat = ProcessLAVSErrorMessages("STATUSANTWOORD#NIETSUCCESVOLVERWERKT", RetourResultaat, lsFoutBerichten)
                                         RetourResultaat.Resultaat = EnumResultaatBerichten.OKMaarStatusNietSuccesvolVerwerktDoorLAVS
                                         Exit Do ' Do while continue
-                                    ElseIf Resultaat.StatusBericht.ToUpper = "ONTVANGEN" Or Resultaat.StatusBericht.ToUpper = "VERWERKEN" Then
-                                        ' Only these two statuses count toward the limit. 60 polls
+                                    Else
+                                        ' Received, processing and any other status count toward the limit. 60 polls
                                         ' with a 500 ms pause between them is roughly 30 seconds
                                         ' of waiting.
                                         liAantalPogingen += 1
@@ -548,6 +548,15 @@ Partial Public Class BRABEVIO_Export
                                         End If
                                     End If
 
+                                Else
+                                    ' A failed status query counts toward the same limit.
+                                    liAantalPogingen += 1
+                                    If liAantalPogingen >= 60 Then
+                                        RetourResultaat = ProcessLAVSErrorMessages("STATUSANTWOORD#ONTVANGENOFVERWERKEN", RetourResultaat, "")
+                                        RetourResultaat.Resultaat = EnumResultaatBerichten.OKMaarStatusNogOpVerwerkenOfOntvangen
+                                        Exit Do ' Do while continue
+                                    End If
+                                    Thread.Sleep(500)
                                 End If
 
                             Loop ' Do while continue
@@ -592,6 +601,13 @@ Partial Public Class BRABEVIO_Export
                 ' never repeats from here.
                 Exit Do
                 Loop
+
+                ' The client channel is closed; a faulted channel is aborted instead.
+                Try
+                    lPortaalServicePort.Close()
+                Catch
+                    lPortaalServicePort.Abort()
+                End Try
 
             End If
         End If
