@@ -142,10 +142,10 @@ Partial Public Class BRABEVIO_Export
                         .bagValidatie = True
                         .postcode = ComplexAddressPart.Postcode
                         .huisnummer = ComplexAddressPart.huisnummer
-                        If ComplexAddressPart.huisletter.Trim <> "" Then
+                        If Not IsNothing(ComplexAddressPart.huisletter) AndAlso ComplexAddressPart.huisletter.Trim <> "" Then
                             .huisletter = ComplexAddressPart.huisletter
                         End If
-                        If ComplexAddressPart.huisToevoeging.Trim <> "" Then
+                        If Not IsNothing(ComplexAddressPart.huisToevoeging) AndAlso ComplexAddressPart.huisToevoeging.Trim <> "" Then
                             .huisToevoeging = ComplexAddressPart.huisToevoeging
                         End If
                         If ComplexAddressPart.ForceExportAddress <> "1" Then
@@ -178,10 +178,10 @@ Partial Public Class BRABEVIO_Export
                 .bagValidatie = False
                 .postcode = ComplexAddressPart.Postcode
                 .huisnummer = ComplexAddressPart.huisnummer
-                If ComplexAddressPart.huisletter.Trim <> "" Then
+                If Not IsNothing(ComplexAddressPart.huisletter) AndAlso ComplexAddressPart.huisletter.Trim <> "" Then
                     .huisletter = ComplexAddressPart.huisletter
                 End If
-                If ComplexAddressPart.huisToevoeging.Trim <> "" Then
+                If Not IsNothing(ComplexAddressPart.huisToevoeging) AndAlso ComplexAddressPart.huisToevoeging.Trim <> "" Then
                     .huisToevoeging = ComplexAddressPart.huisToevoeging
                 End If
             End With
@@ -403,6 +403,12 @@ Partial Public Class BRABEVIO_Export
             lsMsgAll = lsMsgAll & lsBestandsnaam & ": " & ex.Message & vbNewLine
 
             lbGeenMeldingen = lbGeenMeldingenWas
+        Finally
+            Try
+                client.Close()
+            Catch
+                client.Abort()
+            End Try
         End Try
 
         Return ToevoegenBijlage
