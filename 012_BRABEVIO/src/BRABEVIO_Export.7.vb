@@ -207,7 +207,11 @@ Partial Public Class BRABEVIO_Export
                                 Else
                                     Threading.Thread.Sleep(500)
                                 End If
+                            Else
+                                Exit Do
                             End If
+                        Else
+                            Exit Do
                         End If
                     Loop
 
@@ -226,6 +230,12 @@ Partial Public Class BRABEVIO_Export
                 ' The exception text is passed as if it were a code. SetLAVSMessageToText returns
                 ' unknown codes unchanged, so the raw message reaches the user.
                 loRetourResults = ProcessLAVSErrorMessages(ex.Message, loRetourResults, "")
+            Finally
+                Try
+                    loBericht.Close()
+                Catch exClose As Exception
+                    loBericht.Abort()
+                End Try
             End Try
 
         End If
@@ -416,6 +426,12 @@ Partial Public Class BRABEVIO_Export
                 End Try
                 If loSelecteerEnum.ShowDialog = DialogResult.Cancel Then
                     MatchLAVSEnum = "FALSE"
+                    Try
+                        pProgressForm.Show()
+                        Application.DoEvents()
+                    Catch ex2 As Exception
+
+                    End Try
                     Exit Function
                 Else
                     ' If OK is pressed with nothing selected, the result stays "", nothing is
