@@ -263,7 +263,7 @@ Partial Public Class BRABEVIO_Export
         Try
             ' pFile is joined to pDirConfigCentral without a separator; a missing or unreadable
             ' file yields "", the same as no match.
-            Dim myFile As New FileStream(pDirConfigCentral & pFile, FileMode.Open)
+            Dim myFile As New FileStream(pDirConfigCentral & pFile, FileMode.Open, FileAccess.Read)
             Dim myStr As New StreamReader(myFile, System.Text.Encoding.Default)
             lsContent = Split(myStr.ReadToEnd, vbCrLf)
             myStr.Close()
@@ -348,6 +348,8 @@ Partial Public Class BRABEVIO_Export
         End If
 
         Dim lbError As Boolean = False
+        Dim s As ICSharpCode.SharpZipLib.Zip.ZipInputStream = Nothing
+        Dim writer As FileStream = Nothing
         If lsDatadumpfile <> "" Then ToDump("Start unzip C", lsDatadumpfile)
         Try
             If Not Directory.Exists(FolderName) Then
@@ -357,8 +359,7 @@ Partial Public Class BRABEVIO_Export
             Dim totalByteCount As Long = 0
             Dim byteCount As Long = 0
             If lsDatadumpfile <> "" Then ToDump("Start unzip D", lsDatadumpfile)
-            Dim s As ICSharpCode.SharpZipLib.Zip.ZipInputStream = New ICSharpCode.SharpZipLib.Zip.ZipInputStream(File.OpenRead(FileName))
-            Dim writer As FileStream
+            s = New ICSharpCode.SharpZipLib.Zip.ZipInputStream(File.OpenRead(FileName))
             Dim theEntry As ICSharpCode.SharpZipLib.Zip.ZipEntry
 
             Dim data(2047) As Byte
@@ -370,6 +371,9 @@ Partial Public Class BRABEVIO_Export
                 End If
 
                 Dim entryFileName As String = Path.GetFileName(theEntry.Name)
+                If entryFileName = "" Then
+                    Continue While
+                End If
                 ' Path.GetFileName drops any folder part of the entry name, so every entry lands
                 ' directly in FolderName and a later entry with the same file name overwrites an
                 ' earlier one.
@@ -392,6 +396,14 @@ Partial Public Class BRABEVIO_Export
             If lsDatadumpfile <> "" Then ToDump("Einde unzip", lsDatadumpfile)
         Catch ex As Exception
             If lsDatadumpfile <> "" Then ToDump("Error Client_Unzip=" & ex.Message.ToString, lsDatadumpfile)
+            Try
+                If writer IsNot Nothing Then writer.Close()
+            Catch
+            End Try
+            Try
+                If s IsNot Nothing Then s.Close()
+            Catch
+            End Try
             Return False
         End Try
 
