@@ -343,7 +343,7 @@ Partial Public Class BRABEVIO_Export
                 lsEntityConcernedId = MaakOIN(lIniFile.GetAppSetting("Bedrijf", "EntityConcernedId", ""), lsEntityConcernedIdType)
                 lsEntitityConcernedSubIdType = lIniFile.GetAppSetting("Bedrijf", "EntityConcernedSubIdType", "3")
                 lsEntitityConcernedSubIdRaw = lIniFile.GetAppSetting("Bedrijf", "EntityConcernedSubId", "")
-                lsEntitityConcernedSubId = lIniFile.GetAppSetting("Bedrijf", "EntityConcernedSubId", "")
+                lsEntitityConcernedSubId = MaakOIN(lIniFile.GetAppSetting("Bedrijf", "EntityConcernedSubId", ""), lsEntitityConcernedSubIdType)
                 lsLAVSExportOrganisatie = lIniFile.GetAppSetting("Bedrijf", "Organisatie", "")
                 lsGebruikVoorMaatregelen = lIniFile.GetAppSetting("General", "GebruikVoorMaatregelen", "SANERINGSURGENTIE")
                 lsGebruikVoorVerwijdermethode = lIniFile.GetAppSetting("General", "GebruikVoorVerwijdermethode", "VERWIJDERMETHODE")
