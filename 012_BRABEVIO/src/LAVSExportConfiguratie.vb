@@ -464,6 +464,7 @@ Public Class LAVSExportConfiguratie
         Dim dialogDebugShow As New frmDebugshow()
         dialogDebugShow.Messages = BRABEVIO_ExportSchoonmaak.DebugInfo
         dialogDebugShow.ShowDialog()
+        dialogDebugShow.Dispose()
 
 
     End Sub
