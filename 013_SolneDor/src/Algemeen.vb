@@ -1360,7 +1360,7 @@ CYCLIC_L1:
             ANSCALE(5) = 3
             ANSCALE(6) = 6
             ANSCALE(7) = 6
-            ANSCALE(8) = -3
+            ANSCALE(8) = 9
             ANSCALE(10) = -3
             ANSCALE(11) = 3
             ANSCALE(14) = -3
@@ -1585,7 +1585,12 @@ CYCLIC_L1:
         End Try
 
         objEncryptedStream = New MemoryStream(bytEncrypted)
-        objDecryptedStream = OntsleutelStream(objEncryptedStream)
+        Try
+            objDecryptedStream = OntsleutelStream(objEncryptedStream)
+        Catch objException As CryptographicException
+            OntsleutelTekst = "ERROR"
+            Exit Function
+        End Try
         strOntsleutel = ConvertBytesToString(objDecryptedStream.GetBuffer)
         strTekstUit = ""
 
