@@ -214,7 +214,9 @@ Public Class Blootstelling
         Dim proc As Process = Process.Start(psi)
         ' This blocks the dialog until the report program exits. The data file must exist until
         ' then, so it is deleted only afterwards.
+        proc.StandardOutput.ReadToEnd()
         proc.WaitForExit()
+        proc.Dispose()
         If gbMakeDataDump Then ToDump("Blootstelling_Click after WaitForExit")
 
         'delete temp file
