@@ -106,7 +106,7 @@ Partial Public Class Configuratie
         ' These export-folder checks run only when gsFlagAPEX is "1" or "2". For any other value
         ' they are skipped, and gsDirExportAPEX is not reassigned further down.
         If gsFlagAPEX = "1" Or gsFlagAPEX = "2" Then
-            If Trim(txtDirDatabase.Text) <> "" _
+            If Trim(txtAPEXexport.Text) <> "" _
             AndAlso System.IO.Directory.Exists(txtAPEXexport.Text) = False Then
                 MessageBox.Show(TEKST(3270), gsSoftwareNaam, MessageBoxButtons.OK,
                                 MessageBoxIcon.Information)
