@@ -426,6 +426,7 @@ Partial Public Class Configuratie
             ' message and no dialog is shown.
             If lbLBServiceLogPermission = False Then
                 MsgBox(AlgemeenGebruiktAsbestSoftware.TEKST(3410), vbInformation, gsSoftwareNaam)
+                lfrmLaboratoriumConfiguratie.Dispose()
                 Exit Sub
             End If
 
@@ -575,7 +576,7 @@ Partial Public Class Configuratie
             End With
 
             ' These link files are removed before new ones are fetched. If a delete fails, the
-            ' exception is swallowed and the fetch still runs.
+            ' error is shown and no fetch is done.
             Try
                 ' gsDirConfigCentraal is joined directly to the file name, so it must end with a
                 ' path separator.
@@ -595,7 +596,9 @@ Partial Public Class Configuratie
                     System.IO.File.Delete(gsDirConfigCentraal & "SMART_ProductSpecificatie_Koppel.dat")
                 End If
             Catch fileEx As Exception
-
+                Me.Enabled = True
+                MsgBox(fileEx.Message, vbExclamation, gsSoftwareNaam)
+                Exit Sub
             End Try
 
             Dim lsGetNewRegelsetAndConfig As RALVORIA.Smart.RALVORIA_Smart_Functions.RisicoklasseSmart_ErrorStructure
