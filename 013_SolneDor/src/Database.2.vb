@@ -576,10 +576,10 @@ Sluitaf:    'Administratie
 
         While Not lbDatabaseOK
 
-            ' This compares the Seconds part of the elapsed time. Once it exceeds 5, the source is
+            ' This compares the total elapsed time in seconds. Once it exceeds 5, the source is
             ' shown on whichever splash screen is active, and the flag keeps that from happening a
             ' second time.
-            If Not lbRestore_splash And DateTime.Now.Subtract(tmStartdatabase).Seconds > 5 Then
+            If Not lbRestore_splash And DateTime.Now.Subtract(tmStartdatabase).TotalSeconds > 5 Then
                 lbRestore_splash = True
                 If gsTypeOfSplash = "" Then
                     If frmSplashCloudRapportage.Visible Then
