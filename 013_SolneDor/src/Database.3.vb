@@ -95,11 +95,6 @@ Partial Module Database
             Exit Sub
         End If
 
-        EmptyGlobalVariables(gsModusReadASBASC)
-
-        EraseRecords1()
-        EraseRecords2()
-
         lsTypeAsbest = Nothing
         lsSoortAsbest = Nothing
         lsTypeAsbest = Nothing
@@ -154,7 +149,7 @@ Partial Module Database
         iVersieNr = VELDEN0(17)
         On Error GoTo 0
         ' Files below version 3 are refused with IERR 1. EmptyGlobalVariables and EraseRecords1/2
-        ' have already run by this point.
+        ' run only after this check.
         If iVersieNr < 3 Then
             On Error Resume Next
             frmInlezen.Close()
@@ -162,14 +157,17 @@ Partial Module Database
             frmInlezen = Nothing
             FileClose(iBestand)
             On Error GoTo 0
-            ' The room counter goes with the room arrays that EraseRecords1/2 erased.
-            giNrRecord1 = 0
             MsgBox("ASB bestand niet in te lezen! Versie wordt niet ondersteund door Asbest Rapportage 2014." & vbNewLine _
                  & vbNewLine & "Lees het ASB  bestand eerst in in Asbest Inventarisatie en laat het converteren naar de nieuwste versie.",
                 MsgBoxStyle.Information, gsSoftwareNaam)
             IERR = 1
             Exit Sub
         End If
+
+        EmptyGlobalVariables(gsModusReadASBASC)
+
+        EraseRecords1()
+        EraseRecords2()
 
         iVoortgangTeller += 1
         frmInlezen.ProgressFormChange("Inlezen inventarisatiegegevens", "Verwerk regel " & iVoortgangTeller.ToString & " van " & lsLinesTotal.ToString)
@@ -328,6 +326,7 @@ Partial Module Database
         If VELDEN0(67) <> "" Then
             gsInspectieTijdstip = VELDEN0(67)
         End If
+        Dim lsOrdernummerVoorInlezen As String = gsOrdernummer
         If VELDEN0(68) <> "" Then
             If gsOrdernummer = "" Then
                 gsOrdernummer = VELDEN0(68)
@@ -346,7 +345,9 @@ Partial Module Database
         End If
         gsExtraVeldenPerAdres = lsVeld2
 
-        gsOrdernummer = VELDEN0(72)
+        If VELDEN0(72) <> "" And lsOrdernummerVoorInlezen = "" Then
+            gsOrdernummer = VELDEN0(72)
+        End If
         gsOGEnummer = VELDEN0(73)
 
         ' Record lists are 1-based with slot 0 unused. Each counter and its array are reset
