@@ -109,7 +109,7 @@ Partial Module Database
         If Left(ReadAsbRow, 3) = "88|" Then lbKeywordEncoded = False
         If Left(ReadAsbRow, 3) = "89|" Then lbKeywordEncoded = False
         If Left(ReadAsbRow, 3) = "90|" Then lbKeywordEncoded = False
-        If Left(ReadAsbRow, 3) = "200|" Then lbKeywordEncoded = False
+        If Left(ReadAsbRow, 4) = "200|" Then lbKeywordEncoded = False
         ' An empty line matches no prefix, so it also reaches KEYWORD.
         If lbKeywordEncoded Then ReadAsbRow = KEYWORD("ARABAS", ReadAsbRow, 2)
     End Function
