@@ -258,7 +258,7 @@ einde:
                             lbNieuwBestand = False
                         End If
 
-                        If lfFiles.Item(liFile).ToString.ToLower.StartsWith("~$") Then
+                        If lsFile.Substring(lsFile.LastIndexOf("\") + 1).ToLower.StartsWith("~$") Then
                             lbNieuwBestand = False
                         End If
                     End If
