@@ -48,6 +48,7 @@ Partial Module Database
             FileClose(liFreeFile)
         Catch exc As Exception
             'kan eigenlijk niet!
+            FileClose(liFreeFile)
         End Try
         ' The first line holds the delimiter followed by the version code, so skipping
         ' Len(Trim(DLIM)) characters leaves the code. Example: a 3-character delimiter followed by
@@ -365,7 +366,7 @@ Partial Module Database
         Dim lsTermBijzRub As String
         BepaalInfoBijzRubriek(lsTerm, lsTermBijzRub)
         If Trim(lsWaarde) <> "" And Trim(lsTermBijzRub) <> "" Then
-            If MsgBox(TEKST(65) & " " & lsOpmerking & " " & TEKST(66) & " '" & lsTerm & "' " & TEKST(67), MsgBoxStyle.Information, gsSoftwareNaam) = MsgBoxResult.No Then
+            If MsgBox(TEKST(65) & " " & lsOpmerking & " " & TEKST(66) & " '" & lsTerm & "' " & TEKST(67), MsgBoxStyle.YesNo Or MsgBoxStyle.Information, gsSoftwareNaam) = MsgBoxResult.No Then
                 Exit Sub
             End If
         End If
@@ -418,8 +419,9 @@ Partial Module Database
                             lsReturn = Mid(lsAanvullend, 1, liPos - 1)
                             Exit Do
                         Else
-                            ' The text segment is not skipped here, so the next pass also compares
-                            ' it as a term.
+                            ' The text segment is skipped here, so the next pass compares only
+                            ' the following term.
+                            lsAanvullend = Mid(lsAanvullend, liPos + 1)
                             liSoort = 1
                         End If
                     End If
