@@ -153,6 +153,7 @@ Public Class DigitaleInformatiedragers
             liIndex = CInt(lsNodeName.Substring(3))
         End If
         LoadDigitaleinformatiedragers(liIndex)
+        lsModus = "EDIT"
         SetControlsChange(False, 1)
 
     End Sub
@@ -503,6 +504,7 @@ Public Class DigitaleInformatiedragers
             If Not .cmdOK.Enabled Then lotxtTextBox.Text = Trim(.txtGroot.Text)
             SaveSplitterInvoerGroot(frmGroot)
         End With
+        frmGroot.Dispose()
     End Sub
 
     Private Sub tabpageInventarisatieGegevens_Click(sender As Object, e As EventArgs) Handles tabpageGegevens.Click
