@@ -117,7 +117,8 @@ Public Class EerderUitgevoerdOnderzoek
                 Exit Sub
             End If
         End If
-        Dim lsTreeNode As String = Me.treeOverzicht.SelectedNode.Name
+        Dim lsTreeNode As String = "N0"
+        If Me.treeOverzicht.SelectedNode IsNot Nothing Then lsTreeNode = Me.treeOverzicht.SelectedNode.Name
         Dim liIndex As Integer
         If lsTreeNode = "N0" Then
             liIndex = -1
@@ -127,6 +128,7 @@ Public Class EerderUitgevoerdOnderzoek
         End If
         LoadEerderUitgevoerdOnderzoekItem(liIndex)
         SetControlsChange(False)
+        lsModus = "EDIT"
     End Sub
     Private Sub btnOpslaan_Click(sender As System.Object, e As System.EventArgs) Handles btnOpslaan.Click
         If Me.txtTitel.Text.Trim = "" Then
@@ -235,7 +237,7 @@ Public Class EerderUitgevoerdOnderzoek
         ' If gsDateFormat has no space, the Substring call raises an error. Resume Next leaves
         ' lsDateOut empty, and the picker value's default string is stored instead.
         On Error Resume Next
-        lsDateOut = Format(txtEerderOnderzoekVrijgave.Value, gsDateFormat.Substring(0, gsDateFormat.IndexOf(" ") - 1))
+        lsDateOut = Format(txtEerderOnderzoekVrijgave.Value, gsDateFormat.Substring(0, gsDateFormat.IndexOf(" ")))
         If lsDateOut.Trim = "" Then
             lsDateOut = txtEerderOnderzoekVrijgave.Value
         End If
@@ -356,6 +358,7 @@ Public Class EerderUitgevoerdOnderzoek
         txtEerderOnderzoekDoor.TextChanged, txtEerderOnderzoekSCA.TextChanged, txtEerderOnderzoekRapportnummer.TextChanged, txtEerderOnderzoekDIA.TextChanged,
         txtEerderOnderzoekIDDia.TextChanged
         SetControlsChange(True)
+        Call gsRALVORIAAlgemeen.CheckPipeAndHashInText(sender)
     End Sub
     ''' <summary>
     ''' An index above 0 loads that entry. -1 clears the fields and disables them. 0 only clears
@@ -577,8 +580,8 @@ Public Class EerderUitgevoerdOnderzoek
             If liX > -1 Then
                 Dim rCurrentScreen As Size
                 rCurrentScreen = gsRALVORIAGeneral.StartUpPositionFormGetSmallestScreen()
-                Me.Width = rCurrentScreen.Width * 0.8
-                Me.Height = rCurrentScreen.Height * 0.8
+                .Width = rCurrentScreen.Width * 0.8
+                .Height = rCurrentScreen.Height * 0.8
                 .StartPosition = FormStartPosition.Manual
                 .Location = Screen.AllScreens(liX).Bounds.Location
             End If
