@@ -136,6 +136,9 @@ Module Email
             ToDump("Sendmail: fout bij verzenden=" & ex.Message)
             lsSendMail = "5" & ex.Message
             GoTo skip
+        Finally
+            objSENDEmail.Dispose()
+            objEmail.Dispose()
         End Try
         ToDump("SendMail: e-mail correct verzonden")
         'Historie nu in Access of in SQL
@@ -187,6 +190,7 @@ Module Email
                     Catch ex As Exception
                         ToDump("Sendmail: Fout bij toevoegen regel aan opslaan E-mail=" & ex.Message)
                         lsSendMail = "7" & ex.Message
+                        myConnECHO.Dispose()
                         GoTo skip
                     End Try
                     dsEmails.Dispose()
@@ -237,6 +241,7 @@ Module Email
                     Catch ex As Exception
                         ToDump("Sendmail: Fout bij toevoegen regel aan opslaan E-mail=" & ex.Message)
                         lsSendMail = "7" & ex.Message
+                        myConnect.Close()
                         GoTo skip
                     End Try
                     dsEmails.Dispose()
