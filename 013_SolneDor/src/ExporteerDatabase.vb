@@ -14,6 +14,7 @@ Module ExporteerDatabase
     ''' a time, and Exit_All closes it.
     ''' </summary>
     Dim connExport As New OleDbConnection
+    Dim mbExportBezig As Boolean
 
     ''' <summary>
     ''' Exports the open project in a fixed order: Project, Klant and their link, then the link
@@ -74,6 +75,10 @@ Module ExporteerDatabase
         Dim z(14) As String
 
         Dim xtb As TextBox = Nothing
+
+        If mbExportBezig Then
+            Exit Sub
+        End If
 
         ' The export stops before any change when the configured database file is absent.
         If File.Exists(gsAsbestExporteerDatabaseResults) = False Then
@@ -159,6 +164,8 @@ Module ExporteerDatabase
         'Open de database met Projectinformatie
         ToDump("LoadDBItems Open de database met liftinformatie")
         '
+        mbExportBezig = True
+        Try
         SyncLock connExport
             ' This sets the connection string only. Fill opens the closed connection and closes it
             ' again after each query.
@@ -233,6 +240,10 @@ Module ExporteerDatabase
                     ds.Tables(0).Rows.Add(DataRowRow)
                 End If
             Catch ex As Exception
+                If lsProjectID = "-1" Then
+                    MsgBox("De bijgewerkte/nieuwe record kan niet weggeschreven worden in de tabel Project! Neem contact op met uw helpdesk (ERR03).", MsgBoxStyle.Information, gsSoftwareNaam)
+                    GoTo Exit_All
+                End If
             End Try
 
             Try
@@ -305,6 +316,7 @@ Module ExporteerDatabase
                 lsKlantID = ds.Tables(0).Rows.Item(0).Item("ID_Klant")
             Else
                 lsKlantID = "-1"
+                File.Delete(gsDirProjectAktueel & xn & ".INFOPRJ")
             End If
             Try
                 If lsKlantID = "-1" Then
@@ -385,6 +397,8 @@ Module ExporteerDatabase
                     Try
                         oleDa.Update(ds)
                     Catch ex As Exception
+                        MsgBox("De bijgewerkte record kan niet weggeschreven worden in de tabel Koppel_Klant_Project! Neem contact op met uw helpdesk.", MsgBoxStyle.Information, gsSoftwareNaam)
+                        GoTo Exit_All
                     End Try
                     lbOK = True
                 End If
@@ -1297,6 +1311,9 @@ Exit_All:
             End Try
 
         End SyncLock
+        Finally
+            mbExportBezig = False
+        End Try
 
         ' The cursor is reset after the lock is left, on both normal and aborted runs.
         Cursor.Current = Cursors.Default
@@ -1306,7 +1323,7 @@ Exit_All:
     ''' The connection string is chosen by file extension. A ".DSN" file is used as a file DSN.
     ''' Anything else is opened through the Jet 4.0 provider, which runs only in 32-bit processes.
     ''' </summary>
-    Public Sub OpenConnectionDatabase(ByVal lsDatabase As String, ByVal IERR As Integer)
+    Public Sub OpenConnectionDatabase(ByVal lsDatabase As String, ByRef IERR As Integer)
         Dim fnum As Integer
         Dim lsLine As String
 
