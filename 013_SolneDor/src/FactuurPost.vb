@@ -132,6 +132,7 @@ Public Class FactuurPost
 
         LoadFactuurPostItem(lIndexFactuurPostRecord)
         SetControlsChange(False, 1)
+        lsModus = "EDIT"
     End Sub
 
     Private Sub btnOpslaan_Click(sender As Object, e As EventArgs) Handles btnOpslaan.Click
@@ -274,7 +275,7 @@ Public Class FactuurPost
         End If
     End Sub
 
-    Private Sub textbox_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtToelichting.KeyPress, txtTotaalPrijs.KeyPress, cmbOmschrijving.KeyPress, cmbEenheid.KeyPress, cmbAantal.KeyPress, cmbPrijsPerEenheid.KeyPress
+    Private Sub textbox_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtToelichting.KeyPress, txtTotaalPrijs.KeyPress, cmbOmschrijving.KeyPress, cmbEenheid.KeyPress, cmbAantal.KeyPress, cmbPrijsPerEenheid.KeyPress, txtGrootboeknummer.KeyPress
         Dim lbReject As Boolean = CStr(e.KeyChar) = "|"
         If lbReject Then e.Handled = True
 
