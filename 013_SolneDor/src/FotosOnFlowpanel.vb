@@ -412,9 +412,9 @@ Module FotosOnFlowpanel
         lobjThumbWerk.Location = New Point(((giThumbWidth + 6) - liThumbWidthWerk) / 2, 3)
         lobjThumbWerk.Name = liVolgnummer
         Try
-            Dim asgnImag = New FileStream(lsFileWerk, FileMode.Open, FileAccess.Read)
-            lobjThumbWerk.Image = Drawing.Image.FromStream(asgnImag)
-            asgnImag.Close()
+            Using asgnImag As New FileStream(lsFileWerk, FileMode.Open, FileAccess.Read)
+                lobjThumbWerk.Image = Drawing.Image.FromStream(asgnImag)
+            End Using
         Catch ex As Exception
             If gbMakeDataDump Then ToDump("CreatePictureboxAndButtons C: error: " & ex.Message)
         End Try
@@ -1818,7 +1818,7 @@ ErrorHandling:
         End If
         lsWerk = FileNameJHT2JPG(lsWerk)
         For lii = 1 To giNr10Records
-            If gs10Records(lii).ToLower.StartsWith("10|0|" & lsWerk.ToLower & "|") Then
+            If gs10Records(lii).ToLower.StartsWith("10|" & frmInspectie.lblRuimteIndexAlgemeen.Text.ToLower & "|" & lsWerk.ToLower & "|") Then
                 gs10Records(lii) = ""
                 Exit For
             End If
@@ -2126,7 +2126,7 @@ ErrorHandling:
         End If
         lsWerk = FileNameJHT2JPG(lsWerk)
         For lii = 1 To giNr10Records
-            If gs10Records(lii).ToLower.StartsWith("10|0|" & lsWerk.ToLower & "|") Then
+            If gs10Records(lii).ToLower.StartsWith("10|" & frmInspectie.lblBronIndexAlgemeen.Text.ToLower & "|" & lsWerk.ToLower & "|") Then
                 gs10Records(lii) = ""
                 Exit For
             End If
