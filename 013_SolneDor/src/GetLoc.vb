@@ -3,14 +3,15 @@ Public Class GetLoc
     Private Sub OKCMD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKCMD.Click
         ' With nothing selected, TRANSMSG(64) is shown and the dialog stays open.
         If BOORLOCLST.SelectedIndex < 0 Then Call TRANSMSG(64, "", "", "") : Exit Sub
-        ' Both modes store the index in DEFLOC; this mode also records the trimmed item text and
+        ' Only the other mode stores the index in DEFLOC; this mode records the trimmed item text and
         ' index.
         If LOCMODE = "ANALYSENAAM" Then
             TOEGEWEZENBOORLOCATIE = Trim(BOORLOCLST.SelectedItem)
             GeselecteerdeItem = BOORLOCLST.SelectedIndex
             Me.Hide()
+        Else
+            DEFLOC = BOORLOCLST.SelectedIndex
         End If
-        DEFLOC = BOORLOCLST.SelectedIndex
         Me.Hide()
     End Sub
 
