@@ -909,7 +909,7 @@ Partial Public Class Hoofdmenu
                 ' INSPECTEURS.DAT is read as a whole and split on CRLF. Only the first field
                 ' of each non-blank line is shown. If the open fails, the error handler sets
                 ' iFoutcode and the list stays empty.
-                Dim myAsbestIniStream As New FileStream(CheckCfgMap("INSPECTEURS.DAT"), FileMode.Open)
+                Dim myAsbestIniStream As New FileStream(CheckCfgMap("INSPECTEURS.DAT"), FileMode.Open, FileAccess.Read)
                 ' Encoding.Default is the system ANSI code page in .NET Framework, so the file
                 ' is expected in that encoding.
                 Dim sr As New StreamReader(myAsbestIniStream, System.Text.Encoding.Default)
@@ -1451,6 +1451,7 @@ Partial Public Class Hoofdmenu
                     End If
                     VBLEVAL(NVARSTORED) = ""
                     Do
+                        If EOF(iTMP1) Then Exit Do
                         ' Value lines are trimmed before the DLIM check, so leading and
                         ' trailing spaces of values are lost. Multiple lines are joined with
                         ' CRLF.
@@ -1569,7 +1570,7 @@ Partial Public Class Hoofdmenu
         IniFileShowHideRapportage = New RALVORIA.General.iniFile(gsDirConfigCentraal & "ShowHideRapportage.ini")
         ' ShowHideRapportage.ini from the central folder is the default. The plan's own file
         ' replaces it only when it exists there.
-        If Not IsNothing(gsInvestigationPlan(giInvestigationPlanSelected)) Then
+        If giInvestigationPlanSelected > -1 AndAlso Not IsNothing(gsInvestigationPlan(giInvestigationPlanSelected)) Then
             If gsInvestigationPlan(giInvestigationPlanSelected).ShowHideRapportage <> "" Then
                 'Controleer of de config file bestaat
                 If File.Exists(gsDirConfigCentraal & gsInvestigationPlan(giInvestigationPlanSelected).ShowHideRapportage) Then
@@ -1585,7 +1586,7 @@ Partial Public Class Hoofdmenu
         ' The plan's translation table is used only when it exists in the central folder.
         ' LAADTEKST must come after this so texts load from the chosen table.
         gsTranslationTable = "TaldaTo_Asbest_Rapportage_translation.dat"
-        If Not IsNothing(gsInvestigationPlan(giInvestigationPlanSelected)) Then
+        If giInvestigationPlanSelected > -1 AndAlso Not IsNothing(gsInvestigationPlan(giInvestigationPlanSelected)) Then
             If gsInvestigationPlan(giInvestigationPlanSelected).TranslationRAP <> "" Then
                 'Controleer of de config file bestaat
                 If File.Exists(gsDirConfigCentraal & gsInvestigationPlan(giInvestigationPlanSelected).TranslationRAP) Then
