@@ -71,9 +71,9 @@ Partial Public Class Hoofdmenu
 
     ''' <summary>
     ''' Fills the ByRef outputs for one grid row and returns False, after showing a message, when
-    ''' there is no selection or no project file. If liSelectedRow is -1 the current row is used and
-    ''' its index is written back. A value of 0 or more picks that row, which is how the multi-row
-    ''' loops address each selected row.
+    ''' there is no selection or no project file. If liSelectedRow is -1 the one selected row, else the
+    ''' current row, is used and its index is written back. A value of 0 or more picks that row,
+    ''' which is how the multi-row loops address each selected row.
     ''' </summary>
     Public Function CheckAndGetProjectInfoSelectedRow(ByRef lsProjectdir As String, ByRef lsProjectFileName As String,
                                                       ByRef lsProjectName As String, ByRef liSelectedRow As Integer,
@@ -93,6 +93,7 @@ Partial Public Class Hoofdmenu
                 Catch ex As Exception
 
                 End Try
+                If lsDatagrid.SelectedRows.Count = 1 Then liIndex = lsDatagrid.SelectedRows(0).Index
                 If liIndex < 0 Then
                     MsgBox("Geen project geselecteerd!", MsgBoxStyle.Information, gsSoftwareNaam)
                     Return False
@@ -100,6 +101,10 @@ Partial Public Class Hoofdmenu
                 liSelectedRow = liIndex
             End If
             gsProjnaam = ""
+            lsProjectFileName = ""
+            lsProjectdir = ""
+            lsProjectName = ""
+            lsArchiefDir = ""
             ' Both branches read the same columns. In cloud mode ProjectCode is also read once
             ' outside the Try, so a missing ProjectCode column raises to the caller there.
             If gbrapportagesFromCloud Then
@@ -126,9 +131,9 @@ Partial Public Class Hoofdmenu
                 If gbMakeDataDump = True Then ToDump("lsProjectName=" & lsProjectName)
             Else
                 Try
+                    lsProjectName = lsDatagrid.Item("ProjectCode", liIndex).Value
                     lsProjectFileName = lsDatagrid.Item("APRFile", liIndex).Value
                     lsProjectdir = ProperPath(lsDatagrid.Item("APRFileLocation", liIndex).Value)
-                    lsProjectName = lsDatagrid.Item("ProjectCode", liIndex).Value
                 Catch ex As Exception
                     If gbMakeDataDump = True Then ToDump("Error in CheckAndGetProjectInforSelectRow")
                     If gbMakeDataDump = True Then ToDump("ex=" & ex.Message)
@@ -311,6 +316,7 @@ failed:
     Private Sub mnProjectVerwijderen_Click(sender As Object, e As EventArgs) Handles mnProjectVerwijderen.Click, tstrpMnProjectVerwijderen.Click
         If gbrapportagesFromCloud Then
             If tabSelectieProjecten.SelectedTab.Name = tabpageProjectenArchief.Name Then
+                If grdvInventarisatiesArchief.CurrentRow Is Nothing Then MsgBox("Geen project geselecteerd!", MsgBoxStyle.Information, gsSoftwareNaam) : Exit Sub
                 Dim lsProjectcode As String = grdvInventarisatiesArchief.CurrentRow.Cells("Projectcode").Value
                 If MsgBox("Weet u zeker dat u het project '" & lsProjectcode & "' definitief wilt verwijderen uit het archief?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, gsSoftwareNaam) = MsgBoxResult.No Then
                     Exit Sub
@@ -332,7 +338,7 @@ failed:
             If tabSelectieProjecten.SelectedTab.Name = tabpageProjectenArchief.Name Then
                 Dim liIndex As Integer = -1
                 lsArchiefDir = ""
-                ' This first call validates the current row and supplies the name for the
+                ' This first call validates the selected row and supplies the name for the
                 ' single-project confirmation. With several rows selected, each row is read again
                 ' inside the loop by its SelectedRows index.
                 If Not CheckAndGetProjectInfoSelectedRow(lsProjectdir, lsProjectFileName, lsProjectName, liIndex, grdvInventarisatiesArchief, "DELETEARCHIVE",
