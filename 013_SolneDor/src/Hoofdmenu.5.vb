@@ -135,8 +135,10 @@ Partial Public Class Hoofdmenu
                     ' reports ERROR.
                     Database.LockAprFile("UNLOCK", gsDirProject & ProjectList(counter) & "\" & ProjectList(counter) & ".apr")
                     If lError = "ERROR" Then
+                        If IsNothing(ExportList) Then ReDim ExportList(0)
                         lLengthIn = ExportList.Length
                         ReDim Preserve ExportList(lLengthIn)
+                        ExportList(lLengthIn) = ProjectList(counter)
                     Else
                         If tempMessageText <> "" Then tempMessageText = tempMessageText & vbCrLf
                         tempMessageText = tempMessageText & "   - " & ProjectList(counter)
@@ -508,7 +510,7 @@ Go_End:
             If grdvInventarisaties.SelectedRows.Count > 1 Then
                 iCounter = grdvInventarisaties.SelectedRows(i).Index
                 If CheckAndGetProjectInfoSelectedRow(ProjectMapPad, ProjectNaam, ProjectCode, iCounter, grdvInventarisaties, "MOVE", AppendMessage) = False Then
-                    Exit Sub
+                    GoTo Go_End
                 End If
             End If
 
@@ -526,8 +528,8 @@ Go_End:
                 Dim lResult As RALVORIA.Asbestos.RALVORIA_Asbestos_Functions.ResultStructure_General
                 lResult = gsRALVORIAAsbestos.MoveProjectFolder(ProjectMapPad, gsDirDatabase, sDirNewProjectfolderForProjectBasis, ProjectCode, frmProgress, False)
 
-                ' Cancel or abort-after-error stops the whole batch. The jump to Go_End skips
-                ' reloading the grids.
+                ' Cancel or abort-after-error stops the whole batch. The grids are reloaded
+                ' before the jump to Go_End.
                 If lResult.Code = RALVORIA.Asbestos.RALVORIA_Asbestos_Functions.ResultCode_General.Canceled Or
                     lResult.Code = RALVORIA.Asbestos.RALVORIA_Asbestos_Functions.ResultCode_General.AbortAfterError Then
                     Try
@@ -538,8 +540,11 @@ Go_End:
 
                     End Try
                     MsgBox(lResult.Message, MsgBoxStyle.Information, gsSoftwareNaam)
+                    Database.LoadDbItems(gsDirDatabase & "AsbestRapportageProjecten.mdb", gsProjnaam, frmHoofdmenu.grdvInventarisaties, "0", "")
+                    Database.LoadDbItems(gsDirDatabase & "AsbestRapportageProjecten.mdb", gsProjnaam, frmHoofdmenu.grdvInventarisatiesArchief, "1", "")
                     GoTo Go_End
                 ElseIf lResult.Code = RALVORIA.Asbestos.RALVORIA_Asbestos_Functions.ResultCode_General.AlreadyExists Then
+                    If AppendError <> "" Then AppendError &= vbCrLf
                     AppendError = AppendError & TEKST(4442) & " '" & ProjectCode & "': " & lResult.Message
                 ElseIf lResult.Code <> RALVORIA.Asbestos.RALVORIA_Asbestos_Functions.ResultCode_General.ERROR_None Then
                     If AppendError <> "" Then AppendError &= vbCrLf
