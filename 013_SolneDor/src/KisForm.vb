@@ -57,14 +57,14 @@ Public Class KisForm
                     For liLus As Int32 = 1 To grdKlanten.Rows.Count
                         Select Case lsType
                             Case "KN|"
-                                ' The stored value is lower-cased before comparing, while the cell
-                                ' text is only trimmed.
-                                If Trim(grdKlanten.Rows(liLus - 1).Cells("Bedrijf").Value.ToString) = Trim(lsNummer.ToLower) Then
+                                ' The stored value and the cell text are both lower-cased before
+                                ' comparing.
+                                If Trim(grdKlanten.Rows(liLus - 1).Cells("Bedrijf").Value.ToString).ToLower = Trim(lsNummer.ToLower) Then
                                     liSelectedrow = liLus - 1
                                     Exit For
                                 End If
                             Case "LN|"
-                                If Trim(grdKlanten.Rows(liLus - 1).Cells("Correspondentie_adres").Value.ToString) = Trim(lsNummer.ToLower) Then
+                                If Trim(grdKlanten.Rows(liLus - 1).Cells("Correspondentie_adres").Value.ToString).ToLower = Trim(lsNummer.ToLower) Then
                                     liSelectedrow = liLus - 1
                                     Exit For
                                 End If
@@ -151,7 +151,9 @@ Public Class KisForm
 
 
         '  Foto erbij
+        Dim loOudLogo As Drawing.Image = picLogo.Image
         picLogo.Image = Nothing
+        If loOudLogo IsNot Nothing Then loOudLogo.Dispose()
         Dim liError As Int32
 
         ' In LogoKisModus "2", logos are files in the Logos folder named by LogoName. In every
@@ -175,9 +177,9 @@ Public Class KisForm
                     If IO.File.Exists(lsFile & lsLogoName) Then
                         liError = 0
                         On Error GoTo InvalidOp
-                        ' Image.FromFile keeps the file open for as long as the image lives. The
-                        ' logo file stays locked while it is shown in picLogo.
-                        Dim newImage As Drawing.Image = Drawing.Image.FromFile(lsFile & lsLogoName)
+                        ' The logo is copied into memory, so the file is not kept open while it
+                        ' is shown in picLogo.
+                        Dim newImage As Drawing.Image = LaadLogoBestand(lsFile & lsLogoName)
                         On Error Resume Next
                         If liError = 0 Then
                             Dim NewWidth As Int32
@@ -228,7 +230,9 @@ Public Class KisForm
                     Dim ratio1 As Double
                     Dim ratio2 As Double
                     Using ms As IO.MemoryStream = New IO.MemoryStream(myByteArray)
-                        newImage = Drawing.Image.FromStream(ms)
+                        Using loBron As Drawing.Image = Drawing.Image.FromStream(ms)
+                            newImage = New Drawing.Bitmap(loBron)
+                        End Using
                     End Using
 
                     ratio1 = CDbl(172) / newImage.Width
@@ -268,7 +272,7 @@ InvalidOp: '  Error handling
     ''' then applies visibility, headers and widths from the pipe-separated settings and restores
     ''' the previous sort. IERR 3 marks a missing file or a failed Fill.
     ''' </summary>
-    Sub LoadDbKIS(lsDbSource As String, lsLastSelected As String, IERR As Int32)
+    Sub LoadDbKIS(lsDbSource As String, lsLastSelected As String, ByRef IERR As Int32)
 
         '  Load the databases, depending of the user's choose
 
@@ -338,7 +342,13 @@ InvalidOp: '  Error handling
 
                     '  open the connection
                     '
-                    Connection.Open()
+                    Try
+                        Connection.Open()
+                    Catch ex As Exception
+                        MsgBox("Klantendatabase is niet te tonen omdat de database niet geopend kan worden. Neem contact op met uw helpdesk (ERR01)", MsgBoxStyle.Information, gsSoftwareNaam)
+                        IERR = 3
+                        GoTo DataOpene
+                    End Try
 
                     '  add the connection to the command
                     '
@@ -1113,7 +1123,7 @@ DatawelOud:
                     If IO.File.Exists(lsFile & lsLogoName) Then
                         liError = 0
                         Try
-                            myImage = Drawing.Image.FromFile(lsFile & lsLogoName)
+                            myImage = LaadLogoBestand(lsFile & lsLogoName)
                         Catch ex As Exception
                             liError = 1
                         End Try
@@ -1368,6 +1378,12 @@ DatawelOud:
         On Error GoTo 0
         Return lsWaarde
 
+    End Function
+
+    Private Function LaadLogoBestand(lsBestand As String) As Drawing.Image
+        Using loBron As Drawing.Image = Drawing.Image.FromFile(lsBestand)
+            Return New Drawing.Bitmap(loBron)
+        End Using
     End Function
 
     ''' <summary>
