@@ -1158,6 +1158,7 @@ LaatsteImageInvBronId:
                     If lbMonsterInProjectOpnemen2 = True Then
                         For liLooperMonster As Integer = liIncrementstart To liIncrementEind
                             lbMonsterInProjectOpnemen = True
+                            liAantalSamples = 0
                             Dim lbMonsterMatchAnalyse As Boolean = False
                             ' A result row belongs to this code when IndexKoppelAnalysemonsters
                             ' equals the sample's Index. One code may have several rows, one per
@@ -2221,14 +2222,14 @@ FoutinParameters:
                                                 lbExportFoto = True
                                             End If
                                         End If
-                                        ' If any source in the project has export flag "0", no
-                                        ' source photo is sent in this call.
+                                        ' A photo of a source with export flag "0" is not sent
+                                        ' in this call.
                                         Dim lbExporFoto2 As Boolean = True
                                         If Algemeen.giNrRecord1 > 0 Then
                                             For Looper1 As Integer = 1 To Algemeen.giNrRecord1
                                                 If Algemeen.giNrRecord2(Looper1) > 0 Then
                                                     For Looper2 As Integer = 1 To Algemeen.giNrRecord2(Looper1)
-                                                        If Algemeen.gsObjectOpnemenLAVSExport(Looper1, Looper2) = "0" Then
+                                                        If Algemeen.gsObjectOpnemenLAVSExport(Looper1, Looper2) = "0" AndAlso gs10Records(liLooper1).StartsWith("10|" & Algemeen.gsObjectIndex(Looper1, Looper2) & "|") Then
                                                             lbExporFoto2 = False
                                                             Exit For
                                                         End If
