@@ -55,22 +55,22 @@ Module Opstarten
         If sCommand.ToUpper.IndexOf("-DB ") > -1 Then
             gbrapportagesFromCloud = True
             gbKISFromCloud = True
-            sCommand = sCommand.Replace("-DB ", "")
+            sCommand = Microsoft.VisualBasic.Replace(sCommand, "-DB ", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Text)
         End If
         gbTranslationShowNumbers = False
         gsShowTranslationNumbers = "0"
         If sCommand.ToUpper.IndexOf("-NR ") > -1 Then
             gbTranslationShowNumbers = True
             gsShowTranslationNumbers = "1"
-            sCommand = sCommand.Replace("-NR ", "")
+            sCommand = Microsoft.VisualBasic.Replace(sCommand, "-NR ", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Text)
         End If
         If sCommand.ToUpper.IndexOf("-SEL ") > -1 Then
             gsSelectmode = True
-            sCommand = sCommand.Replace("-SEL ", "")
+            sCommand = Microsoft.VisualBasic.Replace(sCommand, "-SEL ", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Text)
         End If
         If sCommand.ToUpper.IndexOf("-LOC ") > -1 Then
             gbLocalInstallation = True
-            sCommand = sCommand.Replace("-LOC ", "")
+            sCommand = Microsoft.VisualBasic.Replace(sCommand, "-LOC ", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Text)
         End If
 
         ' The selector dialog overrides -DB. Any result other than Yes or No leaves the earlier
