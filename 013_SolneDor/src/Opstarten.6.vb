@@ -1809,10 +1809,10 @@ Partial Module Opstarten
 
         'teksten verder kunnen alleen voor de GUI worden vertaald!
         Try
-            ' A FileStream given only a mode asks for read and write access, so a read-only or
-            ' locked file also fails here. Any failure to open ends the application through the
-            ' Catch below.
-            Dim fs As New IO.FileStream(lsVertaalDir & gsTranslationTable, FileMode.Open)
+            ' Opened for reading only, and sharing read and write access with other processes, so
+            ' a read-only file or one being rewritten elsewhere can still be read. Any failure to
+            ' open ends the application through the Catch below.
+            Dim fs As New IO.FileStream(lsVertaalDir & gsTranslationTable, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
             Dim sr As New StreamReader(fs, System.Text.Encoding.Default)
 
             ' Reads until Peek reports the end of the stream.
