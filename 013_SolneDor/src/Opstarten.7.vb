@@ -227,6 +227,7 @@ Partial Module Opstarten
                 If Not IsNothing(loComputer) Then
                     Dim lsPath As String
                     lsPath = CType(loComputer.GetValue("Path"), String)
+                    loComputer.Close()
                     If lsPath <> "" Then
                         If Directory.Exists(lsPath) Then
                             lsDummy(2) = lsPath
