@@ -446,6 +446,7 @@ ReadFileProblems1:
             .TopMost = True
             .ShowDialog()
             .Hide()
+            .Dispose()
         End With
         System.Windows.Forms.Cursor.Current = mouse_cursor_bureauinvoer
         System.Windows.Forms.Application.DoEvents()
