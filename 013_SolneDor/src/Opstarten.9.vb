@@ -86,21 +86,25 @@ Partial Module Opstarten
                         liWaarde = 0
                     End If
                     gsFormulierData(giNrFormulierData).OpmaakVraag = liWaarde
+                    liWaarde = -1
                     liWaarde = CInt(loIni.GetString("LayoutGrid", "Aanwezig", "0"))
                     If liWaarde = -1 Then
                         liWaarde = 0
                     End If
                     gsFormulierData(giNrFormulierData).OpmaakAanwezig = liWaarde
+                    liWaarde = -1
                     liWaarde = CInt(loIni.GetString("LayoutGrid", "Locatie", "0"))
                     If liWaarde = -1 Then
                         liWaarde = 0
                     End If
                     gsFormulierData(giNrFormulierData).OpmaakLocatie = liWaarde
+                    liWaarde = -1
                     liWaarde = CInt(loIni.GetString("LayoutGrid", "Antwoord", "50"))
                     If liWaarde = -1 Then
                         liWaarde = 0
                     End If
                     gsFormulierData(giNrFormulierData).OpmaakAntwoord = liWaarde
+                    liWaarde = -1
                     liWaarde = CInt(loIni.GetString("LayoutGrid", "NaderOnderzoek", "17"))
                     If liWaarde = -1 Then
                         liWaarde = 0
@@ -268,7 +272,7 @@ Partial Module Opstarten
                                 ' "0" points at the no-category bucket in Categorien.
                                 lsTekst &= "0|"
                             End If
-                            lsWaarde = loIni.GetStringFull("Vraag" & liVraag, "VraagLang", "")
+                            lsWaarde = loIni.GetStringFull("Vraag" & liVraag, "VraagLang", "").Replace("|", " ")
                             If Not String.IsNullOrEmpty(lsWaarde) Then
                                 lsTekst = lsTekst & lsWaarde & "|"
                             Else
@@ -279,7 +283,7 @@ Partial Module Opstarten
                                 lsWaarde = "0"
                             End If
                             lsTekst = lsTekst & lsWaarde & "|"
-                            lsWaarde = loIni.GetString("Vraag" & liVraag, "LabelOpmerkingen", "")
+                            lsWaarde = loIni.GetString("Vraag" & liVraag, "LabelOpmerkingen", "").Replace("|", " ")
                             lsLabelOpmerkingenLang = ""
                             If String.IsNullOrEmpty(lsWaarde) Then
                                 lsWaarde = ""
@@ -294,7 +298,8 @@ Partial Module Opstarten
                                 ' MeasureString.
                                 loForm = New Form()
                                 loGraphics = loForm.CreateGraphics()
-                                loSize = loGraphics.MeasureString(lsWaarde, New Font("Microsoft Sans Serif", 11.25!))
+                                Dim loFont As New Font("Microsoft Sans Serif", 11.25!)
+                                loSize = loGraphics.MeasureString(lsWaarde, loFont)
                                 If loSize.Width > 350 Then
                                     lsLabelOpmerkingenLang = lsWaarde
                                     If lsLabelOpmerkingenLang.EndsWith(":") Then
@@ -302,6 +307,9 @@ Partial Module Opstarten
                                     End If
                                     lsWaarde = AlgemeenGebruiktAsbestSoftware.TEKST(4073)
                                 End If
+                                loFont.Dispose()
+                                loGraphics.Dispose()
+                                loForm.Dispose()
                                 ' Turns off error skipping for the rest of this form,
                                 ' including the skipping set earlier; it is set again when the
                                 ' next form is read.
@@ -322,7 +330,7 @@ Partial Module Opstarten
                                 lsWaarde = "0"
                             End If
                             lsTekst = lsTekst & lsWaarde & "|"
-                            lsWaarde = loIni.GetString("Vraag" & liVraag, "LabelToelichtingen", "")
+                            lsWaarde = loIni.GetString("Vraag" & liVraag, "LabelToelichtingen", "").Replace("|", " ")
                             lsLabelToelichtingenLang = ""
                             If String.IsNullOrEmpty(lsWaarde) Then
                                 lsWaarde = ""
@@ -333,7 +341,8 @@ Partial Module Opstarten
                                 On Error Resume Next
                                 loForm2 = New Form()
                                 loGraphics2 = loForm2.CreateGraphics()
-                                loSize2 = loGraphics2.MeasureString(lsWaarde, New Font("Microsoft Sans Serif", 11.25!))
+                                Dim loFont2 As New Font("Microsoft Sans Serif", 11.25!)
+                                loSize2 = loGraphics2.MeasureString(lsWaarde, loFont2)
                                 If loSize2.Width > 350 Then
                                     lsLabelToelichtingenLang = lsWaarde
                                     If lsLabelToelichtingenLang.EndsWith(":") Then
@@ -341,6 +350,9 @@ Partial Module Opstarten
                                     End If
                                     lsWaarde = AlgemeenGebruiktAsbestSoftware.TEKST(4074)
                                 End If
+                                loFont2.Dispose()
+                                loGraphics2.Dispose()
+                                loForm2.Dispose()
                                 On Error GoTo 0
                             End If
                             If Not String.IsNullOrEmpty(lsWaarde) Then
@@ -348,11 +360,11 @@ Partial Module Opstarten
                             Else
                                 lsTekst &= "|"
                             End If
-                            lsWaarde = loIni.GetString("Vraag" & liVraag, "StandaardTekstenOpmerkingen", "")
+                            lsWaarde = loIni.GetString("Vraag" & liVraag, "StandaardTekstenOpmerkingen", "").Replace("|", " ")
                             lsTekst = lsTekst & lsWaarde & "|"
-                            lsWaarde = loIni.GetString("Vraag" & liVraag, "StandaardTekstenToelichtingen", "")
+                            lsWaarde = loIni.GetString("Vraag" & liVraag, "StandaardTekstenToelichtingen", "").Replace("|", " ")
                             lsTekst = lsTekst & lsWaarde & "|"
-                            lsWaarde = loIni.GetString("Vraag" & liVraag, "InformatieToelichtingen", "")
+                            lsWaarde = loIni.GetString("Vraag" & liVraag, "InformatieToelichtingen", "").Replace("|", " ")
                             If String.IsNullOrEmpty(lsWaarde) Then
                                 lsWaarde = ""
                             End If
@@ -371,7 +383,7 @@ Partial Module Opstarten
                             Else
                                 lsTekst &= "|"
                             End If
-                            lsWaarde = loIni.GetString("Vraag" & liVraag, "InformatieOpmerkingen", "")
+                            lsWaarde = loIni.GetString("Vraag" & liVraag, "InformatieOpmerkingen", "").Replace("|", " ")
                             If String.IsNullOrEmpty(lsWaarde) Then
                                 lsWaarde = ""
                             End If
