@@ -389,8 +389,8 @@ Partial Module Opstarten
     ''' GetPriorityClass returns 0 on failure, and SetPriorityClass returns nonzero on success. Both
     ''' take a process handle.
     ''' </summary>
-    Private Declare Function SetPriorityClass Lib "kernel32" (ByVal hProcess As Long, ByVal dwPriorityClass As Long) As Long
-    Private Declare Function GetPriorityClass Lib "kernel32" (ByVal hProcess As Long) As Long
+    Private Declare Function SetPriorityClass Lib "kernel32" (ByVal hProcess As IntPtr, ByVal dwPriorityClass As Integer) As Integer
+    Private Declare Function GetPriorityClass Lib "kernel32" (ByVal hProcess As IntPtr) As Integer
 
     Private Const REALTIME_PRIORITY_CLASS = &H100
 
