@@ -89,6 +89,14 @@ Partial Public Class Rapportage
 
                 On Error Resume Next 'Geen paniek op crediteur niet gevonden
 
+                txtFactuurNaam.Text = ""
+                txtFactuurAdres.Text = ""
+                txtFactuurPostcodePlaats.Text = ""
+                txtFactuurContactpersoonTitel.Text = ""
+                txtFactuurContactpersoonVoorletters.Text = ""
+                txtFactuurContactpersoonAchternaam.Text = ""
+                txtFactuurDebiteurnummer.Text = ""
+
                 txtFactuurNaam.Text = mySelectedRow.Cells("Bedrijf").Value
                 txtFactuurAdres.Text = mySelectedRow.Cells("correspondentie_adres").Value
                 ' Trim drops the joining space when one part is empty. For example, "1234 AB" with
@@ -351,7 +359,7 @@ Partial Public Class Rapportage
     Private Sub FactuurTextAlleenBedragen(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFactuurBTW.KeyPress, _
                                                                                                                                      txtFactuurTotaalPrijsExcl.KeyPress, _
                                                                                                                                      txtFactuurTotaalPrijsIncl.KeyPress
-        If e.KeyChar = vbCr & vbLf Then 'Geen enters toelaten
+        If e.KeyChar = vbCr Then 'Geen enters toelaten
             e.Handled = True
         End If
 
