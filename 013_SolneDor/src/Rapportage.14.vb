@@ -28,6 +28,8 @@ Partial Public Class Rapportage
         Dim ar As IxdeRa.AnalyseResultaten
         Dim lsRetval As String
 
+        On Error GoTo FoutInlezen
+
         ' A file name set elsewhere takes precedence and skips both the overwrite question and
         ' file selection. It is cleared straight away so the next click falls back to the text
         ' box, and the mode becomes NEW instead of RELOAD.
@@ -156,6 +158,7 @@ Partial Public Class Rapportage
         System.Windows.Forms.Application.DoEvents()
         Exit Sub
 
+FoutInlezen:
         liMeldingError = 1
         Resume Next
 
@@ -305,7 +308,7 @@ Partial Public Class Rapportage
                     End If
                 Else
                     'Factuurbedrag voorselecteren
-                    If .Nodes(0).Nodes.Count > 1 Then
+                    If .Nodes(0).Nodes.Count > 0 Then
                         'Selecteer het eerste factuurbedrag
                         Dim tn As System.Windows.Forms.TreeNode = .Nodes(0).Nodes(0)
                         .SelectedNode = tn
@@ -750,6 +753,7 @@ Partial Public Class Rapportage
             SaveSplitterInvoerGroot(frm)
 
         End With
+        frm.Dispose()
 
     End Sub
     '------------------------------------------------------------------------------------------------
