@@ -186,8 +186,7 @@ Partial Public Class Rapportage
                             ' 13 is set to "1" and a note is appended to field 3.
                             If GetField(gs17Records(li), 4) = lsSynotocode Then
                                 SetField(gs17Records(li), 13, "1")
-                                lsSynotocode = GetField(gs17Records(li), 3)
-                                SetField(gs17Records(li), 3, lsSynotocode & ", resultaten worden niet meer ingelezen")
+                                SetField(gs17Records(li), 3, GetField(gs17Records(li), 3) & ", resultaten worden niet meer ingelezen")
                                 Call FillAnalyseOpdrachten()
                                 Exit For
                             End If
@@ -232,6 +231,7 @@ Partial Public Class Rapportage
                     gbAnalyseresultatenIngelezen = True
                 End If
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, gsSoftwareNaam)
             End Try
         End If
         Me.Enabled = True
@@ -282,6 +282,10 @@ Partial Public Class Rapportage
                 System.IO.File.Copy(lsFile, gsDirProjectAktueel & lsFilenaam, True)
                 File.Delete(lsFile)
             Catch ex As Exception
+                If Not File.Exists(gsDirProjectAktueel & lsFilenaam) Then
+                    MsgBox(ex.Message, MsgBoxStyle.Exclamation, gsSoftwareNaam)
+                    Exit Sub
+                End If
             End Try
             ' Results are read from the copy in the project directory, not from the picked
             ' location.
