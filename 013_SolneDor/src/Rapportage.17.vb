@@ -281,11 +281,13 @@ L1:
 
 restart_dragdrop:
         ' dan de drag and drop enz. uitvoeren
+        Dim hDragIcon As IntPtr
         Using bmp As New Bitmap(ctrlThumb.Width, ctrlThumb.Height)
             ' The thumbnail is drawn to a bitmap of its own size, and that bitmap becomes the drag
             ' cursor.
             ctrlThumb.DrawToBitmap(bmp, New Rectangle(Point.Empty, ctrlThumb.Size))
-            dragcursor = New Cursor(bmp.GetHicon())
+            hDragIcon = bmp.GetHicon()
+            dragcursor = New Cursor(hDragIcon)
         End Using
 
         dragtype = ctrlThumb.GetType()
@@ -293,6 +295,7 @@ restart_dragdrop:
         ' disposed only afterwards.
         flowpanelProject.DoDragDrop(ctrlThumb, DragDropEffects.Move)
         dragcursor.Dispose()
+        If Type.GetType("Mono.Runtime") Is Nothing Then DestroyDragIcon(hDragIcon)
     End Sub
     Sub objThumbPanelRuimte_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim intCtrlIndex As Integer
@@ -336,14 +339,17 @@ restart_dragdrop:
 restart_dragdrop:
 
 
+        Dim hDragIcon As IntPtr
         Using bmp As New Bitmap(ctrlThumb.Width, ctrlThumb.Height)
             ctrlThumb.DrawToBitmap(bmp, New Rectangle(Point.Empty, ctrlThumb.Size))
-            dragcursor = New Cursor(bmp.GetHicon())
+            hDragIcon = bmp.GetHicon()
+            dragcursor = New Cursor(hDragIcon)
         End Using
 
         dragtype = ctrlThumb.GetType()
         flowpanelRuimte.DoDragDrop(ctrlThumb, DragDropEffects.Move)
         dragcursor.Dispose()
+        If Type.GetType("Mono.Runtime") Is Nothing Then DestroyDragIcon(hDragIcon)
     End Sub
 
     Sub objThumbPanelBron_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
@@ -387,15 +393,21 @@ restart_dragdrop:
 restart_dragdrop:
 
 
+        Dim hDragIcon As IntPtr
         Using bmp As New Bitmap(ctrlThumb.Width, ctrlThumb.Height)
             ctrlThumb.DrawToBitmap(bmp, New Rectangle(Point.Empty, ctrlThumb.Size))
-            dragcursor = New Cursor(bmp.GetHicon())
+            hDragIcon = bmp.GetHicon()
+            dragcursor = New Cursor(hDragIcon)
         End Using
 
         dragtype = ctrlThumb.GetType()
         flowpanelBron.DoDragDrop(ctrlThumb, DragDropEffects.Move)
         dragcursor.Dispose()
+        If Type.GetType("Mono.Runtime") Is Nothing Then DestroyDragIcon(hDragIcon)
     End Sub
+    ' Windows only: Mono's user32 has no DestroyIcon, so the drags above call it on Windows alone.
+    Private Declare Function DestroyDragIcon Lib "user32.dll" Alias "DestroyIcon" (ByVal hIcon As IntPtr) As Boolean
+
     Private Sub flowpanelRuimte_GiveFeedback(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.GiveFeedbackEventArgs) Handles flowpanelRuimte.GiveFeedback, flowpanelBron.GiveFeedback
         e.UseDefaultCursors = False
         Cursor.Current = dragcursor
