@@ -765,6 +765,7 @@ Partial Public Class Rapportage
                 End If
 
                 .Hide()
+                .Dispose()
             End With
 
             vrVraag = Nothing
