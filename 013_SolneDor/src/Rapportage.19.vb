@@ -78,7 +78,7 @@ Partial Public Class Rapportage
                     End If
                 Else
                     'Selecteer de eerste 
-                    If .Nodes(0).Nodes.Count > 1 Then
+                    If .Nodes(0).Nodes.Count > 0 Then
                         'Expand alle nodes
                         Dim node0 As TreeNode
                         node0 = .Nodes(0).Nodes(0)
@@ -397,7 +397,7 @@ Partial Public Class Rapportage
                                             bVervangOK = True
                                             File.Delete(sFileNameSource)
                                         Catch exX As Exception
-
+                                            If Not bVervangOK Then Continue For
                                         End Try
                                         sFileNameSource = gsDirProjectAktueel & sFileNameDest
 
