@@ -410,6 +410,18 @@ Partial Public Class Rapportage
             liFormNr = CInt(lsNode.Substring(3))
         Catch ex As Exception
         End Try
+        ' Preprogrammed forms are found by their unique code.
+        If Not lsNode.StartsWith("N9L") AndAlso goNodeFormAction.ContainsKey(lsNode) Then
+            Dim fNodeCode As String = ""
+            goNodeFormAction.TryGetValue(lsNode, fNodeCode)
+            For li_lijst As Integer = 1 To giNrFormulierData
+                If gsFormulierData(li_lijst).UniekeCode = fNodeCode Then
+                    liFormNr = li_lijst
+                    Exit For
+                End If
+            Next li_lijst
+        End If
+        If liFormNr < 0 Then Exit Sub
 
         Dim vervangen As String = "0"
         With gsFormulierData(liFormNr)
