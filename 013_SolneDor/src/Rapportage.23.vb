@@ -165,7 +165,7 @@ Partial Public Class Rapportage
                     End If
                 Else
                     'Selecteer het eerste item onder de hoofdnode (indien aanwezig)
-                    If .Nodes(0).Nodes.Count > 1 Then
+                    If .Nodes(0).Nodes.Count > 0 Then
                         Dim lNodeShow As TreeNode = .Nodes(0).Nodes(0)
                         .SelectedNode = lNodeShow
                         lNodeShow.EnsureVisible()
@@ -268,7 +268,7 @@ Partial Public Class Rapportage
                     End If
                 Else
                     'Selecteer het eerste item onder de hoofdnode (indien aanwezig)
-                    If .Nodes(0).Nodes.Count > 1 Then
+                    If .Nodes(0).Nodes.Count > 0 Then
                         Dim lNodeShow As TreeNode = .Nodes(0).Nodes(0)
                         .SelectedNode = lNodeShow
                         lNodeShow.EnsureVisible()
@@ -391,11 +391,12 @@ Partial Public Class Rapportage
             ' "CompletionWizard" instead.
             mnExportAPEXExportSub(sender.name.ToString, liNrHerstelOmschrijvingen, lsHerstelOmschrijvingen, "", "", Nothing, True)
         Catch ex As Exception
-            ' The error is not shown to the user. It is written to the dump only when
+            ' The error is shown to the user. It is written to the dump only when
             ' gbMakeDataDump is set.
             If gbMakeDataDump = True Then Opstarten.ToDump("Error mnExportAPEXGeneral=" & ex.Message.ToString)
 
             Me.Enabled = True
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, gsSoftwareNaam)
         End Try
 
     End Sub
