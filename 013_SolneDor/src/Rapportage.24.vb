@@ -754,11 +754,11 @@ Partial Public Class Rapportage
                             .Name = Opstarten.gsRALVORIAGeneral.SetFormatTextWithPipeForMessage(sGetNaam, TEKST(4501))
                         End If
 
-                        ' A configured prefix is placed before the current source number,
+                        ' A configured prefix is placed before the source code built above,
                         ' separated by a space. For example, prefix "X" and source "12" give "X
                         ' 12".
                         If Opstarten.gsRALVORIAAlgemeen.SmartVoorloperBroncode <> "" Then
-                            .Code = Opstarten.gsRALVORIAAlgemeen.SmartVoorloperBroncode & " " & txtBronnummer.Text
+                            .Code = Opstarten.gsRALVORIAAlgemeen.SmartVoorloperBroncode & " " & .Code
                         End If
 
                         ' With two removal methods the code gets "-" plus the method of this pass,
@@ -1610,7 +1610,11 @@ Partial Public Class Rapportage
                             ' 2 are not added twice.
                             If (sProjectData.BronData(0).Smart(0).Risicoklasse = "1" Or sProjectData.BronData(0).Smart(0).Risicoklasse = "2" Or sProjectData.BronData(0).Smart(0).Risicoklasse = "4") AndAlso sProjectData.BronData(0).Smart(0).NrInstructies > 0 Then
                                 For iGet As Integer = 1 To sProjectData.BronData(0).Smart(0).NrInstructies
-                                    If sSamenvatting.IndexOf(sProjectData.BronData(0).Smart(0).Instructies(iGet).Instructie.Replace("####", vbCrLf)) < 0 Then
+                                    Dim sTestInstructie As String = sProjectData.BronData(0).Smart(0).Instructies(iGet).Instructie.Replace("####", vbCrLf)
+                                    If Opstarten.gsRALVORIAAlgemeen.SmartToelichtingRisicoKlassenOvernemen = "2" Then
+                                        sTestInstructie = sProjectData.BronData(0).Smart(0).Instructies(iGet).Samenvatting
+                                    End If
+                                    If sSamenvatting.IndexOf(sTestInstructie) < 0 Then
                                         If sSamenvatting <> "" Then
                                             sSamenvatting &= vbCrLf
                                         End If
@@ -1739,10 +1743,10 @@ Partial Public Class Rapportage
             Next
 
             ' The records are saved as an intermediate step before the explanation text is merged.
-            ' When the save returns False the handler stops at once and the explanation below is
-            ' not updated.
+            ' When the save returns False the handler goes straight to the common exit and the
+            ' explanation below is not updated.
             If ProjectValideerEnSlaOp("TUSSENTIJDS") = False Then
-                Exit Sub
+                GoTo EindeBepalen
             End If
         End If
 
