@@ -161,6 +161,7 @@ Partial Public Class Rapportage
         Dim lsPath As String = ""
         Dim lsLastAnalysecertificate As String = ""
         Dim lsFilenaam As String = ""
+        Dim lbCopyOk As Boolean = True
         ' lsFilenaam is still "" here, so it serves as the default when the setting is missing.
         lsLastAnalysecertificate = IniFileAsbestIni.GetAppSetting("Directories", "LastAnalysecertificate", lsFilenaam)
 
@@ -217,12 +218,13 @@ Partial Public Class Rapportage
                         Try
                             File.Copy(Trim(lsDir) & Trim(lsPath), Trim(gsDirProjectAktueel) & Trim(lsPath), True)
                         Catch ex As Exception
-
+                            lbCopyOk = False
+                            MsgBox(ex.Message, MsgBoxStyle.Exclamation, gsSoftwareNaam)
                         End Try
 
 
                         ' If the copy failed, the list keeps the original location.
-                        If File.Exists(gsDirProjectAktueel & Trim(lsPath)) Then lsDir = gsDirProjectAktueel
+                        If lbCopyOk AndAlso File.Exists(gsDirProjectAktueel & Trim(lsPath)) Then lsDir = gsDirProjectAktueel
 
                     End If
                     Dim lsFilePdf As String
@@ -251,7 +253,7 @@ Partial Public Class Rapportage
 
         ' lsPath stays empty when the dialog is cancelled. The import runs even if the PDF was
         ' already listed.
-        If Not String.IsNullOrEmpty(lsPath) Then
+        If Not String.IsNullOrEmpty(lsPath) AndAlso lbCopyOk Then
             Dim oPDF2ALXML As New RALVORIA.PDF2ALXML.PDF2ALXML_Functions(gsProjnaam, Trim(lsPath), gsDirProjectAktueel)
 
             Dim FileInfo As String
