@@ -622,10 +622,9 @@ Partial Public Class Rapportage
                             .Add(gsRALVORIAGeneral.GetField(lsWaarde2, 1))
                             lsHelpMessagesSoortAsbest = gsRALVORIAGeneral.GetField(lsWaarde2, 4)
                             If Not String.IsNullOrEmpty(lsHelpMessagesSoortAsbest) Then
-                                ' Field 1 must be unique among lines that carry a help text in
-                                ' field 4, because Dictionary.Add rejects a repeated key and error
-                                ' handling is off at this point.
-                                GSAsbestTypeMessagesDict.Add(gsRALVORIAGeneral.GetField(lsWaarde2, 1), lsHelpMessagesSoortAsbest)
+                                ' When field 1 repeats among lines that carry a help text in
+                                ' field 4, the later line's help text replaces the earlier one.
+                                GSAsbestTypeMessagesDict(gsRALVORIAGeneral.GetField(lsWaarde2, 1)) = lsHelpMessagesSoortAsbest
                             End If
                         End If
                     Loop
