@@ -105,9 +105,9 @@ Partial Public Class Rapportage
             If di.Length = 0 Then
                 MsgBox(TEKST(3258), MsgBoxStyle.Exclamation, gsSoftwareNaam)
             Else
-                ' A hidden sorted ListBox orders the schema file names, and the last item is used.
-                ' The order is alphabetical, not numeric, so "APEX_10.XSD" sorts before
-                ' "APEX_9.XSD" and "APEX_9.XSD" would be picked.
+                ' A hidden sorted ListBox orders the schema file names alphabetically. The file
+                ' with the highest numeric version is then used, so "APEX_10.XSD" wins over
+                ' "APEX_9.XSD". The last item is kept when no version number can be read.
                 Dim lstVersions As New ListBox
                 With lstVersions
                     .Sorted = True
@@ -123,6 +123,19 @@ Partial Public Class Rapportage
                         End If
                     End With
                     sConfigAPEX = gsDirConfigCentraal & .Items(.Items.Count - 1).ToString
+                    Dim oBestVersion As System.Version = Nothing
+                    For Each oVersionItem As Object In .Items
+                        Dim sVersionItem As String = oVersionItem.ToString
+                        ' "APEX_2.1.0.XSD" gives "2.1.0"; a lone number such as "10" is read as "10.0".
+                        Dim sVersionNumber As String = IO.Path.GetFileNameWithoutExtension(sVersionItem)
+                        sVersionNumber = sVersionNumber.Substring(sVersionNumber.IndexOf("_") + 1)
+                        If sVersionNumber.IndexOf(".") < 0 Then sVersionNumber &= ".0"
+                        Dim oVersion As System.Version = Nothing
+                        If System.Version.TryParse(sVersionNumber, oVersion) AndAlso (oBestVersion Is Nothing OrElse oVersion >= oBestVersion) Then
+                            oBestVersion = oVersion
+                            sConfigAPEX = gsDirConfigCentraal & sVersionItem
+                        End If
+                    Next
                 End With
 
                 ' CodeToUse is never assigned, so the default value of the enum is always passed
@@ -1514,11 +1527,11 @@ Partial Public Class Rapportage
                     ' the files are not copied and nothing is sent.
                     If CreateApeXFromAPR_Result.Code = 0 Or CreateApeXFromAPR_Result.Code = CreateApexXMLFromDataFile_ResultCode.CreateApeXXML_Successful Then 'Otherwise NOT completed!!
                         '###########################################################################################################################
-                        If CreateApeXFromAPR_Result.Code = CreateApexXMLFromDataFile_ResultCode.CreateApeXXML_Successful Then
-                            MsgBox(TEKST(3245) & " " & gsAPEXOutputFile, MsgBoxStyle.OkOnly)
-                        ElseIf sender.ToLower = "Milestone".ToLower Or sender.ToLower = "ExportToExcel".ToLower Then
+                        If sender.ToLower = "Milestone".ToLower Or sender.ToLower = "ExportToExcel".ToLower Then
                             'Export > Make Rapport for Milestone
                             FileCreated = gsAPEXOutputFile
+                        ElseIf CreateApeXFromAPR_Result.Code = CreateApexXMLFromDataFile_ResultCode.CreateApeXXML_Successful Then
+                            MsgBox(TEKST(3245) & " " & gsAPEXOutputFile, MsgBoxStyle.OkOnly)
                         End If
                         '###########################################################################################################################
 
@@ -1539,14 +1552,11 @@ Partial Public Class Rapportage
                                         Try
                                             ' The target name is the text after the last
                                             ' backslash, placed in gsDirAPEXOutput, so that folder
-                                            ' must end with a separator. File.Copy without an
-                                            ' overwrite flag throws when the target already
-                                            ' exists, and the empty Catch then keeps the older
-                                            ' file. This happens when an earlier export is still
-                                            ' in the folder or when the same path is listed twice,
-                                            ' for example the final report added once per
-                                            ' location.
-                                            IO.File.Copy("\\?\" & DocumentsData(liNrDocuments), "\\?\" & gsDirAPEXOutput & DocumentsData(liNrDocuments).Substring(DocumentsData(liNrDocuments).LastIndexOf("\") + 1))
+                                            ' must end with a separator. An existing target is
+                                            ' overwritten, e.g. a file left by an earlier export
+                                            ' or the same path listed twice, for example the
+                                            ' final report added once per location.
+                                            IO.File.Copy("\\?\" & DocumentsData(liNrDocuments), "\\?\" & gsDirAPEXOutput & DocumentsData(liNrDocuments).Substring(DocumentsData(liNrDocuments).LastIndexOf("\") + 1), True)
                                         Catch ex As Exception
                                         End Try
                                         'Fotos hebben ook een *.jht bestand. En indien meermaals bewerkt ook een *.gdt bestand. Deze toevoegen.
