@@ -56,7 +56,7 @@ Partial Public Class Rapportage
                                     ' The text after the prefix and one separator character
                                     ' follows TEKST(2403). For a 5-character prefix, the substring
                                     ' starts at index 6.
-                                    If lsAdres.ToLower.StartsWith(TEKST(2402).ToLower) Then lsBevinding &= " " & TEKST(2403) & " " & lsAdres.Substring(TEKST(2402).Length + 1).Trim
+                                    If lsAdres.ToLower.StartsWith(TEKST(2402).ToLower) Then lsBevinding &= " " & TEKST(2403) & " " & lsAdres.Substring(Math.Min(TEKST(2402).Length + 1, lsAdres.Length)).Trim
                                     lsSoort2 = GetField(lsRecord, 3)
                                     lsBevinding &= ", " & gsRALVORIAAlgemeen.TypeMonsterCodeToTekst(lsSoort2)
                                     lsSoort2 = GetField(lsRecord, 7)
@@ -333,6 +333,7 @@ Partial Public Class Rapportage
             ' 801) / 2 = 559.5, which rounds to 560 on the implicit Integer conversion.
             .Location = New Point((ltSize.Width - .Width) / 2, 0)
             .ShowDialog()
+            .Dispose()
         End With
     End Sub
 
