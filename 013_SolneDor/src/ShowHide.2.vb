@@ -1460,6 +1460,7 @@ Partial Module ShowHide
 
                     ' Bron foto afbeelding
                     iStartTop = 10
+                    i = iStartTop
                     gsRALVORIAAlgemeen.SetControlsAlgemeen("Show", "BronFotoAfbeelding", "YY1", iStartTop, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                     iStartTop = i
                     frm.lblBronAfbeelding.Top = iStartTop
