@@ -720,7 +720,7 @@ Partial Module StartRap
                 txt = gsSoftwareNaam + " genereert standaard kolombreedtes en scheidingslijnen "
                 txt = txt + "voor tabellen gebaseerd op het standaard lettertype "
                 txt = txt + "(" + MSGP1 + "). Dit garandeerd een goede layout. "
-                txt = txt + "U heeft een ander lettertype gekozen (" + MSGP1 + ") "
+                txt = txt + "U heeft een ander lettertype gekozen (" + MSGP2 + ") "
                 txt = txt + "welke de bovengenoemde layout kan verstoren."
                 ' Information style is used here and not Exclamation, because this only warns that
                 ' the table layout may suffer. Nothing is refused.
@@ -730,7 +730,7 @@ Partial Module StartRap
                 txt = "Asbest Report generates standard column widths and separating lines "
                 txt = txt + "for tables based on the standard font "
                 txt = txt + "(" + MSGP1 + "). This guarantees an acceptable layout. "
-                txt = txt + "You have chosen a different font (" + MSGP1 + ") "
+                txt = txt + "You have chosen a different font (" + MSGP2 + ") "
                 txt = txt + "that could disturb the afore mentioned layout."
                 MsgBox(txt, MsgBoxStyle.Information)
             End If
