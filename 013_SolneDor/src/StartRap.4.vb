@@ -254,7 +254,7 @@ Partial Module StartRap
       Beep()
       If TAALOPER = "NL" Then
         MsgBox("Het oude configuratie bestand wordt bewaard als CONFIG.OUD. Neem contact op met uw " & gsSoftwareNaam & " beheerder om CONFIG.DAT aan te passen voor WordPerfect NL (indien beschikbaar)")
-      ElseIf TAALREPT = "UK" Then
+      ElseIf TAALOPER = "UK" Then
         MsgBox("The old configuration file has been saved as CONFIG.OUD. Please contact your Asbest Report administrator to have CONFIG.DAT adapted if WordPerfect NL is available.")
       End If
       Exit Sub
@@ -262,7 +262,7 @@ Partial Module StartRap
       Beep()
       If TAALOPER = "NL" Then
         MsgBox("Neem contact op met uw " & gsSoftwareNaam & " beheerder om het CONFIG.DAT bestand aan te passen")
-      ElseIf TAALREPT = "UK" Then
+      ElseIf TAALOPER = "UK" Then
         MsgBox("Please ask your Asbest Report administrator to adapt the CONFIG.DAT file")
       End If
       Exit Sub
@@ -270,7 +270,7 @@ Partial Module StartRap
       Beep()
       If TAALOPER = "NL" Then
         MsgBox("Het " & gsSoftwareNaam & " configuratie bestand CONFIG.DAT is niet geldig - neem contact op met uw " & gsSoftwareNaam & " beheerder", MsgBoxStyle.Exclamation)
-      ElseIf TAALREPT = "UK" Then
+      ElseIf TAALOPER = "UK" Then
         MsgBox("The Asbest Report configuration file CONFIG.DAT is not valid - please contact your Asbest Report administrator")
       End If
       Exit Sub
@@ -407,7 +407,7 @@ Partial Module StartRap
       Beep()
       If TAALOPER = "NL" Then
         MsgBox("Er moet een aantal voor 'Boringen (A)' ingevuld zijn als er een aantal voor 'Boringen (B)' is ingevuld." + CRLF + CRLF + "Pas dit aan en probeer opnieuw.", MsgBoxStyle.Exclamation, "Fout")
-      ElseIf TAALOPER = "FR" Then
+      ElseIf TAALOPER = "UK" Then
         MsgBox("Number of bore holes (A) must be entered when number of bore holes (B) has been entered", MsgBoxStyle.Exclamation, "Error")
       End If
       Exit Sub
@@ -415,7 +415,7 @@ Partial Module StartRap
       Beep()
       If TAALOPER = "NL" Then
         MsgBox("Diepte van de boringen moet ingevuld zijn." + CRLF + CRLF + "Pas dit aan en probeer opnieuw.", MsgBoxStyle.Exclamation, "Fout")
-      ElseIf TAALOPER = "FR" Then
+      ElseIf TAALOPER = "UK" Then
         MsgBox("Depth of bore holes must be entered", MsgBoxStyle.Exclamation, "Error")
       End If
       Exit Sub
@@ -423,7 +423,7 @@ Partial Module StartRap
       Beep()
       If TAALOPER = "NL" Then
         MsgBox("De diepte ingevuld voor 'Boringen (B)' moet groter zijn dan de diepte ingevuld voor 'Boringen (A)'." + CRLF + CRLF + "Pas dit aan en probeer opnieuw.", MsgBoxStyle.Exclamation, "Fout")
-      ElseIf TAALOPER = "FR" Then
+      ElseIf TAALOPER = "UK" Then
         MsgBox("Depth of bore holes (B) must be greater then depth of bore holes (A)", MsgBoxStyle.Exclamation, "Error")
       End If
       Exit Sub
