@@ -105,7 +105,7 @@ Partial Module StartRap
             If Opstarten.TAALOPER = "NL" Then
                 MsgBox("Financiele situatie moet beschreven worden.", MsgBoxStyle.Exclamation, "Fout")
             ElseIf Opstarten.TAALOPER = "UK" Then
-                MsgBox("Surroundings must be specified.", MsgBoxStyle.Exclamation, "Error")
+                MsgBox("Financial situation must be described.", MsgBoxStyle.Exclamation, "Error")
             End If
         ElseIf NMSG = 352 Then
             Beep()
@@ -161,7 +161,7 @@ Partial Module StartRap
                 ' space.
                 MsgBox("Het aantal geselecteerde items in de lijst met humusachtige bestanddelen is groter dan het maximaal toegestane aantal " + Str(400) + "." + Opstarten.CRLF + Opstarten.CRLF + "Pas dit aan en probeer opnieuw.", MsgBoxStyle.Exclamation)
             ElseIf Opstarten.TAALOPER = "UK" Then
-                MsgBox("Too many (>" + MSGP1 + ") sample numbers in drilling logs")
+                MsgBox("The number of selected items in the list of humus-like components is greater than the maximum allowed number " + Str(400) + "." + Opstarten.CRLF + Opstarten.CRLF + "Change this and try again.", MsgBoxStyle.Exclamation)
             End If
         ElseIf NMSG = 359 Then
             Beep()
@@ -177,7 +177,7 @@ Partial Module StartRap
             If Opstarten.TAALOPER = "NL" Then
                 MsgBox("Er moet verplicht tenminste 1 gebruiksvorm geselecteerd worden.", MsgBoxStyle.Exclamation)
             ElseIf Opstarten.TAALOPER = "UK" Then
-                MsgBox("Table with analytical results is too big")
+                MsgBox("At least 1 type of use must be selected.", MsgBoxStyle.Exclamation)
             End If
         ElseIf NMSG = 361 Then
             Beep()
@@ -186,21 +186,21 @@ Partial Module StartRap
                 ' whatever name is set there.
                 MsgBox("Het type onderzoek uit " + Opstarten.gsSoftwareNaam + " moet verplicht gekoppeld worden aan een van de statussen uit Nazca.", MsgBoxStyle.Exclamation)
             ElseIf Opstarten.TAALOPER = "UK" Then
-                MsgBox("Table with analytical results is too big")
+                MsgBox("The type of investigation from " + Opstarten.gsSoftwareNaam + " must be linked to one of the statuses from Nazca.", MsgBoxStyle.Exclamation)
             End If
         ElseIf NMSG = 362 Then
             Beep()
             If Opstarten.TAALOPER = "NL" Then
                 MsgBox("Omschrijving voor 'Overige terrein' of 'Gehele terrein' moet achterwege blijven bij hypothese 'Onverdacht' of 'Grootschalig onverdacht'." + Opstarten.CRLF + Opstarten.CRLF + "Maak het veld leeg en probeer opnieuw.", MsgBoxStyle.Exclamation, "Fout")
             ElseIf Opstarten.TAALOPER = "UK" Then
-                MsgBox("Table with analytical results is too big")
+                MsgBox("Description for 'Other site' or 'Entire site' must be left empty with hypothesis 'Unsuspected' or 'Large-scale unsuspected'." + Opstarten.CRLF + Opstarten.CRLF + "Clear the field and try again.", MsgBoxStyle.Exclamation, "Error")
             End If
         ElseIf NMSG = 363 Then
             Beep()
             If Opstarten.TAALOPER = "NL" Then
                 MsgBox("Omschrijving voor 'Overige terrein' of 'Gehele terrein' moet ingevuld zijn als er een verdachte hypothese is geselecteerd." + Opstarten.CRLF + Opstarten.CRLF + "Vul het veld in en probeer opnieuw.", MsgBoxStyle.Exclamation, "Fout")
             ElseIf Opstarten.TAALOPER = "UK" Then
-                MsgBox("Table with analytical results is too big")
+                MsgBox("Description for 'Other site' or 'Entire site' must be filled in when a suspected hypothesis is selected." + Opstarten.CRLF + Opstarten.CRLF + "Fill in the field and try again.", MsgBoxStyle.Exclamation, "Error")
             End If
         ElseIf NMSG = 364 Then
             Beep()
@@ -208,7 +208,7 @@ Partial Module StartRap
                 ' The warning about the BST file is part of the same box, after two blank lines.
                 MsgBox("Het aantal peilbuizen is kleiner dan het aantal uit te voeren grondwateranalyses. Dit is in " + Opstarten.gsSoftwareNaam + " niet mogelijk." + Opstarten.CRLF + Opstarten.CRLF + "Zorg dat het aantal analyses minder of gelijk is aan het aantal peilbuizen en probeer opnieuw." + Opstarten.CRLF + Opstarten.CRLF + "Let op: hou er rekening mee dat voor elke peilbuis die wordt aangegeven een corresponderend exemplaar in het BST-bestand aanwezig is!", MsgBoxStyle.Exclamation, "Fout")
             ElseIf Opstarten.TAALOPER = "UK" Then
-                MsgBox("Table with analytical results is too big")
+                MsgBox("The number of monitoring wells is smaller than the number of groundwater analyses to be performed. This is not possible in " + Opstarten.gsSoftwareNaam + "." + Opstarten.CRLF + Opstarten.CRLF + "Make sure the number of analyses is less than or equal to the number of monitoring wells and try again." + Opstarten.CRLF + Opstarten.CRLF + "Note: make sure that every monitoring well given has a corresponding entry in the BST file!", MsgBoxStyle.Exclamation, "Error")
             End If
         ElseIf NMSG = 365 Then
             Beep()
@@ -218,7 +218,7 @@ Partial Module StartRap
                 ' of disallowed commands is fixed text here and does not follow any other list.
                 MsgBox("In het gebruikte scriptbestand '" + LCase(MSGP3) + "' is het scriptcommando '" + MSGP2 + "' aanwezig. Dit scriptcommando is echter niet toegestaan in een script dat gebruikt wordt bij het aanmaken van een " + LCase(MSGP1) + ". Kies een ander type onderzoek of pas zonodig het scriptbestand aan en probeer opnieuw." + Opstarten.CRLF + Opstarten.CRLF + "De volgende scriptcommandos zijn niet toegestaan:" + Opstarten.CRLF + "- ANALYSERESULTATEN" + Opstarten.CRLF + "- BOORSTATEN" + Opstarten.CRLF + "- BOORSTATENBORINGEN" + Opstarten.CRLF + "- CONCLUSIESPERLOCATIE" + Opstarten.CRLF + "- MENGMONSTERTABEL" + Opstarten.CRLF + "- OVERSCHRIJDINGENTABEL" + Opstarten.CRLF + "- VELDMETINGENTABEL" + Opstarten.CRLF + "- VERONTREINIGINGENPERMONSTER" + Opstarten.CRLF + "- VERRICHTEWERKZAAMHEDENTABEL" + Opstarten.CRLF + "- ZINTUIGLIJKEWAARNEMINGENTABEL", MsgBoxStyle.Exclamation, "Fout")
             ElseIf Opstarten.TAALOPER = "UK" Then
-                MsgBox("Table with analytical results is too big")
+                MsgBox("The script file used '" + LCase(MSGP3) + "' contains the script command '" + MSGP2 + "'. This script command is not allowed in a script used when creating a " + LCase(MSGP1) + ". Choose another type of investigation or adjust the script file if necessary and try again." + Opstarten.CRLF + Opstarten.CRLF + "The following script commands are not allowed:" + Opstarten.CRLF + "- ANALYSERESULTATEN" + Opstarten.CRLF + "- BOORSTATEN" + Opstarten.CRLF + "- BOORSTATENBORINGEN" + Opstarten.CRLF + "- CONCLUSIESPERLOCATIE" + Opstarten.CRLF + "- MENGMONSTERTABEL" + Opstarten.CRLF + "- OVERSCHRIJDINGENTABEL" + Opstarten.CRLF + "- VELDMETINGENTABEL" + Opstarten.CRLF + "- VERONTREINIGINGENPERMONSTER" + Opstarten.CRLF + "- VERRICHTEWERKZAAMHEDENTABEL" + Opstarten.CRLF + "- ZINTUIGLIJKEWAARNEMINGENTABEL", MsgBoxStyle.Exclamation, "Error")
             End If
         ElseIf NMSG = 366 Then
             Beep()
@@ -227,7 +227,7 @@ Partial Module StartRap
                 ' the samples after it are affected.
                 MsgBox("Het huidige project kent geen 'vrije' monsternamen meer." + Opstarten.CRLF + Opstarten.CRLF + "Het behandelde monster '" + MSGP1 + "' en volgende kunnen daardoor niet toegewezen worden. Pas het ASB-bestand aan en probeer opnieuw.", MsgBoxStyle.Exclamation, "Fout")
             ElseIf Opstarten.TAALOPER = "UK" Then
-                MsgBox("Table with analytical results is too big")
+                MsgBox("The current project has no 'free' sample names left." + Opstarten.CRLF + Opstarten.CRLF + "The sample '" + MSGP1 + "' and the following ones can therefore not be assigned. Change the ASB file and try again.", MsgBoxStyle.Exclamation, "Error")
             End If
         ElseIf NMSG = 367 Then
             Beep()
@@ -236,21 +236,21 @@ Partial Module StartRap
                 ' instead of "Fout".
                 MsgBox("Indien is aangegeven dat recent een sanering heeft plaatsgevonden, moet dit verplicht beargumenteerd worden.", MsgBoxStyle.Exclamation, Opstarten.gsSoftwareNaam)
             ElseIf Opstarten.TAALOPER = "UK" Then
-                MsgBox("Table with analytical results is too big")
+                MsgBox("If a recent remediation has been indicated, a reason for it must be given.", MsgBoxStyle.Exclamation, Opstarten.gsSoftwareNaam)
             End If
         ElseIf NMSG = 368 Then
             Beep()
             If Opstarten.TAALOPER = "NL" Then
                 MsgBox("Export naar Word voor Windows niet mogelijk omdat geen directory is gedefinieerd in CONFIG.DAT." + Opstarten.CRLF + "Pas dit aan en probeer opnieuw.", MsgBoxStyle.Exclamation, Opstarten.gsSoftwareNaam)
             ElseIf Opstarten.TAALOPER = "UK" Then
-                MsgBox("Table with analytical results is too big")
+                MsgBox("Export to Word for Windows is not possible because no directory is defined in CONFIG.DAT." + Opstarten.CRLF + "Change this and try again.", MsgBoxStyle.Exclamation, Opstarten.gsSoftwareNaam)
             End If
         ElseIf NMSG = 369 Then
             Beep()
             If Opstarten.TAALOPER = "NL" Then
                 MsgBox("Bouwgeschiedenis van de locatie moet ingevuld zijn.", MsgBoxStyle.Exclamation, Opstarten.gsSoftwareNaam)
             ElseIf Opstarten.TAALOPER = "UK" Then
-                MsgBox("Table with analytical results is too big")
+                MsgBox("Construction history of the location must be filled in.", MsgBoxStyle.Exclamation, Opstarten.gsSoftwareNaam)
             End If
         ElseIf NMSG = 370 Then
             Beep()
@@ -259,7 +259,7 @@ Partial Module StartRap
                 ' unchanged, so the caller's label becomes the start of the sentence.
                 MsgBox(MSGP1 + " moet ingevuld zijn.", MsgBoxStyle.Exclamation, Opstarten.gsSoftwareNaam)
             ElseIf Opstarten.TAALOPER = "UK" Then
-                MsgBox("Table with analytical results is too big")
+                MsgBox(MSGP1 + " must be filled in.", MsgBoxStyle.Exclamation, Opstarten.gsSoftwareNaam)
             End If
         ElseIf NMSG = 371 Then
             Beep()
@@ -300,14 +300,14 @@ Partial Module StartRap
             If Opstarten.TAALOPER = "NL" Then
                 MsgBox("Beschrijving van de locatie moet ingevuld zijn.", MsgBoxStyle.Exclamation, Opstarten.gsSoftwareNaam)
             ElseIf Opstarten.TAALOPER = "UK" Then
-                MsgBox("Table with analytical results is too big")
+                MsgBox("Description of the location must be filled in.", MsgBoxStyle.Exclamation, Opstarten.gsSoftwareNaam)
             End If
         ElseIf NMSG = 376 Then
             Beep()
             If Opstarten.TAALOPER = "NL" Then
                 MsgBox("Gegevens voor kostenraming moeten ingevoerd zijn.", MsgBoxStyle.Exclamation, Opstarten.gsSoftwareNaam)
             ElseIf Opstarten.TAALOPER = "UK" Then
-                MsgBox("Table with analytical results is too big")
+                MsgBox("Data for the cost estimate must be entered.", MsgBoxStyle.Exclamation, Opstarten.gsSoftwareNaam)
             End If
         ElseIf NMSG = 377 Then
             Beep()
