@@ -341,7 +341,7 @@ Partial Module StartRap
                 End If
             Case 108
                 If Trim(gsKlantLand) = "" Then
-                    Call TRANSMSG(88, "Land klant", "", "")
+                    Call TRANSMSG(370, "Land klant", "", "")
                     lsTab = "N3T2"
                     GoTo L_1
                 End If
