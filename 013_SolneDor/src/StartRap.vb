@@ -273,8 +273,10 @@ L3:
                                 ' of this line.
                                 If CRDMSG(1) = "INVOEGENCOMPLEXXLSX" Then
                                     gbExcelComplexMatrixFlag = True
+                                    On Error Resume Next
                                     giExcelComplexMatrixColumns = CRDMSG(3)
                                     giExcelComplexMatrixRows = CRDMSG(4)
+                                    On Error GoTo 0
                                 End If
                                 If IPASS = 2 Then
 
