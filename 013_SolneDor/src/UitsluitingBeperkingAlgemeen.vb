@@ -157,7 +157,8 @@ Public Class UitsluitingBeperkingAlgemeen
             End If
         End If
 
-        Dim lsNodeNameTemp As String = Me.treeOverzicht.SelectedNode.Name
+        Dim lsNodeNameTemp As String = "N0"
+        If Me.treeOverzicht.SelectedNode IsNot Nothing Then lsNodeNameTemp = Me.treeOverzicht.SelectedNode.Name
         Dim liIndexTemp As Integer
         If lsNodeNameTemp = "N0" Then
             liIndexTemp = -1
