@@ -128,8 +128,9 @@ Public Class ValidatieMetingen
 
         Dim liIndexValidatiemetingRecord As Integer
 
-        Dim lsKeuze As String = treeOverzicht.SelectedNode.Name
-        If lsKeuze = "N0" Then
+        Dim lsKeuze As String = ""
+        If treeOverzicht.SelectedNode IsNot Nothing Then lsKeuze = treeOverzicht.SelectedNode.Name
+        If lsKeuze = "N0" Or lsKeuze = "" Then
             liIndexValidatiemetingRecord = -1
         Else
             liIndexValidatiemetingRecord = CType(lsKeuze.Substring(3), Integer)
@@ -138,6 +139,7 @@ Public Class ValidatieMetingen
         ' The reload fires TextChanged, which is ignored only because LoadValidatiemetingen
         ' suppresses SetControlsChange. Edit mode is then left explicitly.
         LoadValidatiemetingen(liIndexValidatiemetingRecord)
+        lsModus = "EDIT"
         SetControlsChange(False, 1)
 
     End Sub
@@ -653,6 +655,7 @@ Public Class ValidatieMetingen
 
         ' Saving after the dialog closes keeps the splitter position for next time.
         SaveSplitterInvoerGroot(Invoer1)
+        Invoer1.Dispose()
     End Sub
 
 End Class
