@@ -52,6 +52,7 @@ Module modExportMatrix
 
         Dim sRegel As String = ""
 
+        Try
         For Each objRow As DataGridViewRow In dgvComplexInventory.Rows
             sRegel = ""
 
@@ -59,8 +60,8 @@ Module modExportMatrix
                 If obj.ColumnIndex = 0 Then
                     Dim sOne As String = obj.Tag
                     ' Field 1 of the first cell's Tag is an index into gs3Records. Integer.Parse
-                    ' throws if it is not numeric, which aborts the export with the file still
-                    ' open.
+                    ' throws if it is not numeric, which aborts the export after the file is
+                    ' closed.
                     sRegel = GetAdresFrom3Records(Integer.Parse(AlgemeenGebruiktAsbestSoftware.GetField(obj.Tag, 1))) & gsExcelDelimiter & (obj.Value.ToString) & gsExcelDelimiter
                 Else
                     ' An empty cell still writes both fields, so later sources stay under their
@@ -83,7 +84,9 @@ Module modExportMatrix
             Next
             objComplexMatrixFile.WriteLine(sRegel)
         Next
-        objComplexMatrixFile.Close()
+        Finally
+            objComplexMatrixFile.Close()
+        End Try
         MsgBox("In de project folder is het bestand ComplexMatrix.csv aangemaakt.", MsgBoxStyle.Information, gsSoftwareNaam)
 
     End Sub
@@ -151,12 +154,19 @@ Module modExportMatrix
             ExcelLocation = gsDirProjectAktueel & gsProjnaam & "ComplexMatrix_1.xlsx"
 
             'verwijderen van all versions 
+            Try
             Dim ExpFiles As String() = System.IO.Directory.GetFiles(gsDirProjectAktueel, gsProjnaam & "ComplexMatrix_*.xlsx")
             'verwijder alle
             For Each ExpFile In ExpFiles
 
                 IO.File.Delete(ExpFile)
             Next
+            Catch dex As Exception
+                oFormProgress.Close()
+                oFormProgress = Nothing
+                GCP_APEX_XML.WriteDebug("Error in ExportToExcel: " & dex.Message)
+                Return "FOUT:Het bestaande Excel bestand kan niet worden verwijderd, wellicht is het in gebruik. " & dex.Message
+            End Try
 
 
             ' A new instance is built with the XML, template and output paths. The first one only
