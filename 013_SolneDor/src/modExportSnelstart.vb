@@ -342,6 +342,8 @@ Module modExportSnelstart
                     ' An empty line yields booking number 1, and the original file is then not
                     ' rewritten.
                     If String.IsNullOrEmpty(line) Then
+                        fwExportFile.Close()
+                        File.Delete(FullFilename & ".temp")
                         Return CInt("1")
                     End If
                     parseLine = line.Split(Delimiterchar)
@@ -448,6 +450,8 @@ Module modExportSnelstart
             ' Set only after the counter file was updated.
             gsFactuunummerGenerated = "*"
         Catch ex As Exception
+            MsgBox(TEKST(3620), MsgBoxStyle.Information, gsSoftwareNaam)
+            result = ""
         End Try
 
         Return result
