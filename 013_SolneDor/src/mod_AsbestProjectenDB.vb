@@ -633,12 +633,12 @@ MyErrH:
             gsLocatieTelefoon = .LocationPhone
             gsLocatieEmail = .LocationEmail
             ' The first 7 characters of BuildingType go to gsBouwwerk and the rest to
-            ' gsBouwwerkOverige: "ABCDEFGxyz" gives "ABCDEFG" and "xyz". BuildingType must hold at
-            ' least 7 characters, otherwise Substring throws and this method has no handler.
-            gsBouwwerk = .BuildingType.Substring(0, 7)
-            gsBouwwerkOverige = .BuildingType.Substring(7)
-            gsBouwwerk = .BuildingType.Substring(0, 7)
-            If .BuildingType.Length > 6 Then gsBouwwerkOverige = .BuildingType.Substring(7)
+            ' gsBouwwerkOverige: "ABCDEFGxyz" gives "ABCDEFG" and "xyz". A shorter BuildingType
+            ' goes to gsBouwwerk as it is and leaves gsBouwwerkOverige empty.
+            gsBouwwerk = Left$(.BuildingType, 7)
+            gsBouwwerkOverige = Mid$(.BuildingType & "", 8)
+            gsBouwwerk = Left$(.BuildingType, 7)
+            If Len(.BuildingType) > 6 Then gsBouwwerkOverige = .BuildingType.Substring(7)
             gsRecenteSanering = Boolean2String(.RecentRemediations)
             gsRecenteSaneringText = .RecentRemediationsRemarks
             gsToekomstigGebruik = .FutureUse
@@ -656,17 +656,16 @@ MyErrH:
         giNrRecord1 = 0
         For Each lsAPRDataSubLocationItem In my
             If Not String.IsNullOrEmpty(lsAPRDataSubLocationItem.Name) Then
-                ' Each room is stored at slot IDOrg, not at its position in the list, so a skipped
-                ' nameless room does not shift the others. giNrRecord1 counts only the named rooms
-                ' seen so far.
-                Dim liNr As Short = lsAPRDataSubLocationItem.IDOrg
+                ' Each named room is stored at its position among the named rooms, the same slot
+                ' its sources use. giNrRecord1 counts only the named rooms seen so far.
+                Dim liNr As Short = liTeller
                 giNrRecord1 = liTeller
                 RedimVariabelenRecord1()
                 gsRuimteNaam(liNr) = lsAPRDataSubLocationItem.Name
                 gsRuimteOmschrijving(liNr) = lsAPRDataSubLocationItem.Description
                 gsRuimteCode(liNr) = lsAPRDataSubLocationItem.ShortCode '2023
                 gsRuimteAfmeting(liNr) = lsAPRDataSubLocationItem.SurfaceArea
-                ' CONCLOC uses the same offset of one as STDCONC, so room IDOrg 4 stores its
+                ' CONCLOC uses the same offset of one as STDCONC, so room slot 4 stores its
                 ' conclusion in CONCLOC(5).
                 CONCLOC(liNr + 1) = lsAPRDataSubLocationItem.Conclusion
 
@@ -682,8 +681,8 @@ MyErrH:
                 gsRuimteMonstersMinKleef(liNr) = lsAPRDataSubLocationItem.MinimumNumberKleefSamples
                 gsConClusionStandardText(liNr) = lsAPRDataSubLocationItem.ConclusionStandard
 
-                ' The running room count is passed on, not liNr, so the source arrays line up with
-                ' the room slots only when IDOrg runs 1, 2, 3 without gaps.
+                ' The running room count equals liNr, so the source arrays line up with the room
+                ' slots.
                 FillSourcesVariables(lsAPRDataSubLocationItem.Sources, giNrRecord1)
                 liTeller += 1
             End If
@@ -717,17 +716,22 @@ MyErrH:
 
                 If gbComplex Then
 
-                    Dim SubIndex = CInt(gsObjectIndex(liLooper, liTel))
-                    Dim liLooper2 = 1
-                    SetField(gs5Records(liLooper2), 7, lsAPRDataSource.InspectionDate)
-                    SetField(gs5Records(liLooper2), 6, lsAPRDataSource.NameInspector)
-                    SetField(gs5Records(liLooper2), 28, lsAPRDataSource.QuantityNumber)
-                    SetField(gs5Records(liLooper2), 26, lsAPRDataSource.QuantityValue)
-                    SetField(gs5Records(liLooper2), 27, lsAPRDataSource.QuantityDimension)
-                    SetField(gs5Records(liLooper2), 72, lsAPRDataSource.QuantityMethodOfDetermining)
+                    Dim SubIndex = CStr(lsAPRDataSource.IDOrg)
+                    Dim liLooper2 = 0
+                    For liZoek As Integer = 1 To giNr5Records
+                        If gsRALVORIAGeneral.GetField(gs5Records(liZoek), 3) = SubIndex Then liLooper2 = liZoek
+                    Next
+                    If liLooper2 > 0 Then
+                        SetField(gs5Records(liLooper2), 7, lsAPRDataSource.InspectionDate)
+                        SetField(gs5Records(liLooper2), 6, lsAPRDataSource.NameInspector)
+                        SetField(gs5Records(liLooper2), 28, lsAPRDataSource.QuantityNumber)
+                        SetField(gs5Records(liLooper2), 26, lsAPRDataSource.QuantityValue)
+                        SetField(gs5Records(liLooper2), 27, lsAPRDataSource.QuantityDimension)
+                        SetField(gs5Records(liLooper2), 72, lsAPRDataSource.QuantityMethodOfDetermining)
 
-                    SetField(gs5Records(liLooper2), 13, lsAPRDataSource.Reachability)
-                    SetField(gs5Records(liLooper2), 14, lsAPRDataSource.TypeOfAttaching)
+                        SetField(gs5Records(liLooper2), 13, lsAPRDataSource.Reachability)
+                        SetField(gs5Records(liLooper2), 14, lsAPRDataSource.TypeOfAttaching)
+                    End If
 
                 Else
                     gsObjectDatumInspectie(liLooper, liTel) = lsAPRDataSource.InspectionDate
