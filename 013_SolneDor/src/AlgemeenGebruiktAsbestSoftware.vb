@@ -124,7 +124,9 @@ Foutoplossing:
         Try
             Strarray(liField - 1) = lsValue
             Dim lsRecordNew As String = ""
-            For i As Integer = 1 To Strarray.Length
+            Dim liCount As Integer = Strarray.Length
+            If liCount > 1 AndAlso Strarray(liCount - 1) = "" Then liCount = liCount - 1
+            For i As Integer = 1 To liCount
                 lsRecordNew = lsRecordNew & Strarray(i - 1) & "|"
             Next
             If lsRecordNew <> "" Then lsRecord = lsRecordNew
