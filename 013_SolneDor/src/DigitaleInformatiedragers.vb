@@ -143,7 +143,8 @@ Public Class DigitaleInformatiedragers
 
 
         ' Veld opnieuw laden vanuit de array
-        Dim lsNodeName As String = treeOverzicht.SelectedNode.Name
+        Dim lsNodeName As String = "N0"
+        If treeOverzicht.SelectedNode IsNot Nothing Then lsNodeName = treeOverzicht.SelectedNode.Name
         Dim liIndex As Integer
         ' "N0" is the root and has no record, so -1 clears the fields. Any other selected node
         ' must be named "N1I" plus an index.
