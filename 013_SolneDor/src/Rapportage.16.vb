@@ -296,6 +296,7 @@ Partial Class Rapportage
                 Dim myProcess As Process = Process.Start(psiStart)
                 ' This blocks the UI thread until the report module exits. This form and the main
                 ' menu stay hidden until then.
+                myProcess.StandardOutput.ReadToEnd()
                 myProcess.WaitForExit()
                 If gbMakeDataDump = True Then ToDump("mnRapportGenereer_Click after WaitForExit")
                 Call LockAprFile("LOCK", gsAPRFilenaam)

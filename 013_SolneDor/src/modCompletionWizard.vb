@@ -261,6 +261,7 @@ Module modCompletionWizard
         lInfo.WindowStyle = ProcessWindowStyle.Normal
         lInfo.UseShellExecute = False
         Dim p As Process = Process.Start(lInfo)
+        p.StandardOutput.ReadToEnd()
         p.WaitForExit()
         Dim retval As Short = p.ExitCode
         Database.LockAprFile("LOCK", gsAPRFilenaam)
