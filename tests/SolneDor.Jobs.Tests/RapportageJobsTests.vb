@@ -295,6 +295,33 @@ Public Class RapportageJobsTests
         Assert.Equal("1|1", lsTabel("SELECT COUNT(*) || '|' || MAX(ID_Klant) FROM Koppel_Klant_Project"))
     End Sub
     <Fact>
+    Public Sub InternalDatabaseExportMakesOneNewClientWhenTheLinkedClientIsGone()
+        Start()
+        Dim lsDb = gsAsbestExporteerDatabaseResults
+        gsAsbestExporteerDatabaseResults = Path.Combine(Path.GetTempPath(), "export-" & Guid.NewGuid().ToString("N") & ".mdb")
+        File.Copy(Repo & "013_SolneDor/config/Database/AsbestResultaten.mdb", gsAsbestExporteerDatabaseResults)
+        Dim lsTabel = Function(lsSql As String)
+                          Using loDb As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & gsAsbestExporteerDatabaseResults)
+                              loDb.Open()
+                              Dim loCmd = loDb.CreateCommand()
+                              loCmd.CommandText = lsSql
+                              Return CStr(loCmd.ExecuteScalar())
+                          End Using
+                      End Function
+        Try
+            MetProject(Sub(frm)
+                           frm.mnExportDatabaseIntern.PerformClick()
+                           lsTabel("DELETE FROM Klant")
+                           ' The link file names the removed client: the next export makes a new one, and the one after finds it.
+                           frm.mnExportDatabaseIntern.PerformClick()
+                           frm.mnExportDatabaseIntern.PerformClick()
+                       End Sub)
+            Assert.Equal({"1|2", "1|2"}, {lsTabel("SELECT COUNT(*) || '|' || MAX(ID_Klant) FROM Klant"), lsTabel("SELECT COUNT(*) || '|' || MAX(ID_Klant) FROM Koppel_Klant_Project")})
+        Finally
+            gsAsbestExporteerDatabaseResults = lsDb
+        End Try
+    End Sub
+    <Fact>
     Public Sub ResultOfAnUnknownSampleIsLinkedToTheTakenSampleChosenInGetLoc()
         Dim lsStand As String = ""
         Dim loKeuze As New Timer With {.Interval = 100}
