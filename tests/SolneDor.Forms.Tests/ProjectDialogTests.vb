@@ -16,6 +16,9 @@ Public Class ProjectDialogTests
                        Answer(DialogResult.OK, "EerderUitgevoerdOnderzoek", Sub(f)
                                                                                 Dim d As EerderUitgevoerdOnderzoek = f
                                                                                 lsGetoond = d.txtEerderOnderzoekDoor.Text
+                                                                                ' A new entry begun and cancelled: the edit below still changes the shown entry.
+                                                                                d.btnAdd.PerformClick()
+                                                                                d.btnCancel.PerformClick()
                                                                                 d.txtTitel.Text = "Onderzoek 2021"
                                                                                 d.btnOpslaan.PerformClick()
                                                                             End Sub)
@@ -39,6 +42,9 @@ Public Class ProjectDialogTests
                        Answer(DialogResult.OK, "DigitaleInformatiedragers", Sub(f)
                                                                                 Dim d As DigitaleInformatiedragers = f
                                                                                 lsGetoond = d.txtOmschrijving.Text
+                                                                                ' A new carrier begun and cancelled: the edit below still changes the shown one.
+                                                                                d.btnAdd.PerformClick()
+                                                                                d.btnCancel.PerformClick()
                                                                                 d.txtCode.Text = "USB-2"
                                                                                 d.btnOpslaan.PerformClick()
                                                                             End Sub)
