@@ -139,8 +139,13 @@ Public Class ProjectFileTests
 
     <Fact>
     Public Sub OverviewCheckListsAProjectFolderCopiedInByHandOnce()
+        Start()
+        ' A lock file of an open copy, beside the project, is no project.
+        Directory.CreateDirectory(ProperPath(gsDirProject) & "KOPIE\")
+        File.Copy(ProperPath(gsDirProject) & "VOORBEELD\VOORBEELD.apr", ProperPath(gsDirProject) & "KOPIE\~$KOPIE.apr")
         NieuwProject("KOPIE")
         Assert.Single(Codes(frmHoofdmenu.grdvInventarisaties).Where(Function(c) c = "VOORBEELD"))
+        Assert.DoesNotContain("~$KOPIE", Codes(frmHoofdmenu.grdvInventarisaties))
     End Sub
 
     ''' <summary>A project folder copied in by hand (from the shipped sample) and listed by the overview check.</summary>
