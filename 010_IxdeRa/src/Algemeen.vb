@@ -318,6 +318,7 @@ Module Algemeen
 
                     ' Request file, file length
                     ltSize = response1.ContentLength
+                    response1.Close()
                 End With
             Catch ex As Exception
                 ' bepalen lengte bronbestand is niet bekend
@@ -361,7 +362,7 @@ Module Algemeen
 
             Try
                 ' Read file and write
-                Using outputStream As FileStream = File.OpenWrite(_FileName)
+                Using outputStream As FileStream = File.Create(_FileName)
                     response.GetResponseStream.CopyTo(outputStream)
                 End Using
             Catch ex As Exception
@@ -370,6 +371,8 @@ Module Algemeen
                 gs.ToDumpFTP("FTPDownloadFile Error: Data is niet te lezen van FTP site. _DownloadPath=" & _DownloadPath & ", " & _FTPUser & " " & ex.Message)
 
                 Return lsReturn
+            Finally
+                response.Close()
             End Try
 
             ' ===== Validatie 
@@ -436,6 +439,7 @@ Module Algemeen
                     gs.ToDumpFTP("FTPDownloadFile Error: Verwijderen van FTP: niet ingelogd, inloggegevens zijn onjuist. Download niet mogelijk. _DownloadPath=" & _DownloadPath & ", " & _FTPUser & " " & ex.Message)
                     Return lsReturn
                 End Try
+                response.Close()
             End If
 
             ' OK
