@@ -997,6 +997,7 @@ Restart:
 
             Call ToDumpLaboCommunicatie("Verwerk response stream", lsDirConfigCentraal)
             Dim teller As Integer = 0
+            Try
             Do
                 lsStr = myFTPStreamReader.ReadLine
                 ' Len(Nothing) is 0, so the end of the stream stops the loop. An empty line in the
@@ -1034,11 +1035,15 @@ Restart:
                     End If
                 Next
             Loop
+            Catch ex As Exception
+                Call ToDumpLaboCommunicatie("Fout verwerken response stream: " & ex.Message, lsDirConfigCentraal)
+                GoTo Verlaten
+            Finally
+                If Not IsNothing(myFTPStreamReader) Then myFTPStreamReader.Close()
+                myWebResponse.Close()
+            End Try
 
             Call ToDumpLaboCommunicatie("Alle verwerkt", lsDirConfigCentraal)
-
-            myFTPStreamReader.Close()
-            myWebResponse.Close()
 
             ' For FTP the deeper folder is added to lsFTPPath itself, so the downloads below use
             ' that folder.
