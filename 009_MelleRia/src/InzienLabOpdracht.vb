@@ -436,7 +436,7 @@ Public Class InzienLabOpdracht
 
                 stringStream = New System.IO.FileStream(Me.lsOpdrachtBestandNaam, IO.FileMode.Open)
                 lSTXTreader =
-                        New System.IO.FileStream(lsXSDOpdrachtbestandToUse, IO.FileMode.Open)
+                        New System.IO.FileStream(lsXSDOpdrachtbestandToUse, IO.FileMode.Open, IO.FileAccess.Read)
             Catch ex As Exception
 
                 If stringStream IsNot Nothing Then stringStream.Close()
@@ -524,8 +524,8 @@ Public Class InzienLabOpdracht
                 Dim lbOK As Boolean = True
                 Try
 
-                    stringStream = New System.IO.FileStream(DirConfigCentraal & Me.lsAanbodbestand, IO.FileMode.Open)
-                    lSTXTreader = New System.IO.FileStream(lsAanbodbestandXSD, IO.FileMode.Open)
+                    stringStream = New System.IO.FileStream(DirConfigCentraal & Me.lsAanbodbestand, IO.FileMode.Open, IO.FileAccess.Read)
+                    lSTXTreader = New System.IO.FileStream(lsAanbodbestandXSD, IO.FileMode.Open, IO.FileAccess.Read)
                 Catch ex As Exception
                     If stringStream IsNot Nothing Then stringStream.Close()
                     lbOK = False

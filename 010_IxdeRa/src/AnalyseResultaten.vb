@@ -264,7 +264,7 @@ Public Class AnalyseResultaten
         Dim fsXMLBestand, fsXSDBestand As FileStream
         Try
             fsXMLBestand = New FileStream(lsXMLBestand, FileMode.Open)
-            fsXSDBestand = New FileStream(lsXSDBestand, FileMode.Open)
+            fsXSDBestand = New FileStream(lsXSDBestand, FileMode.Open, FileAccess.Read)
         Catch ex As Exception
             MsgBox("Resultatenbestand " & lsXMLBestandNaam.ToString & " kan niet ingelezen worden. Resultaten worden niet meegenomen!", MsgBoxStyle.Information, lsSoftwarenaam)
             LeesAnalyseresultatenXML = "NOTOK"
@@ -1224,7 +1224,7 @@ Verlaten:
         ''' INIT
         '''''''''''''''''''''''''
         Try
-            fsXSDBestand = New FileStream(lsXSDOpdrachtbestandToUse, FileMode.Open)
+            fsXSDBestand = New FileStream(lsXSDOpdrachtbestandToUse, FileMode.Open, FileAccess.Read)
         Catch ex As Exception
             Dim lsResult As String = "XSD validatiebestand of XML bestand niet te openen! Neem contact op met de RALVORIA helpdesk voor een correcte versie. Aanmaken opdrachten is niet mogelijk." & vbCrLf & vbCrLf & "Melding: " & ex.Message
             SchrijfXMLAnalyseresultaten = lsResult
