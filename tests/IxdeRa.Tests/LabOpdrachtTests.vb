@@ -157,6 +157,23 @@ Public Class LabOpdrachtTests
     End Sub
 
     <Fact>
+    Sub SendsOrderByFtpIntoTheAccountFolderAsTheServerSpellsIt()
+        Dim lsRoot As String = NewFolder("ftp")
+        Directory.CreateDirectory(lsRoot & "Lab" & Path.DirectorySeparatorChar & "opdracht")
+        Dim server As New FtpServer.LocalFtpServer(lsRoot, "lab", "geheim")
+        Dim lsWachtwoord As String = SlaLabOp("", Sub(f) f.Controls.Find("txtFTPPassword", True)(0).Text = "geheim").FTPPassword
+        Dim lsConfig As String = NewConfig("CommunicatieMethode=2" & vbCrLf & "FTPPath=ftp://127.0.0.1:" & server.Port & "/" & vbCrLf & "FTPUser=lab" & vbCrLf & "FTPPassword=" & lsWachtwoord)
+        Dim tmr = Antwoord(DialogResult.OK)
+
+        Dim res = VerstuurOpdracht(lsConfig, NewFolder("comm"), NewFolder("project"))
+        tmr.Stop()
+        server.Stop()
+
+        Assert.Equal("Verzonden", res.Status)
+        Assert.True(File.Exists(lsRoot & "Lab" & Path.DirectorySeparatorChar & "opdracht" & Path.DirectorySeparatorChar & res.Bestandsnaam))
+    End Sub
+
+    <Fact>
     Sub FtpUploadWithWrongPasswordIsRefused()
         Dim lsRoot As String = NewFolder("ftp")
         Dim server As New FtpServer.LocalFtpServer(lsRoot, "lab", "geheim")
