@@ -59,6 +59,27 @@ Public Class ExposureRegisterTests
     End Sub
 
     <Fact>
+    Public Sub WithoutAnalysesEachSampleIsJudgedByItsOwnRemark()
+        Dim lsConfig = NewDir()
+        Dim lsData = NewDir()
+        File.Copy(Path.Combine(AppContext.BaseDirectory, "config", "Blootstellingsregistratie sjabloon.mdb"), lsConfig & "Blootstellingsregistratie sjabloon.mdb")
+        Dim a = NewAlgemeen(lsConfig)
+        SetExposure(a, 15)
+        a.lsBlootstellingMethodeBepalen = "2"
+        a.WriteIniAlgemeen("BLOOTSTELLING")
+        ' M2 gives its bonding in field 9 of its 14 record; its remark says it holds no asbestos.
+        Dim ls14() As String = {"", "14|M1|1|", "14|M2|1||||||1|"}
+        Dim lsRecords() As String = {"", Record2("Jan", "1", "M1", "1"), Record2("Jan", "0", "M2", "0")}
+        Using v As New RALVORIA.General.Voortgang
+            Assert.Equal("OK", a.BepaalEnSchrijfBlootstellingsregistratie(2, ls14, 2, lsRecords, lsData, "", "P-003", New String(5000) {}, v, lsConfig, lsConfig, 0, Nothing, 0, Nothing, 0, Nothing))
+        End Using
+
+        Dim jan = Rows(lsData & "Blootstellingsregistratie.mdb").Rows(0)
+        Assert.Equal(1L, CLng(jan("HechtgebondenMateriaal")))
+        Assert.Equal(1L, CLng(jan("NietAsbestHoudendHechtgebondenMateriaal")))
+    End Sub
+
+    <Fact>
     Public Sub MissingExposurePeriodsStopBeforeTheDatabaseIsOpened()
         Dim lsConfig = NewDir()
         File.Copy(Path.Combine(AppContext.BaseDirectory, "config", "Blootstellingsregistratie sjabloon.mdb"), lsConfig & "Blootstellingsregistratie sjabloon.mdb")
