@@ -45,5 +45,15 @@ Public Class LabOpdrachtTests
         Assert.Contains("(OpdrachtID    D-5)", lsPdf)
         Assert.Contains("(Locatie    Hal 3)", lsPdf)
         Assert.Contains("(M9    Kelder    Vloertegel    NEN5897)", lsPdf)
+
+        ' Two samples, the file ending after the second sample's number.
+        Dim regel2(41) As String
+        regel2(0) = "D-6" : regel2(28) = "NEN5897" : regel2(29) = "2" : regel2(30) = "Kelder" : regel2(31) = "M9" : regel2(40) = "Zolder" : regel2(41) = "M10"
+        File.WriteAllText(lsDir & "two_DETECT.XML", String.Join(vbCrLf, regel2))
+        Using f As New InzienLabOpdracht With {.BestandsnaamOpdrachtbestand = lsDir & "two_DETECT.XML", .Laboratorium = "Lab2", .Projnaam = "Proj Y"}
+            Assert.Equal("OK", f.PrintLabopdracht("LabOpdracht", lsDir))
+        End Using
+        lsPdf = Text.Encoding.GetEncoding(1252).GetString(File.ReadAllBytes(lsDir & "Analyseopdrachten\two_DETECT.pdf"))
+        Assert.Contains("(M10    Zolder", lsPdf)
     End Sub
 End Class
