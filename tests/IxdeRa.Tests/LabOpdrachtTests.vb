@@ -139,6 +139,22 @@ Public Class LabOpdrachtTests
     End Sub
 
     <Fact>
+    Sub OrderCarriesThePackageCodeOfTheLabSwitchedTo()
+        Dim lsConfig As String = NewConfig("CommunicatieMethode=1")
+        Dim lsIni As String = lsConfig & "LaboratoriumLogin.ini"
+        File.AppendAllText(lsIni, vbCrLf & File.ReadAllText(lsIni).Replace("Laboratorium1", "Laboratorium2").Replace("TestLab", "Lab2").Replace("Aanbod.xml", "Aanbod2.xml"))
+        File.WriteAllText(lsConfig & "Aanbod2.xml", File.ReadAllText(lsConfig & "Aanbod.xml").Replace("AM01", "AM02"))
+        Dim lsProject As String = NewFolder("project")
+        With OpenOpdracht(lsConfig, NewFolder("comm"), lsProject, NewFolder("werk"))
+            Dim cmb As ComboBox = .Controls.Find("cmbLaboratorium", True)(0)
+            cmb.SelectedIndex = 0
+            cmb.SelectedIndex = 1
+            .Controls.OfType(Of ToolStrip)().First().Items("tstrpSaveAndClose").PerformClick()
+            Assert.Contains("<AnalysePakketCode>AM02</AnalysePakketCode>", File.ReadAllText(lsProject & .GetResult.Bestandsnaam))
+        End With
+    End Sub
+
+    <Fact>
     Sub SendsOrderByFtpIntoOrderFolder()
         Dim lsRoot As String = NewFolder("ftp")
         Directory.CreateDirectory(lsRoot & "opdracht")
