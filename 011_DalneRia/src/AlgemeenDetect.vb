@@ -167,12 +167,14 @@ Module AlgemeenDetect
         End Try
 
         Try
-            Using fileStream As FileStream = File.OpenWrite(_FileName)
+            Using fileStream As FileStream = File.Create(_FileName)
                 _FtpWebResponse.GetResponseStream().CopyTo(fileStream)
             End Using
 
         Catch ex As Exception
             Return "Data is niet te lezen van FTP site"
+        Finally
+            _FtpWebResponse.Close()
         End Try
 
         If lbDelete = True Then
@@ -207,6 +209,7 @@ Module AlgemeenDetect
             Catch ex As Exception
                 Return "Niet ingelogd, inloggegevens zijn onjuist. Download niet mogelijk"
             End Try
+            _FtpWebResponse.Close()
 
         End If
 
@@ -281,6 +284,10 @@ Module AlgemeenDetect
 
         'Ontsleuteling
         streamOntsleuteldeTekst = OntsleutelStream(streamVersleuteldeTekst)
+        If streamOntsleuteldeTekst Is Nothing Then
+            OntsleutelTekst = "ERROR"
+            Exit Function
+        End If
 
         'Omzetting veg. enkodering naar string
         strOntsleuteldeTekst = ConvertBytesToString(streamOntsleuteldeTekst.GetBuffer)
@@ -332,6 +339,10 @@ Module AlgemeenDetect
         On Error GoTo 0
 
 errHandler:
+        If Err.Number <> 0 Then
+            OntsleutelStream = Nothing
+            Exit Function
+        End If
         objDecryptedStream.Write(bytTemp, 0, bytesGeladen)
         OntsleutelStream = objDecryptedStream
 
