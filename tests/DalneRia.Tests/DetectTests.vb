@@ -4,6 +4,7 @@ Imports DalneRia.DetectWebserviceKoppeling
 
 Public Class DetectTests
     Private ReadOnly msData As String = NewFolder("detect")
+    Private ReadOnly msNietVerzonden As String = NewFolder("nietverzonden")
     Private ReadOnly mService As DetectService.LocalDetectService
 
     Public Sub New()
@@ -25,7 +26,7 @@ Public Class DetectTests
     Private Function OpenOpdracht(ByVal lsProject As String, ByVal lsTechTelefoon As String, ByVal ParamArray lsMonsters() As String) As DalneRia.frmLabOpdrachtDetect
         Dim lsConfig As String = NewFolder("config")
         File.WriteAllText(lsConfig & "LaboratoriumLogin.ini", "[Laboratorium1]" & vbCrLf & "Naam=Detect" & vbCrLf & "DetectLaboratorium=1" & vbCrLf &
-                          "AnalyseStandaard=NEN5896Materiaal" & vbCrLf & "FTPUser=user" & vbCrLf & "FTPPassword=pw" & vbCrLf)
+                          "AnalyseStandaard=NEN5896Materiaal" & vbCrLf & "FTPUser=user" & vbCrLf & "FTPPassword=geheim12" & vbCrLf)
         File.WriteAllText(lsConfig & "Contact.ini", "[LabopdrachtDetect]" & vbCrLf & "LastAdmContNaam=Jansen" & vbCrLf & "LastAdmContEmail=jan@example.nl" & vbCrLf &
                           "LastAdmContTelefoon=0101234567" & vbCrLf & "LastTechContNaam=Pietersen" & vbCrLf & "LastTechContEmail=piet@example.nl" & vbCrLf & "LastTechContTelefoon=" & lsTechTelefoon & vbCrLf)
         Dim frm As New DalneRia.frmLabOpdrachtDetect
@@ -44,7 +45,7 @@ Public Class DetectTests
             For Each lsMonster As String In lsMonsters
                 .BeschikbareMonsters = lsMonster
             Next
-            .OpslaanNietVerzondenOpdrachten = NewFolder("nietverzonden")
+            .OpslaanNietVerzondenOpdrachten = msNietVerzonden
             .StatusCorrectVerzonden = "Verzonden"
             .StatusWelAangemaaktNietVeronden = "Niet verzonden"
             .Show()
@@ -68,7 +69,11 @@ Public Class DetectTests
         Dim lsRegels() As String = File.ReadAllText(lsProject & res(1).Bestandsnaam).Split({vbCrLf}, StringSplitOptions.None)
         Assert.Equal(res(1).IDOpdracht, lsRegels(0))
         Assert.Equal("P1", lsRegels(1))
+        ' A sample without a sampling date gets today's date, not the first of year 1.
+        Assert.Equal(Format(Today, "dd-MM-yyyy"), lsRegels(15))
         Assert.Null(mService.Aanvraag(New Guid(res(1).IDOpdracht)))
+        ' A plain ini password that happens to read as base64 is kept for the resend.
+        Assert.Equal("geheim12", File.ReadAllLines(msNietVerzonden & Path.ChangeExtension(res(1).Bestandsnaam, ".OINF"))(7))
     End Sub
 
     <Fact>
