@@ -151,6 +151,11 @@ Partial Public Class BRABEVIO_Export
             ReturnResultaat = ProcessLAVSErrorMessages(ex.Message, ReturnResultaat, "")
 
         End Try
+        Try
+            ClientLAVS.Close()
+        Catch
+            ClientLAVS.Abort()
+        End Try
 
         Return ReturnResultaat
     End Function
@@ -533,6 +538,11 @@ Partial Public Class BRABEVIO_Export
             Application.DoEvents()
             ReturnResultaat = ProcessLAVSErrorMessages(ex.Message, ReturnResultaat, "")
 
+        End Try
+        Try
+            ClientLAVS.Close()
+        Catch
+            ClientLAVS.Abort()
         End Try
 
         Return ReturnResultaat
