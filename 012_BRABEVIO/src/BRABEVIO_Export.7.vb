@@ -320,7 +320,7 @@ Partial Public Class BRABEVIO_Export
         Try
             ' The path is a plain concatenation, so pDirConfigCentral must already end with a
             ' directory separator.
-            Dim fp As New FileStream(pDirConfigCentral & pFile, FileMode.Open)
+            Dim fp As New FileStream(pDirConfigCentral & pFile, FileMode.Open, FileAccess.Read)
             Dim sr2 As New StreamReader(fp, Encoding.Default)
             ' Records are split on CRLF only. Each record is "code|text": field 1 is the LAVS
             ' value that is returned and field 2 is the text matched against, for example
@@ -365,7 +365,7 @@ Partial Public Class BRABEVIO_Export
         If lsResult = "" Then
             If IO.File.Exists(pDirConfigCentral & lsAppSpecificFileName) Then
                 Try
-                    Dim fp As New FileStream(pDirConfigCentral & lsAppSpecificFileName, FileMode.Open)
+                    Dim fp As New FileStream(pDirConfigCentral & lsAppSpecificFileName, FileMode.Open, FileAccess.Read)
                     Dim sr2 As New StreamReader(fp, Encoding.Default)
                     lsaRecordsAppSpecific = Split(sr2.ReadToEnd, vbCrLf)
                     sr2.Close()
