@@ -84,10 +84,10 @@ Partial Public Class BRABEVIO_Export
                             .huisnummer = ComplexAddressPart.huisnummer
                             ' Letter and addition are set only when non-blank, so blank values are
                             ' left unset on the address instead of being sent as empty strings.
-                            If (ComplexAddressPart.huisletter.Trim <> "") Then
+                            If Not IsNothing(ComplexAddressPart.huisletter) AndAlso ComplexAddressPart.huisletter.Trim <> "" Then
                                 .huisletter = ComplexAddressPart.huisletter
                             End If
-                            If (ComplexAddressPart.huisToevoeging.Trim <> "") Then
+                            If Not IsNothing(ComplexAddressPart.huisToevoeging) AndAlso ComplexAddressPart.huisToevoeging.Trim <> "" Then
                                 .huisToevoeging = ComplexAddressPart.huisToevoeging
                             End If
 
