@@ -58,4 +58,39 @@ Public Class LavsExportTests
             server.Stop()
         End Try
     End Sub
+
+    ''' <summary>The LAVS stand-in whose status query fails, as when the service goes down after a message went in.</summary>
+    Private Class StatusOnbereikbaar
+        Inherits LavsServer.LavsServer
+        Public Sub New(ByVal poort As Integer)
+            MyBase.New(poort)
+        End Sub
+        Protected Overrides Sub Handle(ByVal ctx As System.Net.HttpListenerContext)
+            If ("" & ctx.Request.Headers("SOAPAction")).Contains("statusOpvraging") Then
+                ctx.Response.StatusCode = 503
+                ctx.Response.Close()
+            Else
+                MyBase.Handle(ctx)
+            End If
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub FailingStatusQueryEndsThePolling()
+        Dim server As New StatusOnbereikbaar(18735)
+        server.Start()
+        Try
+            Dim dir As String = Configuratie(server.Url)
+            Dim export As New BRABEVIO_Export
+            Dim voortgang As RALVORIA.General.Voortgang = Nothing
+            Assert.True(export.LAVSSetBerichtAlgemeen1(export, voortgang, "", "Test", dir, dir, False, Activatie, "", ""))
+            export.GeenMeldingenTonen = True
+            export.ZaaknummerOpdracht = "ZAAK-2"
+            Assert.Equal(BRABEVIO_Export.EnumResultaatBerichten.OKMaarStatusNogOpVerwerkenOfOntvangen, export.OpdrachtAannemen("0").Resultaat)
+            Assert.Equal(BRABEVIO_Export.EnumResultaatBerichten.OK, export.VerstuurMeldingVoorOpdracht("").Resultaat)
+            Assert.Equal(BRABEVIO_Export.EnumResultaatBerichten.OKMaarStatusNogOpVerwerkenOfOntvangen, export.ExporteerResultatenInventarisatieZaak(False, Deel()).Resultaat)
+        Finally
+            server.Stop()
+        End Try
+    End Sub
 End Class
