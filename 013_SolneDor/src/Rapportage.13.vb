@@ -122,6 +122,16 @@ Partial Public Class Rapportage
                     'OPDRACHTGEVER GEGEVENS INVULLEN:
                     On Error Resume Next 'Geen paniek op emailadres niet gevonden
 
+                    txtOpdrachtgeverNaam.Text = ""
+                    txtOpdrachtgeverAdres.Text = ""
+                    txtOpdrachtgeverPlaats.Text = ""
+                    txtOpdrachtgeverContactpersoonTitel.Text = ""
+                    txtOpdrachtgeverContactpersoonVoorletters.Text = ""
+                    txtOpdrachtgeverContactpersoonAchternaam.Text = ""
+                    txtOpdrachtgeverTelefoon.Text = ""
+                    txtOpdrachtgeverEmail.Text = ""
+                    txtOpdrachtgeverKlantnummer.Text = ""
+
                     txtOpdrachtgeverNaam.Text = mySelectedRow.Cells("Bedrijf").Value
                     ' Cleared before the lookup so that, if the next line fails under Resume Next,
                     ' the label is left empty rather than keeping the previous relation's logo
@@ -158,6 +168,13 @@ Partial Public Class Rapportage
                     'EIGENAAR GEGEVENS INVULLEN:
 
                     On Error Resume Next 'Geen paniek op emailadres niet gevonden
+
+                    txtEigenaarNaam.Text = ""
+                    txtEigenaarAdres.Text = ""
+                    txtEigenaarPostcode.Text = ""
+                    txtEigenaarPlaats.Text = ""
+                    txtEigenaarTelefoon.Text = ""
+                    txtEigenaarEmail.Text = ""
 
                     txtEigenaarNaam.Text = mySelectedRow.Cells("Bedrijf").Value
                     lblEigenaarLogoNaam.Text = ""
