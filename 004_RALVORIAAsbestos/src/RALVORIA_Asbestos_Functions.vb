@@ -306,9 +306,8 @@ Partial Public Class RALVORIA_Asbestos_Functions
                         fsub(0).Expand()
                     End If
                 Else
-                    ' Without a preset address, the first complex is selected only when there is
-                    ' more than one complex.
-                    If .Nodes(0).Nodes.Count > 1 Then
+                    ' Without a preset address, the first complex is selected when there is one.
+                    If .Nodes(0).Nodes.Count > 0 Then
                         ff = .Nodes(0).Nodes(0)
                         .SelectedNode = ff
                         ff.EnsureVisible()

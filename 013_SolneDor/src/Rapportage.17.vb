@@ -624,9 +624,8 @@ deskresearchbrongeest:
                         End If
                     End If
                 Else
-                    ' With exactly one item, no node is preselected; the first child is selected
-                    ' only when there are two or more.
-                    If .Nodes(0).Nodes.Count > 1 Then
+                    ' The first item is selected whenever there is one.
+                    If .Nodes(0).Nodes.Count > 0 Then
                         Dim objNode2 As TreeNode = .Nodes(0).Nodes(0)
                         .SelectedNode = objNode2
                         objNode2.EnsureVisible()
