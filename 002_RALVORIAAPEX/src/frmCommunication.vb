@@ -1890,6 +1890,18 @@ ExitError:
                         Dim lsXSDFiles() As String = System.IO.Directory.GetFiles(lsDir, "APEX_*.XSD")
                         Array.Sort(lsXSDFiles)
                         If lsXSDFiles.Length > 0 Then lsDir = lsXSDFiles(lsXSDFiles.Length - 1)
+                        ' Newest by version number, so "APEX_10.XSD" wins over "APEX_9.XSD".
+                        Dim loBestVersion As System.Version = Nothing
+                        For Each lsXSDFile As String In lsXSDFiles
+                            Dim lsVersion As String = System.IO.Path.GetFileNameWithoutExtension(lsXSDFile)
+                            lsVersion = lsVersion.Substring(lsVersion.IndexOf("_") + 1)
+                            If lsVersion.IndexOf(".") < 0 Then lsVersion &= ".0"
+                            Dim loVersion As System.Version = Nothing
+                            If System.Version.TryParse(lsVersion, loVersion) AndAlso (loBestVersion Is Nothing OrElse loVersion >= loBestVersion) Then
+                                loBestVersion = loVersion
+                                lsDir = lsXSDFile
+                            End If
+                        Next
                         Dim lsError As RALVORIA_ApeX_Functions.CreateASBFileFromApexXML_Result = CreateAPRFileFromApexXmlSub(lsFileName, "", lsDir, myVoortGang, i, frmTcpVoortgang)
 
                         If lsError.Code <> RALVORIA_ApeX_Functions.CreateASBFileFromApexXml_ResultCode.OK Then

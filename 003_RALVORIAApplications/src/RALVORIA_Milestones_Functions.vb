@@ -825,7 +825,7 @@ Public Class RALVORIA_Milestones_Functions
         End If
 
         ' The ListBox only sorts the file names as text and is never shown. The loop takes the
-        ' last one whose version parts can be read.
+        ' highest version among the names whose version parts can be read.
         Dim ls1 As New ListBox
         With ls1
             .Sorted = True
@@ -850,15 +850,19 @@ Public Class RALVORIA_Milestones_Functions
                                 lsName = lsName.Substring(lsName.IndexOf("_") + 1)
                                 lsName = lsName.Substring(0, lsName.Length - 4)
                                 lsName = lsName.Replace(".", "|")
+                                Dim liNameVersion, liNameVersionSub As Integer
                                 Try
-                                    liVersion = gsRALVORIAGeneral.GetField(lsName, 1)
-                                    liVersionSub = gsRALVORIAGeneral.GetField(lsName, 2)
+                                    liNameVersion = gsRALVORIAGeneral.GetField(lsName, 1)
+                                    liNameVersionSub = gsRALVORIAGeneral.GetField(lsName, 2)
                                 Catch ex As Exception
                                     ' A name whose parts are not numeric is skipped and the next
                                     ' lower name is tried.
                                     Continue For
                                 End Try
-                                Exit For
+                                If liNameVersion > liVersion OrElse (liNameVersion = liVersion AndAlso liNameVersionSub > liVersionSub) Then
+                                    liVersion = liNameVersion
+                                    liVersionSub = liNameVersionSub
+                                End If
                             End If
                         End If
                     End If
