@@ -147,6 +147,21 @@ Public Class RapportageJobsTests
         Assert.Equal({"1,1,1,0,2-5%", "2,2,2,0", "1,1,1,1"}, laFasen.ToArray)
     End Sub
 
+    ''' <summary>Deleting a lab's DETECT result file marks its order and takes its result PDF off the attachments.</summary>
+    <Fact>
+    Public Sub DeletingADetectResultFileMarksItsOrderAndDropsItsPdf()
+        Dim lsStand As String = ""
+        MetProject(Sub(frm)
+                       giNr17Records = 1
+                       gs17Records = {"", "17|1-12-2026|Verzonden|A1|"}
+                       frm.lstAnalyseresultatenBijlagePDFs.Items.Add(gsDirProjectAktueel & "R_VOORBEELD_A1_DETECT.pdf")
+                       frm.lstvAnalyseresultatenBestanden.Items.Add(New ListViewItem({"", "", "", "", "", "", "R_VOORBEELD_A1_DETECT.XML"})).Selected = True
+                       frm.ANLVERWIJDERCMD.PerformClick()
+                       lsStand = gs17Records(1).Split("|"c)(2) & "," & frm.lstAnalyseresultatenBijlagePDFs.Items.Count
+                   End Sub)
+        Assert.Equal("Verzonden, resultaten worden niet meer ingelezen,0", lsStand)
+    End Sub
+
     <Fact>
     Public Sub LabResultsAreFetchedFromTheLabsFtpServerReadAndSaved()
         Dim lsFtp = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"), "resultaten") & Path.DirectorySeparatorChar
