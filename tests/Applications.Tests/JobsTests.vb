@@ -57,6 +57,7 @@ Public Class MilestonesTests
         Assert.Equal(0, subVersion)
         File.WriteAllText(root & "APEX_2.10.0.XSD", "")
         File.WriteAllText(root & "APEX_notaversion.XSD", "")
+        File.WriteAllText(root & "APEX_2.9.0.XSD", "")
         milestones.GetNewestVersionXSD(root, version, subVersion)
         Assert.Equal(10, subVersion)
     End Sub
