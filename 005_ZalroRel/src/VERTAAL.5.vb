@@ -270,7 +270,7 @@ Partial Module VERTAAL
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Fout"
             ElseIf TAALOPER = "UK" Then
-                ResultChoice.MessageText = "Table with analytical results is too big"
+                ResultChoice.MessageText = "The type of investigation from " + gsSoftwareNaam + " must be linked to one of the statuses from Nazca."
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Error"
             End If
@@ -280,7 +280,7 @@ Partial Module VERTAAL
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Fout"
             ElseIf TAALOPER = "UK" Then
-                ResultChoice.MessageText = "Table with analytical results is too big"
+                ResultChoice.MessageText = "Description for 'Other site' or 'Entire site' must be left empty with hypothesis 'Unsuspected' or 'Large-scale unsuspected'." + Chr(13) + Chr(10) + Chr(13) + Chr(10) + "Clear the field and try again."
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Error"
             End If
@@ -290,7 +290,7 @@ Partial Module VERTAAL
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Fout"
             ElseIf TAALOPER = "UK" Then
-                ResultChoice.MessageText = "Table with analytical results is too big"
+                ResultChoice.MessageText = "Description for 'Other site' or 'Entire site' must be filled in when a suspected hypothesis is selected." + Chr(13) + Chr(10) + Chr(13) + Chr(10) + "Fill in the field and try again."
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Error"
             End If
@@ -302,7 +302,7 @@ Partial Module VERTAAL
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Fout"
             ElseIf TAALOPER = "UK" Then
-                ResultChoice.MessageText = "Table with analytical results is too big"
+                ResultChoice.MessageText = "The number of monitoring wells is smaller than the number of groundwater analyses to be performed. This is not possible in " + gsSoftwareNaam + "." + Chr(13) + Chr(10) + Chr(13) + Chr(10) + "Make sure the number of analyses is less than or equal to the number of monitoring wells and try again." + Chr(13) + Chr(10) + Chr(13) + Chr(10) + "Note: make sure that every monitoring well given has a corresponding entry in the BST file!"
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Error"
             End If
@@ -316,7 +316,7 @@ Partial Module VERTAAL
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Fout"
             ElseIf TAALOPER = "UK" Then
-                ResultChoice.MessageText = "Table with analytical results is too big"
+                ResultChoice.MessageText = "The script file used '" + LCase(MSGP3) + "' contains the script command '" + MSGP2 + "'. This script command is not allowed in a script used when creating a " + LCase(MSGP1) + ". Choose another type of investigation or adjust the script file if necessary and try again." + Chr(13) + Chr(10) + Chr(13) + Chr(10) + "The following script commands are not allowed:" + Chr(13) + Chr(10) + "- ANALYSERESULTATEN" + Chr(13) + Chr(10) + "- BOORSTATEN" + Chr(13) + Chr(10) + "- BOORSTATENBORINGEN" + Chr(13) + Chr(10) + "- CONCLUSIESPERLOCATIE" + Chr(13) + Chr(10) + "- MENGMONSTERTABEL" + Chr(13) + Chr(10) + "- OVERSCHRIJDINGENTABEL" + Chr(13) + Chr(10) + "- VELDMETINGENTABEL" + Chr(13) + Chr(10) + "- VERONTREINIGINGENPERMONSTER" + Chr(13) + Chr(10) + "- VERRICHTEWERKZAAMHEDENTABEL" + Chr(13) + Chr(10) + "- ZINTUIGLIJKEWAARNEMINGENTABEL"
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Error"
             End If
@@ -328,7 +328,7 @@ Partial Module VERTAAL
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Fout"
             ElseIf TAALOPER = "UK" Then
-                ResultChoice.MessageText = "Table with analytical results is too big"
+                ResultChoice.MessageText = "The current project has no 'free' sample names left." + Chr(13) + Chr(10) + Chr(13) + Chr(10) + "The sample '" + MSGP1 + "' and the following ones can therefore not be assigned. Change the ASB file and try again."
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ' From this branch on, most titles use gsSoftwareNaam instead of "Fout" or
                 ' "Error". Numbers 371 to 374 are the exception.
@@ -340,7 +340,7 @@ Partial Module VERTAAL
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = gsSoftwareNaam
             ElseIf TAALOPER = "UK" Then
-                ResultChoice.MessageText = "Table with analytical results is too big"
+                ResultChoice.MessageText = "If a recent remediation has been indicated, a reason for it must be given."
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = gsSoftwareNaam
             End If
@@ -350,7 +350,7 @@ Partial Module VERTAAL
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = gsSoftwareNaam
             ElseIf TAALOPER = "UK" Then
-                ResultChoice.MessageText = "Table with analytical results is too big"
+                ResultChoice.MessageText = "Export to Word for Windows is not possible because no directory is defined in CONFIG.DAT." + Chr(13) + Chr(10) + "Change this and try again."
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = gsSoftwareNaam
             End If
@@ -360,7 +360,7 @@ Partial Module VERTAAL
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = gsSoftwareNaam
             ElseIf TAALOPER = "UK" Then
-                ResultChoice.MessageText = "Table with analytical results is too big"
+                ResultChoice.MessageText = "Construction history of the location must be filled in."
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = gsSoftwareNaam
             End If
@@ -372,7 +372,7 @@ Partial Module VERTAAL
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = gsSoftwareNaam
             ElseIf TAALOPER = "UK" Then
-                ResultChoice.MessageText = "Table with analytical results is too big"
+                ResultChoice.MessageText = MSGP1 + " must be filled in."
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = gsSoftwareNaam
             End If
@@ -408,7 +408,7 @@ Partial Module VERTAAL
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Fout"
             ElseIf TAALOPER = "UK" Then
-                ResultChoice.MessageText = "File '" + MSGP1 + "' isen't available in configuration directory. File is obliged." + Chr(13) + Chr(10) + Chr(13) + Chr(10) + "Put file or contact the Helpdesk"
+                ResultChoice.MessageText = "Room/object name for file '" + MSGP1 + "' must not be empty. Change this and try again."
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Error"
             End If
@@ -420,7 +420,7 @@ Partial Module VERTAAL
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Fout"
             ElseIf TAALOPER = "UK" Then
-                ResultChoice.MessageText = "File '" + MSGP1 + "' isen't available in configuration directory. File is obliged." + Chr(13) + Chr(10) + Chr(13) + Chr(10) + "Put file or contact the Helpdesk"
+                ResultChoice.MessageText = "Room/source name for file '" + MSGP1 + "' is already in use for a previous photo. Only 1 photo per room or source allowed. Change this and try again."
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = "Error"
             End If
@@ -430,7 +430,7 @@ Partial Module VERTAAL
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = gsSoftwareNaam
             ElseIf TAALOPER = "UK" Then
-                ResultChoice.MessageText = "Table with analytical results is too big"
+                ResultChoice.MessageText = "Description of the location must be filled in."
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = gsSoftwareNaam
             End If
@@ -440,7 +440,7 @@ Partial Module VERTAAL
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = gsSoftwareNaam
             ElseIf TAALOPER = "UK" Then
-                ResultChoice.MessageText = "Table with analytical results is too big"
+                ResultChoice.MessageText = "Data for the cost estimate must be entered."
                 ResultChoice.MessageType = MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly
                 ResultChoice.Header = gsSoftwareNaam
             End If

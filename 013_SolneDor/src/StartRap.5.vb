@@ -284,7 +284,7 @@ Partial Module StartRap
             If Opstarten.TAALOPER = "NL" Then
                 MsgBox("Ruimte/objectnaam voor bestand '" & MSGP1 & "' mag niet leeg zijn. Pas dit aan en probeer opnieuw.", MsgBoxStyle.Exclamation, "Fout")
             ElseIf Opstarten.TAALOPER = "UK" Then
-                MsgBox("File '" & MSGP1 & "' isen't available in configuration directory. File is obliged." & Opstarten.CRLF & Opstarten.CRLF & "Put file or contact the Helpdesk", MsgBoxStyle.Exclamation, "Error")
+                MsgBox("Room/object name for file '" & MSGP1 & "' must not be empty. Change this and try again.", MsgBoxStyle.Exclamation, "Error")
             End If
         ElseIf NMSG = 374 Then
             Beep()
@@ -293,7 +293,7 @@ Partial Module StartRap
                 ' for a name that is already taken.
                 MsgBox("Ruimte/bronnaam voor bestand '" & MSGP1 & "' is al in gebruik voor een vorige foto. Slechts 1 foto per ruimte of bron toegestaan. Pas dit aan en probeer opnieuw.", MsgBoxStyle.Exclamation, "Fout")
             ElseIf Opstarten.TAALOPER = "UK" Then
-                MsgBox("File '" & MSGP1 & "' isen't available in configuration directory. File is obliged." & Opstarten.CRLF & Opstarten.CRLF & "Put file or contact the Helpdesk", MsgBoxStyle.Exclamation, "Error")
+                MsgBox("Room/source name for file '" & MSGP1 & "' is already in use for a previous photo. Only 1 photo per room or source allowed. Change this and try again.", MsgBoxStyle.Exclamation, "Error")
             End If
         ElseIf NMSG = 375 Then
             Beep()
