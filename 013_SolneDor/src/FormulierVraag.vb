@@ -193,6 +193,7 @@ Public Class FormulierVraag
             If .cmdOK.Enabled = False Then txtVeld.Text = Trim(.txtGroot.Text)
             SaveSplitterInvoerGroot(frm)
         End With
+        frm.Dispose()
     End Sub
 
 End Class

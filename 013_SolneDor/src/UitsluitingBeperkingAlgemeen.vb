@@ -167,6 +167,7 @@ Public Class UitsluitingBeperkingAlgemeen
             liIndexTemp = CInt(lsNodeNameTemp.Substring(3))
         End If
         LoadUitslBepItem(liIndexTemp)
+        lsModus = "EDIT"
 
         SetControlsChange(False, 1)
 
@@ -681,6 +682,7 @@ Public Class UitsluitingBeperkingAlgemeen
             'Splitter/Opsplitsing
             SaveSplitterInvoerGroot(lfrm)
         End With
+        lfrm.Dispose()
     End Sub
 
 
