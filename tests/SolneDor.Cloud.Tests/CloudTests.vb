@@ -168,4 +168,21 @@ Public Class CloudTests
         frmHoofdmenu.Hide()
         gbrapportagesFromCloud = False
     End Sub
+
+    ''' <summary>
+    ''' Rooms from the database fill the room slots in list order, each with its own sources, also
+    ''' after a nameless room left a gap in the stored room numbers, and also in a complex.
+    ''' </summary>
+    <Fact>
+    Public Sub RoomsAfterAGapLoadWithTheirOwnSources()
+        Dim Ruimte = Function(lsNr As String, lsNaam As String) New RALVORIA.APEX.RALVORIA_ApeX_Functions.APRDataStructure_SubLocation With {.IDOrg = lsNr, .Name = lsNaam,
+                         .Sources = {New RALVORIA.APEX.RALVORIA_ApeX_Functions.APRDataStructure_Source With {.IDOrg = lsNr, .Name = "B" & lsNr, .Samples = {}}}}
+        Dim loProject As New RALVORIA.AsbestProjectenDB.RALVORIA_AsbestProjectenDB_Functions.APRDataStructure_TOTAL With {.lsAPRDataSubLocation = {Ruimte("1", "Hal"), Ruimte("3", "Zolder")}}
+        For Each lbComplex In {True, False}
+            gbComplex = lbComplex
+            mod_AsbestProjectenDB.FillSubLocationsVariables(loProject)
+            Assert.Equal({"2", "Zolder", "B3"}, {giNrRecord1.ToString, gsRuimteNaam(2), gsObjectNaam(2, 1)})
+        Next
+        gbComplex = False
+    End Sub
 End Class
