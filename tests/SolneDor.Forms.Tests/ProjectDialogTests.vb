@@ -99,6 +99,9 @@ Public Class ProjectDialogTests
                        Answer(DialogResult.OK, "ValidatieMetingen", Sub(f)
                                                                         Dim d As ValidatieMetingen = f
                                                                         lsGetoond = d.txtUitgevoerdDoor.Text
+                                                                        ' A new record begun and cancelled leaves the change to update the shown one.
+                                                                        d.btnAdd.PerformClick()
+                                                                        d.btnCancel.PerformClick()
                                                                         d.txtCode.Text = "V-2"
                                                                         d.btnOpslaan.PerformClick()
                                                                     End Sub)
