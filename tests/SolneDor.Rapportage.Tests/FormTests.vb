@@ -106,7 +106,10 @@ Public Class FormTests
                        End Sub, DialogResult.Yes)
     End Sub
 
-    ''' <summary>The edit button opens the exclusions screen on the item selected in the list.</summary>
+    ''' <summary>
+    ''' The edit button opens the exclusions screen on the item selected in the list; an Add cancelled
+    ''' there leaves a change to update that item.
+    ''' </summary>
     <Fact>
     Public Sub ExclusionsScreenOpensOnTheSelectedItem()
         MetOpenProject(Sub(frm)
@@ -121,6 +124,11 @@ Public Class FormTests
                                                         For Each loScherm In Application.OpenForms.OfType(Of UitsluitingBeperkingAlgemeen)().ToList()
                                                             If loScherm.Visible Then
                                                                 lsGetoond = loScherm.treeOverzicht.SelectedNode.Name & " " & loScherm.txtBetreft.Text
+                                                                ' A new item begun and cancelled leaves the change to update the shown one.
+                                                                loScherm.btnAdd.PerformClick()
+                                                                loScherm.btnCancel.PerformClick()
+                                                                loScherm.txtBetreft.Text = "Zolder"
+                                                                loScherm.btnOpslaan.PerformClick()
                                                                 loScherm.DialogResult = DialogResult.Cancel
                                                             End If
                                                         Next
@@ -129,6 +137,8 @@ Public Class FormTests
                            frm.btnBeperkingenSepEdit.PerformClick()
                            loTimer.Dispose()
                            Assert.Equal("N1I2 Kruipruimte", lsGetoond)
+                           Assert.Equal(2, giNrUitslBepZBE)
+                           Assert.Equal("Zolder", gsRALVORIAGeneral.GetField(gsUitslBepZBE(2), 4))
                        End Sub)
     End Sub
 
