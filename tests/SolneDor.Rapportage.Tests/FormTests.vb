@@ -70,6 +70,19 @@ Public Class FormTests
         loForm.DialogResult = DialogResult.OK
     End Sub
 
+    ''' <summary>The shipped script with a complex matrix line that gives no size passes the key check.</summary>
+    <Fact>
+    Public Sub ScriptWithAComplexMatrixLineWithoutSizePassesTheKeyCheck()
+        Start()
+        TRANSSCRPT()
+        Dim lsScript As String = DirConfig & "MATRIX.WW"
+        File.WriteAllText(lsScript, File.ReadAllText(DirConfig & "ASBINV.WW") & "INVOEGENCOMPLEXXLSX|Matrix|" & vbLf)
+        Dim liFout As Integer = -1
+        WWSCRIPT(4, lsScript, liFout, False, "")
+        gbExcelComplexMatrixFlag = False
+        Assert.Equal(0, liFout)
+    End Sub
+
     ''' <summary>Report validation without a chosen layout points the open form at its tab group N1.</summary>
     <Fact>
     Public Sub ValidationWithoutLayoutSelectsItsNode()
