@@ -200,6 +200,20 @@ Public Class ProjectFileTests
     End Sub
 
     <Fact>
+    Public Sub ArchivingTakesTheOneSelectedRowNotTheCurrentOne()
+        NieuwProject("GEKOZEN")
+        NieuwProject("HUIDIG")
+        Kies(frmHoofdmenu.grdvInventarisaties, "HUIDIG")
+        frmHoofdmenu.grdvInventarisaties.ClearSelection()
+        frmHoofdmenu.grdvInventarisaties.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("ProjectCode").Value) = "GEKOZEN").Selected = True
+        Using Antwoord(DialogResult.Yes)
+            Klik("mnProjectVerwijderen_Click")
+        End Using
+        Assert.Contains("GEKOZEN", Codes(frmHoofdmenu.grdvInventarisatiesArchief))
+        Assert.Contains("HUIDIG", Codes(frmHoofdmenu.grdvInventarisaties))
+    End Sub
+
+    <Fact>
     Public Sub DeArchiveBringsTheProjectBack()
         NieuwProject("TERUG")
         Kies(frmHoofdmenu.grdvInventarisaties, "TERUG")
