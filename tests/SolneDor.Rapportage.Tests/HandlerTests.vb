@@ -146,6 +146,24 @@ Public Class HandlerTests
         End Try
     End Sub
 
+    ''' <summary>A .VBL whose last variable lacks its closing line still opens, with that value.</summary>
+    <Fact>
+    Public Sub OwnVariablesFileWithoutItsLastClosingLineOpens()
+        Start()
+        Dim lsVbl As String = DirConfig & "Projecten/VOORBEELD/VOORBEELD.VBL"
+        Dim laOrigineel As Byte() = File.ReadAllBytes(lsVbl)
+        Try
+            File.WriteAllLines(lsVbl, File.ReadAllLines(lsVbl).Take(7))
+            MetOpenProject(Sub(frm)
+                               Kies(frm, "N7")
+                               frm.OWNVLST.SelectedIndex = 1
+                               Assert.Equal({"Sleutel bij de buren"}, frm.txtEigenvariabelenMulti.Lines)
+                           End Sub)
+        Finally
+            File.WriteAllBytes(lsVbl, laOrigineel)
+        End Try
+    End Sub
+
     ''' <summary>Two desk research sources added, each through the Add button and its screen, and one deleted.</summary>
     <Fact>
     Public Sub DeskResearchSourcesAreAddedAndDeleted()
