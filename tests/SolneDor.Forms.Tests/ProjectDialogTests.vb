@@ -127,6 +127,9 @@ Public Class ProjectDialogTests
                        Answer(DialogResult.OK, "FactuurPost", Sub(f)
                                                                   Dim d As FactuurPost = f
                                                                   lsGetoond = d.cmbOmschrijving.Text
+                                                                  ' Add, then Cancel, leaves the shown post to be edited.
+                                                                  d.btnAdd.PerformClick()
+                                                                  d.btnCancel.PerformClick()
                                                                   d.txtTotaalPrijs.Text = "150"
                                                                   d.btnOpslaan.PerformClick()
                                                               End Sub)
