@@ -122,7 +122,7 @@ Partial Public Class Rapportage
         ' The plan is looked up by giInvestigationPlanSelected, and Pre2017 is compared as the
         ' string "1". Pre2017 plans and later plans use different label texts here and further
         ' down.
-        If gsInvestigationPlan(Opstarten.giInvestigationPlanSelected).Pre2017 = "1" Then
+        If Opstarten.giInvestigationPlanSelected > -1 AndAlso gsInvestigationPlan(Opstarten.giInvestigationPlanSelected).Pre2017 = "1" Then
             Me.lblVolledigheid.Text = TEKST(2416)
         Else
             Me.lblVolledigheid.Text = TEKST(3187)
@@ -191,7 +191,7 @@ Partial Public Class Rapportage
         End If
         '13.0
         Me.lblRisicobeoordelingBRLLabel.Text = TEKST(4276)
-        If gsInvestigationPlan(Opstarten.giInvestigationPlanSelected).Pre2017 = "1" Then
+        If Opstarten.giInvestigationPlanSelected > -1 AndAlso gsInvestigationPlan(Opstarten.giInvestigationPlanSelected).Pre2017 = "1" Then
             Me.lblOmvang.Text = TEKST(2754)
             Me.lblOmvangKort.Text = TEKST(2755)
         Else
@@ -210,7 +210,7 @@ Partial Public Class Rapportage
         Me.lblGeschiktVoorDoel.Text = TEKST(2757)
         ' This overrides the text set on the line above for plans not marked Pre2017. Keep the two
         ' lines in this order.
-        If gsInvestigationPlan(Opstarten.giInvestigationPlanSelected).Pre2017 <> "1" Then Me.lblGeschiktVoorDoel.Text = TEKST(3878)
+        If Opstarten.giInvestigationPlanSelected = -1 OrElse gsInvestigationPlan(Opstarten.giInvestigationPlanSelected).Pre2017 <> "1" Then Me.lblGeschiktVoorDoel.Text = TEKST(3878)
         Me.lblDoelRapportToelichting.Text = TEKST(3825)
         Me.lblToekomstigGebruik.Text = TEKST(3909)
 
@@ -466,7 +466,7 @@ Partial Public Class Rapportage
         Me.mnProjectConverteerComplex.Visible = False
         ' The project menu and its address conversion appear only for plans marked Pre2017. The
         ' complex conversion item stays hidden in every case here.
-        If gsInvestigationPlan(Opstarten.giInvestigationPlanSelected).Pre2017 = "1" Then
+        If Opstarten.giInvestigationPlanSelected > -1 AndAlso gsInvestigationPlan(Opstarten.giInvestigationPlanSelected).Pre2017 = "1" Then
             Me.mnProject.Visible = True
             Me.mnProjectConverteer.Visible = True
             Me.mnProjectConverteerAdres.Visible = True
