@@ -15,10 +15,13 @@ Partial Public Class Configuratie
     End Sub
 
     ''' <summary>
-    ''' The base Form releases its child controls only when disposing is True; from a finalizer it
-    ''' is False.
+    ''' The base Form releases its child controls, and this form its timer and tooltip, only when
+    ''' disposing is True; from a finalizer it is False.
     ''' </summary>
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
         MyBase.Dispose(disposing)
     End Sub
 
