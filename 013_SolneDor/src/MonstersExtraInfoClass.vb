@@ -140,8 +140,8 @@ Public Class MonstersExtraInfoClass
             ' ignoring case. Only the first matching record is changed.
             If lstMonsterFotos.Items(lnt - 1).ToString.ToLower.StartsWith(("18|" & Me.lblUniekeIndex14RecordMonsterVeld19.Text & "|" & FileName & "|").ToString.ToLower) Then
                 lsVeldenOverzicht = lstMonsterFotos.Items(lnt - 1).ToString
-                ' Drops the last character of the stored line before SetField, so the line written
-                ' back is that much shorter than the one read.
+                ' SetField puts a separator after every part, so the trailing one is taken off first
+                ' and the line written back is as long as the one read.
                 lsVeldenOverzicht = lsVeldenOverzicht.Substring(0, lsVeldenOverzicht.Length - 1)
 
                 If objCheckbox.Checked = True Then
