@@ -22,7 +22,7 @@ Partial Module WORD2
 
 
         'Tekstgrootte instellen
-        EerdereRUBRIEK = RUBRIEK(CInt("7"))
+        EerdereRUBRIEK = RUBRIEK(7)
         ' lTemp is reset to -1 before each conversion, so a failed or overflowing CShort (text, or
         ' above 32767) leaves -1 and the default applies. Without the reset, the previous field's
         ' value would be reused.
@@ -36,7 +36,7 @@ Partial Module WORD2
             EerdereRUBRIEK = CStr(lTemp)
         End If
 
-        fz = RUBRIEK(CInt("4"))
+        fz = RUBRIEK(4)
         lTemp = -1
         On Error Resume Next
         lTemp = CShort(fz)
@@ -47,12 +47,12 @@ Partial Module WORD2
             fz = CStr(lTemp)
         End If
 
-        letter = RUBRIEK(CInt("3"))
+        letter = RUBRIEK(3)
         If letter = "" Then
             letter = "Wingdings 2"
         End If
 
-        Bredeletters = RUBRIEK(CInt("5"))
+        Bredeletters = RUBRIEK(5)
         lTemp = -1
         On Error Resume Next
         lTemp = CShort(Bredeletters)
@@ -63,7 +63,7 @@ Partial Module WORD2
             Bredeletters = CStr(lTemp)
         End If
 
-        Bredelijnen = RUBRIEK(CInt("6"))
+        Bredelijnen = RUBRIEK(6)
         lTemp = -1
         On Error Resume Next
         lTemp = CShort(Bredelijnen)
@@ -79,11 +79,11 @@ Partial Module WORD2
         lettergrootte = ""
         lTemp = -1
         On Error Resume Next
-        If RUBRIEK(CInt("9")) <> "" Then
+        If RUBRIEK(9) <> "" Then
             ' CorrigeerDecimaal runs before CDbl so a decimal size can be read. CShort then rounds
             ' to even, so 10.5 gives 10 and 11.5 gives 12. Only 6 to 19 is kept; otherwise
             ' lettergrootte stays empty and no font size command is sent.
-            lTemp = CShort(CDbl(CorrigeerDecimaal(RUBRIEK(CInt("9")))))
+            lTemp = CShort(CDbl(CorrigeerDecimaal(RUBRIEK(9))))
         End If
         On Error GoTo 0
         If lTemp > 5 And lTemp < 20 Then
@@ -92,8 +92,8 @@ Partial Module WORD2
 
         Dim Omvang_Onderzoek As String
         Omvang_Onderzoek = ""
-        If RUBRIEK(CInt("10")) <> "" Then
-            Omvang_Onderzoek = RUBRIEK(CInt("10")) 'optional
+        If RUBRIEK(10) <> "" Then
+            Omvang_Onderzoek = RUBRIEK(10) 'optional
         End If
         ' Omvang_Onderzoek is a seven-character mask. Position n decides whether option n is
         ' printed at all, while the tick comes from Omvang. A mask starting with seven zeros
@@ -139,7 +139,7 @@ Partial Module WORD2
         z = "[FormatParagraph .Before=""" & EerdereRUBRIEK & " pt"", .After=""" & EerdereRUBRIEK & " pt"", .LineSpacingRule = 0, .LineSpacing = """"]" : Call LKE(z)
         ' Layout "9" uses one tab stop with a hanging indent, so wrapped text lines up after the
         ' symbol. Other layouts set two stops.
-        If RUBRIEK(CInt("2")) = "9" Then
+        If RUBRIEK(2) = "9" Then
             z = "[FormatTabs .Position = ""0.6 cm"", .Align = 0, .Set]" : Call LKE(z)
             z = "[FormatParagraph .LeftIndent=""0.6 cm"", .FirstIndent=""-0.6 cm""]" : Call LKE(z)
         Else
@@ -274,7 +274,7 @@ Partial Module WORD2
                 If Not IsNothing(gsReikwijdteOnderzoekNamelijk) AndAlso gsReikwijdteOnderzoekNamelijk.Trim <> "" AndAlso j = "1" Then
                     z = " " & TEKST(509) & " " & gsReikwijdteOnderzoekNamelijk : Call OUTSTR(z, WAIT)
                 Else
-                    If RUBRIEK(CInt("11")) = "1" Then
+                    If RUBRIEK(11) = "1" Then
                         z = " " & TEKST(509) : Call OUTSTR(z, WAIT)
                     End If
                 End If
@@ -345,7 +345,7 @@ Partial Module WORD2
 
         ' Any value but "0", including empty, closes the list with a separator and returns to the
         ' Normal style. "0" leaves the list formatting in place for what follows.
-        If RUBRIEK(CInt("8")) <> "0" Then
+        If RUBRIEK(8) <> "0" Then
             z = "~" : Call OUTSTR(z, WAIT)
             z = "[Style ""Normal""]" : Call LKE(z)
         End If
@@ -368,7 +368,7 @@ Partial Module WORD2
         Dim a2 As String
         Dim new_aantal_kolommen As Short
 
-        a2 = RUBRIEK(CInt("2"))
+        a2 = RUBRIEK(2)
         If a2 = "" Then
             new_aantal_kolommen = 12 'Standaard
         Else
@@ -388,7 +388,7 @@ Partial Module WORD2
 
 
         'Tekstgrootte instellen
-        EerdereRUBRIEK = RUBRIEK(CInt("7"))
+        EerdereRUBRIEK = RUBRIEK(7)
         lTemp = -1
         On Error Resume Next
         lTemp = CShort(EerdereRUBRIEK)
@@ -399,7 +399,7 @@ Partial Module WORD2
         End If
 
         Dim fz As String
-        fz = RUBRIEK(CInt("4"))
+        fz = RUBRIEK(4)
         lTemp = -1
         On Error Resume Next
         lTemp = CShort(fz)
@@ -409,12 +409,12 @@ Partial Module WORD2
             fz = CStr(lTemp)
         End If
 
-        letter = RUBRIEK(CInt("3"))
+        letter = RUBRIEK(3)
         If letter = "" Then
             letter = "Wingdings 2"
         End If
 
-        Bredeletters = RUBRIEK(CInt("5"))
+        Bredeletters = RUBRIEK(5)
         lTemp = -1
         On Error Resume Next
         lTemp = CShort(Bredeletters)
@@ -424,7 +424,7 @@ Partial Module WORD2
             Bredeletters = CStr(lTemp)
         End If
 
-        Bredelijnen = RUBRIEK(CInt("6"))
+        Bredelijnen = RUBRIEK(6)
         lTemp = -1
         On Error Resume Next
         lTemp = CShort(Bredelijnen)
@@ -439,8 +439,8 @@ Partial Module WORD2
         lettergrootte = ""
         lTemp = -1
         On Error Resume Next
-        If RUBRIEK(CInt("9")) <> "" Then
-            lTemp = CShort(CDbl(CorrigeerDecimaal(RUBRIEK(CInt("9")))))
+        If RUBRIEK(9) <> "" Then
+            lTemp = CShort(CDbl(CorrigeerDecimaal(RUBRIEK(9))))
         End If
         On Error GoTo 0
         If lTemp > 5 And lTemp < 20 Then
@@ -525,7 +525,7 @@ Partial Module WORD2
             z = "^{TAB}" : Call OUTSTR(z, WAIT)
             z = TEKST(511) : Call OUTSTR(z, WAIT)
 
-            If RUBRIEK(CInt("10")) = "1" Then
+            If RUBRIEK(10) = "1" Then
                 ' Risicoclassificatie is reused for the destructive-work flag, since the
                 ' classification is not read after this point.
                 Risicoclassificatie = Trim(gsOpdrachtDestructiefWerkenToegestaan)
@@ -556,7 +556,7 @@ Partial Module WORD2
         End If
 
 
-        If RUBRIEK(CInt("8")) <> "0" Then
+        If RUBRIEK(8) <> "0" Then
             z = "~" : Call OUTSTR(z, WAIT)
             z = "[Style ""Normal""]" : Call LKE(z)
         End If
