@@ -17,7 +17,7 @@ Partial Module VERTAAL
       TRANSMSG2.MessageText = ""
       ' 0 is MsgBoxStyle.OkOnly with no icon, so a MessageType of 0 alone cannot tell an unmatched
       ' code from a plain notice. Test MessageText for "" to detect "no message".
-      TRANSMSG2.MessageType = 0
+      TRANSMSG2.MessageType = MsgBoxStyle.OkOnly
       TRANSMSG2.Header = ""
       ' One ElseIf per code, tested in order, so each number matches at most one branch. Numbers
       ' below 100 or above 199 fall through and keep the defaults set above. A new code needs both

@@ -20,7 +20,7 @@ Partial Module VERTAAL
         ' MessageText for an empty string instead.
         oResult.Header = ""
         oResult.MessageText = ""
-        oResult.MessageType = 0
+        oResult.MessageType = MsgBoxStyle.OkOnly
         ' Branches are tried from top to bottom and the first matching number wins, so a new
         ' ElseIf that repeats a number would never be reached. Numbers 258 and 259 have no branch
         ' and return the defaults. The parameters are ByRef but are never assigned here, so the
