@@ -396,7 +396,6 @@ Partial Module ALGEMEE1
 		Else
 			gsDatumInspectie = TMPSTR
 		End If
-		' sluit wens 4120 in
 		TMPSTR = LineInput(FNR)
 		If TMPSTR = DLIM Then
 			gsInventarisatieVolledig = LineInput(FNR)

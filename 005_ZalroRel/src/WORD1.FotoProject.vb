@@ -12,7 +12,6 @@ Partial Module WORD1
     ''' per row, 8 is lsDoenhoet and 9 is the part number.
     ''' </summary>
     Public Sub FotoProjectWW(ByRef lsModus As String, ByRef RUBRIEK() As String, ByRef WAIT As Boolean)
-        'PELVANIA-RFC-001  Word full picture constant
         Dim i As Short
         Dim DIR As String
         Dim j As Short
@@ -48,7 +47,7 @@ Partial Module WORD1
         End If
         On Error GoTo 0
         Dim lsDoenhoet As String = RUBRIEK(8)
-        'PELVANIA-RFC-008 Current part
+        ' Current part
         Dim lsCurrentPart As String = RUBRIEK(9)
         ' Any value other than "2" is treated as part 1.
         If lsCurrentPart <> "2" Then
@@ -78,7 +77,6 @@ Partial Module WORD1
             ' This first pass only checks whether any record qualifies; the photos themselves are
             ' handled in the loop below.
             If giNr10Records > 0 Then
-                'PELVANIA-RFC-008 Begin
                 If lsCurrentPart = "2" Then
                     ' Part 2 takes records other than "10|0|" whose field 6 is "1" or empty and
                     ' that GetFotoRuimteObjectType reports as "OBJECT".
@@ -115,10 +113,8 @@ Partial Module WORD1
                 teller = 0
                 For j = 1 To giNr10Records
                     Dim bgevonden As Boolean = False
-                    'PELVANIA-RFC-008 Begin current part
                     'If lsCurrentPart="2" nu per OBJECT, WORKAREA configuratie ophalen
                     If lsCurrentPart = "2" Then
-                        'PELVANIA-RFC-008 Einde
                         If Left(Trim(gs10Records(j)), 5) <> "10|0|" Then
                             If GetField(gs10Records(j), "6") = "1" Or GetField(gs10Records(j), "6") = "" Then
                                 lsRACEINFO = GetFotoRuimteObjectType(j, _Nummer, _Veld)
@@ -148,7 +144,6 @@ Partial Module WORD1
                         If LSFILEOLD <> LSFILE Then
                             DIR = ProperPath(gsDirProject) & LSFILE
                         End If
-                        'PELVANIA-RFC-001  Word full picture constant
                         i = 0
                         On Error GoTo L0
                         Dim f As Short = FreeFile()
@@ -177,7 +172,6 @@ Partial Module WORD1
                                 On Error Resume Next
                                 breedteFoto = CorrigeerDecimaal(ljV1)
                                 breedte = CorrigeerDecimaal(ljS1)
-                                'PELVANIA-RFC-001  Word full picture constant
                                 i = 0
                                 On Error GoTo L0
                                 Dim AfbeeldingBitmap As System.Drawing.Bitmap = Nothing
@@ -186,7 +180,6 @@ Partial Module WORD1
                                 If Not IsNothing(AfbeeldingBitmap) AndAlso i = 0 Then
                                     hoogteFoto = Pixels2TwipsX(AfbeeldingBitmap.Width)
                                     lengte = Pixels2TwipsY(AfbeeldingBitmap.Height)
-                                    'PELVANIA-RFC-001  Word full picture constant
                                     If ljV1 = "" And ljS1 <> "" Then
                                         ' Same aspect-ratio rule as the single-photo branch,
                                         ' applied here to the values from Pixels2TwipsX and
@@ -280,7 +273,6 @@ Partial Module WORD1
             If DIR <> "" Then
                 TE_VERWIJDEREN_BESTAND = ""
                 LSFLAGASBESTHOUDEND = ""
-                'PELVANIA-RFC-001  Word full picture constant
                 If lsFlagOutbuildings = "NEE" Then LSFLAGASBESTHOUDEND = "0"
                 If lsFlagOutbuildings = "JA" Then LSFLAGASBESTHOUDEND = "1"
                 LSFILEOLD = LSFILE
@@ -309,7 +301,6 @@ Partial Module WORD1
                 If Not String.IsNullOrEmpty(RUBRIEK(6)) Then
                     DIR = OverLayPhoto(ProperPath(gsDirProject) & LSFILE, ProperPath(gsDirConfigCentraal) & RUBRIEK(6))
                 End If
-                'PELVANIA-RFC-001  Word full picture constant
                 i = 0
                 On Error GoTo L0
                 Dim f As Short = FreeFile()
@@ -340,7 +331,6 @@ Partial Module WORD1
                         If ljS1 <> "" Then
                             breedte = CorrigeerDecimaal(ljS1)
                         End If
-                        'PELVANIA-RFC-001  Word full picture constant
                         i = 0
                         Dim AfbeeldingBitmap As System.Drawing.Bitmap = Nothing
                         On Error GoTo L0
@@ -349,7 +339,6 @@ Partial Module WORD1
                         If Not IsNothing(AfbeeldingBitmap) AndAlso i = 0 Then
                             hoogteFoto = AfbeeldingBitmap.Width
                             lengte = AfbeeldingBitmap.Height
-                            'PELVANIA-RFC-001  Word full picture constant
                             If ljV1 = "" And ljS1 <> "" Then
                                 ' A missing dimension follows the photo's aspect ratio. For
                                 ' example, a height of 10 cm on an 800 x 600 pixel photo gives a
