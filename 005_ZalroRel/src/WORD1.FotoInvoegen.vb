@@ -393,7 +393,7 @@ ErrorHandler:
 
         Do
             liTeller = liTeller + 1
-            lsTemp = GetField((CType(lsTemp101, String)), liTeller)
+            lsTemp = GetField(lsTemp101, liTeller)
             If lsTemp = "" Then Exit Do
             lsTemp2 = lsTemp
             ' Left-pads the key with zeros to 50 characters, so "A2" becomes 48 zeros followed by
@@ -404,7 +404,7 @@ ErrorHandler:
 
             SortlistID = SortlistID + 1
             ReDim Preserve SortList(SortlistID)
-            SortList(SortlistID) = CType(lsTemp2, String) & "|" & lsTemp
+            SortList(SortlistID) = lsTemp2 & "|" & lsTemp
         Loop
 
         If SortlistID > 1 Then Array.Sort(SortList, 1, SortlistID, StringComparer.Ordinal)
@@ -415,13 +415,13 @@ ErrorHandler:
             lsTemp103 = lsMonsterLijst
         ElseIf SortlistID = 1 Then
             lsTemp = SortList(1)
-            lsTemp = GetField((CType(lsTemp, String)), CType(2, Short))
+            lsTemp = GetField(lsTemp, CType(2, Short))
             lsTemp103 = lsTemp
         Else
 
             Do
                 lsTemp = SortList(1)
-                lsTemp = GetField((CType(lsTemp, String)), CType(2, Short))
+                lsTemp = GetField(lsTemp, CType(2, Short))
                 lsTemp1020 = ""
                 lsTemp101 = ""
                 lsTemp101a = ""
@@ -430,7 +430,7 @@ ErrorHandler:
                     lsTemp102 = Mid$(lsTemp, liPos, 1)
                     ' Splits the code at its first digit into a prefix and a number, for example
                     ' "A12" into "A" and "12". A code without digits is used whole as its prefix.
-                    If lsTemp102 = CType("1", String) Or lsTemp102 = CType("2", String) Or lsTemp102 = CType("3", String) Or lsTemp102 = CType("4", String) Or lsTemp102 = CType("5", String) Or lsTemp102 = CType("6", String) Or lsTemp102 = CType("7", String) Or lsTemp102 = CType("8", String) Or lsTemp102 = CType("9", String) Or lsTemp102 = CType("0", String) Then
+                    If lsTemp102 = "1" Or lsTemp102 = "2" Or lsTemp102 = "3" Or lsTemp102 = "4" Or lsTemp102 = "5" Or lsTemp102 = "6" Or lsTemp102 = "7" Or lsTemp102 = "8" Or lsTemp102 = "9" Or lsTemp102 = "0" Then
                         lsTemp101 = Mid$(lsTemp, liPos)
                         lsTemp1020 = Left(lsTemp, liPos - 1)
                         lsTemp101a = lsTemp
@@ -447,7 +447,7 @@ ErrorHandler:
                 End If
                 If SortlistID > 0 Then SortlistID = SortlistID - 1
 
-                If lsTemp1020 = CType("", String) And lsTemp101 = CType("", String) Then lsTemp1020 = lsTemp
+                If lsTemp1020 = "" And lsTemp101 = "" Then lsTemp1020 = lsTemp
 
                 liTemp1022 = -1
                 On Error Resume Next
@@ -457,8 +457,8 @@ ErrorHandler:
                 On Error GoTo ErrorHandlerCase101
 
                 If SortlistID = 0 Then
-                    If lsTemp101a = CType("", String) Then lsTemp101a = lsTemp
-                    If lsTemp103 <> CType("", String) Then lsTemp103 = lsTemp103 & "|"
+                    If lsTemp101a = "" Then lsTemp101a = lsTemp
+                    If lsTemp103 <> "" Then lsTemp103 = lsTemp103 & "|"
                     lsTemp103 = lsTemp103 & lsTemp101a
                 Else
                     If liTemp1022 > -1 Then
@@ -469,7 +469,7 @@ ErrorHandler:
                             liTemp1022 = liTemp1022 + 1
                             lsTemp1022 = lsTemp1020 & liTemp1022
                             lsTemp = SortList(1)
-                            lsTemp = GetField((CType(lsTemp, String)), CType(2, Short))
+                            lsTemp = GetField(lsTemp, CType(2, Short))
                             If lsTemp = lsTemp1022 Then
                                 lsTemp1021 = lsTemp
                                 If SortlistID > 1 Then
@@ -500,7 +500,7 @@ ErrorHandler:
                         Loop
                     Else
                         'onderstaand gerommel is om netjes de groepen te krijgen zodat er niet alleen komma’s tussen de groepen staan bv BOXB DOSB
-                        If lsTemp103 <> CType("", String) Then lsTemp103 = lsTemp103 & "|"
+                        If lsTemp103 <> "" Then lsTemp103 = lsTemp103 & "|"
                         lsTemp103 = lsTemp103 & lsTemp1020
                         If SortlistID > 0 Then GoTo MoreToFollow
                     End If
@@ -515,9 +515,9 @@ MoreToFollow:
         If liFout = 1 Then
             lsTemp103 = lsMonsterLijst
         End If
-        If lsTemp103 = CType("", String) Then lsTemp103 = lsMonsterLijst
+        If lsTemp103 = "" Then lsTemp103 = lsMonsterLijst
 
-        If lsTemp103 <> CType("", String) Then
+        If lsTemp103 <> "" Then
             ' liTeller is one more than the number of codes read, because the loop stops on the
             ' first empty field.
             lsTemp103 = VervangPipeDoorEnKomma(lsTemp103, liTeller)
