@@ -53,7 +53,7 @@ Partial Module ALGEMEE1
                 ' Only for complex surveys: field 7 holds the survey date. Empty values are
                 ' skipped. Repeats are matched exactly and case-insensitively against the
                 ' "|"-delimited list, unlike the InStr test on room and object dates.
-                Dim lsDatumVanSchouwen As String = General.GetField(gs5Records(m), 7)
+                Dim lsDatumVanSchouwen As String = General.GetField(gs5Records(m), FieldName._5_datum)
                 If lsDatumVanSchouwen <> "" Then
                     If lsUniekeData.IndexOf("|" + lsDatumVanSchouwen.ToUpper + "|") < 0 Then
                         If lsTekst <> "" Then

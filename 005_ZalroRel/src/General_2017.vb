@@ -438,9 +438,9 @@ Module General_2017
 
             For ll = 1 To giNr5Records
 
-                If gsRALVORIAGeneral.GetField(gs5Records(ll), 3) = IndexBron Then
+                If gsRALVORIAGeneral.GetField(gs5Records(ll), FieldName._5_ObjectIndex) = IndexBron Then
 
-                    lsResult &= gsRALVORIAGeneral.GetField(gs5Records(ll), 2) & "|"
+                    lsResult &= gsRALVORIAGeneral.GetField(gs5Records(ll), FieldName._5_BronNummer) & "|"
 
                 End If
 

@@ -92,7 +92,7 @@ Partial Module WORD0
 
                 '// Selectie van het uiteindelijke object is hetgeen wat zichtbaar en leidend
                 '// is voor het bepalen van objectcode van het specifieke object.
-                Dim lsIndex As String = gsRALVORIAGeneral.GetField(gs5Records(liLooper2), 3)
+                Dim lsIndex As String = gsRALVORIAGeneral.GetField(gs5Records(liLooper2), FieldName._5_ObjectIndex)
                 ' With no object index matching field 3, both texts stay empty and are scored as
                 ' such.
                 strTypeAsbest = ""
@@ -121,8 +121,8 @@ Partial Module WORD0
                 End If
                 ' For a complex summary, structure and condition come from fields 18 and 19 of the
                 ' summary record, not from the object arrays.
-                strOppAsbestStructuur = gsRALVORIAGeneral.GetField(gs5Records(liLooper2), 18)
-                strOppAsbestConditie = gsRALVORIAGeneral.GetField(gs5Records(liLooper2), 19)
+                strOppAsbestStructuur = gsRALVORIAGeneral.GetField(gs5Records(liLooper2), FieldName._5_Structuur)
+                strOppAsbestConditie = gsRALVORIAGeneral.GetField(gs5Records(liLooper2), FieldName._5_Conditie)
             Else
                 '// Object of objectonderdeel heeft maar 1 Asbestproduct.
                 strTypeAsbest = gsObjectTypeAsbest(liLooper, liLooper2)

@@ -36,9 +36,9 @@ Partial Module WORD1
                     If gsObjectBevestigingVermoedenAsbest(J, K) = "2" And RUBRIEK(4) <> "1" Then GoTo VOLGENDE
                     OBJECTINDEX = gsObjectIndex(J, K)
                     For J500 = 1 To giNr5Records
-                        If gsRALVORIAGeneral.GetField(gs5Records(J500), 3) = OBJECTINDEX Then
+                        If gsRALVORIAGeneral.GetField(gs5Records(J500), FieldName._5_ObjectIndex) = OBJECTINDEX Then
                             AL = True
-                            RISICOKLASSE = gsRALVORIAGeneral.GetField(gs5Records(J500), 29)
+                            RISICOKLASSE = gsRALVORIAGeneral.GetField(gs5Records(J500), FieldName._5_Risicoklasse)
                             RISICOKLASSE = RISICOKLASSE.Replace("#", "|")
                             CC = 0
                             GETEXCLUDE = (RUBRIEK(5) = "1" AndAlso InStr(RESTANT, "|" + UCase(gsObjectBronnummer(J, K)) + "|") > 0)
