@@ -319,7 +319,7 @@ Partial Public Class Rapportage
         ' cmb branch.
         Dim tb As TextBox = CType(sender, TextBox)
         If Not IsNothing(tb) Then
-            If tb.Name.ToLower = "txtcomplexcode" Then 'Oplossing van Messagebus 5691
+            If tb.Name.ToLower = "txtcomplexcode" Then
                 If tb.Text.IndexOf("_") > -1 Then
                     tb.Text = tb.Text.Replace("_", "")
                     tb.SelectionStart = tb.Text.Length

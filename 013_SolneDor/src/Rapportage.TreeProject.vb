@@ -456,14 +456,14 @@ Partial Public Class Rapportage
                         ' field 11.
                         Dim sFound As String = gs3Records(CInt(gsShowBronForAddress))
                         If gsRALVORIAGeneral.GetField(sFound, 2) = "2" Then
-                            lblBronPerAdresAdres2.Text = gsRALVORIAGeneral.GetField(sFound, 3) 'MC-3200
+                            lblBronPerAdresAdres2.Text = gsRALVORIAGeneral.GetField(sFound, 3)
                             sFound = gsRALVORIAGeneral.SetText(3853, TEKSTEN(3853), gsShowTranslationNumbers) & " " & gsRALVORIAGeneral.GetField(sFound, 11)
                         Else
-                            lblBronPerAdresAdres2.Text = (gsRALVORIAGeneral.GetField(sFound, 3) & " " & gsRALVORIAGeneral.GetField(sFound, 4) & gsRALVORIAGeneral.GetField(sFound, 5) & gsRALVORIAGeneral.GetField(sFound, 6)).TrimEnd 'MC-3200
+                            lblBronPerAdresAdres2.Text = (gsRALVORIAGeneral.GetField(sFound, 3) & " " & gsRALVORIAGeneral.GetField(sFound, 4) & gsRALVORIAGeneral.GetField(sFound, 5) & gsRALVORIAGeneral.GetField(sFound, 6)).TrimEnd
                             sFound = gsRALVORIAGeneral.SetText(3854, TEKSTEN(3854), gsShowTranslationNumbers) & " " & gsRALVORIAGeneral.GetField(sFound, 11)
                         End If
                         tabpageBronPerAddress.Text = sFound
-                        lblBronPerAdresBron2.Text = txtRuimteNaam.Text & " " & txtBronNaam.Text 'MC-3200
+                        lblBronPerAdresBron2.Text = txtRuimteNaam.Text & " " & txtBronNaam.Text
 
                         tabBronnenSub.SelectedTab = tabpageBronPerAddress
                         ' This makes the next selection clear gsShowBronForAddress at the top of
