@@ -145,7 +145,7 @@ Partial Public Class Rapportage
         Next
         If lsResultaat = "OK" Then
             gsLAVSStatusExport = "4"
-            gsLAVSDatumExport = Format(Now, "yyyyMMddHHmmss").ToString
+            gsLAVSDatumExport = Format(Now, "yyyyMMddHHmmss")
             Call LAVS.FillLAVSStatus()
             ProjectValideerEnSlaOp("TUSSENTIJDS")
         ElseIf lsResultaat <> "" Then
