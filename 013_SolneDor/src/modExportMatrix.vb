@@ -273,8 +273,7 @@ Module modExportMatrix
     End Sub
 
     Public Function ExportTOApex() As String
-        Dim FuncResult As String = Nothing
-        Return FuncResult
+        Return Nothing
     End Function
 
     ''' <summary>

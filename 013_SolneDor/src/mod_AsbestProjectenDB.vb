@@ -1739,8 +1739,7 @@ MyErrH:
         ' When the path has no backslash, LastIndexOf gives -1 and the whole string is returned;
         ' "C:\a\b.jpg" gives "b.jpg".
         Dim start As Short = path.LastIndexOf("\")
-        Dim result = CType(path.Substring(start + 1), String)
-        Return result
+        Return path.Substring(start + 1)
 
     End Function
 
