@@ -13,7 +13,7 @@ Imports System.Data.OleDb
 
 Module Module1
 
-    Public WrongDecimalDigit As String 'Tbv Issue 58
+    Public WrongDecimalDigit As String
     Public DecimalDigit As String
     Public gsRALVORIAGeneral As RALVORIA.General.RALVORIA_General_Functions
     Public gsRALVORIAApplications As RALVORIA.Applications.RALVORIA_Applications_Functions
