@@ -188,28 +188,27 @@ Public Class ComplexAddresses
         Loading = True
         ItemIndex = Index
         ItemType = Type
-        Dim g = gsRALVORIAGeneral
         If Type = "SC" Then
             For Each c As Control In tabpageAddress.Controls
                 c.Visible = (c Is lblSubComplexName OrElse c Is txtSubComplexName)
             Next
             lblSubComplexName.Top = 10
             txtSubComplexName.Top = 8
-            txtSubComplexName.Text = g.GetField(gs6Records(Index), 3)
+            txtSubComplexName.Text = gsRALVORIAGeneral.GetField(gs6Records(Index), 3)
         Else
             For Each c As Control In tabpageAddress.Controls
                 c.Visible = Not (c Is lblSubComplexName OrElse c Is txtSubComplexName)
             Next
             Dim r As String = gs3Records(Index)
-            txtStreet.Text = g.GetField(r, 3)
-            txtNumber.Text = g.GetField(r, 4)
-            txtNumberLetter.Text = g.GetField(r, 5)
-            txtNumberAddition.Text = g.GetField(r, 6)
-            txtPostcode.Text = g.GetField(r, 7)
-            txtPlace.Text = g.GetField(r, 8)
-            txtDescriptionCD.Text = g.GetField(r, 9).Replace("[CRLF]", vbCrLf)
-            txtExplanation.Text = g.GetField(r, 10).Replace("[CRLF]", vbCrLf)
-            txtDescriptionShort.Text = g.GetField(r, 11)
+            txtStreet.Text = gsRALVORIAGeneral.GetField(r, 3)
+            txtNumber.Text = gsRALVORIAGeneral.GetField(r, 4)
+            txtNumberLetter.Text = gsRALVORIAGeneral.GetField(r, 5)
+            txtNumberAddition.Text = gsRALVORIAGeneral.GetField(r, 6)
+            txtPostcode.Text = gsRALVORIAGeneral.GetField(r, 7)
+            txtPlace.Text = gsRALVORIAGeneral.GetField(r, 8)
+            txtDescriptionCD.Text = gsRALVORIAGeneral.GetField(r, 9).Replace("[CRLF]", vbCrLf)
+            txtExplanation.Text = gsRALVORIAGeneral.GetField(r, 10).Replace("[CRLF]", vbCrLf)
+            txtDescriptionShort.Text = gsRALVORIAGeneral.GetField(r, 11)
             SetControlsComplexAddresses(Me, Type)
             LoadFotos(-1)
         End If
@@ -261,12 +260,11 @@ Public Class ComplexAddresses
         If ItemIndex < 1 Then Exit Sub
         Dim nodes = treeOverzicht.Nodes.Find(If(ItemType = "SC", "N2I", "N1I") & ItemIndex.ToString, True)
         If nodes.Length = 0 Then Exit Sub
-        Dim g = gsRALVORIAGeneral
         If ItemType = "SC" Then
-            nodes(0).Text = g.GetField(gs6Records(ItemIndex), 3)
+            nodes(0).Text = gsRALVORIAGeneral.GetField(gs6Records(ItemIndex), 3)
         Else
             Dim r As String = gs3Records(ItemIndex)
-            nodes(0).Text = g.GetField(r, 11) & ": " & g.GetField(r, 3) & If(ItemType = "CD", "", " " & g.GetField(r, 4) & (" " & g.GetField(r, 5) & " " & g.GetField(r, 6)).TrimEnd)
+            nodes(0).Text = gsRALVORIAGeneral.GetField(r, 11) & ": " & gsRALVORIAGeneral.GetField(r, 3) & If(ItemType = "CD", "", " " & gsRALVORIAGeneral.GetField(r, 4) & (" " & gsRALVORIAGeneral.GetField(r, 5) & " " & gsRALVORIAGeneral.GetField(r, 6)).TrimEnd)
         End If
     End Sub
 

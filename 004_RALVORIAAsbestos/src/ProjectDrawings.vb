@@ -88,13 +88,12 @@ Public Class ProjectDrawings
         End If
         Loading = True
         ItemIndex = Index
-        Dim g = gsRALVORIAGeneral
         Dim r As String = gsDrawingsProject(Index)
-        txtName.Text = g.GetField(r, 2)
-        txtDocument.Text = g.GetField(r, 3)
-        txtCode.Text = g.GetField(r, 4)
-        txtExplanation.Text = g.GetField(r, 5).Replace("[CRLF]", vbCrLf)
-        cmbTypeDrawing.SelectedIndex = cmbTypeDrawing.Items.IndexOf(g.GetField(r, 7))
+        txtName.Text = gsRALVORIAGeneral.GetField(r, 2)
+        txtDocument.Text = gsRALVORIAGeneral.GetField(r, 3)
+        txtCode.Text = gsRALVORIAGeneral.GetField(r, 4)
+        txtExplanation.Text = gsRALVORIAGeneral.GetField(r, 5).Replace("[CRLF]", vbCrLf)
+        cmbTypeDrawing.SelectedIndex = cmbTypeDrawing.Items.IndexOf(gsRALVORIAGeneral.GetField(r, 7))
         Loading = False
     End Sub
 
