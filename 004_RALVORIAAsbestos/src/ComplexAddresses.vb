@@ -199,16 +199,16 @@ Public Class ComplexAddresses
             For Each c As Control In tabpageAddress.Controls
                 c.Visible = Not (c Is lblSubComplexName OrElse c Is txtSubComplexName)
             Next
-            Dim r As String = gs3Records(Index)
-            txtStreet.Text = gsRALVORIAGeneral.GetField(r, 3)
-            txtNumber.Text = gsRALVORIAGeneral.GetField(r, 4)
-            txtNumberLetter.Text = gsRALVORIAGeneral.GetField(r, 5)
-            txtNumberAddition.Text = gsRALVORIAGeneral.GetField(r, 6)
-            txtPostcode.Text = gsRALVORIAGeneral.GetField(r, 7)
-            txtPlace.Text = gsRALVORIAGeneral.GetField(r, 8)
-            txtDescriptionCD.Text = gsRALVORIAGeneral.GetField(r, 9).Replace("[CRLF]", vbCrLf)
-            txtExplanation.Text = gsRALVORIAGeneral.GetField(r, 10).Replace("[CRLF]", vbCrLf)
-            txtDescriptionShort.Text = gsRALVORIAGeneral.GetField(r, 11)
+            Dim lsRecord As String = gs3Records(Index)
+            txtStreet.Text = gsRALVORIAGeneral.GetField(lsRecord, 3)
+            txtNumber.Text = gsRALVORIAGeneral.GetField(lsRecord, 4)
+            txtNumberLetter.Text = gsRALVORIAGeneral.GetField(lsRecord, 5)
+            txtNumberAddition.Text = gsRALVORIAGeneral.GetField(lsRecord, 6)
+            txtPostcode.Text = gsRALVORIAGeneral.GetField(lsRecord, 7)
+            txtPlace.Text = gsRALVORIAGeneral.GetField(lsRecord, 8)
+            txtDescriptionCD.Text = gsRALVORIAGeneral.GetField(lsRecord, 9).Replace("[CRLF]", vbCrLf)
+            txtExplanation.Text = gsRALVORIAGeneral.GetField(lsRecord, 10).Replace("[CRLF]", vbCrLf)
+            txtDescriptionShort.Text = gsRALVORIAGeneral.GetField(lsRecord, 11)
             SetControlsComplexAddresses(Me, Type)
             LoadFotos(-1)
         End If
@@ -263,8 +263,8 @@ Public Class ComplexAddresses
         If ItemType = "SC" Then
             nodes(0).Text = gsRALVORIAGeneral.GetField(gs6Records(ItemIndex), 3)
         Else
-            Dim r As String = gs3Records(ItemIndex)
-            nodes(0).Text = gsRALVORIAGeneral.GetField(r, 11) & ": " & gsRALVORIAGeneral.GetField(r, 3) & If(ItemType = "CD", "", " " & gsRALVORIAGeneral.GetField(r, 4) & (" " & gsRALVORIAGeneral.GetField(r, 5) & " " & gsRALVORIAGeneral.GetField(r, 6)).TrimEnd)
+            Dim lsRecord As String = gs3Records(ItemIndex)
+            nodes(0).Text = gsRALVORIAGeneral.GetField(lsRecord, 11) & ": " & gsRALVORIAGeneral.GetField(lsRecord, 3) & If(ItemType = "CD", "", " " & gsRALVORIAGeneral.GetField(lsRecord, 4) & (" " & gsRALVORIAGeneral.GetField(lsRecord, 5) & " " & gsRALVORIAGeneral.GetField(lsRecord, 6)).TrimEnd)
         End If
     End Sub
 

@@ -88,12 +88,12 @@ Public Class ProjectDrawings
         End If
         Loading = True
         ItemIndex = Index
-        Dim r As String = gsDrawingsProject(Index)
-        txtName.Text = gsRALVORIAGeneral.GetField(r, 2)
-        txtDocument.Text = gsRALVORIAGeneral.GetField(r, 3)
-        txtCode.Text = gsRALVORIAGeneral.GetField(r, 4)
-        txtExplanation.Text = gsRALVORIAGeneral.GetField(r, 5).Replace("[CRLF]", vbCrLf)
-        cmbTypeDrawing.SelectedIndex = cmbTypeDrawing.Items.IndexOf(gsRALVORIAGeneral.GetField(r, 7))
+        Dim lsRecord As String = gsDrawingsProject(Index)
+        txtName.Text = gsRALVORIAGeneral.GetField(lsRecord, 2)
+        txtDocument.Text = gsRALVORIAGeneral.GetField(lsRecord, 3)
+        txtCode.Text = gsRALVORIAGeneral.GetField(lsRecord, 4)
+        txtExplanation.Text = gsRALVORIAGeneral.GetField(lsRecord, 5).Replace("[CRLF]", vbCrLf)
+        cmbTypeDrawing.SelectedIndex = cmbTypeDrawing.Items.IndexOf(gsRALVORIAGeneral.GetField(lsRecord, 7))
         Loading = False
     End Sub
 
