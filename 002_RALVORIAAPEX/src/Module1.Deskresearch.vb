@@ -42,7 +42,7 @@ Partial Module Module1
           End If
         End If
         ' drRow is replaced by this call, and every AddToApex call below writes into that row.
-        If CType(CreateDatarowOfTable("PreviousInventory", dsData, dtTable, drRow, Nothing, lsIDORG, lsMode, lsError).Code, RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode) <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
+        If CreateDatarowOfTable("PreviousInventory", dsData, dtTable, drRow, Nothing, lsIDORG, lsMode, lsError).Code <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
           Return lsError
         End If
         AddToApexField("ID", lsAPRDataPrevInv(liCount).ID, drRow, 100, False)
@@ -82,7 +82,7 @@ Partial Module Module1
         ' AddDatarowToTable.
         If lsMode = "ADDNEW" Then
           ' The row wasn't added yet to the table, so add it now
-          If CType(AddDatarowToTable(dtTable, drRow, lsError).Code, RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode) <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
+          If AddDatarowToTable(dtTable, drRow, lsError).Code <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
             Return lsError
           End If
         End If
@@ -102,7 +102,7 @@ Partial Module Module1
           ' the bound of ResultsOfPreviousInventory. Result rows get no ID or title check.
           For liCount2 = 1 To lsAPRDataPrevInv(liCount).NrResultsOfPreviousInventory
             ' Create new datarow
-            If CType(CreateDatarowOfTable("PreviousInventoryResults", dsData, dtTable, drRow, Nothing, lsIDORG, lsMode, lsError).Code, RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode) <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
+            If CreateDatarowOfTable("PreviousInventoryResults", dsData, dtTable, drRow, Nothing, lsIDORG, lsMode, lsError).Code <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
               Return lsError
             End If
             Call AddToApexField("Description", lsAPRDataPrevInv(liCount).ResultsOfPreviousInventory(liCount2).Description, drRow, 250, False)
@@ -118,7 +118,7 @@ Partial Module Module1
             Call AddToApexFieldinteger("PreviousInventory_id", liId, drRow)
             If lsMode = "ADDNEW" Then
               ' Add the row ResultsOfPreviousInventories into the table ResultsOfPreviousInventories
-              If CType(AddDatarowToTable(dtTable, drRow, lsError).Code, RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode) <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
+              If AddDatarowToTable(dtTable, drRow, lsError).Code <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
                 Return lsError
               End If
             End If
@@ -203,7 +203,7 @@ Partial Module Module1
       ' interviews use their own IDOrg.
       lsIDORG = "-1"
     End If
-    If CType(CreateDatarowOfTable("Deskresearch", dsData, dtTable, drRow, Nothing, lsIDORG, lsMode, lsError).Code, RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode) <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
+    If CreateDatarowOfTable("Deskresearch", dsData, dtTable, drRow, Nothing, lsIDORG, lsMode, lsError).Code <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
       Return lsError
     End If
     AddToApexField("ID", lsAPRDataDeskresearch.ID, drRow, 100, False)
@@ -267,7 +267,7 @@ Partial Module Module1
 
     If lsMode = "ADDNEW" Then
       ' The row wasn't added yet to the table, so add it now
-      If CType(AddDatarowToTable(dtTable, drRow, lsError).Code, RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode) <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
+      If AddDatarowToTable(dtTable, drRow, lsError).Code <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
         Return lsError
       End If
     End If
@@ -302,7 +302,7 @@ Partial Module Module1
                 lsIDORG = lsAPRDataDeskResearchSources(liCount).IDOrg
               End If
             End If
-            If CType(CreateDatarowOfTable("Deskresearchsource", dsData, dtTable, drRow, Nothing, lsIDORG, lsMode, lsError).Code, RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode) <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
+            If CreateDatarowOfTable("Deskresearchsource", dsData, dtTable, drRow, Nothing, lsIDORG, lsMode, lsError).Code <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
               Return lsError
             End If
             AddToApexField("ID", lsAPRDataDeskResearchSources(liCount).ID, drRow, 100, False)
@@ -338,7 +338,7 @@ Partial Module Module1
             End If
             If lsMode = "ADDNEW" Then
               ' The row wasn't added yet to the table, so add it now
-              If CType(AddDatarowToTable(dtTable, drRow, lsError).Code, RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode) <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
+              If AddDatarowToTable(dtTable, drRow, lsError).Code <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
                 Return lsError
               End If
             End If
@@ -373,7 +373,7 @@ Partial Module Module1
                 lsIDORG = lsAPRDataInterviews(liCount).IDOrg
               End If
             End If
-            If CType(CreateDatarowOfTable("Interview", dsData, dtTable, drRow, Nothing, lsIDORG, lsMode, lsError).Code, RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode) <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
+            If CreateDatarowOfTable("Interview", dsData, dtTable, drRow, Nothing, lsIDORG, lsMode, lsError).Code <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
               Return lsError
             End If
             AddToApexField("ID", lsAPRDataInterviews(liCount).ID, drRow, 100, False)
@@ -412,7 +412,7 @@ Partial Module Module1
             End If
             If lsMode = "ADDNEW" Then
               ' The row wasn't added yet to the table, so add it now
-              If CType(AddDatarowToTable(dtTable, drRow, lsError).Code, RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode) <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
+              If AddDatarowToTable(dtTable, drRow, lsError).Code <> RALVORIA_ApeX_Functions.CreateApexXMLFromDataFile_ResultCode.Succeeded Then
                 Return lsError
               End If
             End If
