@@ -77,7 +77,6 @@ Partial Public Class Algemeen
     End Sub
 
     ''' <summary>
-    ''' issue 2803
     ''' voor het bepalen of het om een thumbnail gaat moet de extensie hieraan zijn toegevoegd
     ''' Thumbnail: A3ORWT20041124_0001_Thumb.jpg
     ''' AllFikjes: A3ORWT20041124_0001.JPG
