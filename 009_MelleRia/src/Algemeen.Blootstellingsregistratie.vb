@@ -258,13 +258,13 @@ Partial Public Class Algemeen
                     If colDetermineMethodByInspector.Contains(lsInspecteur) Then
                         Dim lsKey As String = lsInspecteur
                         Dim myobjectDetail As Object = colDetermineMethodByInspector(lsKey)
-                        Dim rCpGType As DetermineMethodByInspector
+                        Dim loInspecteurMethode As DetermineMethodByInspector
                         If myobjectDetail Is Nothing Then
-                            rCpGType = New DetermineMethodByInspector
+                            loInspecteurMethode = New DetermineMethodByInspector
                         Else
-                            rCpGType = myobjectDetail
+                            loInspecteurMethode = myobjectDetail
                         End If
-                        Integer.TryParse(rCpGType.DetermineMethod, liNrMethodeBepalen)
+                        Integer.TryParse(loInspecteurMethode.DetermineMethod, liNrMethodeBepalen)
                     End If
                 End If
                 lsValue = "" : Dim lsResult As String = "1"

@@ -27,11 +27,11 @@ Partial Public Class Algemeen
         Dim j As Integer
         Dim lnIndex As Integer
         Dim lbAfbreken As Boolean
-        Dim loeAn As Integer
+        Dim lnResultaat As Integer
         Dim lnNrAnalyseMonstersFound As Integer
         Dim lnNrAnalyseMonsters As Integer
         Dim lsValue As String
-        Dim lsOach As String
+        Dim lsAsbesthoudend As String
         Dim lasAnswers() As String
         Dim lnAnswer As Integer
         Dim lbAnswer As Boolean
@@ -59,9 +59,9 @@ Partial Public Class Algemeen
                     lnNrAnalyseMonsters = lnNrAnalyseMonsters + 1
                     lnIndex = lsAnalyseMonsters(i).Index
                     If Not lbAfbreken Then
-                        For loeAn = 1 To lsAnalyseResultaten.Length - 1
-                            If lnIndex = lsAnalyseResultaten(loeAn).IndexKoppelAnalysemonsters Then
-                                lsValue = lsAnalyseResultaten(loeAn).AnalyseNaam
+                        For lnResultaat = 1 To lsAnalyseResultaten.Length - 1
+                            If lnIndex = lsAnalyseResultaten(lnResultaat).IndexKoppelAnalysemonsters Then
+                                lsValue = lsAnalyseResultaten(lnResultaat).AnalyseNaam
                                 'controleer lsValue aan de hand van asbestlijst
                                 lasAnswers = New String(0) {}
                                 lnAnswer = 0
@@ -126,10 +126,10 @@ Partial Public Class Algemeen
                                     ' Values starting with "<" and the three fixed texts are
                                     ' compared trimmed and ignoring case. They are skipped without
                                     ' a question, but the result still counted above.
-                                    If Left(Trim(lsAnalyseResultaten(loeAn).Meetwaarde), 1) = "<" _
-                                    Or Trim(lsAnalyseResultaten(loeAn).Meetwaarde).ToLower = "n.a." _
-                                    Or Trim(lsAnalyseResultaten(loeAn).Meetwaarde).ToLower = "niet aantoonbaar" _
-                                    Or Trim(lsAnalyseResultaten(loeAn).Meetwaarde).ToLower = "niet van toepassing" Then
+                                    If Left(Trim(lsAnalyseResultaten(lnResultaat).Meetwaarde), 1) = "<" _
+                                    Or Trim(lsAnalyseResultaten(lnResultaat).Meetwaarde).ToLower = "n.a." _
+                                    Or Trim(lsAnalyseResultaten(lnResultaat).Meetwaarde).ToLower = "niet aantoonbaar" _
+                                    Or Trim(lsAnalyseResultaten(lnResultaat).Meetwaarde).ToLower = "niet van toepassing" Then
                                         'dit analysemonster niet meetellen als Asbesthoudend
                                         lbAfbreken = False
                                     Else
@@ -155,9 +155,9 @@ Partial Public Class Algemeen
                                                 ' The lookup uses the raw Meetwaarde, untrimmed and
                                                 ' upper-cased, and the same raw text is written
                                                 ' below. So " 5" and "5" are separate entries.
-                                                If lasAnswers(lnValueIndex).ToUpper.StartsWith(UCase(lsAnalyseResultaten(loeAn).Meetwaarde) & "|") Then
-                                                    lsOach = gsRALVORIAGeneral.GetField(lasAnswers(lnValueIndex), 2)
-                                                    'lsOach gevonden
+                                                If lasAnswers(lnValueIndex).ToUpper.StartsWith(UCase(lsAnalyseResultaten(lnResultaat).Meetwaarde) & "|") Then
+                                                    lsAsbesthoudend = gsRALVORIAGeneral.GetField(lasAnswers(lnValueIndex), 2)
+                                                    'lsAsbesthoudend gevonden
                                                     lbAnswer = True
                                                     Exit For
                                                 End If
@@ -166,16 +166,16 @@ Partial Public Class Algemeen
                                         'vraag nu of dit analyseresultaat asbesthoudend is (analyseresultaat)
                                         If Not lbAnswer Then
                                             If MsgBox(gsRALVORIAGeneral.SetText(3442, psTeksten(3442), "0") & vbCrLf & vbCrLf _
-                                            & "     " & lsAnalyseResultaten(loeAn).Meetwaarde & vbCrLf & vbCrLf _
+                                            & "     " & lsAnalyseResultaten(lnResultaat).Meetwaarde & vbCrLf & vbCrLf _
                                             & gsRALVORIAGeneral.SetText(3443, psTeksten(3443), "0"), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, lsSoftwarenaam) = MsgBoxResult.Yes Then
-                                                lsOach = "1"
+                                                lsAsbesthoudend = "1"
                                             Else
-                                                lsOach = "0"
+                                                lsAsbesthoudend = "0"
                                             End If
                                             Try
                                                 Dim fs2 As New FileStream(lsDirConfigCentraal & "BlootstellingRegistratieAnalysisValues.dat", FileMode.Append)
                                                 Dim sw As New StreamWriter(fs2, System.Text.Encoding.Default)
-                                                sw.WriteLine(lsAnalyseResultaten(loeAn).Meetwaarde & "|" & lsOach)
+                                                sw.WriteLine(lsAnalyseResultaten(lnResultaat).Meetwaarde & "|" & lsAsbesthoudend)
                                                 sw.Close()
                                             Catch eX As Exception
                                                 lnAnswer = 1
@@ -184,7 +184,7 @@ Partial Public Class Algemeen
                                         ' The first value confirmed as asbestos-containing ends
                                         ' both loops. Later results are not examined, so no
                                         ' further questions are asked in this call.
-                                        If lsOach = "1" Then
+                                        If lsAsbesthoudend = "1" Then
                                             lbAfbreken = True
                                             Exit For
                                         End If
@@ -192,7 +192,7 @@ Partial Public Class Algemeen
                                     If lbAfbreken Then Exit For
                                 End If 'asbest in analyseresultaat
                             End If 'zelfde IndexKoppelAnalysemonsters
-                        Next loeAn
+                        Next lnResultaat
                     Else
                         'Dit is reeds bevestigd dus is reeds Asbest-containing
                         lbAfbreken = True
