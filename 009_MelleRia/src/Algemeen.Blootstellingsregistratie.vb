@@ -256,8 +256,7 @@ Partial Public Class Algemeen
                     ' DetermineMethodByInspector supplies the value.
                     Dim lsInspecteur As String = lsInspecteurnamen(liTeller)
                     If colDetermineMethodByInspector.Contains(lsInspecteur) Then
-                        Dim lsKey As String = lsInspecteur
-                        Dim myobjectDetail As Object = colDetermineMethodByInspector(lsKey)
+                        Dim myobjectDetail As Object = colDetermineMethodByInspector(lsInspecteur)
                         Dim loInspecteurMethode As DetermineMethodByInspector
                         If myobjectDetail Is Nothing Then
                             loInspecteurMethode = New DetermineMethodByInspector
