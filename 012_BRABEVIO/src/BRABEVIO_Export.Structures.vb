@@ -189,7 +189,7 @@ Partial Public Class BRABEVIO_Export
         If lsResult.Resultaat Then
             'ERROR
         Else
-            If lsResult.Resultaat = 0 Then
+            If lsResult.Resultaat = EnumResultaatBerichten.OK Then
                 'OK
                 If lsResult.StatusBericht <> "" Then
                     Dim Tekst As String = lsResult.StatusBericht
