@@ -26,7 +26,7 @@ Module Module1
 
         If IsNothing(gsRALVORIAGeneral) Then Return False
         Try
-            Return gsRALVORIAGeneral.ReadWriteTranslationTable(ConfigFolder, "RALVORIA_LaboratoryCommunication.Tra", gsTranslationLC).Result = 0
+            Return gsRALVORIAGeneral.ReadWriteTranslationTable(ConfigFolder, "RALVORIA_LaboratoryCommunication.Tra", gsTranslationLC).Result = RALVORIA_General_Functions.ReadWriteTranslationTable_ResultCode.OK
         Catch ex As Exception
             Return False
         End Try
