@@ -266,8 +266,7 @@ Public Class RALVORIA_Barcode_Functions
             If Not IsNothing(liIcon) Then .Icon = liIcon
 
             .lblInfoLabel.Font = New Font("Microsoft Sans Serif", liFontsizeLabel)
-            Dim liFontsizeChkBox As Integer = liFontsizeCheckbox
-            .chkJumpToNextRed.Font = New Font("Microsoft Sans Serif", liFontsizeChkBox)
+            .chkJumpToNextRed.Font = New Font("Microsoft Sans Serif", liFontsizeCheckbox)
 
             Dim lbChkJumpToNextRed As Boolean
 

@@ -49,8 +49,7 @@ Friend Class formSelectAddressOfDatabase
     Private Sub txtZoek_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtZoek.TextChanged, cmbZoekIn.SelectedIndexChanged
         Dim dt As DataTable = TryCast(grdKlanten.DataSource, DataTable)
         If IsNothing(dt) Then Exit Sub
-        Dim lsColumn As String = If(cmbZoekIn.SelectedIndex = 1, "Email", "Name")
-        dt.DefaultView.RowFilter = lsColumn & " LIKE '%" & txtZoek.Text.Replace("'", "''").Replace("[", "[[]").Replace("%", "[%]").Replace("*", "[*]") & "%'"
+        dt.DefaultView.RowFilter = If(cmbZoekIn.SelectedIndex = 1, "Email", "Name") & " LIKE '%" & txtZoek.Text.Replace("'", "''").Replace("[", "[[]").Replace("%", "[%]").Replace("*", "[*]") & "%'"
     End Sub
 
     Private Sub grdKlanten_CellDoubleClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles grdKlanten.CellDoubleClick

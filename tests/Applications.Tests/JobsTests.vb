@@ -100,8 +100,7 @@ Public Class QRDownloadTests
 
         Dim sticker = root & "/sticker.jpg"
         Assert.Equal(RALVORIA_QRDownload_Functions.CreateQRSticket_Type.OK, qr.CreateQRSticker(guid, ini, sticker, "Someone"))
-        Dim read = New ZXing.BarcodeReader().Decode(New Drawing.Bitmap(sticker))
-        Assert.Equal("https://qr.example/doc/" & guid & ".pdf", read.Text)
+        Assert.Equal("https://qr.example/doc/" & guid & ".pdf", New ZXing.BarcodeReader().Decode(New Drawing.Bitmap(sticker)).Text)
 
         ' No sticker without a URL in the configuration set, or without a GUID.
         Dim noUrl = root & "/nourl.ini"

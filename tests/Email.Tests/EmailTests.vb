@@ -92,8 +92,7 @@ Public Class EmailTests
         ' The address book offers the stored recipient; closing the compose form is a Quit.
         Dim lsPicked As String = ""
         Using tmrAddress = WhenOpen("formSelectAddressOfDatabase", Sub(f)
-                                                                       Dim grd = CType(Member(f, "grdKlanten"), DataGridView)
-                                                                       f.GetType().GetMethod("SelectRow", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {grd.Rows(0)})
+                                                                       f.GetType().GetMethod("SelectRow", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {CType(Member(f, "grdKlanten"), DataGridView).Rows(0)})
                                                                    End Sub)
             Using tmr = WhenOpen("formCreateEmailAndSend", Sub(f)
                                                                CType(Member(f, "btnSearchNameAndMail"), Button).PerformClick()

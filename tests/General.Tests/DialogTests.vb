@@ -116,8 +116,7 @@ Public Class DialogTests
             Assert.Equal("Bezig", frm.Controls.Find("lblVoortgang", True)(0).Text)
             frm.SetProgressBar(10, "Stap")
             frm.RaiseProgressBar(50)
-            Dim bar = CType(frm.Controls.Find("ProgressBar1", True)(0), ProgressBar)
-            Assert.Equal(10, bar.Value)
+            Assert.Equal(10, CType(frm.Controls.Find("ProgressBar1", True)(0), ProgressBar).Value)
             Assert.Equal("Stap", frm.Controls.Find("lblVoortganghead", True)(0).Text)
         End Using
     End Sub

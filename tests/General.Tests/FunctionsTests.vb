@@ -131,8 +131,7 @@ Public Class ProgramTests
 
     <Fact>
     Sub RestartNeedsTheUpdater()
-        Dim f = NewFunctions()
-        Assert.Equal(RALVORIA_General_Functions.RestartApplication_ResultCode.UpdaterNotAvailable, f.RestartApplication(NewFolder(), "app.exe", ""))
+        Assert.Equal(RALVORIA_General_Functions.RestartApplication_ResultCode.UpdaterNotAvailable, NewFunctions().RestartApplication(NewFolder(), "app.exe", ""))
     End Sub
 
     <Fact>

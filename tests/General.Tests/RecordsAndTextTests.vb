@@ -108,8 +108,7 @@ Public Class TranslationTests
         File.WriteAllText(lsFolder & "t.Tra", "[Text]" & vbLf & "' comment" & vbLf & "0002=Twee=2" & vbLf & "x=y" & vbLf)
         Dim texts(3) As String
         texts(1) = "One" : texts(2) = "Two"
-        Dim res = f.ReadWriteTranslationTable(lsFolder, "t.Tra", texts)
-        Assert.Equal(RALVORIA_General_Functions.ReadWriteTranslationTable_ResultCode.OK, res.Result)
+        Assert.Equal(RALVORIA_General_Functions.ReadWriteTranslationTable_ResultCode.OK, f.ReadWriteTranslationTable(lsFolder, "t.Tra", texts).Result)
         Assert.Equal("One", texts(1))
         Assert.Equal("Twee=2", texts(2))
         Dim lsLines() As String = File.ReadAllLines(lsFolder & "t.Tra")
