@@ -189,7 +189,7 @@ Module Module1
         gsTranslationRALVORIAApp(226) = "Notificatie verzonden"
         gsTranslationRALVORIAApp(227) = "Bestanden verzonden"
 
-        If gsRALVORIAGeneral.ReadWriteTranslationTable(ConfigFolder, "RALVORIA Applications translation.dat", gsTranslationRALVORIAApp).Result <> 0 Then Return False
+        If gsRALVORIAGeneral.ReadWriteTranslationTable(ConfigFolder, "RALVORIA Applications translation.dat", gsTranslationRALVORIAApp).Result <> RALVORIA_General_Functions.ReadWriteTranslationTable_ResultCode.OK Then Return False
         Return True
 
     End Function

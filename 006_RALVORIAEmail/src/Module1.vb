@@ -140,7 +140,7 @@ Module Module1
         'Add *.tra file name here
         '****************************
         Select Case gsRALVORIAGeneral.ReadWriteTranslationTable(ConfigFolder, "RALVORIA_Email.Tra", gsTranslationEmail).Result
-            Case 0 '"0" Rewrite type succeeded
+            Case RALVORIA_General_Functions.ReadWriteTranslationTable_ResultCode.OK
             Case Else
                 Return False
         End Select

@@ -176,7 +176,7 @@ errGetTemplate:
         gsTranslationTexts(5) = "Sluiten en selecteren"
         gsTranslationTexts(6) = "Sluiten en niet verwerken"
         gsTranslationTexts(7) = "Voer informatie in"
-        If gsRALVORIAGeneral.ReadWriteTranslationTable(ConfigurationFolder, "RALVORIA InputFormStandardText translation.Tra", gsTranslationTexts).Result <> 0 Then
+        If gsRALVORIAGeneral.ReadWriteTranslationTable(ConfigurationFolder, "RALVORIA InputFormStandardText translation.Tra", gsTranslationTexts).Result <> RALVORIA_General_Functions.ReadWriteTranslationTable_ResultCode.OK Then
             Return False
         End If
 

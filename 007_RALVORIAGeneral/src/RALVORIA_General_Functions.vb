@@ -2701,7 +2701,7 @@ EndOfFunction:
         gsTranslationTexts(30) = "Toelichting:"
 
         ' Read and write translationtable file
-        If ReadWriteTranslationTable(ConfigurationFolder, "RALVORIA General translation.dat", gsTranslationTexts).Result = 0 Then
+        If ReadWriteTranslationTable(ConfigurationFolder, "RALVORIA General translation.dat", gsTranslationTexts).Result = ReadWriteTranslationTable_ResultCode.OK Then
         Else
             Exit Function
         End If
