@@ -127,7 +127,7 @@ Module LAVS
                 gs41Records(giNr41Records) &= "AFWIJZENOPDRACHT|"
         End Select
         ' Codes 0 and 9 are both logged as OK; every other code is logged as FALSE.
-        If lrResult.Resultaat <> 0 And lrResult.Resultaat <> 9 Then
+        If lrResult.Resultaat <> BRABEVIO_Export.EnumResultaatBerichten.OK And lrResult.Resultaat <> BRABEVIO_Export.EnumResultaatBerichten.OKMaarStatusNogOpVerwerkenOfOntvangen Then
             gs41Records(giNr41Records) &= "FALSE|"
         Else
             gs41Records(giNr41Records) &= "OK|"
@@ -154,14 +154,14 @@ Module LAVS
         ' before the database entry and before the progress window is closed. So lvVoortgang is
         ' still open and set when the caller gets it back.
         If lsActieTeDoen.ToLower = "LAVSOpleverenOpdracht".ToLower Then
-            If lrResult.Resultaat = 1 Then
+            If lrResult.Resultaat = BRABEVIO_Export.EnumResultaatBerichten.OngeldigeActieStatusAlBekend Then
                 'OK
                 Return "OK"
             End If
         End If
         ' On failure, the progress window is closed first, ignoring any error on close, and the
         ' attempt is then logged with the code and message.
-        If (lrResult.Resultaat <> 0 And lrResult.Resultaat <> 9) Then
+        If (lrResult.Resultaat <> BRABEVIO_Export.EnumResultaatBerichten.OK And lrResult.Resultaat <> BRABEVIO_Export.EnumResultaatBerichten.OKMaarStatusNogOpVerwerkenOfOntvangen) Then
             If IsNothing(lvVoortgang) = False Then
                 Try
                     lvVoortgang.Close()
@@ -1748,7 +1748,7 @@ LaatsteImageInvBronId:
         ' A validation failure leaves without a message and returns Nothing, after the usual
         ' restore.
         Dim lrResultvalidatie As BRABEVIO_Export.StructureRetourResultaatValidatie = BRABEVIO.ValidateBaseInformation()
-        If lrResultvalidatie.Resultaat <> 0 Then
+        If lrResultvalidatie.Resultaat <> BRABEVIO_Export.EnumResultaatValidatie.OK Then
             If lbDubbeleNaamGevonden Then gs14Records = gs14RecordsOrigineel.Clone
             If BRABEVIO.NietAsbesthoudendeBronnenExporteren = "0" And liNumberOpnemenExportNaarLAVS > 0 Then
                 RememberSettingsOpnemenExportNaarLAVS("RESET", tempOpnemenLAVSExport, liNumberOpnemenExportNaarLAVS)
@@ -1891,7 +1891,7 @@ LaatsteImageInvBronId:
         ReDim Preserve gs41Records(giNr41Records)
         gs41Records(giNr41Records) = "41|"
         gs41Records(giNr41Records) &= "EXPORTRESULTATEN|"
-        If lrResult.Resultaat <> 0 And lrResult.Resultaat <> 9 Then
+        If lrResult.Resultaat <> BRABEVIO_Export.EnumResultaatBerichten.OK And lrResult.Resultaat <> BRABEVIO_Export.EnumResultaatBerichten.OKMaarStatusNogOpVerwerkenOfOntvangen Then
             gs41Records(giNr41Records) &= "FALSE|"
         Else
             gs41Records(giNr41Records) &= "OK|"
@@ -1916,7 +1916,7 @@ LaatsteImageInvBronId:
 
         ' Failure returns the code as text. State is restored on both paths because the changes
         ' were made only for this export.
-        If (lrResult.Resultaat <> 0 And lrResult.Resultaat <> 9) Then
+        If (lrResult.Resultaat <> BRABEVIO_Export.EnumResultaatBerichten.OK And lrResult.Resultaat <> BRABEVIO_Export.EnumResultaatBerichten.OKMaarStatusNogOpVerwerkenOfOntvangen) Then
             'Monster niet geldig (statistisch...)bijvoorbeeld de omschrijving van de ruimte mag niet gebruikt worden
             If IsNothing(lvVoortgang) = False Then
                 Try
@@ -2330,7 +2330,7 @@ FoutinParameters:
                 If lbExporteerBijlage = True Then
                     Dim lrResult = BRABEVIO.ToevoegenBijlage(lsBestandnaam(Looper1), lsTitel(Looper1), lsOmschrijving(Looper1), lsSoort(Looper1), lsArtefact(Looper1), lsMime(Looper1), lsInhoud(Looper1), lsTekst, lbComplex, ComplexAddressPart, NrComplexAddressPart, ComplexAddressPartAll)
                     ' A failed upload is logged, and the loop goes on with the next attachment.
-                    If lrResult.Resultaat <> 0 And lrResult.Resultaat <> 9 Then
+                    If lrResult.Resultaat <> BRABEVIO_Export.EnumResultaatBerichten.OK And lrResult.Resultaat <> BRABEVIO_Export.EnumResultaatBerichten.OKMaarStatusNogOpVerwerkenOfOntvangen Then
                         Dim SeverityNummer As Integer = 3
                         Dim SeverityTekst As String = "Export attachment NOT successful"
                         BRABEVIO.LogToWebsiteDatabaseGetTextAndSeverity(lrResult, SeverityNummer, SeverityTekst, "Export attachment successful,", "Export attachment NOT successful")
@@ -2343,7 +2343,7 @@ FoutinParameters:
                     ReDim Preserve gs41Records(giNr41Records)
                     gs41Records(giNr41Records) = "41|"
                     gs41Records(giNr41Records) &= lsResultaatType(Looper1) & "|"
-                    If lrResult.Resultaat <> 0 And lrResult.Resultaat <> 9 Then
+                    If lrResult.Resultaat <> BRABEVIO_Export.EnumResultaatBerichten.OK And lrResult.Resultaat <> BRABEVIO_Export.EnumResultaatBerichten.OKMaarStatusNogOpVerwerkenOfOntvangen Then
                         gs41Records(giNr41Records) &= "FALSE|"
                     Else
                         gs41Records(giNr41Records) &= "OK|"
