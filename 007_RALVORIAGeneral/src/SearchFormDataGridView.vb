@@ -38,11 +38,8 @@ Public Class SearchFormDataGridView
 
     Public Sub New(ByVal ActivationCode As String, ByRef ResultActivation As Boolean, ByRef DataGridView As DataGridView, ByVal ConfigurationFolder As String, ByRef WaitAutoRefresh As CheckBox)
         ResultActivation = False
-        If ActivationCode = "YUWBCQ029JFNRT712SD" Then
-            gbActivated = True
-            ResultActivation = True
-        End If
-        gsRALVORIAGeneral = New RALVORIA_General_Functions("YUWBCQ029JFNRT712SD", False)
+        gsRALVORIAGeneral = New RALVORIA_General_Functions(ActivationCode, ResultActivation)
+        gbActivated = ResultActivation
         DataGridView1 = DataGridView
         gsConfigurationFolder = ConfigurationFolder
         gbWaitAutoRefresh = WaitAutoRefresh
