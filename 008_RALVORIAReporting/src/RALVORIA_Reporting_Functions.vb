@@ -20,12 +20,12 @@ Public Class RALVORIA_Reporting_Functions
     End Enum
 
     ''' <summary>
-    ''' ResultActivation tells whether the general library and the texts could be loaded.
+    ''' ResultActivation tells whether the general library accepted the activation code and the texts could be loaded.
     ''' </summary>
     Public Sub New(ByVal ActivationCode As String, ByRef ResultActivation As Boolean, ByVal ConfigCentralFolder As String)
         ResultActivation = False
         Try
-            gRALVORIAGeneralDll = New RALVORIA_General_Functions("YUWBCQ029JFNRT712SD", ResultActivation)
+            gRALVORIAGeneralDll = New RALVORIA_General_Functions(ActivationCode, ResultActivation)
         Catch ex As Exception
             Exit Sub
         End Try

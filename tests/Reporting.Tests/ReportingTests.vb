@@ -7,7 +7,7 @@ Public Class ReportingTests
         Dim folder = Path.Combine(Path.GetTempPath(), "reptest_" & Guid.NewGuid().ToString("N")) & "/"
         Directory.CreateDirectory(folder)
         Dim ok As Boolean
-        Dim reporting As New RALVORIA_Reporting_Functions("", ok, folder)
+        Dim reporting As New RALVORIA_Reporting_Functions("YUWBCQ029JFNRT712SD", ok, folder)
         Assert.True(ok)
         If script IsNot Nothing Then File.WriteAllText(folder & "report.scr", script)
         Dim data As New GeneralStructures.APRData_Structure With {.KlantBedNaam = "Acme"}
