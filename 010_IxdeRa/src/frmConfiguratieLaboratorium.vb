@@ -66,11 +66,7 @@ Public Class frmConfiguratieLaboratorium
     End Property
 
     Public Sub New(ByVal ActivationCode As String, ByRef ResultActivation As Boolean, ByVal ConfigCentralFolder As String, ByVal LogFile As String, ByVal LogPermission As String)
-        ResultActivation = False
-        If ActivationCode = "<LAB_COMMUNICATION_ACTIVATION_CODE>" Then
-            gbCommunicationLaboratoriumActivated = True
-            ResultActivation = True
-        End If
+        ResultActivation = gbCommunicationLaboratoriumActivated
         gsDirConfigCentral = ConfigCentralFolder
         gsLogPermission = LogPermission
 

@@ -35,7 +35,10 @@ Module Helpers
     ''' <summary>Opens the lab settings dialog as the program does with the stored FTP password, lets lTyp fill it in and presses OK.</summary>
     Function SlaLabOp(ByVal lsFTPPassword As String, ByVal lTyp As Action(Of Form)) As IxdeRa.frmConfiguratieLaboratorium
         Dim lbActief As Boolean
-        Dim frm As New IxdeRa.frmConfiguratieLaboratorium("<LAB_COMMUNICATION_ACTIVATION_CODE>", lbActief, NewFolder("config"), "", "0")
+        Dim lsConfig As String = NewFolder("config")
+        ' The settings dialog opens where the order form has switched lab communication on.
+        Call New IxdeRa.frmLabOpdracht("<LAB_COMMUNICATION_ACTIVATION_CODE>", lbActief, lsConfig, lsConfig).Dispose()
+        Dim frm As New IxdeRa.frmConfiguratieLaboratorium("<LABORATORIUM_LICENSE_CODE>", lbActief, lsConfig, "", "0")
         Assert.True(lbActief)
         With frm
             .NamenLabsGebruikt = "Ander lab|"
