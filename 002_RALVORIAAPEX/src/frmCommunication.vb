@@ -2253,6 +2253,7 @@ ExitError:
         AddVoortgang(gRALVORIAGeneralDll.SetText(1144, gsTranslationAPEX(1144), gsShowTranslationNumbers), False)
 
         lsGebruikIPV6 = "0"
+        startTime = Now
         Do
             lbCommAccepted = False
             lbCommVerworpen = False
@@ -2260,8 +2261,6 @@ ExitError:
 
             Try
                 If gsLogFile <> "" Then ToDump("Trace A")
-
-                startTime = Now
 
                 aantaldelen = aantaldelen + 1
 
@@ -2288,6 +2287,7 @@ ExitError:
                 client.GetStream.BeginRead(data, 0, client.ReceiveBufferSize, AddressOf ReceiveMessage, Nothing)
 
             Catch ex As Exception
+                If Not IsNothing(client) Then client.Close()
 
                 If Now.Subtract(startTime).TotalSeconds < 2 Then
                     If gsLogFile <> "" Then ToDump("Herhaal aanmelden")

@@ -78,4 +78,27 @@ Public Class CommunicationTests
             End Using
         End Using
     End Sub
+
+    <Fact>
+    Sub RefusedConnectionEndsWithAnError()
+        Dim loListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        loListener.Start()
+        Dim liPort = CType(loListener.LocalEndpoint, Net.IPEndPoint).Port
+        loListener.Stop()
+        Dim lsProject = NewFolder()
+        File.WriteAllText(lsProject & "P4711.apr", "0|School|")
+        Dim loApex = NewApex(NewFolder())
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f As Form In Application.OpenForms
+                                     If f.GetType.Name = "MessageBoxForm" AndAlso f.Visible Then f.DialogResult = DialogResult.OK : Exit For
+                                 Next
+                             End Sub
+        tmr.Start()
+
+        WhileCommunicating()
+        Dim loResult = loApex.SentInspectionExport("127.0.0.1", "inspecteur1", liPort, NewFolder(), lsProject, NewFolder(), "P4711")
+        tmr.Stop()
+        Assert.Equal(Communication_CodeEnum.CommunicationNotAccepted, loResult.Code)
+    End Sub
 End Class
