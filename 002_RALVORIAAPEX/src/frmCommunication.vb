@@ -1144,7 +1144,7 @@ ExitError:
 
                 lsData = lsData.Replace(vbCrLf, "")
 
-                Dim lsFileNameToCheck As String = ""
+                Dim lsFileNameToCheck As String = gsDirSend & lsData
                 Dim llSize As Long = 0
                 Try
                     Dim lifs As New FileStream(lsFileNameToCheck, FileMode.Open)

@@ -101,4 +101,26 @@ Public Class CommunicationTests
         tmr.Stop()
         Assert.Equal(Communication_CodeEnum.CommunicationNotAccepted, loResult.Code)
     End Sub
+
+    <Fact>
+    Sub FileRequestedByTheServerIsOfferedWithItsSize()
+        Dim lsSend = NewFolder()
+        File.WriteAllText(lsSend & "APEX_R_P4711.zip", "12345")
+        Dim loAssembly = GetType(RALVORIA_ApeX_Functions).Assembly
+        loAssembly.GetType("RALVORIA.APEX.Module1").GetField("gsDirSend").SetValue(Nothing, lsSend)
+        Dim loListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        loListener.Start()
+        Dim loClient As New Net.Sockets.TcpClient("127.0.0.1", CType(loListener.LocalEndpoint, Net.IPEndPoint).Port)
+        Using loServer = loListener.AcceptTcpClient()
+            Dim loForm As Object = Activator.CreateInstance(loAssembly.GetType("RALVORIA.APEX.frmCommunication"), True)
+            loForm.GetType.GetField("client", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(loForm, loClient)
+            loForm.GetType.GetMethod("UpdateHistory").Invoke(loForm, {"[RequestFile]APEX_R_P4711.zip"})
+            Dim laBuffer(255) As Byte
+            Dim liRead = loServer.GetStream.Read(laBuffer, 0, laBuffer.Length)
+            Assert.Equal("[PushFile]APEX_R_P4711.zip|5", Text.Encoding.ASCII.GetString(laBuffer, 0, liRead))
+            loForm.Dispose()
+        End Using
+        loClient.Close()
+        loListener.Stop()
+    End Sub
 End Class
