@@ -1734,6 +1734,7 @@ Partial Module Module1
         Catch ex As Exception
             Result_APR = 1
         End Try
+        If Result_APR = 1 Then myError.Code = RALVORIA_ApeX_Functions.CreateASBFileFromApexXml_ResultCode.FileCouldNotBeCreated
 
         If Result_APR = 0 Then
             ' myArray is filled from index 1; index 0 is never written.

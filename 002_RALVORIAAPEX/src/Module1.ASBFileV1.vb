@@ -10,7 +10,7 @@ Partial Module Module1
     ''' <summary>
     ''' Converts one exported XML file into a single pipe-delimited record file named after the
     ''' project code. liCountFile is advanced once per progress step and is visible to the caller.
-    ''' The result code is OK unless a check below returns early.
+    ''' The result code is OK unless a check below returns early or the file cannot be written.
     ''' </summary>
     Public Function CreateASBFileFromApexXmlSubV1(ByVal lsFileToConvert As String, ByVal lsASBExtension As String, ByVal lsPathToSave As String, ByVal myVoortGang As RALVORIA_ApeX_Functions.VoortGangStruct, ByRef liCountFile As Integer, ByRef frmTcpVoortgang As TcpVoortgang) As RALVORIA_ApeX_Functions.CreateASBFileFromApexXML_Result
 
@@ -1758,6 +1758,7 @@ Partial Module Module1
             ' names.
             hasError = 1
         End Try
+        If hasError = 1 Then loApexReturn.Code = CreateASBFileFromApexXml_ResultCode.FileCouldNotBeCreated
 
         If hasError = 0 Then
 

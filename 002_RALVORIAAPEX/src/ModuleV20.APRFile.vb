@@ -2419,9 +2419,9 @@ Partial Module ModuleV20
                                                                                 liError = 1
                                                                             End Try
                                                                             ' Nothing is written when the name was refused or
-                                                                            ' the open failed. Neither case changes the result
-                                                                            ' code, so the caller receives the code as it was
-                                                                            ' set earlier in this method.
+                                                                            ' the open failed, and the caller receives
+                                                                            ' FileCouldNotBeCreated.
+                                                                            If liError = 1 Then CreateASBFileFromApexXml_Result.Code = RALVORIA_ApeX_Functions.CreateASBFileFromApexXml_ResultCode.FileCouldNotBeCreated
                                                                             If liError = 0 Then
                                                                                 ' nrV04 counts the filled slots from 1. Slot 0 is
                                                                                 ' never written.

@@ -1960,8 +1960,8 @@ Partial Module ModuleV20
         Dim lnErrorNumber As Integer = 0
         ' The project code becomes the file name. A code containing a character that Windows
         ' forbids in file names means nothing is written at all. A failure to open the file has
-        ' the same effect. In both cases no message is shown and myReturn is returned as it
-        ' stands.
+        ' the same effect. In both cases no message is shown and myReturn is returned with
+        ' FileCouldNotBeCreated.
         If lsProjectCode.IndexOfAny(Path.GetInvalidFileNameChars()) >= 0 Then lnErrorNumber = 1
         If lnErrorNumber = 0 Then
             Try
@@ -1972,6 +1972,7 @@ Partial Module ModuleV20
                 lnErrorNumber = 1
             End Try
         End If
+        If lnErrorNumber = 1 Then myReturn.Code = RALVORIA_ApeX_Functions.CreateASBFileFromApexXml_ResultCode.FileCouldNotBeCreated
         If lnErrorNumber = 0 Then
             ' Record 0 is always the first line. The order of the PrintLine calls below is the
             ' record order in the file.

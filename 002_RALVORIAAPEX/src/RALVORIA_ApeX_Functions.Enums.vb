@@ -95,6 +95,7 @@ Partial Public Class RALVORIA_ApeX_Functions
         NoProjectCodeField
         DataRowCouldNotBeRead
         NoAddressTown
+        FileCouldNotBeCreated
     End Enum
 
     ''' <summary>

@@ -140,4 +140,21 @@ Public Class ConversionTests
         Assert.Equal(CreateASBFileFromApexXml_ResultCode.OK, loApex.CreateAPRFileFromApexXml(lsFolder & "P4711.XML", lsFolder, XsdFile, Nothing, 0).Code)
         Assert.Contains("Rapport 2015", File.ReadAllText(lsFolder & "P4711.apr"))
     End Sub
+
+    <Fact>
+    Sub AprOrAsbFileThatCannotBeWrittenIsReportedAsFailed()
+        Dim lsFolder = NewFolder()
+        File.Copy(XsdFile, lsFolder & "APEX_1.XSD")
+        Dim loApex = NewApex(lsFolder)
+        WriteProjectXml(loApex, lsFolder & "P4711.XML")
+        WriteProjectXml(loApex, lsFolder & "P4711_1.XML", lsFolder & "APEX_1.XSD")
+        ' A folder where the output file would go stops it from being opened.
+        Directory.CreateDirectory(lsFolder & "P4711.apr")
+        Directory.CreateDirectory(lsFolder & "P4711.ASB")
+        GetType(RALVORIA_ApeX_Functions).Assembly.GetType("RALVORIA.APEX.Module1").GetField("gsDirReceivedFilesBeforeProcessing").SetValue(Nothing, lsFolder)
+        Assert.Equal(CreateASBFileFromApexXml_ResultCode.FileCouldNotBeCreated, loApex.CreateAPRFileFromApexXml(lsFolder & "P4711_1.XML", "", lsFolder & "APEX_1.XSD", Nothing, 0).Code)
+        Assert.Equal(CreateASBFileFromApexXml_ResultCode.FileCouldNotBeCreated, loApex.CreateAPRFileFromApexXml(lsFolder & "P4711.XML", lsFolder, XsdFile, Nothing, 0).Code)
+        Assert.Equal(CreateASBFileFromApexXml_ResultCode.FileCouldNotBeCreated, loApex.CreateASBFileFromApexXml(lsFolder & "P4711_1.XML", "ASB", lsFolder, XsdFile, Nothing).Code)
+        Assert.Equal(CreateASBFileFromApexXml_ResultCode.FileCouldNotBeCreated, loApex.CreateASBFileFromApexXml(lsFolder & "P4711.XML", "ASB", lsFolder, XsdFile, Nothing).Code)
+    End Sub
 End Class
