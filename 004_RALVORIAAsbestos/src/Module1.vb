@@ -922,8 +922,10 @@ Module Module1
                                     startInfo.UseShellExecute = False
                                     Dim myProcess As Process = Process.Start(startInfo)
 
+                                    ' Its progress output is read to the end, so a full pipe cannot stop it.
                                     ' WaitForExit blocks the calling thread until Ghostscript has
                                     ' finished all pages. No timeout is set.
+                                    myProcess.StandardOutput.ReadToEnd()
                                     myProcess.WaitForExit()
 
                                 Catch ex As Exception

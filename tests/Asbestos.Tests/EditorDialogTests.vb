@@ -154,5 +154,15 @@ Public Class EditorDialogTests
         Assert.Equal(2, nr)
         Assert.StartsWith("54|plan_1|P1_plan_1.JPG|", tekeningen(1))
         Assert.True(File.Exists(dir & "P1_plan_2.JPG"))
+        ' A Ghostscript whose progress output is more than a pipe holds still finishes (written over
+        ' a copy of the stand-in, so it keeps its execute permission).
+        Dim luid As String = dir & "gs" & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(luid)
+        File.Copy(programma & "gswin32.exe", luid & "gswin32.exe")
+        File.WriteAllText(luid & "gswin32.exe", "#!/bin/sh" & vbLf & "seq 20000 | sed 's/^/Page /'" & vbLf & "exec gs -dNOSAFER ""$@""" & vbLf)
+        asbest.ProgramFolder = luid
+        Dim klaar = Threading.Tasks.Task.Run(Function() asbest.ProjectDrawingsConvertPDFToGraphics(nr, tekeningen, pdf, fout, 2, Nothing))
+        Assert.True(klaar.Wait(60000) AndAlso klaar.Result, fout)
+        Assert.Equal(4, nr)
     End Sub
 End Class
