@@ -741,9 +741,9 @@ Partial Public Class frmLabOpdrachtDetect
                 End Try
 
                 ' OINF layout, one value per line: project code, project name, project folder, lab
-                ' index, lab name, empty line, user, password, "1", creation date, filtered sample
-                ' codes, request id, empty status code, location, urgent flag. The order is
-                ' positional like the order file.
+                ' index, lab name, empty line, user, password as the ini holds it (encrypted where the
+                ' lab settings stored it so), "1", creation date, filtered sample codes, request id,
+                ' empty status code, location, urgent flag. The order is positional like the order file.
                 If OK Then
                     OpdrachtWriter.WriteLine(lsProjectCode)
                     OpdrachtWriter.WriteLine(lsProjectNaam)
@@ -752,7 +752,7 @@ Partial Public Class frmLabOpdrachtDetect
                     OpdrachtWriter.WriteLine(lblLaboratoriumValue.Text.ToString)
                     OpdrachtWriter.WriteLine("")
                     OpdrachtWriter.WriteLine(User)
-                    OpdrachtWriter.WriteLine(Passw)
+                    OpdrachtWriter.WriteLine(PasswDecrypt)
                     OpdrachtWriter.WriteLine("1")
                     OpdrachtWriter.WriteLine(Format(Now, "dd-MM-yyyy"))
                     OpdrachtWriter.WriteLine(HulpMonstercodesFiltered)

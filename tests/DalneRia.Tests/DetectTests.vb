@@ -6,6 +6,7 @@ Public Class DetectTests
     Private ReadOnly msData As String = NewFolder("detect")
     Private ReadOnly msNietVerzonden As String = NewFolder("nietverzonden")
     Private ReadOnly mService As DetectService.LocalDetectService
+    Private msWachtwoord As String = "geheim12"
 
     Public Sub New()
         Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
@@ -26,7 +27,7 @@ Public Class DetectTests
     Private Function OpenOpdracht(ByVal lsProject As String, ByVal lsTechTelefoon As String, ByVal ParamArray lsMonsters() As String) As DalneRia.frmLabOpdrachtDetect
         Dim lsConfig As String = NewFolder("config")
         File.WriteAllText(lsConfig & "LaboratoriumLogin.ini", "[Laboratorium1]" & vbCrLf & "Naam=Detect" & vbCrLf & "DetectLaboratorium=1" & vbCrLf &
-                          "AnalyseStandaard=NEN5896Materiaal" & vbCrLf & "FTPUser=user" & vbCrLf & "FTPPassword=geheim12" & vbCrLf)
+                          "AnalyseStandaard=NEN5896Materiaal" & vbCrLf & "FTPUser=user" & vbCrLf & "FTPPassword=" & msWachtwoord & vbCrLf)
         File.WriteAllText(lsConfig & "Contact.ini", "[LabopdrachtDetect]" & vbCrLf & "LastAdmContNaam=Jansen" & vbCrLf & "LastAdmContEmail=jan@example.nl" & vbCrLf &
                           "LastAdmContTelefoon=0101234567" & vbCrLf & "LastTechContNaam=Pietersen" & vbCrLf & "LastTechContEmail=piet@example.nl" & vbCrLf & "LastTechContTelefoon=" & lsTechTelefoon & vbCrLf)
         Dim frm As New DalneRia.frmLabOpdrachtDetect
@@ -74,6 +75,13 @@ Public Class DetectTests
         Assert.Null(mService.Aanvraag(New Guid(res(1).IDOpdracht)))
         ' A plain ini password that happens to read as base64 is kept for the resend.
         Assert.Equal("geheim12", File.ReadAllLines(msNietVerzonden & Path.ChangeExtension(res(1).Bestandsnaam, ".OINF"))(7))
+
+        ' A password stored encrypted, with the key the order above set up, is kept encrypted for the resend.
+        msWachtwoord = GetType(DalneRia.frmLabOpdrachtDetect).Assembly.GetType("DalneRia.AlgemeenDetect").GetMethod("VersleutelTekst").Invoke(Nothing, {"geheim12"})
+        frm = OpenOpdracht(NewFolder("project"), "0107654321", "14|1|1|M1|||Plaatmateriaal")
+        frm.Controls.OfType(Of ToolStrip)().First().Items("tstrpSaveAndClose").PerformClick()
+        res = frm.GetResult
+        Assert.Equal(msWachtwoord, File.ReadAllLines(msNietVerzonden & Path.ChangeExtension(res(1).Bestandsnaam, ".OINF"))(7))
     End Sub
 
     <Fact>
