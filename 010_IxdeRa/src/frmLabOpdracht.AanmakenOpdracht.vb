@@ -459,7 +459,8 @@ Partial Public Class frmLabOpdracht
             End Try
             If lblnresult Then
                 ' One value per line in this fixed order, which a reader of the queued order
-                ' depends on. The password line holds lsFTPPassword as set after decryption above.
+                ' depends on. The password line holds the password as stored in the lab settings,
+                ' not the decrypted one.
                 lsHulp.WriteLine(lsProjectCode)
                 lsHulp.WriteLine(lsProjectNaam)
                 lsHulp.WriteLine(lsDirProjectAktueel)
@@ -467,7 +468,7 @@ Partial Public Class frmLabOpdracht
                 lsHulp.WriteLine(cmbLaboratorium.Text)
                 lsHulp.WriteLine(lsFTPDir)
                 lsHulp.WriteLine(lsFTPAccount)
-                lsHulp.WriteLine(lsFTPPassword)
+                lsHulp.WriteLine(lsTempWachtwoord)
                 lsHulp.WriteLine("-1")
                 lsHulp.WriteLine(lblDatumOpdrachtValue.Text)
                 lsHulp.WriteLine(lsMonstersRuw)

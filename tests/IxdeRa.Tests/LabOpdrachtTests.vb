@@ -58,6 +58,8 @@ End Module
 
 Public Class LabOpdrachtTests
 
+    Private msNietVerzonden As String
+
     ' Opens the order form as the program does, with the samples M1 and M2.
     Private Function OpenOpdracht(ByVal lsConfig As String, ByVal lsComm As String, ByVal lsProject As String, ByVal lsWerk As String) As IxdeRa.frmLabOpdracht
         Dim lbActief As Boolean
@@ -73,7 +75,8 @@ Public Class LabOpdrachtTests
             .ContactpersoonNaam = "Jan Jansen"
             .BeschikbareMonsters = "14|1|1|M1|||Plaatmateriaal"
             .BeschikbareMonsters = "14|2|1|M2|||Kit"
-            .OpslaanNietVerzondenOpdrachten = NewFolder("nietverzonden")
+            msNietVerzonden = NewFolder("nietverzonden")
+            .OpslaanNietVerzondenOpdrachten = msNietVerzonden
             .StatusCorrectVerzonden = "Verzonden"
             .StatusWelAangemaaktNietVeronden = "Niet verzonden"
             .Show()
@@ -190,6 +193,23 @@ Public Class LabOpdrachtTests
 
         Assert.Equal("Verzonden", res.Status)
         Assert.True(File.Exists(lsRoot & "Lab" & Path.DirectorySeparatorChar & "opdracht" & Path.DirectorySeparatorChar & res.Bestandsnaam))
+    End Sub
+
+    <Fact>
+    Sub QueuesAnOrderThatCannotBeSentWithThePasswordAsStored()
+        ' The server has no order folder, so the order is not sent but queued with its info file.
+        Dim server As New FtpServer.LocalFtpServer(NewFolder("ftp"), "lab", "geheim")
+        Dim lsWachtwoord As String = SlaLabOp("", Sub(f) f.Controls.Find("txtFTPPassword", True)(0).Text = "geheim").FTPPassword
+        Dim lsConfig As String = NewConfig("CommunicatieMethode=2" & vbCrLf & "FTPPath=ftp://127.0.0.1:" & server.Port & "/" & vbCrLf & "FTPUser=lab" & vbCrLf & "FTPPassword=" & lsWachtwoord)
+        Dim tmr = Antwoord(DialogResult.OK)
+
+        Dim res = VerstuurOpdracht(lsConfig, NewFolder("comm"), NewFolder("project"))
+        tmr.Stop()
+        server.Stop()
+
+        Assert.Equal("Niet verzonden", res.Status)
+        Assert.True(File.Exists(msNietVerzonden & res.Bestandsnaam))
+        Assert.Equal(lsWachtwoord, File.ReadAllLines(msNietVerzonden & Path.ChangeExtension(res.Bestandsnaam, ".OINF"))(7))
     End Sub
 
     <Fact>
