@@ -619,8 +619,7 @@ Public Class AnalyseResultaten
                 lsAnalyseMonsters(liNrAnalyseMonsters).Index = lnKoppelAnalysemonsters
 
                 ' i is advanced inside the For loop. When the block ends, the For loop continues
-                ' from the terminating line, so every block must end before the last line of the
-                ' file.
+                ' from the terminating line. The result lines may run to the end of the file.
                 i = i + 1
                 lsColonne1 = lsFiles(i)
                 i = i + 1
@@ -652,7 +651,7 @@ Public Class AnalyseResultaten
                 ' the project status.
                 GetFieldAnl(219, 20, lsAnalyseMonsters(liNrAnalyseMonsters).Status, lsRegel)
 
-                Do
+                Do While i < lsFiles.Length - 1
                     i = i + 1
                     lsRegel = lsFiles(i)
 

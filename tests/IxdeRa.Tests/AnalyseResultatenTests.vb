@@ -27,6 +27,20 @@ Public Class AnalyseResultatenTests
     End Sub
 
     <Fact>
+    Sub ReadsAnAnlFileWhoseLastSampleRunsToTheEndOfTheFile()
+        Dim lsProject As String = NewFolder("project")
+        File.WriteAllText(lsProject & "P1.anl", "Projekt    : Testproject" & vbCrLf & "Datum" & vbCrLf & "M1" & vbCrLf & "Chrysotiel")
+        Dim liP, liM, liR As Integer, lsP() As DefAnalyseprojecten = Nothing, lsM() As DefAnalysemonsters = Nothing, lsR() As DefAnalyseResultaten = Nothing
+
+        Assert.Equal("OK", New IxdeRa.AnalyseResultaten().LeesAnalyseresultatenAll("Test", lsProject, "P1", lsProject, lsProject, liP, lsP, liM, lsM, liR, lsR))
+
+        Assert.Equal(1, liM)
+        Assert.Equal("M1", lsM(1).AnlMons)
+        Assert.Equal(1, liR)
+        Assert.Equal("Chrysotiel", lsR(1).AnalyseNaam)
+    End Sub
+
+    <Fact>
     Sub FetchesResultFilesAndAttachmentsFromLabServer()
         Dim lsRoot As String = NewFolder("ftp")
         Directory.CreateDirectory(lsRoot & "resultaten")
