@@ -872,7 +872,7 @@ Restart:
             ''''''' Bestanden ophalen
             '''''''''''''''''''''''''''''''''''''''''''''
 
-            Dim bestanden As WinSCP.RemoteDirectoryInfo
+            Dim bestanden As WinSCP.RemoteDirectoryInfo = Nothing
 
             ' A listing error is not reported. bestanden stays Nothing, and the pass ends as "no
             ' results found" with "OK".
