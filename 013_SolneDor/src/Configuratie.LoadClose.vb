@@ -46,9 +46,9 @@ Partial Public Class Configuratie
             gbNietReageren = True
             Me.Close()
         End If
-        ' End stops the whole process at once when the window was opened at start-up. It sits
-        ' outside the Yes branch, so it runs after either answer.
-        If gbConfigFromStart Then End
+        ' End stops the whole process at once when the window was opened at start-up and the
+        ' answer was Yes. After No the window stays open.
+        If gbConfigFromStart AndAlso IERR = 0 Then End
     End Sub
 
 

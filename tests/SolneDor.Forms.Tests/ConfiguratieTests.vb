@@ -34,6 +34,11 @@ Public Class ConfiguratieTests
         Answer(DialogResult.No)
         Klik(frm, "btnCancel_Click")
         Assert.True(frm.Visible)
+        ' opened at start-up: No keeps the window and the program
+        gbConfigFromStart = True
+        Klik(frm, "btnCancel_Click")
+        gbConfigFromStart = False
+        Assert.True(frm.Visible)
         Answer(DialogResult.Yes)
         Klik(frm, "btnCancel_Click")
         Answer(DialogResult.None)
