@@ -372,12 +372,12 @@ COMMFOUT:
             Dim lMessage As String
 
             ' With one selected row, the loop uses the info already read above. With several rows,
-            ' each pass reads the info again for SelectedRows(i), and a failed read leaves the sub
-            ' at once.
+            ' each pass reads the info again for SelectedRows(i), and a failed read stops the batch
+            ' as an error result does.
             For i As Integer = 0 To lAantalrijen - 1
                 If (lActiveGrid.SelectedRows.Count > 1) Then
                     liIndex = lActiveGrid.SelectedRows(i).Index
-                    If Not CheckAndGetProjectInfoSelectedRow(lProjdir, lAPRfilename, lProjNAAM, liIndex, lActiveGrid, "DEARCHIVEREN", lProjectDirectory) Then Exit Sub
+                    If Not CheckAndGetProjectInfoSelectedRow(lProjdir, lAPRfilename, lProjNAAM, liIndex, lActiveGrid, "DEARCHIVEREN", lProjectDirectory) Then GoTo NIETDERACTIVEREN
                 End If
 
                 ' The progress screen is created lazily, only once a project needs its folder

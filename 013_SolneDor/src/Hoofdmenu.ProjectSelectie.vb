@@ -368,7 +368,7 @@ failed:
                     If grdvInventarisatiesArchief.SelectedRows.Count > 1 Then
                         liIndex = grdvInventarisatiesArchief.SelectedRows(liTeller).Index
                         If Not CheckAndGetProjectInfoSelectedRow(lsProjectdir, lsProjectFileName, lsProjectName, liIndex, grdvInventarisatiesArchief, "DELETEARCHIVE",
-                                                             lsArchiefDir) Then Exit Sub
+                                                             lsArchiefDir) Then GoTo Afronden
                     End If
                     loRALVORIAResult = gsRALVORIAAsbestos.ArchiveDeleteProject(lsProjectdir, gsDirDatabase, lsProjectName, gsRALVORIAAlgemeen.SaveLocationFile, False, lsArchiefDir)
                     ' Input errors, cancel and hold stop the whole batch. Any other result that is
@@ -437,7 +437,7 @@ failed:
                     If grdvInventarisaties.SelectedRows.Count > 1 Then
                         liIndex = grdvInventarisaties.SelectedRows(liTeller).Index
                         If Not CheckAndGetProjectInfoSelectedRow(lsProjectdir, lsProjectFileName, lsProjectName, liIndex, grdvInventarisaties, "DELETE",
-                                                         lsArchiefDirRetour) Then Exit Sub
+                                                         lsArchiefDirRetour) Then GoTo Afronden
                     End If
 
                     If Not IsNothing(lofVoortgang) Then lofVoortgang.ProgressFormChange(TEKST(4440) & ": " & lsProjectName, TEKST(4441))
@@ -518,8 +518,8 @@ failed:
                 End If
             End If
 
-' Reached by falling through and by the GoTo on a stopping result. It re-enables the form in both
-' cases. The Try also absorbs the call on a Nothing progress form, which is the case in the delete
+' Reached by falling through and by the GoTo on a stopping result or a failed read of a selected
+' row. It re-enables the form in each case. The Try also absorbs the call on a Nothing progress form, which is the case in the delete
 ' path and in record-only mode.
 Afronden:
             Me.Enabled = True
