@@ -7,9 +7,9 @@ Module modExportSnelstart
 
 
     ''' <summary>
-    ''' Order matters: the settings and invoice fields are checked first, then the earlier lines of
-    ''' this invoice are removed from the export file, then the rows are checked, and only then are
-    ''' the new lines appended.
+    ''' Order matters: the settings and invoice fields are checked first, then the rows, then the
+    ''' earlier lines of this invoice are removed from the export file, and only then are the new
+    ''' lines appended.
     ''' </summary>
     Public Sub ExportSnelstart(ByVal frmrapp As Rapportage)
         Dim Ini As iniFile
@@ -89,19 +89,6 @@ Module modExportSnelstart
             Exit Sub
         End If
 
-        'Verwijder het factuurnummer uit de exportfile. ook haalt deze methode het boekingsnummer op.
-        fldBoekingscode = RemoveCurrentFactuurnummer(ExportPath & ExportFilename, ExportDelimiterchar, fldFactuurnummer)
-        ' -999 means the export file could not be read or replaced, and a message has already been
-        ' shown. Any other negative value means no earlier lines exist for this invoice, so a new
-        ' booking number is drawn. A value of zero or more reuses the booking number of the
-        ' replaced lines.
-        If fldBoekingscode = -999 Then Exit Sub
-        If fldBoekingscode < 0 Then
-            'Bepaal nieuw Boekingscode
-            fldBoekingscode = CInt(newBoekingscode(ExportPath & ExportFilename, ExportDelimiterchar))
-        End If
-
-
         ' Valideer de gegevens
         rowcounter = 1
         ' gs32Records is indexed from 1 and runs parallel to the list items. Record 1 belongs to
@@ -125,6 +112,18 @@ Module modExportSnelstart
             End If
             rowcounter = rowcounter + 1
         Next
+
+        'Verwijder het factuurnummer uit de exportfile. ook haalt deze methode het boekingsnummer op.
+        fldBoekingscode = RemoveCurrentFactuurnummer(ExportPath & ExportFilename, ExportDelimiterchar, fldFactuurnummer)
+        ' -999 means the export file could not be read or replaced, and a message has already been
+        ' shown. Any other negative value means no earlier lines exist for this invoice, so a new
+        ' booking number is drawn. A value of zero or more reuses the booking number of the
+        ' replaced lines.
+        If fldBoekingscode = -999 Then Exit Sub
+        If fldBoekingscode < 0 Then
+            'Bepaal nieuw Boekingscode
+            fldBoekingscode = CInt(newBoekingscode(ExportPath & ExportFilename, ExportDelimiterchar))
+        End If
 
         'Exporteer de gegevens
         gVoortgang = New Voortgang

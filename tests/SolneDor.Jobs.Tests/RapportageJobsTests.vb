@@ -430,9 +430,13 @@ Public Class RapportageJobsTests
     Public Sub SnelstartExportWritesTheLinesEnteredInTheDialogAndReplacesThemOnTheNextExport()
         Dim lbKnop As Boolean
         Dim liGeopend As Integer
+        Dim lsEerder As String = "VK;1;01-12-2026;8000;450,00;0,00;;;;Inventarisatie;D100;F001;", lsNaEerste As String = Nothing
         Dim laBoxes = MetProject(Sub(frm)
                                      ' The shipped export folder is relative to the folder the program starts in, as the other shipped folders are.
                                      File.WriteAllText(gsDirConfigCentraal & "SnelstartExport.ini", File.ReadAllText(gsDirConfigCentraal & "SnelstartExport.ini").Replace("./013_SolneDor/config/", DirConfig))
+                                     ' F001 was exported before.
+                                     Directory.CreateDirectory(DirConfig & "SnelstartExport")
+                                     File.WriteAllText(DirConfig & "SnelstartExport/Snelstart.csv", "fldDagboek;fldBoekingcode;Datum;Grootboeknummer;Debet;Credit;importBoekingID;Volgnummer;Boekstuk;Omschrijving;Relatiecode;Factuurnummer;Kostenplaatsnummer" & vbCrLf & lsEerder & vbCrLf)
                                      frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find("N3T3", True)(0)
                                      Application.DoEvents()
                                      lbKnop = frm.toolstripExportSnelstart.Visible
@@ -441,6 +445,7 @@ Public Class RapportageJobsTests
                                      For Each lsFactuur In {"F001", "F001", "F002", "F001"}
                                          frm.txtFactuurNummer.Text = lsFactuur
                                          frm.toolstripExportSnelstart.PerformClick()
+                                         If lsNaEerste Is Nothing Then lsNaEerste = File.ReadAllText(DirConfig & "SnelstartExport/Snelstart.csv")
                                      Next
                                  End Sub,
                                  Sub(loDialoog)
@@ -467,6 +472,8 @@ Public Class RapportageJobsTests
                                  End Sub)
         Assert.True(lbKnop)
         Assert.Equal({TEKST(3612)}, laBoxes.ToArray)
+        ' The first export stopped at the line without its ledger number and kept F001's earlier lines.
+        Assert.Contains(lsEerder, lsNaEerste)
         Dim lsRegels = File.ReadAllLines(DirConfig & "SnelstartExport/Snelstart.csv")
         Assert.Equal(5, lsRegels.Length)
         Assert.StartsWith("fldDagboek;fldBoekingcode;Datum;", lsRegels(0))
