@@ -243,7 +243,7 @@ Partial Public Class Rapportage
                 gsLAVSDatumAcceptatie = Format(Now, "yyyyMMddHHmmss").ToString
             End If
             Call LAVS.FillLAVSStatus()
-            If ProjectValideerEnSlaOp("TUSSENTIJDS") = False Then Exit Sub
+            Call ProjectValideerEnSlaOp("TUSSENTIJDS")
         End If
         frmInspectie.Enabled = True
         System.Windows.Forms.Application.DoEvents()
