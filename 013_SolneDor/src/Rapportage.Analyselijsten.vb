@@ -61,7 +61,7 @@ Partial Public Class Rapportage
                     a = a + 1
                     Header(a) = s
 
-                    'Laboratorium
+                    'ID
                     s = AlgemeenGebruiktAsbestSoftware.GetField(gs17Records(iRecord), 4)
 
                     a = a + 1
@@ -79,7 +79,7 @@ Partial Public Class Rapportage
                     a = a + 1
                     Header(a) = s
 
-                    'Rapportnummer
+                    'Laboratorium
                     s = AlgemeenGebruiktAsbestSoftware.GetField(gs17Records(iRecord), 10)
 
                     a = a + 1
