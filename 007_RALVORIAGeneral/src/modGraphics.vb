@@ -8,10 +8,8 @@ Public Module modGraphics
         Dim stream As New IO.FileStream(PhotoFile, IO.FileMode.Open, IO.FileAccess.Read)
 
         Photo = Image.FromStream(stream)
-        stream.Close()
-        stream = New IO.FileStream(OverlayFile, IO.FileMode.Open, IO.FileAccess.Read)
-        Overlay = Image.FromStream(stream)
-        stream.Close()
+        Dim streamOverlay As New IO.FileStream(OverlayFile, IO.FileMode.Open, IO.FileAccess.Read)
+        Overlay = Image.FromStream(streamOverlay)
 
         ' Output takes the overlay's size, so the photo is stretched to fit it, and drawing
         ' the overlay second keeps it on top.
@@ -19,6 +17,9 @@ Public Module modGraphics
         Dim g = Graphics.FromImage(bm)
         g.DrawImage(Photo, 0, 0, Overlay.Width, Overlay.Height)
         g.DrawImage(Overlay, 0, 0, Overlay.Width, Overlay.Height)
+        ' An image read from a stream needs that stream open until it has been drawn.
+        stream.Close()
+        streamOverlay.Close()
         ' Saved through a stream: GDI+ gets no file name, so a name with backslashes also works here.
         Using fs As New IO.FileStream(sNewFile, IO.FileMode.Create)
             bm.Save(fs, Imaging.ImageFormat.Jpeg)
