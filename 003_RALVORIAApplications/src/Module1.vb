@@ -296,7 +296,11 @@ Module Module1
         Dim objTekstStream As MemoryStream
 
         'Ontsleutel de stream
-        objTekstStream = OntsleutelStream(objEncryptedStream)
+        Try
+            objTekstStream = OntsleutelStream(objEncryptedStream)
+        Catch ex As CryptographicException
+            Return "ERROR"
+        End Try
 
         'Converteer de byte array naar een String
         Dim strTekst As String = ConvertBytesToString(objTekstStream.GetBuffer())

@@ -42,6 +42,11 @@ Public Class MilestonesTests
         milestones.MileStonesFillListExported("START", "1", list, count, exported)
         Assert.EndsWith("|FilesProcessed|3|", exported(1))
         Assert.Equal(4, list.Columns.Count)
+
+        ' A password kept unencrypted in the ini is used as it is.
+        File.WriteAllText(root & "/MileStones.ini", "[Communication]" & vbCrLf & "Type=1" & vbCrLf & "sFTPHostName=127.0.0.1" & vbCrLf & "sFTPUser=u" & vbCrLf &
+                          "sFTPPassword=geheim12" & vbCrLf & "[SubMenu1]" & vbCrLf & "Name=Start" & vbCrLf & "Status=Started" & vbCrLf & "StatusCode=M1" & vbCrLf)
+        Assert.True(milestones.ValidateIniFile())
     End Sub
 
     <Fact>
