@@ -317,11 +317,11 @@ Partial Public Class BRABEVIO_Export
         Try
 
 
-            ' Complex reports can make two uploads of the same file with the same request:
-            ' addresses first, then complex parts. Only the last response is kept, so the
+            ' Complex reports and floor plans can make two uploads of the same file with the same
+            ' request: addresses first, then complex parts. Only the last response is kept, so the
             ' reference ID comes from the last call made. If both wrappers are Nothing, no call is
             ' made.
-            If lbComplex AndAlso (lsDocumenttype = "INVENTARISATIERAPPORT" Or lsDocumenttype = "NEN2991RAPPORT") AndAlso ComplexAddressPart.ForceExportAddress = "0" Then
+            If lbComplex AndAlso (lsDocumenttype = "INVENTARISATIERAPPORT" Or lsDocumenttype = "PLATTEGROND" Or lsDocumenttype = "NEN2991RAPPORT") AndAlso ComplexAddressPart.ForceExportAddress = "0" Then
                 If Not IsNothing(larBijlageAdressen) Then
                     'dus eerste de complex informatie.
                     lToevoegenBijlageRequest.ComplexAddressOrPartInfo = larBijlageAdressen

@@ -54,6 +54,10 @@ Public Class LavsExportTests
 
             export.ReferenceIDBericht = CInt(b.ReferenceIDBericht)
             Assert.Equal("SUCCESVOLVERWERKT", export.StatusOpvraging().StatusBericht)
+
+            ' A complex floor plan carries the complex's addresses, as the complex report does.
+            export.ToevoegenBijlage("", "plattegrond.pdf", "Plattegrond", "", "PLATTEGROND", "application/pdf", bestand, msg, True, Deel(), 1, New BRABEVIO_Export.StructureComplexPart() {Nothing, Deel()})
+            Assert.Equal("1234AB", CType(CType(server.Ontvangen.Last.Value, ToevoegenBijlageRequest).ComplexAddressOrPartInfo(0), BijlageAdressen).adres(0).postcode)
         Finally
             server.Stop()
         End Try
