@@ -443,10 +443,16 @@ Module modCompletionWizard
                         End Select
                     End If
                     ' The copies go to the user's temp folder under their new names. The original
-                    ' documents are left as they are.
+                    ' documents are left as they are. A missing document, or a phase that gives no
+                    ' name, stops the step with a message before anything is uploaded.
                     llBestandssource = llTempFolder & llBestandssource
                     NewFiles.Add(llBestandssource)
-                    Call FileCopy(SourceStep.GeneratedDoc, llBestandssource)
+                    Try
+                        Call FileCopy(SourceStep.GeneratedDoc, llBestandssource)
+                    Catch ex As Exception
+                        MessageBox.Show("taak " & wstep.DisplayText & " is niet correct uitgevoerd" & vbNewLine & ex.Message, "completion wizard", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        Return False
+                    End Try
                     Exit For
                 End If
             Next
@@ -956,14 +962,23 @@ Module modCompletionWizard
         ' Only "Dalbedor" is handled. Both documents are copied into "Asbestrapport\" under the
         ' project root and named after the address, for example "Utrecht, Dorpsstraat 12a.PDF" and
         ' "Meterkastkaart_Utrecht, Dorpsstraat 12a.PDF". Any other value leaves both names empty,
-        ' and the attachment list is just ";".
+        ' and the attachment list is just ";". A missing document or "Asbestrapport" folder stops the
+        ' step with a message.
         Select Case wstep.Parameters(7)
             Case "Dalbedor"
                 NewFilename = ProjectRootFolder & "Asbestrapport\" & gsPlaatsnaam & ", " & gsLocationStreet & " " & Trim(gsLocationNumber & Trim(gsLocationNumberLetter) & " " & Trim(gsLocationNumberAddition)) & ".PDF"
-                Call FileCopy(DocumentnaamRapportProject, NewFilename)
+                Try
+                    Call FileCopy(DocumentnaamRapportProject, NewFilename)
 
-                NewFilenameGuideschets = ProjectRootFolder & "Asbestrapport\" & "Meterkastkaart_" & gsPlaatsnaam & ", " & gsLocationStreet & " " & Trim(gsLocationNumber & Trim(gsLocationNumberLetter) & " " & Trim(gsLocationNumberAddition)) & ".PDF"
-                Call FileCopy(DocumentnaamMeterkastProject, NewFilenameGuideschets)
+                    NewFilenameGuideschets = ProjectRootFolder & "Asbestrapport\" & "Meterkastkaart_" & gsPlaatsnaam & ", " & gsLocationStreet & " " & Trim(gsLocationNumber & Trim(gsLocationNumberLetter) & " " & Trim(gsLocationNumberAddition)) & ".PDF"
+                    Call FileCopy(DocumentnaamMeterkastProject, NewFilenameGuideschets)
+                Catch ex As Exception
+                    llvoortgang.Close()
+                    llvoortgang.Dispose()
+                    llvoortgang = Nothing
+                    MessageBox.Show("taak " & wstep.DisplayText & " is niet correct uitgevoerd" & vbNewLine & ex.Message, "completion wizard", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Return False
+                End Try
         End Select
 
         EmailFileName = NewFilename & ";" & NewFilenameGuideschets

@@ -103,6 +103,48 @@ Public Class JobsTests
         ' Closing the wizard puts the state back into the 81 records.
         Assert.StartsWith("81|2|1|1|", gs81Records(2))
         Assert.True(ReadStepsConfig()(1).Completed)
+
+        ' The rename-and-mail step, with the report of step 1 and a meterkastkaart that is not there, stays open with a message.
+        Directory.CreateDirectory(lsProject & "Asbestrapport")
+        Dim loRename As New CompletionWizardSteps With {.Order = 3, .DisplayText = "Hernoemen", .Parameters = New List(Of String) From {"mail.txt", "Rapport", "klant@example.nl", "", "Inventarisatie BV", "1", "4", "Dalbedor"}}
+        Dim lsRename As New List(Of String)
+        Using tmr = CloseMessageBoxes(lsRename)
+            Assert.False(RenameAndSendEmail(Nothing, loRename, New List(Of CompletionWizardSteps) From {lSteps(0), New CompletionWizardSteps With {.Order = 4, .GeneratedDoc = lsProject & "kaart.pdf"}}))
+        End Using
+        Assert.Contains("completion wizard", lsRename)
+    End Sub
+
+    ''' <summary>
+    ''' The export step sends copies of the steps' documents, named after the OGE number, to the server, and is done only when
+    ''' each one is there; else it stays open with a message and can be run again.
+    ''' </summary>
+    <Fact>
+    Public Sub WizardExportStepIsDoneOnlyWhenEachDocumentIsUploaded()
+        Dim lsDocs = NewFolder("export")
+        Dim lsFtp = NewFolder("ftp")
+        gsDirConfigCentraal = NewFolder("centraal")
+        gsOGEnummer = "12345"
+        File.WriteAllText(lsDocs & "kaart.pdf", "meterkastkaart")
+        Dim loServer As New FtpServer.LocalFtpServer(lsFtp, "wizard", "geheim")
+        Dim lsUrl = "ftp://127.0.0.1:" & loServer.Port & "/"
+        Dim grid As New DataGridView
+        grid.Columns.Add("stap", "stap")
+        grid.Columns.Add(New DataGridViewCheckBoxColumn With {.Name = "ok"})
+        grid.Rows.Add(3, False)
+        ' In FTP mode the remote path names the file that each upload writes.
+        Dim loExport As New CompletionWizardSteps With {.Order = 3, .DisplayText = "Uploaden", .Parameters = New List(Of String) From {"wizard", "geheim", lsUrl, "", "", lsUrl & "upload", "1;2"}}
+        Dim lSteps As New List(Of CompletionWizardSteps) From {
+            New CompletionWizardSteps With {.Order = 1, .Fase = "Meterkastkaart opgeven", .GeneratedDoc = lsDocs & "kaart.pdf"},
+            New CompletionWizardSteps With {.Order = 2, .Fase = "APEX is gegenereerd", .GeneratedDoc = lsDocs & "P-001.xml"}, loExport}
+        Dim lsShown As New List(Of String)
+
+        ' The APEX document is not there yet.
+        Using tmr = CloseMessageBoxes(lsShown)
+            Assert.False(ExportFiles(grid, loExport, lSteps))
+        End Using
+        Assert.Equal({"completion wizard"}, lsShown)
+        Assert.False(loExport.Completed)
+        Assert.False(File.Exists(lsFtp & "upload"))
     End Sub
 
     <Fact>
