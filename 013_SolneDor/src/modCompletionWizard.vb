@@ -499,11 +499,12 @@ Module modCompletionWizard
         Servername = tempstr2
 
         Dim PdfUploadResult As New IxdeRa.Communicatie
-        ' Each upload overwrites UploadResult, so the check below sees only the last file's
-        ' result. With no files it stays empty and the step fails.
+        ' The uploads stop at the first that fails, so the check below sees that result, and an OK
+        ' only when every file was sent. With no files it stays empty and the step fails.
         For Each Bestand As String In NewFiles
             UploadResult = PdfUploadResult.FTPUploadFile(Bestand, DestinationFolder, Servername, UserName, Password,
                                                  Port, PortNumer, gsDirConfigCentraal)
+            If Not UploadResult.StartsWith("OK") Then Exit For
         Next
 
         llvoortgang.Close()

@@ -145,6 +145,41 @@ Public Class JobsTests
         Assert.Equal({"completion wizard"}, lsShown)
         Assert.False(loExport.Completed)
         Assert.False(File.Exists(lsFtp & "upload"))
+
+        ' Both documents there, and the server's first connection breaks off: the first upload fails, the second gets through.
+        File.WriteAllText(lsDocs & "P-001.xml", "<apex/>")
+        Dim loVoor As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        loVoor.Start()
+        loExport.Parameters(5) = "ftp://127.0.0.1:" & CType(loVoor.LocalEndpoint, Net.IPEndPoint).Port & "/upload"
+        Dim Doorgeven = Sub(van As Stream, naar As Stream)
+                            Dim t As New Threading.Thread(Sub()
+                                                              Try : van.CopyTo(naar) : Catch : End Try
+                                                              naar.Close()
+                                                          End Sub) With {.IsBackground = True}
+                            t.Start()
+                        End Sub
+        Dim tVoor As New Threading.Thread(Sub()
+                                              Try
+                                                  loVoor.AcceptTcpClient().Close()
+                                                  Do
+                                                      Dim c = loVoor.AcceptTcpClient().GetStream, s = New Net.Sockets.TcpClient("127.0.0.1", loServer.Port).GetStream
+                                                      Doorgeven(c, s) : Doorgeven(s, c)
+                                                  Loop
+                                              Catch
+                                              End Try
+                                          End Sub) With {.IsBackground = True}
+        tVoor.Start()
+        Using tmr = CloseMessageBoxes(lsShown)
+            Assert.False(ExportFiles(grid, loExport, lSteps))
+        End Using
+        Assert.Equal({"completion wizard", "completion wizard"}, lsShown)
+        Assert.False(loExport.Completed)
+        ' Run again, both uploads get through and the step is done.
+        Assert.True(ExportFiles(grid, loExport, lSteps))
+        Assert.True(CBool(grid.Rows(0).Cells("ok").Value))
+        Assert.Equal("<apex/>", File.ReadAllText(lsFtp & "upload"))
+        loVoor.Stop()
+        loServer.Stop()
     End Sub
 
     <Fact>
