@@ -1303,13 +1303,14 @@ Module modCompletionWizard
             myIPrintProcess.StartInfo.WindowStyle = ProcessWindowStyle.Normal
             myIPrintProcess.StartInfo.FileName = src
             myIPrintProcess.StartInfo.CreateNoWindow = True
-            myIPrintProcess.Start()
-            ' A fixed 15-second wait on the calling thread gives the application time to take the
-            ' print job before its window is closed and the process is killed. The UI does not
-            ' respond during the wait.
-            System.Threading.Thread.Sleep(15000)
-            myIPrintProcess.CloseMainWindow()
-            myIPrintProcess.Kill()
+            ' A wait of at most 15 seconds on the calling thread gives the application time to take
+            ' the print job before its window is closed and the process is killed. A viewer that has
+            ' exited by then, or an application already running that took the job (Start gives
+            ' False), is left alone. The UI does not respond during the wait.
+            If myIPrintProcess.Start() AndAlso Not myIPrintProcess.WaitForExit(15000) Then
+                myIPrintProcess.CloseMainWindow()
+                myIPrintProcess.Kill()
+            End If
 
 
         Catch ex As Exception
