@@ -2,13 +2,15 @@ Imports System.Windows.Forms
 Imports BRABEVIO
 
 Public Class LAVSExportConfiguratieTests
+    ' The value the form's own activation check accepts.
+    Const Activatie As String = "QOIDFNVJWE90824I45678SDBSIHJ"
+
     <Fact>
     Public Sub SavesSettingsToBothIniFiles()
         Dim dir As String = Path.Combine(Path.GetTempPath, "lavscfg" & Guid.NewGuid.ToString("N")) & Path.DirectorySeparatorChar
         Directory.CreateDirectory(dir)
         Dim form As New LAVSExportConfiguratie
-        ' The value the form's own activation check accepts.
-        form.Activation = "QOIDFNVJWE90824I45678SDBSIHJ"
+        form.Activation = Activatie
         form.SoftwareNaam = "Test"
         form.ConfigCentraal = dir
         form.Config = dir
@@ -33,5 +35,14 @@ Public Class LAVSExportConfiguratieTests
         Dim gebruiker As String = File.ReadAllText(dir & "LAVS.ini")
         Assert.Contains("Naam=Tester", gebruiker)
         Assert.Contains("Contactpersoon=J. Jansen", gebruiker)
+
+        ' Opened again, the form shows the stored find type, not the one the subject text would give.
+        form = New LAVSExportConfiguratie With {.Activation = Activatie, .SoftwareNaam = "Test", .ConfigCentraal = dir, .Config = dir}
+        form.Show()
+        Try
+            Assert.Equal(5, CType(form.Controls.Find("cmbFindTypeSubject", True)(0), ComboBox).SelectedIndex)
+        Finally
+            form.Dispose()
+        End Try
     End Sub
 End Class
