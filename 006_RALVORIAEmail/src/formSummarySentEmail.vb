@@ -372,6 +372,7 @@ Friend Class formSummarySentEmail
                     Dim bOpen As Boolean = False
                     OleDbCon.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;User ID=Admin;Data Source=" & gsDirDatabaseSentEmail & "SentEmail.mdb"
                     Dim gestartOpen As DateTime = DateTime.Now
+                    liSkipRecord = 0
                     While bOpen = False
                         If DateTime.Now.Subtract(gestartOpen).Seconds > 2 Then
                             'Database niet beschikbaar

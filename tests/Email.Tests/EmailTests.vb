@@ -171,4 +171,37 @@ Public Class EmailTests
             Assert.Equal(1, smtp.Messages.Count)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ResendingSeveralMailsKeepsTheAttachmentsAfterOneFailedLookup()
+        Dim lsDirs = Folders()
+        Dim lsDb = lsDirs(1) & "SentEmail.mdb"
+        Dim lsData = lsDirs(1).Replace("/", "\")
+        File.WriteAllText(lsDirs(1) & "een.txt", "1")
+        File.WriteAllText(lsDirs(1) & "twee.txt", "2")
+        SqliteConnection.CreateFile(lsDb)
+        Query(lsDb, File.ReadAllText(lsDirs(0) & "EMailSent_sjabloon.mdb") &
+              "INSERT INTO EmailSent (ID, StatusFlag, ToEmail, ToName, Subject, Message) VALUES (1, '0', 'a@example.nl', 'A', 'Eerste', 'x'), (2, '0', 'b@example.nl', 'B', 'Tweede', 'y');" &
+              "INSERT INTO Attachments (IDEmailSent, FileName) VALUES (1, '" & lsData & "een.txt'), (2, '" & lsData & "twee.txt')")
+        Dim lbOK As Boolean
+        Dim mail As New RALVORIA_Email_Functions(Code, lbOK, lsDirs(0), lsDirs(0), lsDirs(1))
+        Using smtp As New SmtpServer
+            ' The attachment lookup fails for the first mail resent: its table is back once that mail arrives.
+            Query(lsDb, "ALTER TABLE Attachments RENAME TO Weg")
+            smtp.OnMessage = Sub()
+                                 smtp.OnMessage = Nothing
+                                 Query(lsDb, "ALTER TABLE Weg RENAME TO Attachments")
+                             End Sub
+            Using tmr = WhenOpen("formSummarySentEmail", Sub(f)
+                                                             CType(Member(f, "grdKlanten"), DataGridView).SelectAll()
+                                                             CType(Member(f, "tstrpResendMail"), ToolStripButton).PerformClick()
+                                                             f.Close()
+                                                         End Sub)
+                mail.EmailSummaryOfSentEmail("127.0.0.1", smtp.Port, "van@example.nl", "Van", "", "0", "0", "", "", -1)
+            End Using
+            Assert.Equal(2, smtp.Messages.Count)
+            Dim lsSecond = smtp.Messages(1).Data
+            Assert.Contains(If(lsSecond.Contains("Subject: Tweede"), "twee.txt", "een.txt"), lsSecond)
+        End Using
+    End Sub
 End Class

@@ -17,6 +17,8 @@ Public Class SmtpServer
     Private ReadOnly oListener As New TcpListener(IPAddress.Loopback, 0)
     Private ReadOnly oThread As Threading.Thread
     Public ReadOnly Messages As New List(Of Received)
+    ' Called on the server's thread after a message is kept and before the sender hears it was taken.
+    Public OnMessage As Action
 
     Public Sub New()
         oListener.Start()
@@ -61,6 +63,7 @@ Public Class SmtpServer
                                 Messages.Add(message)
                             End SyncLock
                             message = New Received
+                            If OnMessage IsNot Nothing Then OnMessage()
                             writer.WriteLine("250 OK queued")
                         ElseIf lsCommand = "QUIT" Then
                             writer.WriteLine("221 Bye")
