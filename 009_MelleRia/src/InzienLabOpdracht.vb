@@ -995,12 +995,12 @@ Public Class InzienLabOpdracht
         If Not System.IO.Directory.Exists(lsPDFDir) Then
             lsPDFDir = lsOpdrachtBestandNaam.Substring(0, lsOpdrachtBestandNaam.LastIndexOf("\")) & "\"
         End If
-        ' A failed save is ignored and "OK" is still returned. "NOTOK" comes only from the input
-        ' checks above.
+        ' A failed save returns "NOTOK", as the input checks above do.
         Try
             TXText_Formulier.Save(lsPDFDir & lsPDFOutputFilenaam & ".pdf", 0, 12, False)
         Catch ex As Exception
-
+            createFile = "NOTOK"
+            Return createFile
         End Try
         createFile = "OK"
 

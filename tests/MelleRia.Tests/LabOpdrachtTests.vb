@@ -29,6 +29,13 @@ Public Class LabOpdrachtTests
         Assert.Contains("(Monster M1)", lsPdf)
         Assert.Contains("(Materiaal    Vloerzeil)", lsPdf)
         Assert.Contains("(Barcode    BC-22)", lsPdf)
+
+        ' A report that cannot be written (a folder stands at its file name) is not reported as made.
+        File.WriteAllText(lsDir & "blocked.xml", Xml)
+        Directory.CreateDirectory(lsDir & "Analyseopdrachten\blocked.pdf")
+        Using f As New InzienLabOpdracht With {.BestandsnaamOpdrachtbestand = lsDir & "blocked.xml", .XSDOpdrachtbestandToUse = lsDir & "order.xsd"}
+            Assert.Equal("NOTOK", f.PrintLabopdracht("LabOpdracht", lsDir))
+        End Using
     End Sub
 
     <Fact>
