@@ -515,7 +515,7 @@ Partial Public Class Rapportage
                                                                     Exit Do
                                                                 Else
                                                                     If sWaarde.IndexOf("#") > -1 Then
-                                                                        sBronmonsterIDs = sWaarde.Substring(sWaarde.IndexOf("#") + 1) & "|"
+                                                                        sBronmonsterIDs = sBronmonsterIDs & sWaarde.Substring(sWaarde.IndexOf("#") + 1) & "|"
                                                                     End If
                                                                 End If
                                                             Loop
@@ -535,7 +535,7 @@ Partial Public Class Rapportage
                                                         If sBronmonsterIDs <> "" Then
                                                             ' The leading pipe lets the first ID match the
                                                             ' "|id|" lookup. The trailing pipe was added when
-                                                            ' the ID was taken.
+                                                            ' each ID was taken.
                                                             sBronmonsterIDs = "|" & sBronmonsterIDs.Replace(";", "|")
                                                             If sBronmonsterIDs.ToLower.IndexOf("|" & gsAnalyseMonsters(i).AnlMons.ToLower & "|") > -1 Then
                                                                 ' Objects linked through a "#" code are added as

@@ -362,17 +362,22 @@ Public Class RapportageJobsTests
         Assert.Equal("K1,1,M1", lsStand)
     End Sub
 
-    ''' <summary>A source's "Monsters en analyses" page lists its samples with their lab results; selecting one shows its photos' button.</summary>
+    ''' <summary>
+    ''' A source's "Monsters en analyses" page lists its samples with their lab results; selecting one shows its photos' button. The
+    ''' results overview names each source of a sample, also one linked through the first of its visual samples' codes.
+    ''' </summary>
     <Fact>
     Public Sub SourcesSamplesPageListsItsSamplesWithTheirResults()
         Dim lsStand As New List(Of String)
         MetProject(Sub(frm)
-                       ' Fieldwork: source Plaat (index 7) with sample M1 and its photo (key in field 19), source Dak without samples.
-                       File.WriteAllLines(gsDirProjectAktueel & "veld.asb", {"0|Kantoor|2|Kerkweg|1234AB|Utrecht|Piet|01-12-2026|Klant BV||||||||3|", "1|Kelder|", "2|Plaat|" & New String("|"c, 35) & "7|", "2|Dak|" & New String("|"c, 35) & "8|", "14|7|1|M1|" & New String("|"c, 14) & "F1|", "18|F1|m1.jpg|"})
+                       ' Fieldwork: source Plaat (index 7) with sample M1 and its photo (key in field 19), source Dak without samples, source Vloer
+                       ' with visual samples V1 and V2 that refer to M1 and M2 (field 10).
+                       File.WriteAllLines(gsDirProjectAktueel & "veld.asb", {"0|Kantoor|2|Kerkweg|1234AB|Utrecht|Piet|01-12-2026|Klant BV||||||||3|", "1|Kelder|", "2|Plaat|" & New String("|"c, 35) & "7|", "2|Dak|" & New String("|"c, 35) & "8|", "2|Vloer|" & New String("|"c, 35) & "9|", "14|7|1|M1|" & New String("|"c, 14) & "F1|", "18|F1|m1.jpg|", "14|9|5|V1||||||M1|", "14|9|5|V2||||||M2|"})
                        frm.txtASBbestand.Text = gsDirProjectAktueel & "veld.asb"
                        frm.btnSelecteerASBBestand.PerformClick()
                        SchrijfUitslag(gsDirProjectAktueel & "R_VOORBEELD_1.xml")
                        frm.ANLCMDAddNew(gsDirProjectAktueel & "R_VOORBEELD_1.xml", "R_VOORBEELD_1.xml")
+                       lsStand.Add(frm.lstvAnalyseresultatenOverzicht.Items(0).SubItems(3).Text)
                        For Each lsBron In {"N5R1B2", "N5R1B1"}
                            frm.treeProject.SelectedNode = frm.treeProject.Nodes.Find(lsBron, True)(0)
                            Application.DoEvents()
@@ -383,7 +388,7 @@ Public Class RapportageJobsTests
                        Application.DoEvents()
                        lsStand.Add(frm.btnMonsterToonAanvullendeInformatie.Enabled & "," & frm.lblMonsterToonAanvullendeInformatieMonster.Text)
                    End Sub)
-        Assert.Equal({"", "M1,C-1/11,,Chrysotiel,2-5%", "True,M1"}, lsStand.ToArray)
+        Assert.Equal({"Plaat (Kelder) en Vloer (VM, Kelder)", "", "M1,C-1/11,,Chrysotiel,2-5%", "True,M1"}, lsStand.ToArray)
     End Sub
 
     ''' <summary>The shipped wizard steps are the example client's set, each with the parameters its step handler reads.</summary>
