@@ -185,4 +185,19 @@ Public Class CloudTests
         Next
         gbComplex = False
     End Sub
+
+    ''' <summary>A sample from the database keeps its packing barcode (field 15) beside its packing material (field 16).</summary>
+    <Fact>
+    Public Sub SampleLoadsWithItsPackingBarcodeAndMaterial()
+        Start()
+        Dim loActief = GetType(RALVORIA.General.iniFile).Assembly.GetType("RALVORIA.General.Module1").GetField("gbActivated")
+        Dim lbActief As Boolean = loActief.GetValue(Nothing)
+        loActief.SetValue(Nothing, True)
+        giNr14Records = 0
+        mod_AsbestProjectenDB.FillSamplesVariables({New RALVORIA.APEX.RALVORIA_ApeX_Functions.APRDataStructure_Sample With {.Type = "1", .SampleCode = "M1", .DescriptionMaterial = "", .Remarks = "",
+            .DegreeOfAdherence = "", .DateSample = "", .Time = "", .BarcodePacking = "123456", .PackingMaterial = "Zak", .Code2 = "", .Code19 = "", .Code20 = "", .Code21 = "", .DateTimeStampEnd = "",
+            .FlowStart = "", .FlowEnd = ""}})
+        loActief.SetValue(Nothing, lbActief)
+        Assert.Equal({"123456", "Zak"}, gs14Records(1).Split("|"c).Skip(14).Take(2))
+    End Sub
 End Class
