@@ -361,7 +361,7 @@ Partial Module mod_AsbestProjectenDB
             Dim r As String = gs3Records(i)
             loLocaties.Add(New APRDataStructure_Location With {.LocationAddress = GetField(r, 3), .LocationNumber = GetField(r, 4), .LocationNumberLetter = GetField(r, 5), .LocationNumberAddition = GetField(r, 6),
                 .LocationZIPCode = GetField(r, 7), .LocationTown = GetField(r, 8), .DescriptionComplexPart = GetField(r, 9), .LocationExplanation = GetField(r, 10), .LocationCodeShort = GetField(r, 11),
-                .IDSubComplex2 = Val(GetField(r, 12)), .LocationID = GetField(r, 13)})
+                .IDSubComplex2 = Val(GetField(r, 12)), .LocationID = GetField(r, 13), .IsComplexPart = GetField(r, 2) = "2"})
         Next
         If loLocaties.Count = 1 Then loLocaties.Add(New APRDataStructure_Location With {.LocationAddress = gsLocationStreet, .LocationNumber = gsLocationNumber, .LocationNumberLetter = gsLocationNumberLetter,
             .LocationNumberAddition = gsLocationNumberAddition, .LocationZIPCode = gsPostcodeLokatie, .LocationTown = gsPlaatsnaam})

@@ -572,6 +572,7 @@ MyErrH:
                 ' and the location id.
                 If APRDataLocationItem.IDSubComplex2 > 0 Then
                     liTellerKeepingTrack += 1
+                    gs3Records(liTellerKeepingTrack) = "3|" & If(APRDataLocationItem.IsComplexPart, "2", "1") & "|"
                     SetField(gs3Records(liTellerKeepingTrack), 3, APRDataLocationItem.LocationAddress)
                     SetField(gs3Records(liTellerKeepingTrack), 4, APRDataLocationItem.LocationNumber)
                     SetField(gs3Records(liTellerKeepingTrack), 5, APRDataLocationItem.LocationNumberLetter)

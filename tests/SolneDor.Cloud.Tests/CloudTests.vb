@@ -105,6 +105,40 @@ Public Class CloudTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' The complex example, one of its addresses made a complex part, is stored with the project
+    ''' form's Save to database button and, with its folder gone, opened with -DB: its 3 records
+    ''' (record type, address type, street and the rest) load back as they were.
+    ''' </summary>
+    <Fact>
+    Public Sub ComplexProjectLoadsBackItsAddresses()
+        Start()
+        gbFlagEigenFormulierenIngelezen = True
+        Vergeet("VOORBEELDCOMPLEX")
+        HerstelProject("VOORBEELDCOMPLEX")
+        Dim lsApr = DirConfig & "Projecten/VOORBEELDCOMPLEX/VOORBEELDCOMPLEX.apr"
+        File.WriteAllText(lsApr, File.ReadAllText(lsApr).Replace("3|1|Kerkstraat|3|", "3|2|Kerkstraat|3|"))
+        LoadDbItems(gsDirDatabase & "AsbestRapportageProjecten.mdb", "", frmHoofdmenu.grdvInventarisaties, "0", "")
+        gsSelectmode = True
+        Dim la3Records() As String = Nothing
+        MetOpenProject(Sub(frm)
+                           la3Records = gs3Records.Skip(1).Take(giNr3Records).ToArray
+                           frm.tstrpMnSaveDB.PerformClick()
+                       End Sub, DialogResult.OK, lsProject:="VOORBEELDCOMPLEX")
+        gsSelectmode = False
+        gbrapportagesFromCloud = True
+        Uitvoeren("INSERT INTO Projecten (ProjectCode, Archief) VALUES (@p0, '0')", "VOORBEELDCOMPLEX")
+        LoadDbItems("", "", frmHoofdmenu.grdvInventarisaties, "0", "")
+        Directory.Delete(gsDirProjectAktueel, True)
+        Dim la3Geladen() As String = Nothing
+        MetOpenProject(Sub(frm) la3Geladen = gs3Records.Skip(1).Take(giNr3Records).ToArray, DialogResult.OK, lsProject:="VOORBEELDCOMPLEX")
+        gbrapportagesFromCloud = False
+        LoadDbItems(gsDirDatabase & "AsbestRapportageProjecten.mdb", "", frmHoofdmenu.grdvInventarisaties, "0", "")
+        Assert.Empty(Meldingen)
+        Assert.Equal({"3|1|Kerkstraat|1|||1234AB|Voorbeeldstad|||1|1|ADR1|", "3|2|Kerkstraat|3|||1234AB|Voorbeeldstad|||2|1|ADR2|"}, la3Records)
+        Assert.Equal(la3Records, la3Geladen)
+    End Sub
+
     ''' <summary>A listed project with no stored version opens (empty) from the list with -DB.</summary>
     <Fact>
     Public Sub ProjectWithNoStoredVersionOpens()
